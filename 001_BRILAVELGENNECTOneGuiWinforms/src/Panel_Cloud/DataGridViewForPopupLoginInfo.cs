@@ -1,0 +1,362 @@
+using System;
+using System.Collections.Generic;
+using System.ComponentModel;
+using System.Drawing;
+using System.Reflection;
+using System.Windows.Forms;
+using BRILAVEL.GENNECT.One.Common.Setting.GennectOneCommonUserSetting.CloudSetting;
+
+namespace BRILAVEL.GENNECT.One.Gui.Winforms.Panel_Cloud
+{
+	/// <summary>
+	/// Popup list of saved accounts; each row can be picked by the select link or a double click,
+	/// or removed by the delete link, which also removes it from the list passed in.
+	/// </summary>
+	public class DataGridViewForPopupLoginInfo : UserControl
+	{
+		#region フィールド
+		private System.ComponentModel.IContainer components;
+		private DataGridView dgv;
+		#endregion /フィールド
+
+		#region プロパティ
+		private BindingSource bindingSource { get; set; } = new BindingSource();
+		/// <summary>
+		/// 表示するユーザ情報リストを格納する。
+		/// </summary>
+		private List<UserInfo> UserInfoList { get; set; }
+		#endregion /プロパティ
+
+		#region イベント定義
+		public event EventHandler? DgvItemSelectedEvent;
+		public event EventHandler? DgvItemDeletedEvent;
+		#endregion /イベント定義
+
+		#region コンストラクタ
+		/// <summary>
+		/// このコントロールの標準コンストラクタ。
+		/// </summary>
+		/// <param name="userInfoList">表示するユーザ情報リストを指定する。</param>
+		public DataGridViewForPopupLoginInfo(List<UserInfo> userInfoList)
+		{
+			InitializeComponent();
+			// The list is kept by reference, not copied, so a delete here changes the caller's
+			// list, and UpdateUserInfoList returns that same object.
+			UserInfoList = userInfoList;
+			// Columns must exist before the data source is set, because AutoGenerateColumns is
+			// turned off inside MakeDataGridView.
+			MakeDataGridView();
+			bindingSource.DataSource = UserInfoList;
+
+			EnableDoubleBuffering(dgv);
+
+			this.Load += DataGridViewPanel_Load; // 読み込み時に高さを合わせるためのイベント
+			dgv.CellContentClick += DataGridView1_CellContentClick; // リンク列がクリックされたときの処理
+			dgv.CellDoubleClick += Dgv_CellDoubleClick;
+		}
+
+		private void Dgv_CellDoubleClick(object? sender, DataGridViewCellEventArgs e)
+		{
+			var dgv = (DataGridView)sender!;
+			// A double click on either link column raises nothing, so a click on the select link
+			// does not fire the selected event a second time through CellContentClick.
+			if (dgv.Columns[e.ColumnIndex].Name != "LinkSelect" && dgv.Columns[e.ColumnIndex].Name != "LinkDelete")
+			{
+				DgvItemSelectedEvent?.Invoke(sender, e);
+			}
+			// ResizeDGV calls ResetBindings itself, so this call and the one in ResizeDGV both
+			// run.
+			bindingSource.ResetBindings(false);
+			ResizeDGV();
+		}
+
+		/// <summary>
+		/// このコントロールの読み込みが完了した際、DataGridViewの高さを更新する。
+		/// </summary>
+		private void DataGridViewPanel_Load(object? sender, EventArgs e)
+		{
+			ResizeDGV();
+		}
+
+		/// <summary>
+		/// DataGridViewの高さを更新する。
+		/// </summary>
+		public void ResizeDGV()
+		{
+			// Rows are rebound first so that RowCount below matches the list after a removal.
+			bindingSource.ResetBindings(false);
+
+			// Height is the sum of the row heights, plus the header when it is shown; with three
+			// rows of 25 that gives 75 + 1 = 76. MaximumSize caps it at 126, so with more rows the
+			// vertical scroll bar appears.
+			int dgvHeight = 0;
+			for (int i = 0; i < dgv.RowCount; i++)
+			{
+				dgvHeight += dgv.Rows[i].Height;
+			}
+			if (dgv.ColumnHeadersVisible)
+			{
+				dgvHeight += dgv.ColumnHeadersHeight;
+			}
+			// The extra pixel keeps the bottom border of the last row visible.
+			dgv.Height = dgvHeight + 1;
+			this.Size = new Size(dgv.Width, dgv.Height);
+		}
+
+		private void DataGridView1_CellContentClick(object? sender, DataGridViewCellEventArgs e)
+		{
+			var dgv = (DataGridView)sender!;
+			// The row selection colour is set again on every click.
+			dgv.DefaultCellStyle.SelectionBackColor = SystemColors.GradientInactiveCaption;
+
+			// LinkSelect列がクリックされたときの処理
+			if (dgv.Columns[e.ColumnIndex].Name == "LinkSelect")
+			{
+				DgvItemSelectedEvent?.Invoke(sender, e);
+			}
+			if (dgv.Columns[e.ColumnIndex].Name == "LinkDelete")
+			{
+				// The loop only finds the row equal to e.RowIndex; if the index is -1 or past the
+				// end, nothing is removed and no event is raised.
+				for (int i = 0; i < this.dgv.RowCount; i++)
+				{
+					// LinkDelete列がクリックされたときの処理
+					if (i == e.RowIndex)
+					{
+						// The row index is used as the list index, which holds only while rows are
+						// neither sorted nor filtered.
+						UserInfoList.RemoveAt(i);
+						// The event is raised after the removal, so handlers already see the
+						// shorter list.
+						DgvItemDeletedEvent?.Invoke(sender, e);
+						break;
+					}
+				}
+			}
+			bindingSource.ResetBindings(false);
+			ResizeDGV();
+		}
+
+		/// <summary>
+		/// 現在のユーザ情報リストを返す。
+		/// </summary>
+		/// <returns></returns>
+		public List<UserInfo> UpdateUserInfoList()
+		{
+			return UserInfoList;
+		}
+		#endregion /イベント処理
+
+		/// <summary>
+		/// Parameterless constructor for the designer; it creates no grid, so any member that
+		/// touches dgv fails on an instance built with it.
+		/// </summary>
+		public DataGridViewForPopupLoginInfo()
+		{
+		}
+		#region メソッド
+		/// <summary>
+		/// DataGridView内の行から、DataGridViewCellCollection[2]の値を返します。
+		/// </summary>
+		/// <param name="rowIndex">DataGridViewCellCollection[2]から値を取得したい行Index</param>
+		/// <returns>DataGridViewCellCollection[2]から取得した値</returns>
+		public string GetSelectedAccountId(int rowIndex)
+		{
+			// An index of -1 (header or no row) returns an empty string; any other index must be a
+			// valid row.
+			if (rowIndex > -1)
+			{
+				// Column 2 is AccountId, by the order of Columns.Add in MakeDataGridView;
+				// reordering the columns changes what this returns. A null cell value throws here.
+				return dgv.Rows[rowIndex].Cells[2].Value.ToString()!;
+			}
+
+			return String.Empty;
+		}
+
+		/// <summary>
+		/// DataGridView内の行から、DataGridViewCellCollection[3]の値を返します。
+		/// </summary>
+		/// <param name="rowIndex">DataGridViewCellCollection[3]から値を取得したい行Index</param>
+		/// <returns>DataGridViewCellCollection[3]から取得した値</returns>
+		public string GetSelectedUserId(int rowIndex)
+		{
+			if (rowIndex > -1)
+			{
+				// Column 3 is UserId, by the same column order.
+				return dgv.Rows[rowIndex].Cells[3].Value.ToString()!;
+			}
+			return String.Empty;
+		}
+
+		#region 内部データ設定
+
+		/// <summary>
+		/// ユーザ情報リストを表示する DataGridViewを作成する。
+		/// </summary>
+		private void MakeDataGridView()
+		{
+			dgv.AutoGenerateColumns = false;
+			dgv.AllowUserToAddRows = false;
+			dgv.AllowUserToDeleteRows = false;
+			dgv.AllowUserToOrderColumns = false;
+			dgv.AllowUserToResizeRows = false;
+			// Width is fixed at 360, and the height is capped at 126, about five rows of 25.
+			dgv.MaximumSize = new Size(360, 126);
+			dgv.MinimumSize = new Size(360, 0);
+			dgv.ScrollBars = ScrollBars.Vertical;
+			dgv.RowTemplate.Height = 25;
+			dgv.AutoSizeRowsMode = DataGridViewAutoSizeRowsMode.None;
+			dgv.DataSource = bindingSource;
+			dgv.RowHeadersVisible = false;
+			dgv.ColumnHeadersVisible = false;
+			dgv.SelectionMode = DataGridViewSelectionMode.FullRowSelect;
+			dgv.MultiSelect = false;
+			dgv.ReadOnly = true;
+			dgv.CellBorderStyle = DataGridViewCellBorderStyle.SingleHorizontal;
+			// The name column's Fill mode takes the width left over by the columns sized to their
+			// cells.
+			dgv.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.AllCells;
+
+			DataGridViewImageColumn userIcon = new DataGridViewImageColumn();
+			userIcon.Name = "UserIcon";
+			userIcon.DataPropertyName = "UserIcon";
+			userIcon.HeaderText = "UserIcon";
+			userIcon.ImageLayout = DataGridViewImageCellLayout.Zoom;
+			// A null NullValue makes an empty icon cell draw blank instead of the default
+			// missing-image mark.
+			userIcon.DefaultCellStyle.NullValue = null;
+			userIcon.Width = 30;
+			userIcon.MinimumWidth = 25;
+
+			DataGridViewTextBoxColumn userName = new DataGridViewTextBoxColumn();
+			userName.Name = "UserName";
+			userName.DataPropertyName = "UserName";
+			userName.AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill;
+			userName.HeaderText = "UserName";
+			userName.MinimumWidth = 70;
+
+			DataGridViewTextBoxColumn accountId = new DataGridViewTextBoxColumn();
+			accountId.Name = "AccountId";
+			accountId.DataPropertyName = "AccountId";
+			accountId.AutoSizeMode = DataGridViewAutoSizeColumnMode.AllCells;
+			accountId.MinimumWidth = 50;
+			accountId.HeaderText = "AccountId";
+
+			DataGridViewTextBoxColumn userId = new DataGridViewTextBoxColumn();
+			userId.Name = "UserId";
+			userId.DataPropertyName = "UserId";
+			userId.AutoSizeMode = DataGridViewAutoSizeColumnMode.AllCells;
+			userId.MinimumWidth = 70;
+			userId.HeaderText = "UserId";
+
+			DataGridViewLinkColumn linkSelect = new DataGridViewLinkColumn();
+			linkSelect.Name = "LinkSelect";
+			// The link text comes from the column's Text, not from the bound data.
+			linkSelect.UseColumnTextForLinkValue = true;
+			linkSelect.LinkColor = Color.DodgerBlue;
+			linkSelect.Text = Properties.Resources.Txt_Cloud_PopupDGV_Select;
+			linkSelect.Width = 50;
+			linkSelect.MinimumWidth = 40;
+			linkSelect.LinkBehavior = LinkBehavior.HoverUnderline;
+			linkSelect.TrackVisitedState = false;
+
+			DataGridViewLinkColumn linkDelete = new DataGridViewLinkColumn();
+			linkDelete.Name = "LinkDelete";
+			linkDelete.UseColumnTextForLinkValue = true;
+			linkDelete.LinkColor = Color.Black;
+			linkDelete.LinkBehavior = LinkBehavior.HoverUnderline;
+			linkDelete.TrackVisitedState = false;
+			linkDelete.ActiveLinkColor = Color.DodgerBlue;
+			linkDelete.Text = Properties.Resources.Txt_Cloud_PopupDGV_Delete;
+			linkDelete.DefaultCellStyle.Font = new Font("Segoe UI", 12);
+			linkDelete.Width = 40;
+			linkDelete.MinimumWidth = 20;
+
+			dgv.Columns.Add(userIcon);
+			dgv.Columns.Add(userName);
+			dgv.Columns.Add(accountId);
+			dgv.Columns.Add(userId);
+			dgv.Columns.Add(linkSelect);
+			dgv.Columns.Add(linkDelete);
+			dgv.Columns["LinkSelect"].DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter;
+			dgv.Columns["LinkDelete"].DefaultCellStyle.Alignment = DataGridViewContentAlignment.TopCenter;
+		}
+
+		/// <summary>
+		/// DataGridViewにて、グラフィック描画時のちらつきを解消するための処理。
+		/// </summary>
+		/// <param name="control">改善を施すコントロールを指定する。</param>
+		public static void EnableDoubleBuffering(Control control)
+		{
+			// DoubleBuffered is protected on Control, so reflection is the only way to set it from
+			// outside the control.
+			control.GetType().InvokeMember(
+				"DoubleBuffered",
+				BindingFlags.NonPublic | BindingFlags.Instance | BindingFlags.SetProperty,
+				null, control, new object[] { true });
+		}
+		#endregion /内部データ設定
+		#endregion /メソッド
+
+		/// <summary>
+		/// 使用済みのリソースをすべてクリーンアップします。
+		/// </summary>
+		/// <param name="disposing">マネージド リソースを破棄する場合は true を指定し、その他の場合は false を指定します。</param>
+		protected override void Dispose(bool disposing)
+		{
+			if (disposing && (components != null))
+			{
+				components.Dispose();
+			}
+			base.Dispose(disposing);
+		}
+
+		#region Component Designer generated code
+
+		/// <summary>
+		/// デザイナー サポートに必要なメソッドです。このメソッドの内容を
+		/// コード エディターで変更しないでください。
+		/// </summary>
+		private void InitializeComponent()
+		{
+			System.Windows.Forms.DataGridViewCellStyle dataGridViewCellStyle1 = new System.Windows.Forms.DataGridViewCellStyle();
+			this.dgv = new System.Windows.Forms.DataGridView();
+			((System.ComponentModel.ISupportInitialize)(this.dgv)).BeginInit();
+			this.SuspendLayout();
+			// 
+			// dgv
+			// 
+			this.dgv.BackgroundColor = System.Drawing.Color.White;
+			this.dgv.BorderStyle = System.Windows.Forms.BorderStyle.None;
+			this.dgv.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize;
+			dataGridViewCellStyle1.Alignment = System.Windows.Forms.DataGridViewContentAlignment.MiddleLeft;
+			dataGridViewCellStyle1.BackColor = System.Drawing.SystemColors.Window;
+			dataGridViewCellStyle1.Font = new System.Drawing.Font("Segoe UI", 9F, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, ((byte)(0)));
+			dataGridViewCellStyle1.ForeColor = System.Drawing.SystemColors.ControlText;
+			dataGridViewCellStyle1.SelectionBackColor = System.Drawing.SystemColors.GradientInactiveCaption;
+			dataGridViewCellStyle1.SelectionForeColor = System.Drawing.SystemColors.ControlText;
+			dataGridViewCellStyle1.WrapMode = System.Windows.Forms.DataGridViewTriState.False;
+			this.dgv.DefaultCellStyle = dataGridViewCellStyle1;
+			this.dgv.Location = new System.Drawing.Point(0, 0);
+			this.dgv.Margin = new System.Windows.Forms.Padding(0);
+			this.dgv.MinimumSize = new System.Drawing.Size(300, 0);
+			this.dgv.Name = "dgv";
+			this.dgv.RowHeadersWidth = 62;
+			this.dgv.RowTemplate.Height = 21;
+			this.dgv.Size = new System.Drawing.Size(500, 135);
+			this.dgv.TabIndex = 1;
+			// 
+			// DataGridViewForPopupLoginInfo
+			// 
+			this.AutoScaleDimensions = new System.Drawing.SizeF(6F, 12F);
+			this.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font;
+			this.Controls.Add(this.dgv);
+			this.Name = "DataGridViewForPopupLoginInfo";
+			this.Size = new System.Drawing.Size(503, 150);
+			((System.ComponentModel.ISupportInitialize)(this.dgv)).EndInit();
+			this.ResumeLayout(false);
+		}
+		#endregion
+	}
+}

@@ -1,0 +1,36 @@
+Option Strict On
+Option Explicit On
+Imports System.IO
+Imports System.Runtime.Serialization.Json
+Imports System.Text
+
+Public Class ClassJsonSerializer
+    Public Shared Function Serialize(Of T)(obj As T, Optional encoding As Encoding = Nothing) As String
+        Dim json As String = String.Empty
+
+        Dim ser As New DataContractJsonSerializer(GetType(T))
+        ' WriteObject emits UTF-8 bytes, so decoding with another encoding would corrupt
+        ' non-ASCII text.
+        encoding = If(encoding, System.Text.Encoding.UTF8)
+
+        Using ms As New MemoryStream()
+            ser.WriteObject(ms, obj)
+            json = encoding.GetString(ms.ToArray())
+        End Using
+
+        Return json
+
+    End Function
+
+    Public Shared Function Deserialize(Of T)(ByVal str As String, Optional encoding As Encoding = Nothing) As T
+        Dim ser As New DataContractJsonSerializer(GetType(T))
+        ' The encoding must match the one used by Serialize so the bytes round-trip unchanged.
+        encoding = If(encoding, System.Text.Encoding.UTF8)
+
+        Using ms As New MemoryStream(encoding.GetBytes(str))
+            Return DirectCast(ser.ReadObject(ms), T)
+        End Using
+
+    End Function
+
+End Class

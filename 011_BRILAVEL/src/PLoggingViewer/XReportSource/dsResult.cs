@@ -1,0 +1,10 @@
+namespace PLoggingViewer.XReportSource
+{
+    /// <summary>
+    /// データセット（印刷用）
+    /// </summary>
+    public class dsResult
+    {
+
+    }
+}

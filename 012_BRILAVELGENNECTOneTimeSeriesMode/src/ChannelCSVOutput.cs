@@ -1,0 +1,2426 @@
+using BRILAVEL.GENNECT.One.Common.Model;
+using BRILAVEL.GENNECT.One.Common.Setting;
+using BRILAVEL.GENNECT.One.Common.Utilities;
+using BRILAVEL.GENNECT.One.Common.Utilities.Serializer;
+using BRILAVEL.GENNECT.One.TimeSeries.Common.Constant;
+using BRILAVEL.GENNECT.One.TimeSeries.Common.Utilities;
+using Newtonsoft.Json;
+using OxyPlot;
+using System;
+using System.Collections.Generic;
+using System.ComponentModel;
+using System.Globalization;
+using System.IO;
+using System.Linq;
+using System.Text;
+
+
+namespace BRILAVEL.GENNECT.One.TimeSeries.Model
+{
+    public class ChannelCSVOutput
+	{
+		private readonly long MAX_LINE = 1000000;
+		private readonly int MAX_CH = 15000;
+		private int fileChSaparateMax = 1;
+		private int fileChSeparateNo = 0;
+		private int decimalPointNumberCsv = 5;
+		private bool[] intervalMode = new bool[] { true, true };
+		private long rangeStart = -1;
+		private long rangeStop = -1;
+		private string comment = string.Empty; 
+		private string title = string.Empty;
+		private string type = "timeseries";
+		private const string DATE_FORMAT = "yyyy-MM-dd HH:mm:ss";
+		private const double TICK_COUNT = 10000000.0;
+		private Dictionary<string, List<BRILAVEL.GENNECT.One.TimeSeries.Model.EventBase>> analysisEvents = new Dictionary<string, List<BRILAVEL.GENNECT.One.TimeSeries.Model.EventBase>>();
+        private bool isLogging = false;
+        private GennectOneCommonUserSetting gennectOneCommonUserSetting;
+		private string spr = ",";
+		private TimeSeriesFormatter csvFormatter = TimeSeriesFormatter.Default;
+        private long rangeStart_100ps_999999900ps;
+        private long rangeStop_100ps_999999900ps;
+        private double intervalMinDouble;
+        private long intervalMin;
+        private BRILAVEL.GENNECT.One.TimeSeries.Common.Constant.AxisMode axisMode;
+        private BRILAVEL.GENNECT.One.TimeSeries.Common.Constant.AxisRelativeMode axisRelativeMode;
+        private BRILAVEL.GENNECT.One.TimeSeries.Common.Constant.TimeRelativeZeroPos axisRelativeZeroPos;
+        private CsvChNameType axisCsvChName;
+        private Communication.AutoGenerateCsv autoGenerateCsv;
+        private CommonHeader commonHeader;
+
+        public bool CSVOutput(Dictionary<string, object> args, out string errMsg)
+		{
+			this.autoGenerateCsv = args["autoGenerateCsv"] as Communication.AutoGenerateCsv;
+			List<ChannelMetaData> list = args["channelList"] as List<ChannelMetaData>;
+			bool flag = true;
+			StreamWriter streamWriter = null;
+			List<string> list2 = new List<string>();
+			string path = this.autoGenerateCsv.TargetDir;
+			string text = Guid.NewGuid().ToString();
+			string text2 = Path.Combine(this.autoGenerateCsv.TargetDir, text) + ".csv";
+			string path2 = Path.Combine(path, Path.GetFileNameWithoutExtension(text2));
+			string extension = Path.GetExtension(text2);
+			errMsg = string.Empty;
+			long num = 0L;
+			int num2 = 0;
+			string[] array = new string[2];
+			List<CSVObject> list3 = new List<CSVObject>();
+			BackgroundWorker backgroundWorker = null;
+            this.gennectOneCommonUserSetting = GennectOneCommonUserSetting.LoadSetting();
+			this.spr = gennectOneCommonUserSetting?.Common?.CsvSeparator != null ? this.gennectOneCommonUserSetting?.Common?.CsvSeparator : ",";
+			string decimalPoint = this.gennectOneCommonUserSetting?.Common?.CsvDecimal != null ? this.gennectOneCommonUserSetting?.Common?.CsvDecimal : ".";
+			this.csvFormatter = decimalPoint == ","
+				? (TimeSeriesFormatter.CsvDecimalComma)
+				: (TimeSeriesFormatter.CsvDecimalPeriod);
+
+            this.isLogging = this.autoGenerateCsv.IsLogging;
+			this.axisMode = this.autoGenerateCsv.TimeFormat;
+
+			// Absolute time columns only reach millisecond resolution, so sub-millisecond data is
+			// always written on a relative axis. The channel list must not be empty:
+			// GetIntervalMinDouble reads element 0.
+			if (GetIntervalMinDouble(list) < 0.001)
+			{
+				this.axisMode = AxisMode.Relative;
+			}
+
+			this.axisRelativeMode = this.autoGenerateCsv.TimeRelativeFormat;
+			this.axisRelativeZeroPos = this.autoGenerateCsv.TimeRelativeZeroPos;
+			this.axisCsvChName = this.autoGenerateCsv.CsvChName;
+
+			bool isRangeStart = false;
+			string status = string.Empty;
+			int completed = 0;
+			int total = 0;
+			string parsing = string.Empty;
+			string saving = string.Empty;
+			bool complement = false;
+			if (args.ContainsKey("Complement"))
+			{
+				complement = (bool)args["Complement"];
+			}
+			int intervalCount = 1;
+			if (args.ContainsKey("intervalCount"))
+			{
+				intervalCount = (int)args["intervalCount"];
+			}
+
+			if (args.ContainsKey("rangeStart"))
+			{
+				this.rangeStart = (long)args["rangeStart"];
+				isRangeStart = true;
+			}
+
+			if (args.ContainsKey("rangeStop"))
+			{
+				this.rangeStop = (long)args["rangeStop"];
+			}
+
+			if (args.ContainsKey("rangeStart_100ps_999999900ps"))
+			{
+				this.rangeStart_100ps_999999900ps = (long)args["rangeStart_100ps_999999900ps"];
+			}
+
+			if (args.ContainsKey("rangeStop_100ps_999999900ps"))
+			{
+				this.rangeStop_100ps_999999900ps = (long)args["rangeStop_100ps_999999900ps"];
+			}
+
+			if (args.ContainsKey("comment"))
+			{
+				this.comment = args["comment"] as string;
+			}
+
+			if (args.ContainsKey("title"))
+			{
+				this.title = args["title"] as string;
+			}
+
+            if (args.ContainsKey("type"))
+            {
+                this.type = args["type"] as string;
+            }
+
+            if (args.ContainsKey("commonHeader"))
+            {
+                this.commonHeader = args["commonHeader"] as CommonHeader;
+            }
+
+			this.decimalPointNumberCsv = this.autoGenerateCsv.DecimalDigits;
+
+            if (args.ContainsKey("backgroundWorker"))
+			{
+				backgroundWorker = (args["backgroundWorker"] as BackgroundWorker);
+			}
+
+			if (args.ContainsKey("status"))
+			{
+				status = (string)args["status"];
+			}
+			if (args.ContainsKey("completed"))
+			{
+				completed = (int)args["completed"];
+			}
+			if (args.ContainsKey("total"))
+			{
+				total = (int)args["total"];
+			}
+			if (args.ContainsKey("parsing"))
+			{
+				parsing = (string)args["parsing"];
+			}
+			if (args.ContainsKey("saving"))
+			{
+				saving = (string)args["saving"];
+			}
+
+			// The time range is taken from the channels only when the caller passed no rangeStart
+			// at all. A rangeStart passed in without a rangeStop keeps the stop at -1.
+			if (this.rangeStart < 0L)
+			{
+				if (isRangeStart == false)
+				{
+					this.GetTimeRange(list, out this.rangeStart, out this.rangeStop, out rangeStart_100ps_999999900ps, out rangeStop_100ps_999999900ps);
+				}
+			}
+
+            this.intervalMin = GetIntervalMin(list);
+            this.intervalMinDouble = GetIntervalMinDouble(list);
+            if (this.axisMode == Common.Constant.AxisMode.Absolute)
+            {
+                array[0] = "yyyy-MM-dd HH:mm:ss";
+                array[1] = "fff";
+            }
+            else
+            {
+                // In relative mode the span of the largest stop sets the time unit and format used
+                // for every row. For example, a stop of 90 s gives "m\ms\.fff" and unit "s".
+                TimeSpan timeSpan = new TimeSpan(rangeStop);
+                array[0] = this.GetTimeIncFormat(timeSpan, out array[1]);
+            }
+
+            for (int i = 0; i < list.Count; i++)
+			{
+				// Every channel starts at its own first time within the range. Values start as
+				// NaN, so a channel prints an empty cell until its first sample.
+				list3.Add(new CSVObject
+				{
+					Time = GetStartTime(list[i]),
+					IntervalCount = intervalCount,
+					Value = double.NaN,
+					Value_Max = double.NaN,
+					Value_Min = double.NaN,
+					MetaData = list[i],
+					Time_100ps_999999900ps = rangeStart_100ps_999999900ps,
+					Csv_Count = 0,
+                    Time_Top = GetStartTime(list[i]),
+                    Time_Top_100ps_999999900ps = rangeStart_100ps_999999900ps
+
+
+                });
+                string text3 = Path.Combine(Path.GetDirectoryName(list[i].ChannelDataFile), Common.Constant.ChannelEventFileName);
+				if (File.Exists(text3))
+				{
+					string s = string.Empty;
+					using (StreamReader streamReader = new StreamReader(text3, Encoding.UTF8))
+					{
+						s = streamReader.ReadToEnd();
+					}
+					var customJsonConverters = new List<JsonConverter>
+					{
+						new JsonNetEventBaseConverter("type"),
+						new JsonNetAnalysisConditionConverter("type"),
+						new JsonNetAlarmConditionConverter("type"),
+					};
+					
+					var eventList = JsonNetSerializer.Deserialize<List<EventBase>>(s, customJsonConverters);
+					// Only AlarmEvent entries are kept. They are sorted by AlarmTime text, which
+					// orders by time only while the strings share a sortable layout. The lists are
+					// used by the alarm sections, which run for Analysis calls only.
+					if (eventList != null && eventList.Count != 0)
+					{
+						// 解析イベントのみにする。
+						List<EventBase> list4 = new List<EventBase>();
+						foreach (EventBase eventBase in eventList)
+						{
+							if (eventBase.GetType() == typeof(AlarmEvent))
+							{
+								list4.Add(eventBase);
+							}
+						}
+						// AlarmTimeでソートする。
+						if (list4.Count != 0)
+						{
+							list4.Sort((EventBase a, EventBase b) =>
+							{
+								return string.Compare(((a as AlarmEvent).Condition as AlarmCondition).AlarmTime, ((b as AlarmEvent).Condition as AlarmCondition).AlarmTime);
+							});
+							this.analysisEvents[list[i]._Id] = list4;
+						}
+					}
+				}
+			}
+
+			try
+			{
+				this.fileChSeparateNo = 0;
+				if (list.Count == 0)
+				{
+					this.fileChSaparateMax = 1;
+				}
+				else
+				{
+					// Ceiling division into groups of MAX_CH channels. For example, 15,001
+					// channels give (15000 / 15000) + 1 = 2 groups.
+					this.fileChSaparateMax = (list.Count - 1) / this.MAX_CH + 1;
+				}
+
+				for (int j = 0; j < this.fileChSaparateMax; j++)
+				{
+					this.fileChSeparateNo++;
+					num = 0L;
+					num2 = 0;
+					long num3 = this.rangeStart;
+					long num4 = 0L;
+                    long num5 = rangeStop - rangeStart;
+					int num6 = 0;
+					long num7 = rangeStart_100ps_999999900ps;
+					long num8 = rangeStop_100ps_999999900ps - rangeStart_100ps_999999900ps;
+					// When the stop sub-field is smaller than the start sub-field, borrow 1 ms:
+					// 10,000 ticks from the tick span and 10,000,000 units of 100 ps into the
+					// sub-span. This keeps both span parts non-negative.
+					if (rangeStop_100ps_999999900ps < rangeStart_100ps_999999900ps)
+					{
+						num5 -= 10000;
+						num8 += 10000000;
+					}
+
+					// A time is two parts: ticks, and a sub-millisecond remainder in 100 ps units.
+					// The loop runs while the current time is before the stop time, comparing
+					// ticks first and then the sub-field. CSVOutputLine moves num3 and num7
+					// forward to the next pending sample time, and sets num3 to long.MaxValue once
+					// every channel in the group is exhausted, which ends the loop.
+					while (num3 < rangeStop || (num3 == rangeStop && num7 <= rangeStop_100ps_999999900ps + 1))
+					{
+						if (backgroundWorker != null)
+						{
+							if (backgroundWorker.CancellationPending)
+							{
+								break;
+							}
+							int num9 = 0;
+							if (intervalMinDouble < 0.001)
+							{
+								// For sub-millisecond channels, progress is measured in 100 ps
+								// units. Ticks × 1000 gives 100 ps units (written here as
+								// ×10,000,000 ÷ 10,000), and then the sub-field is added.
+								long num10 = num5 * 10000000 / 10000 + num8;
+								long num11 = num3 * 10000000 / 10000 + num7;
+								long nRangStart_100ns = rangeStart * 10000000 / 10000 + rangeStart_100ps_999999900ps;
+								if (num10 == 0)
+								{
+									num9 = 100;
+								}
+								else
+								{
+									// With several channel groups, each group fills its own share
+									// of the 0–100 range. For example, group 2 of 2 reports
+									// 50–100.
+									if (this.fileChSaparateMax != 1)
+									{
+										num9 = (int)((num11 - nRangStart_100ns + num10 * (this.fileChSeparateNo - 1)) * 100 / (num10 * this.fileChSaparateMax));
+									}
+									else
+									{
+										num9 = (int)((num11 - nRangStart_100ns) * 100 / (num10));
+									}
+									if (num9 > 100)
+									{
+										num9 = 100;
+									}
+								}
+							}
+							else
+							{
+								if (num5 == 0)
+								{
+									num9 = 100;
+								}
+								else
+								{
+									if (this.fileChSaparateMax != 1)
+									{
+										num9 = (int)((num3 - rangeStart + num5 * (this.fileChSeparateNo - 1)) * 100 / (num5 * this.fileChSaparateMax));
+									}
+									else
+									{
+										num9 = (int)((num3 - rangeStart) * 100 / (num5));
+									}
+									if (num9 > 100)
+									{
+										num9 = 100;
+									}
+								}
+							}
+
+							if (num9 != num6)
+							{
+								num6 = num9;
+								if (status != string.Empty)
+								{
+									string text4 = string.Format(status, completed, total);
+									text4 = text4 + " " + saving;
+									backgroundWorker.ReportProgress(num6, text4);
+								}
+								else
+								{
+									backgroundWorker.ReportProgress(num6);
+								}
+							}
+						}
+
+						// A new file is started every MAX_LINE data rows, and also before the
+						// first row because num starts at 0. Each file repeats the header, channel
+						// information, statistics and column titles, so every part can be read on
+						// its own.
+						if (num % MAX_LINE == 0)
+						{
+							num2++;
+							num4 = 0L;
+							if (streamWriter != null)
+							{
+								streamWriter.Close();
+								streamWriter = null;
+							}
+
+							string text5 = string.Empty;
+							if (this.fileChSaparateMax != 1)
+							{
+								// Part files are named "<temp>_<group:000>_<part:0000>", or
+								// "<temp>_<part:0000>" when there is one group. A four-digit
+								// counter is appended when the name is already taken.
+								text5 = string.Format("{0}_{1:000}_{2:0000}", path2, this.fileChSeparateNo, num2) + extension;
+								if (File.Exists(text5))
+								{
+									for (int k = 1; k <= 9999; k++)
+									{
+										text5 = string.Format("{0}_{1:000}_{2:0000}_{3:0000}", path2, this.fileChSeparateNo, num2, k) + extension;
+										if (!File.Exists(text5))
+										{
+											break;
+										}
+									}
+								}
+							}
+							else
+							{
+								text5 = string.Format("{0}_{1:0000}", path2, num2) + extension;
+								if (File.Exists(text5))
+								{
+									for (int l = 1; l <= 9999; l++)
+									{
+										text5 = string.Format("{0}_{1:0000}_{2:0000}", path2, num2, l) + extension;
+										if (!File.Exists(text5))
+										{
+											break;
+										}
+									}
+								}
+							}
+							// The first part of a single-group export keeps the plain temporary
+							// name. The rename step below relies on this: a single file is copied
+							// from it, and multi-part files get "_0001"-style names.
+							if (num2 == 1 && this.fileChSaparateMax == 1)
+							{
+								text5 = text2;
+							}
+
+							// The file is written with a UTF-8 byte order mark.
+							streamWriter = new StreamWriter(text5, false, new UTF8Encoding(true));
+							list2.Add(text5);
+							this.CsvOutputHeader(streamWriter, num2, intervalCount, this.fileChSaparateMax, this.fileChSeparateNo);
+							this.CsvOutputChannelInformation(streamWriter, list);
+							this.CsvOutputChannelStatistics(streamWriter, list);
+							streamWriter.WriteLine();
+							streamWriter.WriteLine("#Data List");
+							streamWriter.WriteLine();
+							if (this.axisMode == AxisMode.Absolute)
+							{
+								if (isLogging && this.gennectOneCommonUserSetting.Logging.CsvFormat == GennectOneCommonUserSetting.CsvType.TypeA)
+								{
+									streamWriter.Write("No." + this.spr + "Date" + this.spr + "Time" + this.spr + "DateTime");
+								}
+								else
+								{
+									streamWriter.Write("No." + this.spr + "Time" + this.spr + "ms");
+								}
+							}
+							else
+							{
+								streamWriter.Write("No." + this.spr + "Time" + this.spr);
+							}
+							// This file covers channels from index (group−1)×MAX_CH up to the
+							// smaller of group×MAX_CH and the channel count. The same window is
+							// recomputed in every section writer and in CSVOutputLine, so they
+							// must stay in step.
+							int num12 = (this.fileChSeparateNo - 1) * this.MAX_CH;
+							int num13 = Math.Min((this.fileChSeparateNo - 1 + 1) * this.MAX_CH, list.Count);
+							for (int m = num12; m < num13; m++)
+							{
+								if (isLogging && this.gennectOneCommonUserSetting.Logging.CsvFormat == GennectOneCommonUserSetting.CsvType.TypeA)
+								{
+									if (this.axisCsvChName == CsvChNameType.InsNameWithUnit)
+									{
+										streamWriter.Write(this.spr + list[m]._Name + "(" + list[m]._Value._Unit + ")-" + list[m]._Instrument._Name);
+									}
+									else if (this.axisCsvChName == CsvChNameType.Name)
+									{
+										streamWriter.Write(this.spr + list[m]._Name + "(" + list[m]._Value._Unit + ")");
+									}
+									else
+									{
+										streamWriter.Write(string.Format("{0}CH{1}({2})", this.spr, m + 1, list[m]._Value._Unit));
+									}
+								}
+								else if (list[m]._PlotType == "LINE_AREA" || list[m]._PlotType == "STEP_AREA_LOG" || list[m]._PlotType == "STEP_AREA_ANA")
+								{
+									if (this.axisCsvChName == CsvChNameType.InsNameWithUnit)
+									{
+										streamWriter.Write(string.Concat(new object[]
+										{
+										this.spr,
+										list[m]._Name,
+										" Max(",
+										list[m]._Value._UnitPrefix,
+										list[m]._Value._Unit,
+										")-",
+										list[m]._Instrument._Name
+										}));
+									}
+									else if (this.axisCsvChName == CsvChNameType.Name)
+									{
+										streamWriter.Write(string.Concat(new object[]
+										{
+										this.spr,
+										list[m]._Name,
+										" Max(",
+										list[m]._Value._UnitPrefix,
+										list[m]._Value._Unit,
+										")"
+										}));
+									}
+									else
+									{
+										streamWriter.Write(string.Format("{0}CH{1} Max({2})", this.spr, m + 1, list[m]._Value._UnitPrefix + list[m]._Value._Unit));
+									}
+									if (this.axisCsvChName == CsvChNameType.InsNameWithUnit)
+									{
+										streamWriter.Write(string.Concat(new object[]
+										{
+										this.spr,
+										list[m]._Name,
+										" Min(",
+										list[m]._Value._UnitPrefix,
+										list[m]._Value._Unit,
+										")-",
+										list[m]._Instrument._Name
+										}));
+									}
+									else if (this.axisCsvChName == CsvChNameType.Name)
+									{
+										streamWriter.Write(string.Concat(new object[]
+										{
+										this.spr,
+										list[m]._Name,
+										" Min(",
+										list[m]._Value._UnitPrefix,
+										list[m]._Value._Unit,
+										")"
+										}));
+									}
+									else
+									{
+										streamWriter.Write(string.Format("{0}CH{1} Min({2})", this.spr, m + 1, list[m]._Value._UnitPrefix + list[m]._Value._Unit));
+									}
+								}
+								else if (this.axisCsvChName == CsvChNameType.InsNameWithUnit)
+								{
+									streamWriter.Write(string.Concat(new object[]
+									{
+									this.spr,
+									list[m]._Name,
+									"(",
+									list[m]._Value._UnitPrefix,
+									list[m]._Value._Unit,
+									")-",
+									list[m]._Instrument._Name
+									}));
+								}
+								else if (this.axisCsvChName == CsvChNameType.Name)
+								{
+									streamWriter.Write(string.Concat(new object[]
+									{
+									this.spr,
+									list[m]._Name,
+									"(",
+									list[m]._Value._UnitPrefix,
+									list[m]._Value._Unit,
+									")"
+									}));
+								}
+								else
+								{
+									streamWriter.Write(string.Format("{0}CH{1}({2})", this.spr, m + 1, list[m]._Value._UnitPrefix + list[m]._Value._Unit));
+								}
+							}
+							streamWriter.WriteLine();
+						}
+
+						// Only a row that was actually written counts toward the line number and
+						// the MAX_LINE file split.
+						if (this.CSVOutputLine(streamWriter, num, ref num3, ref num7, array, complement, list3))
+						{
+							num += 1L;
+							num4 += 1L;
+						}
+					}
+					if (backgroundWorker != null)
+					{
+						if (!backgroundWorker.CancellationPending)
+						{
+							backgroundWorker.ReportProgress(100);
+						}
+						else
+						{
+							backgroundWorker.ReportProgress(0);
+						}
+					}
+				}
+			}
+			catch (Exception ex)
+			{
+				errMsg = ex.Message;
+				flag = false;
+			}
+
+			// Alarm sections go only to the last open file, after its data rows. They run only if
+			// the data export succeeded.
+			if (flag && this.autoGenerateCsv.SystemType == Communication.AutoGenerateCsv.CallSystemType.Analysis)
+			{
+				try
+				{
+					this.AlarmInformation(streamWriter, list);
+					this.AlarmCountStatistics(streamWriter, list);
+					this.AlarmList(streamWriter, list);
+				}
+				catch (Exception ex)
+				{
+					errMsg = ex.Message;
+					flag = false;
+				}
+			}
+
+			if (streamWriter != null)
+			{
+				streamWriter.Close();
+				streamWriter = null;
+			}
+
+			// On cancel or any failure, every temporary file written so far is deleted. Delete
+			// errors are ignored so the rest still get removed.
+			if ((backgroundWorker != null && backgroundWorker.CancellationPending) || flag == false)
+			{
+				for (int n = 0; n < list2.Count; n++)
+				{
+					try
+					{
+						File.Delete(list2[n]);
+					}
+					catch
+					{
+					}
+				}
+			}
+			else if (list2.Count != 0)
+			{
+				bool flag2 = false;
+				// flag2 means the files will be renamed with a date or time postfix further down.
+				// In that case the steps below must leave the temporary files in place for that
+				// rename.
+				if (autoGenerateCsv.TargetSaveMethod == Communication.AutoGenerateCsv.OutputSaveMethod.Overwrite && autoGenerateCsv.FileNamePostfix != Communication.AutoGenerateCsv.FileNamePostfixType.None)
+				{
+					flag2 = true;
+				}
+
+				// Several parts in one channel group are renamed to "<FileNameBody>_<n:0000>.csv"
+				// in write order. A four-digit suffix is added on a name clash.
+				if (list2.Count > 1 && this.fileChSaparateMax == 1)
+				{
+					try
+					{
+						text2 = Path.Combine(this.autoGenerateCsv.TargetDir, this.autoGenerateCsv.FileNameBody) + ".csv";
+						path2 = Path.Combine(path, Path.GetFileNameWithoutExtension(text2));
+						for (int num14 = 0; num14 < list2.Count; num14++)
+						{
+							string text6 = string.Format("{0}_{1:0000}", path2, num14 + 1) + extension;
+							if (File.Exists(text6))
+							{
+								for (int num15 = 1; num15 <= 9999; num15++)
+								{
+									text6 = string.Format("{0}_{1:0000}_{2:0000}", path2, num14 + 1, num15) + extension;
+									if (!File.Exists(text6))
+									{
+										break;
+									}
+								}
+							}
+							File.Move(list2[num14], text6);
+						}
+					}
+					catch (Exception ex)
+					{
+						errMsg = ex.Message;
+						flag = false;
+					}
+				}
+				else if (list2.Count == 1)
+				{
+					// A single file goes to "<FileNameBody>.csv" and replaces any existing file.
+					// With a postfix pending, a copy failure is ignored and the temporary file is
+					// kept for the postfix rename.
+					text2 = Path.Combine(this.autoGenerateCsv.TargetDir, this.autoGenerateCsv.FileNameBody) + ".csv";
+
+					try
+					{
+						// ファイルがマージないため移動ではなくコピー
+						File.Copy(list2[0], text2, true);
+					}
+					catch (Exception ex)
+					{
+						if(flag2 == false)
+						{
+							errMsg = ex.Message;
+							flag = false;
+						}
+					}
+
+					try
+					{
+						if(flag2 == false)
+						{
+							File.Delete(list2[0]);
+						}
+					}
+					catch
+					{
+					}
+				}
+				else if (flag2 == false && this.fileChSaparateMax != 1)
+				{
+					try
+					{
+						text2 = Path.Combine(this.autoGenerateCsv.TargetDir, this.autoGenerateCsv.FileNameBody) + ".csv";
+						path2 = Path.Combine(path, Path.GetFileNameWithoutExtension(text2));
+						for (int num16 = 0; num16 < list2.Count; num16++)
+						{
+							string fileNameWithoutExtension = Path.GetFileNameWithoutExtension(list2[num16]);
+							// Strip the GUID prefix, which leaves "<group>_<part>" and possibly a
+							// clash counter. Only the first two numbers are parsed back to rebuild
+							// the final name.
+							fileNameWithoutExtension = fileNameWithoutExtension.Replace(text + "_", string.Empty);
+							string[] array2 = fileNameWithoutExtension.Split(new char[]
+							{
+							'_'
+							});
+							int num17 = int.Parse(array2[0]);
+							num2 = int.Parse(array2[1]);
+							string text7 = string.Format("{0}_{1:000}_{2:0000}", path2, num17, num2) + extension;
+							if (File.Exists(text7))
+							{
+								for (int num18 = 1; num18 <= 9999; num18++)
+								{
+									text7 = string.Format("{0}_{1:000}_{2:0000}_{3:0000}", path2, num17, num2, num18) + extension;
+									if (!File.Exists(text7))
+									{
+										break;
+									}
+								}
+							}
+							File.Move(list2[num16], text7);
+						}
+					}
+					catch (Exception ex)
+					{
+						errMsg = ex.Message;
+						flag = false;
+					}
+				}
+
+
+				if (flag2 == true)
+                {
+					// The postfix date comes from the range start ticks, not from the current
+					// clock.
+					DateTime t = DateTime.FromBinary(this.rangeStart);
+					try
+					{
+						for (int k = 0; k < list2.Count; k++)
+						{
+							// Swapping the GUID for FileNameBody keeps any "_group_part" suffixes,
+							// and the postfix is added after them. On a clash, "_0001", "_0002"
+							// and so on are tried until a free name is found.
+							path2 = list2[k].Replace(text, this.autoGenerateCsv.FileNameBody);
+							text2 = this.GetCSVFileName(Path.GetFileNameWithoutExtension(path2), t);
+							if (File.Exists(text2))
+							{
+								string path3 = Path.GetDirectoryName(text2);
+								string fileNameWithoutExtension = Path.GetFileNameWithoutExtension(text2);
+								string ext = Path.GetExtension(text2);
+								num2 = 1;
+								do
+								{
+									text2 = Path.Combine(path3, string.Format("{0}_{1:0000}", fileNameWithoutExtension, num2++)) + ext;
+								}
+								while (File.Exists(text2));
+								File.Move(list2[k], text2);
+							}
+							else
+							{
+								File.Move(list2[k], text2);
+							}
+						}
+					}
+					catch (Exception ex)
+                    {
+						errMsg = ex.Message;
+						flag = false;
+					}
+				}
+
+                // 不要ファイルの削除は必ず実施する
+                try
+                {
+					// Files already moved or renamed are gone, so only leftovers, such as the
+					// copied single file, are deleted here.
+					for (int k = 0; k < list2.Count; k++)
+                    {
+						// 重複を考慮して上書き保存するため,無くなっている可能性を考慮しチェックする。
+						if (File.Exists(list2[k]) == true)
+                        {
+							File.Delete(list2[k]);
+						}
+					}
+				}
+                catch
+                {
+				}
+			}
+			return flag;
+		}
+
+		/// <summary>
+		/// Finds the earliest start and latest stop across all channels. Equal tick values are
+		/// decided by the 100 ps sub-field. The list must hold at least one channel.
+		/// </summary>
+		private void GetTimeRange(List<ChannelMetaData> channelMetas, out long start, out long end, out long start_100ps_999999900ps, out long end_100ps_999999900ps)
+		{
+			start = channelMetas[0]._Time._Start;
+			end = channelMetas[0]._Time._Stop;
+			start_100ps_999999900ps = channelMetas[0]._Time._Start_100ps_999999900ps;
+			end_100ps_999999900ps = channelMetas[0]._Time._Stop_100ps_999999900ps;
+			for (int i = 1; i < channelMetas.Count; i++)
+			{
+				if (channelMetas[i]._Time._Start < start)
+				{
+					start = channelMetas[i]._Time._Start;
+					start_100ps_999999900ps = channelMetas[i]._Time._Start_100ps_999999900ps;
+				}
+				if(channelMetas[i]._Time._Start == start)
+                {
+					if(channelMetas[i]._Time._Start_100ps_999999900ps < start_100ps_999999900ps)
+                    {
+						start = channelMetas[i]._Time._Start;
+						start_100ps_999999900ps = channelMetas[i]._Time._Start_100ps_999999900ps;
+					}
+				}
+				if (channelMetas[i]._Time._Stop > end)
+				{
+					end = channelMetas[i]._Time._Stop;
+					end_100ps_999999900ps = channelMetas[i]._Time._Stop_100ps_999999900ps;
+				}
+				if (channelMetas[i]._Time._Stop == end)
+                {
+					if (channelMetas[i]._Time._Stop_100ps_999999900ps > end_100ps_999999900ps)
+					{
+						end = channelMetas[i]._Time._Stop;
+						end_100ps_999999900ps = channelMetas[i]._Time._Stop_100ps_999999900ps;
+					}
+				}
+			}
+		}
+
+		private long GetIntervalMin(List<ChannelMetaData> channelMetas)
+		{
+			double num = channelMetas[0]._Time._Interval._Interval;
+			for (int i = 1; i < channelMetas.Count; i++)
+			{
+				if (channelMetas[i]._Time._Interval._Interval < num)
+				{
+					num = channelMetas[i]._Time._Interval._Interval;
+				}
+			}
+			// The shortest interval, converted from seconds to ticks. For example, 0.01 s becomes
+			// 100,000 ticks.
+			return (long)Math.Round(num * 10000000.0);
+		}
+
+		private double GetIntervalMinDouble(List<ChannelMetaData> channelMetas)
+		{
+			double num = channelMetas[0]._Time._Interval._Interval;
+			for (int i = 1; i < channelMetas.Count; i++)
+			{
+				if (channelMetas[i]._Time._Interval._Interval < num)
+				{
+					num = channelMetas[i]._Time._Interval._Interval;
+				}
+			}
+			return num;
+		}
+
+		/// <summary>
+		/// In absolute mode this is the later of the channel start and the range start. In relative
+		/// mode a pre-trigger channel aligned to the start begins at minus trigger samples ×
+		/// interval, and the result is still clamped to rangeStart.
+		/// </summary>
+		private long GetStartTime(ChannelMetaData channelMetaData)
+		{
+			if (this.axisMode == AxisMode.Absolute)
+			{
+				return Math.Max(this.rangeStart, channelMetaData._Time._Start);
+			}
+			long num = 0L;
+			bool flag = this.axisRelativeZeroPos == Common.Constant.TimeRelativeZeroPos.Start;
+			if (channelMetaData._Time._Trigger._IsStart && flag)
+			{
+				long num2 = (long)(channelMetaData._Time._Trigger._Start * channelMetaData._Time._Interval._Interval * 10000000.0);
+				num -= num2;
+			}
+
+			return Math.Max(this.rangeStart, num);
+		}
+
+		/// <summary>
+		/// Writes the row for the current time and moves the time on to the next pending sample. It
+		/// returns false when no channel in the group has samples left.
+		/// </summary>
+		private bool CSVOutputLine(StreamWriter streamWriter, long lineNo, ref long time, ref long time_100ps_999999900ps, string[] timeFormat, bool complement, List<CSVObject> csvObjects)
+		{
+			bool flag = false;
+			string text;
+			long t;
+			long t_100ns_9999900ns;
+
+			ChannelMetaData channelMetaData = csvObjects[0].MetaData;
+			// Retry at the next time until at least one channel yields a value, so no all-empty
+			// rows are written. With complement set, a channel that has no sample at this time
+			// repeats its last value instead of leaving the cell empty.
+			do
+			{
+				text = string.Empty;
+				t = time;
+                t_100ns_9999900ns = time_100ps_999999900ps;
+				int num = (this.fileChSeparateNo - 1) * this.MAX_CH;
+				int num2 = Math.Min((this.fileChSeparateNo - 1 + 1) * this.MAX_CH, csvObjects.Count);
+				for (int i = num; i < num2; i++)
+				{
+					double num3 = double.NaN;
+					double num4 = double.NaN;
+					double num5 = double.NaN;
+					CSVObject csvObject = csvObjects[i];
+					channelMetaData = csvObjects[i].MetaData;
+					if (csvObject.IsValidateTime(this.axisMode, time, t_100ns_9999900ns, this.axisRelativeZeroPos))
+					{
+						csvObject.UpdateValue(this.axisMode, this.axisRelativeZeroPos);
+						if (channelMetaData._PlotType == "LINE_AREA" || channelMetaData._PlotType == "STEP_AREA_LOG" || channelMetaData._PlotType == "STEP_AREA_ANA")
+						{
+							if (csvObject.IsValidateValue_Max() && csvObject.IsValidateValue_Min())
+							{
+								num4 = csvObject.Value_Max;
+								num5 = csvObject.Value_Min;
+								flag = true;
+							}
+						}
+						else if (csvObject.IsValidateValue())
+						{
+							num3 = csvObject.Value;
+							flag = true;
+						}
+					}
+					else if (complement)
+					{
+						if (channelMetaData._PlotType == "LINE_AREA" || channelMetaData._PlotType == "STEP_AREA_LOG" || channelMetaData._PlotType == "STEP_AREA_ANA")
+						{
+							if (csvObject.IsValidateValue_Max() && csvObject.IsValidateValue_Min())
+							{
+								num4 = csvObject.Value_Max;
+								num5 = csvObject.Value_Min;
+								flag = true;
+							}
+						}
+						else if (csvObject.IsValidateValue())
+						{
+							num3 = csvObject.Value;
+							flag = true;
+						}
+					}
+
+					if (channelMetaData._PlotType == "LINE_AREA" || channelMetaData._PlotType == "STEP_AREA_LOG" || channelMetaData._PlotType == "STEP_AREA_ANA")
+					{
+						if (double.IsNaN(num4))
+						{
+							text += this.spr;
+						}
+						else if (csvObject.MetaData.SpecialPlotValues.ContainsKey(num4.ToString("G", CultureInfo.InvariantCulture)))
+						{
+							text = text + this.spr + csvObject.MetaData.SpecialPlotValues[num4.ToString("G", CultureInfo.InvariantCulture)];
+						}
+						else if (isLogging)
+						{
+							// Logging output uses plain E notation. Otherwise the unit prefix is
+							// added to the format specifier handed to csvFormatter.
+							string format = this.spr + "{0:" + string.Format("{0}{1}{2}", "E", this.decimalPointNumberCsv, string.Empty) + "}";
+							text += string.Format(this.csvFormatter, format, num4);
+						}
+						else
+						{
+							string format = this.spr + "{0:" + string.Format("{0}{1}{2}", "E", this.decimalPointNumberCsv, channelMetaData._Value._UnitPrefix) + "}";
+							text += string.Format(this.csvFormatter, format, num4);
+						}
+
+						if (double.IsNaN(num5))
+						{
+							text += this.spr;
+						}
+						else if (csvObject.MetaData.SpecialPlotValues.ContainsKey(num5.ToString("G", CultureInfo.InvariantCulture)))
+						{
+							text += string.Format(this.spr + csvObject.MetaData.SpecialPlotValues[num5.ToString("G", CultureInfo.InvariantCulture)]);
+						}
+						else if (isLogging)
+						{
+							string format = this.spr + "{0:" + string.Format("{0}{1}{2}", "E", this.decimalPointNumberCsv, string.Empty) + "}";
+							text += string.Format(this.csvFormatter, format, num5);
+						}
+						else
+						{
+							string format = this.spr + "{0:" + string.Format("{0}{1}{2}", "E", this.decimalPointNumberCsv, channelMetaData._Value._UnitPrefix) + "}";
+							text += string.Format(this.csvFormatter, format, num5);
+						}
+					}
+					else if (double.IsNaN(num3))
+					{
+						text += this.spr;
+					}
+					else if (csvObject.MetaData.SpecialPlotValues.ContainsKey(num3.ToString("G", CultureInfo.InvariantCulture)))
+					{
+						text = text + this.spr + csvObject.MetaData.SpecialPlotValues[num3.ToString("G", CultureInfo.InvariantCulture)];
+					}
+					else if (isLogging)
+					{
+						string format = this.spr + "{0:" + string.Format("{0}{1}{2}", "E", this.decimalPointNumberCsv, string.Empty) + "}";
+						text += string.Format(this.csvFormatter, format, num3);
+					}
+					else
+					{
+						string format = this.spr + "{0:" + string.Format("{0}{1}{2}", "E", this.decimalPointNumberCsv, channelMetaData._Value._UnitPrefix) + "}";
+						text += string.Format(this.csvFormatter, format, num3);
+					}
+				}
+
+				int num6 = (this.fileChSeparateNo - 1) * this.MAX_CH;
+				int num7 = Math.Min((this.fileChSeparateNo - 1 + 1) * this.MAX_CH, csvObjects.Count);
+				// Pick the smallest pending time across the group as the next row time. Ties on
+				// ticks are decided by the sub-field. long.MaxValue marks an exhausted channel.
+				time = 9223372036854775807L;
+				for (int j = num6; j < num7; j++)
+				{
+					if (csvObjects[j].Time < time)
+					{
+						time = csvObjects[j].Time;
+						time_100ps_999999900ps = csvObjects[j].Time_100ps_999999900ps;
+					}
+					if(csvObjects[j].Time == time)
+                    {
+						if (csvObjects[j].Time_100ps_999999900ps < time_100ps_999999900ps)
+						{
+							time = csvObjects[j].Time;
+							time_100ps_999999900ps = csvObjects[j].Time_100ps_999999900ps;
+						}
+					}
+				}
+
+				if (time == 9223372036854775807L)
+				{
+					return false;
+				}
+			}
+			while (!flag);
+			if (this.axisMode == AxisMode.Absolute)
+			{
+				if (isLogging && this.gennectOneCommonUserSetting.Logging.CsvFormat == GennectOneCommonUserSetting.CsvType.TypeA)
+				{
+					DateTime dateTime = DateTime.FromBinary(t);
+					streamWriter.Write("{0}", lineNo + 1L);
+					streamWriter.Write(this.spr + dateTime.ToString("yyyy-MM-dd"));
+					streamWriter.Write(this.spr + dateTime.ToString("HH:mm:ss"));
+					streamWriter.Write(this.spr + dateTime.ToString("yyyy-MM-dd HH:mm:ss"));
+					streamWriter.WriteLine("{0}", text);
+				}
+				else
+				{
+					DateTime dateTime2 = DateTime.FromBinary(t);
+					streamWriter.Write("{0}", lineNo + 1L);
+					streamWriter.Write(this.spr + dateTime2.ToString(timeFormat[0]));
+					streamWriter.Write(this.spr + dateTime2.ToString(timeFormat[1]));
+					streamWriter.WriteLine("{0}", text);
+				}
+			}
+			else
+			{
+				TimeSpan timeSpan = TimeSpan.FromTicks(t);
+				streamWriter.Write("{0}", lineNo + 1L);
+				if (this.axisRelativeMode == Common.Constant.AxisRelativeMode.Min)
+				{
+					// Relative seconds are the ticks plus, for sub-millisecond channels, the 100
+					// ps sub-field divided by 1e10.
+					double value = t / 10000000.0;
+					string text2 = string.Empty;
+					if (intervalMinDouble < 0.001)
+					{
+						value += t_100ns_9999900ns / 10000000000.0;
+						text2 = this.GetTimeValue_Relative_Auto_100ps_999999900ps(value, false);
+					}
+					else
+					{
+						text2 = ((!(timeSpan < TimeSpan.Zero)) ? string.Empty : "-") + timeSpan.ToString(timeFormat[0], CultureInfo.InvariantCulture) + timeFormat[1];
+					}
+					streamWriter.Write(this.spr + text2);
+					streamWriter.Write(this.spr + "");
+				}
+				else if (this.axisRelativeMode == Common.Constant.AxisRelativeMode.Interval)
+				{
+					double value = t / 10000000.0;
+					if (intervalMinDouble < 0.001)
+					{
+						value += t_100ns_9999900ns / 10000000000.0;
+					}
+
+					if (value >= 0.0)
+					{
+						value += 0.000000000050000000;
+					}
+					else
+					{
+						value -= 0.000000000050000000;
+					}
+
+					// Interval mode writes the sample index as truncated time divided by the
+					// shortest interval. The half-unit offset keeps, for example, 2.9999999999
+					// from truncating to 2.
+					double value2 = intervalMinDouble;
+					double value3 = value / value2;
+					string text3 = string.Format("{0}", (long)value3);
+					streamWriter.Write(this.spr + text3);
+					streamWriter.Write(this.spr + "");
+				}
+				else
+				{
+					double value = t / 10000000.0;
+					string text2 = string.Empty;
+					if (intervalMinDouble < 0.001)
+					{
+						value += t_100ns_9999900ns / 10000000000.0;
+						text2 = this.GetTimeValue_Relative_Sec_100ps_999999900ps(value, false);
+					}
+					else
+					{
+						text2 = value.ToString("F3", CultureInfo.InvariantCulture);
+					}
+					streamWriter.Write(this.spr + text2);
+					streamWriter.Write(this.spr + "s");
+				}
+				streamWriter.WriteLine("{0}", text);
+			}
+			return true;
+		}
+
+		/// <summary>
+		/// TypeA logging files with a common header get a fixed header block. All other exports get
+		/// the generic header with the thinning count and the "group_part" split number.
+		/// </summary>
+		private void CsvOutputHeader(StreamWriter streamWriter, int splitNo, int intervalCount, int chSaparateMax, int chSeparateNo)
+		{
+			if (isLogging && this.gennectOneCommonUserSetting.Logging.CsvFormat == GennectOneCommonUserSetting.CsvType.TypeA && commonHeader != null)
+			{
+				streamWriter.WriteLine("#Type" + spr + "=" + spr + "\"logging\"");
+				streamWriter.WriteLine("#Date" + spr + "=" + spr + "\"" + commonHeader.Datetime + "\"");
+
+				streamWriter.WriteLine("#Model No." + spr + "=" + spr + "\"" + string.Join(this.spr, commonHeader.Model) + "\"");
+				streamWriter.WriteLine("#Serial No." + spr + "=" + spr + "\"" + string.Join(spr, commonHeader.Serial.Select(s => string.Format("#{0}", s)).ToList()) + "\"");
+				streamWriter.WriteLine("#Additional Info." + spr + "=" + spr + "\"" + string.Join(spr, commonHeader.Additional) + "\"");
+
+				streamWriter.WriteLine("#Tag" + spr + "=" + spr + "\"" + string.Join(spr, commonHeader.Tag) + "\"");
+				streamWriter.WriteLine("#Title" + spr + "=" + spr + "\"" + commonHeader.Title + "\"");
+				streamWriter.WriteLine("#Comment" + spr + "=" + spr + "\"" + this.GetHeaderComment() + "\"");
+				streamWriter.WriteLine();
+				streamWriter.WriteLine("#Start" + spr + "=" + spr + "\"" + new DateTime(this.rangeStart).ToString("yyyy-MM-dd HH:mm:ss") + "\"");
+				streamWriter.WriteLine("#Stop" + spr + "=" + spr + "\"" + new DateTime(this.rangeStop).ToString("yyyy-MM-dd HH:mm:ss") + "\"");
+				// The interval is printed without leading zeros, for example "0:0:1" for one
+				// second.
+				streamWriter.WriteLine("#Interval" + spr + "=" + spr + "\"" + new TimeSpan(intervalMin).ToString("h\\:m\\:s") + "\"");
+				streamWriter.WriteLine();
+			}
+			else
+			{
+				DateTime now = DateTime.Now;
+				string str = "Absolute";
+				if (this.axisMode == AxisMode.Relative)
+				{
+					str = "Relative";
+				}
+				string str2 = (intervalCount == 1) ? "None" : intervalCount.ToString(CultureInfo.InvariantCulture);
+				streamWriter.WriteLine("#Type" + spr + "=" + spr + "\"" + type + "\"");
+				streamWriter.WriteLine("#Creation DateTime" + spr + "=" + spr + "\"" + now.ToString("yyyy-MM-dd HH:mm:ss") + "\"");
+				streamWriter.WriteLine("#Time Axis Format" + spr + "=" + spr + "\"" + str + "\"");
+				streamWriter.WriteLine("#Thining Number" + spr + "=" + spr + "\"" + str2 + "\"");
+				if (chSaparateMax != 1)
+				{
+					streamWriter.WriteLine(string.Format("#Splitting Number{0}={1}\"{2}_{3}\"", new object[]
+					{
+					spr,
+					spr,
+					chSeparateNo,
+					splitNo,
+					}));
+				}
+				else
+				{
+					streamWriter.WriteLine(string.Format("#Splitting Number{0}={1}\"{2}\"", new object[]
+					{
+					spr,
+					spr,
+					splitNo,
+					}));
+				}
+				streamWriter.WriteLine("#Title" + spr + "=" + spr + "\"" + title + "\"");
+				streamWriter.WriteLine("#Comment" + spr + "=" + spr + "\"" + GetHeaderComment() + "\"");
+				streamWriter.WriteLine();
+			}
+		}
+
+
+		private void CsvOutputChannelInformation(StreamWriter streamWriter, List<ChannelMetaData> channelMetas)
+		{
+			if (isLogging && this.gennectOneCommonUserSetting.Logging.CsvFormat == GennectOneCommonUserSetting.CsvType.TypeA)
+			{
+				streamWriter.WriteLine("#Channel Information");
+				streamWriter.WriteLine();
+				streamWriter.WriteLine("CH" + this.spr + "Instrument" + this.spr + "Comment");
+				int num = (this.fileChSeparateNo - 1) * this.MAX_CH;
+				int num2 = Math.Min((this.fileChSeparateNo - 1 + 1) * this.MAX_CH, channelMetas.Count);
+				for (int i = num; i < num2; i++)
+				{
+					ChannelMetaData channelMetaData = channelMetas[i];
+					streamWriter.Write("CH{0}", i + 1);
+					streamWriter.Write(this.spr + channelMetaData._Instrument._Name);
+					streamWriter.Write(this.spr + channelMetaData._Name);
+					streamWriter.WriteLine();
+				}
+			}
+			else
+			{
+				streamWriter.WriteLine("#Channel Information");
+				streamWriter.WriteLine();
+				streamWriter.WriteLine("CH" + this.spr + "Name" + this.spr + "Instrument" + this.spr + "Interval(s)" + this.spr + "Start Time" + this.spr + "ms" + this.spr + "End Time" + this.spr + "ms" + this.spr + "Trigger Time" + this.spr + "ms");
+				int num3 = (this.fileChSeparateNo - 1) * this.MAX_CH;
+				int num4 = (this.fileChSeparateNo - 1 + 1) * this.MAX_CH;
+				if (num4 > channelMetas.Count)
+				{
+					num4 = channelMetas.Count;
+				}
+				for (int j = num3; j < num4; j++)
+				{
+					ChannelMetaData channelMetaData = channelMetas[j];
+					streamWriter.Write("CH{0}", j + 1);
+					streamWriter.Write(this.spr + channelMetaData._Name);
+					streamWriter.Write(this.spr + channelMetaData._Instrument._Name);
+
+					// External and optional clocks have no fixed interval or end time, so "---" is
+					// written in their place.
+					if (channelMetaData._Time._Interval._Category != null && channelMetaData._Time._Interval._Category.Contains("EXTERNAL"))
+                    {
+						string strCH1 = "---";
+						streamWriter.Write(this.spr + "EXTERNAL " + strCH1);
+					}
+					else if (channelMetaData._Time._Interval._Category != null && channelMetaData._Time._Interval._Category.Contains("OPTIONAL"))
+					{
+						string strCH2 = "---";
+						if (channelMetaData._Time._Interval._Type.Contains(","))
+						{
+							// For optional clocks, the text after the first comma of the interval
+							// type is shown.
+							strCH2 = channelMetaData._Time._Interval._Type.Substring(channelMetaData._Time._Interval._Type.IndexOf(",") + 1);
+						}
+                        streamWriter.Write(this.spr + "OPTIONAL " + strCH2);
+                    }
+					else
+                    {
+                        streamWriter.Write(this.spr + channelMetaData._Time._Interval._Interval);
+                    }
+					DateTime dateTime = DateTime.FromBinary(channelMetaData._Time._Start);
+							streamWriter.Write(this.spr + dateTime.ToString("yyyy-MM-dd HH:mm:ss"));
+					streamWriter.Write(this.spr + dateTime.ToString("fff"));
+
+					if (channelMetaData._Time._Interval._Category != null && channelMetaData._Time._Interval._Category.Contains("EXTERNAL"))
+					{
+						streamWriter.Write(this.spr + "---");
+						streamWriter.Write(this.spr + "---");
+					}
+					else if (channelMetaData._Time._Interval._Category != null && channelMetaData._Time._Interval._Category.Contains("OPTIONAL"))
+					{
+						streamWriter.Write(this.spr + "---");
+						streamWriter.Write(this.spr + "---");
+					}
+					else
+					{
+						dateTime = DateTime.FromBinary(channelMetaData._Time._Stop);
+						streamWriter.Write(this.spr + dateTime.ToString("yyyy-MM-dd HH:mm:ss"));
+						streamWriter.Write(this.spr + dateTime.ToString("fff"));
+					}
+
+					if (channelMetaData._Time._Trigger._IsStart)
+					{
+						// The trigger time is the start plus trigger samples × interval in ticks.
+						long num5 = (long)(channelMetaData._Time._Interval._Interval * 10000000.0);
+						long binary = channelMetaData._Time._Start + channelMetaData._Time._Trigger._Start * num5;
+						dateTime = DateTime.FromBinary(binary);
+						streamWriter.Write(this.spr + dateTime.ToString("yyyy-MM-dd HH:mm:ss"));
+						streamWriter.Write(this.spr + dateTime.ToString("fff"));
+					}
+					else
+					{
+						streamWriter.Write(this.spr + "");
+						streamWriter.Write(this.spr + "");
+					}
+					streamWriter.WriteLine();
+				}
+			}
+		}
+
+		/// <summary>
+		/// Chooses the relative time format from the total span. Days, hours and minutes spans
+		/// print seconds with ms, one second or more uses "s", under one second uses ms, and under
+		/// 1 ms uses "us". The format itself is always "fff".
+		/// </summary>
+		private string GetTimeIncFormat(TimeSpan timeSpan, out string unit)
+		{
+			unit = "s";
+			if (timeSpan.TotalDays >= 1.0)
+			{
+				return "d\\dh\\hm\\ms\\.fff";
+			}
+			if (timeSpan.TotalHours >= 1.0)
+			{
+				return "h\\hm\\ms\\.fff";
+			}
+			if (timeSpan.TotalMinutes >= 1.0)
+			{
+				return "m\\ms\\.fff";
+			}
+			if (timeSpan.TotalSeconds >= 1.0)
+			{
+				return "s\\.fff";
+			}
+			if (timeSpan.TotalMilliseconds >= 1.0)
+			{
+				unit = "ms";
+				return "fff";
+			}
+			unit = "us";
+			return "fff";
+		}
+
+		private void CsvOutputChannelStatistics(StreamWriter streamWriter, List<ChannelMetaData> channelMetas)
+		{
+			if (isLogging && this.gennectOneCommonUserSetting.Logging.CsvFormat == GennectOneCommonUserSetting.CsvType.TypeA)
+			{
+				streamWriter.WriteLine();
+				streamWriter.WriteLine("#Statistics");
+				streamWriter.WriteLine();
+				if (this.axisMode == Common.Constant.AxisMode.Absolute)
+				{
+					streamWriter.WriteLine("CH" + this.spr + "Ave" + this.spr + "" + this.spr + "Max" + this.spr + "" + this.spr + "Date" + this.spr + "Time" + this.spr + "Min" + this.spr + "" + this.spr + "Date" + this.spr + "Time");
+				}
+				else
+				{
+					streamWriter.WriteLine("CH" + this.spr + "Ave" + this.spr + "" + this.spr + "Max" + this.spr + "" + this.spr + "Time" + this.spr + "" + this.spr + "Min" + this.spr + "" + this.spr + "Time" + this.spr);
+				}
+				int num = (this.fileChSeparateNo - 1) * this.MAX_CH;
+				int i = Math.Min((this.fileChSeparateNo - 1 + 1) * this.MAX_CH, channelMetas.Count);
+				for (int j = num; j < i; j++)
+				{
+					ChannelMetaData channelMetaData = channelMetas[j];
+					string text = string.Empty;
+					if (this.axisCsvChName == CsvChNameType.InsNameWithUnit)
+					{
+						streamWriter.Write(channelMetas[j]._Name + "-" + channelMetas[j]._Instrument._Name, j + 1);
+					}
+					else if (this.axisCsvChName == CsvChNameType.Name)
+					{
+						streamWriter.Write(channelMetas[j]._Name + "", j + 1);
+					}
+					else
+					{
+						streamWriter.Write("CH{0}", j + 1);
+					}
+
+					if (channelMetaData.SpecialPlotValues.ContainsKey(channelMetaData._Value._Statistic._Avg.ToString("G", CultureInfo.InvariantCulture)))
+					{
+						streamWriter.Write(this.spr + channelMetaData.SpecialPlotValues[channelMetaData._Value._Statistic._Avg.ToString("G", CultureInfo.InvariantCulture)]);
+					}
+					else
+					{
+						text = this.spr + "{0:" + string.Format("{0}{1}{2}", "E", this.decimalPointNumberCsv, string.Empty) + "}";
+						streamWriter.Write(string.Format(this.csvFormatter, text, channelMetaData._Value._Statistic._Avg));
+					}
+					streamWriter.Write(this.spr + channelMetaData._Value._Unit);
+					if (channelMetaData.SpecialPlotValues.ContainsKey(channelMetaData._Value._Statistic._Max.ToString("G", CultureInfo.InvariantCulture)))
+					{
+						streamWriter.Write(this.spr + channelMetaData.SpecialPlotValues[channelMetaData._Value._Statistic._Max.ToString("G", CultureInfo.InvariantCulture)]);
+					}
+					else if (channelMetaData._Data._ValueType == "DOUBLE" && channelMetaData._Value._Statistic._Max == double.MinValue)
+					{
+						streamWriter.Write(this.spr + "NONE");
+					}
+					else
+					{
+						text = this.spr + "{0:" + string.Format("{0}{1}{2}", "E", this.decimalPointNumberCsv, string.Empty) + "}";
+						streamWriter.Write(string.Format(this.csvFormatter, text, channelMetaData._Value._Statistic._Max));
+					}
+					streamWriter.Write(this.spr + channelMetaData._Value._Unit);
+					if (this.axisMode == Common.Constant.AxisMode.Absolute)
+					{
+						// Index2DateTime gives an OLE Automation date, hence FromOADate.
+						DateTime dateTime = DateTime.FromOADate(channelMetaData.Index2DateTime(channelMetaData._Value._Statistic._MaxIndex));
+						streamWriter.Write(this.spr + dateTime.ToString("yyyy-MM-dd"));
+						streamWriter.Write(this.spr + dateTime.ToString("HH:mm:ss"));
+					}
+					else
+					{
+						bool flag = this.axisRelativeZeroPos == Common.Constant.TimeRelativeZeroPos.Start;
+						if (this.axisRelativeMode == Common.Constant.AxisRelativeMode.Min)
+						{
+							string arg2 = string.Empty;
+							TimeSpan timeSpan = new TimeSpan(this.rangeStop);
+							string text2 = string.Empty;
+							if (channelMetaData.Interval() < 0.001)
+							{
+								double value = channelMetaData.Index2Time(channelMetaData._Value._Statistic._MaxIndex, flag);
+								text2 = this.GetTimeValue_Relative_Auto_100ps_999999900ps(value, false);
+							}
+							else
+							{
+								double num2 = channelMetaData.Index2Time(channelMetaData._Value._Statistic._MaxIndex, flag);
+								string str = (!(num2 < 0.0)) ? string.Empty : "-";
+								TimeSpan t = new TimeSpan((long)(num2 * 10000000.0));
+								text2 = str + t.ToString(this.GetTimeIncFormat(timeSpan, out arg2), CultureInfo.InvariantCulture) + arg2;
+							}
+							streamWriter.Write(this.spr + text2);
+							streamWriter.Write(this.spr + "");
+						}
+						else if (this.axisRelativeMode == Common.Constant.AxisRelativeMode.Interval)
+						{
+							double num3 = channelMetaData.Index2Time(channelMetaData._Value._Statistic._MaxIndex, flag);
+							double num4 = channelMetaData.Interval();
+							if (num3 >= 0.0)
+							{
+								num3 += 0.000000000050000000;
+							}
+							else
+							{
+								num3 -= 0.000000000050000000;
+							}
+
+							double num5 = num3 / num4;
+							string text2 = string.Format("{0}", (long)num5);
+							streamWriter.Write(this.spr + text2);
+							streamWriter.Write(this.spr + "");
+						}
+						else
+						{
+							double value2 = channelMetaData.Index2Time(channelMetaData._Value._Statistic._MaxIndex, flag);
+							string text2 = string.Empty;
+							if (channelMetaData.Interval() < 0.001)
+							{
+								text2 = this.GetTimeValue_Relative_Sec_100ps_999999900ps(value2, false);
+							}
+							else
+							{
+								text2 = value2.ToString("F3", csvFormatter.CultureInformation);
+							}
+							streamWriter.Write(this.spr + text2);
+							streamWriter.Write(this.spr + "s");
+						}
+					}
+					if (channelMetaData.SpecialPlotValues.ContainsKey(channelMetaData._Value._Statistic._Min.ToString("G", CultureInfo.InvariantCulture)))
+					{
+						streamWriter.Write(this.spr + channelMetaData.SpecialPlotValues[channelMetaData._Value._Statistic._Min.ToString("G", CultureInfo.InvariantCulture)]);
+					}
+					else if (channelMetaData._Data._ValueType == "DOUBLE" && channelMetaData._Value._Statistic._Min == double.MaxValue)
+					{
+						streamWriter.Write(this.spr + "NONE");
+					}
+					else
+					{
+						text = this.spr + "{0:" + string.Format("{0}{1}{2}", "E", this.decimalPointNumberCsv, string.Empty) + "}";
+						streamWriter.Write(string.Format(this.csvFormatter, text, channelMetaData._Value._Statistic._Min));
+					}
+					streamWriter.Write(this.spr + channelMetaData._Value._Unit);
+					if (this.axisMode == Common.Constant.AxisMode.Absolute)
+					{
+						DateTime dateTime = DateTime.FromOADate(channelMetaData.Index2DateTime(channelMetaData._Value._Statistic._MinIndex));
+						streamWriter.Write(this.spr + dateTime.ToString("yyyy-MM-dd"));
+						streamWriter.Write(this.spr + dateTime.ToString("HH:mm:ss"));
+					}
+					else
+					{
+						bool flag2 = this.axisRelativeZeroPos == Common.Constant.TimeRelativeZeroPos.Start;
+						if (this.axisRelativeMode == Common.Constant.AxisRelativeMode.Min)
+						{
+							string arg4 = string.Empty;
+							TimeSpan timeSpan = new TimeSpan(this.rangeStop);
+							string text3 = string.Empty;
+							if (channelMetaData.Interval() < 0.001)
+							{
+								double value3 = channelMetaData.Index2Time(channelMetaData._Value._Statistic._MinIndex, flag2);
+								text3 = this.GetTimeValue_Relative_Auto_100ps_999999900ps(value3, false);
+							}
+							else
+							{
+								double num6 = channelMetaData.Index2Time(channelMetaData._Value._Statistic._MinIndex, flag2);
+								string str2 = (!(num6 < 0.0)) ? string.Empty : "-";
+								TimeSpan t2 = new TimeSpan((long)(num6 * 10000000.0));
+								text3 = str2 + t2.ToString(this.GetTimeIncFormat(timeSpan, out arg4), CultureInfo.InvariantCulture) + arg4;
+							}
+							streamWriter.Write(this.spr + text3);
+							streamWriter.Write(this.spr + "");
+						}
+						else if (this.axisRelativeMode == Common.Constant.AxisRelativeMode.Interval)
+						{
+							double num7 = channelMetaData.Index2Time(channelMetaData._Value._Statistic._MinIndex, flag2);
+							double num8 = channelMetaData.Interval();
+							if (num7 >= 0.0)
+							{
+								num7 += 0.000000000050000000;
+							}
+							else
+							{
+								num7 -= 0.000000000050000000;
+							}
+
+							double num9 = num7 / num8;
+							string text3 = string.Format("{0}", (long)num9);
+							streamWriter.Write(this.spr + text3);
+							streamWriter.Write(this.spr + "");
+						}
+						else
+						{
+							double value4 = channelMetaData.Index2Time(channelMetaData._Value._Statistic._MinIndex, flag2);
+							string text3 = string.Empty;
+							if (channelMetaData.Interval() < 0.001)
+							{
+								text3 = this.GetTimeValue_Relative_Sec_100ps_999999900ps(value4, false);
+							}
+							else
+							{
+								text3 = value4.ToString("F3", csvFormatter.CultureInformation);
+							}
+							streamWriter.Write(this.spr + text3);
+							streamWriter.Write(this.spr + "s");
+						}
+					}
+					streamWriter.WriteLine();
+				}
+			}
+			else
+			{
+				TimeSpan timeSpan = new TimeSpan(1L);
+				string unit = string.Empty;
+				string timeFormat = string.Empty;
+				streamWriter.WriteLine();
+				streamWriter.WriteLine("#Statistics");
+				streamWriter.WriteLine();
+				if (this.axisMode == Common.Constant.AxisMode.Absolute)
+				{
+					streamWriter.WriteLine("CH" + this.spr + "Avg" + this.spr + "" + this.spr + "Max" + this.spr + "" + this.spr + "Time" + this.spr + "ms" + this.spr + "Min" + this.spr + "" + this.spr + "Time" + this.spr + "ms");
+				}
+				else
+				{
+					streamWriter.WriteLine("CH" + this.spr + "Avg" + this.spr + "" + this.spr + "Max" + this.spr + "" + this.spr + "Time" + this.spr + "" + this.spr + "Min" + this.spr + "" + this.spr + "Time" + this.spr);
+				}
+				int num10 = (this.fileChSeparateNo - 1) * this.MAX_CH;
+				int num11 = Math.Min((this.fileChSeparateNo - 1 + 1) * this.MAX_CH, channelMetas.Count);
+				for (int k = num10; k < num11; k++)
+				{
+					ChannelMetaData channelMetaData2 = channelMetas[k];
+					string format = string.Empty;
+					if (this.axisCsvChName == CsvChNameType.InsNameWithUnit)
+					{
+						streamWriter.Write(channelMetas[k]._Name + "-" + channelMetas[k]._Instrument._Name, k + 1);
+					}
+					else if (this.axisCsvChName == CsvChNameType.Name)
+					{
+						streamWriter.Write(channelMetas[k]._Name + "", k + 1);
+					}
+					else
+					{
+						streamWriter.Write("CH{0}", k + 1);
+					}
+					if (channelMetaData2.SpecialPlotValues.ContainsKey(channelMetaData2._Value._Statistic._Avg.ToString("G", CultureInfo.InvariantCulture)))
+					{
+						streamWriter.Write(this.spr + channelMetaData2.SpecialPlotValues[channelMetaData2._Value._Statistic._Avg.ToString("G", CultureInfo.InvariantCulture)]);
+					}
+					else
+					{
+						format = this.spr + "{0:" + string.Format("{0}{1}{2}", "E", this.decimalPointNumberCsv, channelMetaData2._Value._UnitPrefix) + "}";
+						streamWriter.Write(string.Format(this.csvFormatter, format, channelMetaData2._Value._Statistic._Avg));
+					}
+					streamWriter.Write(this.spr + channelMetaData2._Value._UnitPrefix + channelMetaData2._Value._Unit);
+					if (channelMetaData2.SpecialPlotValues.ContainsKey(channelMetaData2._Value._Statistic._Max.ToString("G", CultureInfo.InvariantCulture)))
+					{
+						streamWriter.Write(this.spr + channelMetaData2.SpecialPlotValues[channelMetaData2._Value._Statistic._Max.ToString("G", CultureInfo.InvariantCulture)]);
+					}
+					else if (channelMetaData2._Data._ValueType == "DOUBLE" && channelMetaData2._Value._Statistic._Max == double.MinValue)
+					{
+						streamWriter.Write(this.spr + "NONE");
+					}
+					else
+					{
+						format = this.spr + "{0:" + string.Format("{0}{1}{2}", "E", this.decimalPointNumberCsv, channelMetaData2._Value._UnitPrefix) + "}";
+						streamWriter.Write(string.Format(this.csvFormatter, format, channelMetaData2._Value._Statistic._Max));
+					}
+					streamWriter.Write(this.spr + channelMetaData2._Value._UnitPrefix + channelMetaData2._Value._Unit);
+					if (this.axisMode == Common.Constant.AxisMode.Absolute)
+					{
+						DateTime dateTime2 = DateTime.FromOADate(channelMetaData2.Index2DateTime(channelMetaData2._Value._Statistic._MaxIndex));
+						streamWriter.Write(this.spr + dateTime2.ToString("yyyy-MM-dd HH:mm:ss"));
+						streamWriter.Write(this.spr + dateTime2.ToString("fff"));
+					}
+					else
+					{
+						bool flag3 = this.axisRelativeZeroPos == Common.Constant.TimeRelativeZeroPos.Start;
+						if (this.axisRelativeMode == Common.Constant.AxisRelativeMode.Min)
+						{
+							timeSpan = new TimeSpan(this.rangeStop);
+							timeFormat = this.GetTimeIncFormat(timeSpan, out unit);
+							string text4 = string.Empty;
+							if (channelMetaData2.Interval() < 0.001)
+							{
+								double value5 = channelMetaData2.Index2Time(channelMetaData2._Value._Statistic._MaxIndex, flag3);
+								text4 = this.GetTimeValue_Relative_Auto_100ps_999999900ps(value5, false);
+							}
+							else
+							{
+								double num12 = channelMetaData2.Index2Time(channelMetaData2._Value._Statistic._MaxIndex, flag3);
+								TimeSpan timeSpan2 = new TimeSpan((long)(num12 * 10000000.0));
+								text4 = ((!(timeSpan2 < TimeSpan.Zero)) ? string.Empty : "-") + timeSpan2.ToString(timeFormat) + unit;
+							}
+							streamWriter.Write(this.spr + text4);
+							streamWriter.Write(this.spr + "");
+						}
+						else if (this.axisRelativeMode == Common.Constant.AxisRelativeMode.Interval)
+						{
+							double num13 = channelMetaData2.Index2Time(channelMetaData2._Value._Statistic._MaxIndex, flag3);
+							double num14 = channelMetaData2.Interval();
+							if (num13 >= 0.0)
+							{
+								num13 += 0.000000000050000000;
+							}
+							else
+							{
+								num13 -= 0.000000000050000000;
+							}
+
+							double num15 = num13 / num14;
+							string text4 = string.Format("{0}", (long)num15);
+							streamWriter.Write(this.spr + text4);
+							streamWriter.Write(this.spr + "");
+						}
+						else
+						{
+							double value6 = channelMetaData2.Index2Time(channelMetaData2._Value._Statistic._MaxIndex, flag3);
+							string text4 = string.Empty;
+							if (channelMetaData2.Interval() < 0.001)
+							{
+								text4 = this.GetTimeValue_Relative_Sec_100ps_999999900ps(value6, false);
+							}
+							else
+							{
+								text4 = value6.ToString("F3", csvFormatter.CultureInformation);
+							}
+							streamWriter.Write(this.spr + text4);
+							streamWriter.Write(this.spr + "s");
+						}
+					}
+
+					if (channelMetaData2.SpecialPlotValues.ContainsKey(channelMetaData2._Value._Statistic._Min.ToString("G", CultureInfo.InvariantCulture)))
+					{
+						streamWriter.Write(this.spr + channelMetaData2.SpecialPlotValues[channelMetaData2._Value._Statistic._Min.ToString("G", CultureInfo.InvariantCulture)]);
+					}
+					else if (channelMetaData2._Data._ValueType == "DOUBLE" && channelMetaData2._Value._Statistic._Min == double.MaxValue)
+					{
+						streamWriter.Write(this.spr + "NONE");
+					}
+					else
+					{
+						format = this.spr + "{0:" + string.Format("{0}{1}{2}", "E", this.decimalPointNumberCsv, channelMetaData2._Value._UnitPrefix) + "}";
+						streamWriter.Write(string.Format(this.csvFormatter, format, channelMetaData2._Value._Statistic._Min));
+					}
+					streamWriter.Write(this.spr + channelMetaData2._Value._UnitPrefix + channelMetaData2._Value._Unit);
+					if (this.axisMode == Common.Constant.AxisMode.Absolute)
+					{
+						DateTime dateTime2 = DateTime.FromOADate(channelMetaData2.Index2DateTime(channelMetaData2._Value._Statistic._MinIndex));
+						streamWriter.Write(this.spr + dateTime2.ToString("yyyy-MM-dd HH:mm:ss"));
+						streamWriter.Write(this.spr + dateTime2.ToString("fff"));
+					}
+					else
+					{
+						bool flag4 = this.axisRelativeZeroPos == Common.Constant.TimeRelativeZeroPos.Start;
+						if (this.axisRelativeMode == Common.Constant.AxisRelativeMode.Min)
+						{
+							timeSpan = new TimeSpan(this.rangeStop);
+							timeFormat = this.GetTimeIncFormat(timeSpan, out unit);
+							string text4 = string.Empty;
+							if (channelMetaData2.Interval() < 0.001)
+							{
+								double value7 = channelMetaData2.Index2Time(channelMetaData2._Value._Statistic._MinIndex, flag4);
+								text4 = this.GetTimeValue_Relative_Auto_100ps_999999900ps(value7, false);
+							}
+							else
+							{
+								double num16 = channelMetaData2.Index2Time(channelMetaData2._Value._Statistic._MinIndex, flag4);
+								TimeSpan timeSpan3 = new TimeSpan((long)(num16 * 10000000.0));
+								text4 = ((!(timeSpan3 < TimeSpan.Zero)) ? string.Empty : "-") + timeSpan3.ToString(timeFormat) + unit;
+							}
+							streamWriter.Write(this.spr + text4);
+							streamWriter.Write(this.spr + "");
+						}
+						else if (this.axisRelativeMode == Common.Constant.AxisRelativeMode.Interval)
+						{
+							double num17 = channelMetaData2.Index2Time(channelMetaData2._Value._Statistic._MinIndex, flag4);
+							double num18 = channelMetaData2.Interval();
+							if (num17 >= 0.0)
+							{
+								num17 += 0.000000000050000000;
+							}
+							else
+							{
+								num17 -= 0.000000000050000000;
+							}
+
+							double num19 = num17 / num18;
+							string text4 = string.Format("{0}", (long)num19);
+							streamWriter.Write(this.spr + text4);
+							streamWriter.Write(this.spr + "");
+						}
+						else
+						{
+							double value8 = channelMetaData2.Index2Time(channelMetaData2._Value._Statistic._MinIndex, flag4);
+							string text4 = string.Empty;
+							if (channelMetaData2.Interval() < 0.001)
+							{
+								text4 = this.GetTimeValue_Relative_Sec_100ps_999999900ps(value8, false);
+							}
+							else
+							{
+								text4 = value8.ToString("F3", csvFormatter.CultureInformation);
+							}
+							streamWriter.Write(this.spr + text4);
+							streamWriter.Write(this.spr + "s");
+						}
+					}
+					streamWriter.WriteLine();
+				}
+			}
+		}
+
+		/// <summary>
+		/// Date and DateTime postfixes are added to the body. Any other postfix value leaves the
+		/// name unchanged.
+		/// </summary>
+		private string GetCSVFileName(string fileNameBody, DateTime now)
+		{
+			string text = ".csv";
+			string text2 = fileNameBody;
+			switch (autoGenerateCsv.FileNamePostfix)
+			{
+				case Communication.AutoGenerateCsv.FileNamePostfixType.Date:
+					text2 += string.Format("_{0:0000}-{1:00}-{2:00}", now.Year, now.Month, now.Day);
+					break;
+
+				case Communication.AutoGenerateCsv.FileNamePostfixType.DateTime:
+					text2 += string.Format("_{0:0000}-{1:00}-{2:00}_{3:00}-{4:00}-{5:00}", now.Year, now.Month, now.Day, now.Hour, now.Minute, now.Second);
+					break;
+			}
+
+			return Path.Combine(autoGenerateCsv.TargetDir, text2) + text;
+		}
+
+		/// <summary>
+		/// The common header comment and the caller's comment are joined with the separator when
+		/// both are present. Otherwise whichever exists is used, or an empty string.
+		/// </summary>
+		private string GetHeaderComment()
+		{
+			string strComment = string.Empty;
+			if (string.IsNullOrEmpty(this.commonHeader?.Comment ?? string.Empty))
+			{
+				if (string.IsNullOrEmpty(this.comment ?? string.Empty))
+				{
+					strComment = string.Format("{0}", string.Empty);
+					return strComment;
+				}
+			}
+
+			if (!string.IsNullOrEmpty(this.commonHeader?.Comment ?? string.Empty))
+			{
+				if (!string.IsNullOrEmpty(this.comment ?? string.Empty))
+				{
+                    strComment = string.Format(this.commonHeader.Comment + this.spr + this.comment);
+                    return strComment;
+                }
+			}
+			if (!string.IsNullOrEmpty(this.commonHeader?.Comment ?? string.Empty))
+			{
+                strComment = string.Format("{0}", this.commonHeader.Comment);
+            }
+			else
+			{
+                strComment = string.Format("{0}", this.comment);
+            }
+			return strComment;
+		}
+
+		private void AlarmInformation(StreamWriter streamWriter, List<ChannelMetaData> channelMetas)
+		{
+			streamWriter.WriteLine();
+			streamWriter.WriteLine("#Alarm Information");
+			streamWriter.WriteLine();
+			streamWriter.WriteLine("CH" + this.spr + "Name" + this.spr + "Instrument" + this.spr + "Instrument Comment" + this.spr + "Lower Limit" + this.spr + "Upper Limit" + this.spr + "Unit");
+			string format = "{0:" + string.Format("{0}{1}", "E", this.decimalPointNumberCsv) + "}";
+			for (int i = 0; i < channelMetas.Count; i++)
+			{
+				ChannelMetaData channelMetaData = channelMetas[i];
+				if (channelMetaData._Value._IsAlarm)
+				{
+					streamWriter.Write("CH{0}", i + 1);
+					streamWriter.Write(this.spr + channelMetaData._Name);
+					streamWriter.Write(this.spr + channelMetaData._Instrument._Name);
+					streamWriter.Write(this.spr + channelMetaData._Instrument._Name);
+					// ±3.4E+38 stands for an unset limit and is written as an empty cell.
+					if (channelMetaData._Value._AlarmLoValue == -3.4E+38)
+					{
+						streamWriter.Write(this.spr);
+					}
+					else
+					{
+						streamWriter.Write(this.spr + string.Format(this.csvFormatter, format, channelMetaData._Value._AlarmLoValue));
+					}
+
+					if (channelMetaData._Value._AlarmHiValue == 3.4E+38)
+					{
+						streamWriter.Write(this.spr);
+					}
+					else
+					{
+						streamWriter.Write(this.spr + string.Format(this.csvFormatter, format, channelMetaData._Value._AlarmHiValue));
+					}
+
+					streamWriter.Write(this.spr + channelMetaData._Value._Unit);
+					streamWriter.WriteLine();
+				}
+			}
+		}
+
+		private void AlarmCountStatistics(StreamWriter streamWriter, List<ChannelMetaData> channelMetas)
+		{
+			streamWriter.WriteLine();
+			streamWriter.WriteLine("#Alarm Count Statistics");
+			streamWriter.WriteLine();
+			streamWriter.Write("No." + this.spr + "Time");
+			int num = 0;
+			long num2 = 9223372036854775807L;
+			long num3 = -9223372036854775808L;
+			for (int i = 0; i < channelMetas.Count; i++)
+			{
+				ChannelMetaData channelMetaData = channelMetas[i];
+				num2 = Math.Min(num2, channelMetaData._Time._Start);
+				num3 = Math.Max(num3, channelMetaData._Time._Stop);
+				if (channelMetaData._Value._IsAlarm)
+				{
+					streamWriter.Write(string.Format("{0}CH{1}", this.spr, i + 1));
+					num++;
+				}
+			}
+			streamWriter.WriteLine();
+			if (num <= 0)
+			{
+				return;
+			}
+			DateTime dateTime = DateTime.FromBinary(num2);
+			DateTime dateTime2 = DateTime.FromBinary(num3);
+			// One row per clock hour, counted from the hour of the earliest start to the hour of
+			// the latest stop. Only the hour fields are used, not the dates.
+			int num4 = dateTime2.Hour - dateTime.Hour + 1;
+			int[,] array = new int[num4, num];
+			int num5 = 0;
+			for (int j = 0; j < channelMetas.Count; j++)
+			{
+				ChannelMetaData channelMetaData2 = channelMetas[j];
+				if (channelMetaData2._Value._IsAlarm)
+				{
+					if (this.analysisEvents.ContainsKey(channelMetaData2._Id))
+					{
+						List<EventBase> list = this.analysisEvents[channelMetaData2._Id];
+						for (int k = 0; k < list.Count; k++)
+						{
+							DateTime dateTime3 = DateTime.Parse(((list[k] as AlarmEvent).Condition as AlarmCondition).AlarmTime);
+							TimeSpan timeSpan = dateTime3 - dateTime;
+							// Events before the first start or more than 24 hours after it are not
+							// counted.
+							if (!(timeSpan.TotalHours < 0.0) && !(timeSpan.TotalHours > 24.0) && dateTime3.Hour - dateTime.Hour <= num4)
+							{
+								ref int ptr = ref array[dateTime3.Hour - dateTime.Hour, num5];
+								ptr++;
+							}
+						}
+					}
+					num5++;
+				}
+			}
+
+			for (int l = 0; l < num4; l++)
+			{
+				streamWriter.Write("{0}", l + 1);
+				streamWriter.Write(this.spr + "{0:00}:00", dateTime.Hour + l);
+				for (int m = 0; m < num; m++)
+				{
+					streamWriter.Write(this.spr + "{0}", array[l, m]);
+				}
+				streamWriter.WriteLine();
+			}
+		}
+
+		private void AlarmList(StreamWriter streamWriter, List<ChannelMetaData> channelMetas)
+		{
+			// This timestamp marks an unset clear time or confirm time, and is written as "-".
+			string text = "0001-01-01 00:00:00.000";
+			Dictionary<string, string> dictionary = new Dictionary<string, string>();
+			streamWriter.WriteLine();
+			streamWriter.WriteLine("#Alarm List");
+			streamWriter.WriteLine();
+			streamWriter.WriteLine(string.Concat(new string[]
+			{
+			"No.",
+			this.spr,
+			"Time Alarm Occurred",
+			this.spr,
+			"Time Alarm Cleared",
+			this.spr,
+			"ID",
+			this.spr,
+			"Intrument Comment",
+			this.spr,
+			"Measurement Item",
+			this.spr,
+			"Value",
+			this.spr,
+			"Unit",
+			this.spr,
+			"Lower Limit",
+			this.spr,
+			"Upper Limit",
+			this.spr,
+			"Category",
+			this.spr,
+			"Time Alarm Confirmed"
+			}));
+			List<EventBase> list = new List<EventBase>();
+			for (int i = 0; i < channelMetas.Count; i++)
+			{
+				ChannelMetaData channelMetaData = channelMetas[i];
+				if (this.analysisEvents.ContainsKey(channelMetaData._Id))
+				{
+					list.AddRange(this.analysisEvents[channelMetaData._Id]);
+					dictionary[channelMetaData._Id] = string.Format("CH{0}", i + 1);
+				}
+			}
+
+			if (list.Count <= 0)
+			{
+				return;
+			}
+			// The events of all channels are merged and re-sorted by AlarmTime text, so numbering
+			// runs across all channels.
+			list.Sort((EventBase a, EventBase b) =>
+			{
+				return String.Compare(((a as AlarmEvent).Condition as AlarmCondition).AlarmTime, ((b as AlarmEvent).Condition as AlarmCondition).AlarmTime);
+			});
+			for (int i = 0; i < list.Count; i++)
+			{
+				AlarmCondition alarmCondition = (list[i] as AlarmEvent).Condition as AlarmCondition;
+				ChannelMetaData s = channelMetas.Find((ChannelMetaData ch) =>
+				{
+					return ch._Id == (list[i] as AlarmEvent).ChannelId;
+				});
+				streamWriter.Write("{0}", i + 1);
+				streamWriter.Write(this.spr + alarmCondition.AlarmTime);
+				if (alarmCondition.RecoveryTime == text)
+				{
+					streamWriter.Write(this.spr + "-");
+				}
+				else
+				{
+					streamWriter.Write(this.spr + alarmCondition.RecoveryTime);
+				}
+
+				streamWriter.Write(this.spr + s._Instrument._Name);
+				streamWriter.Write(this.spr + s._Instrument._Name);
+				streamWriter.Write(this.spr + dictionary[s._Id]);
+				string format = "{0:" + string.Format("{0}{1}", "E", this.decimalPointNumberCsv) + "}";
+				if (string.IsNullOrEmpty(alarmCondition.StrSpecialValue))
+				{
+					streamWriter.Write(this.spr + string.Format(this.csvFormatter, format, alarmCondition.Value));
+				}
+				else
+				{
+					streamWriter.Write(this.spr + alarmCondition.StrSpecialValue);
+				}
+				// Alarm conditions of version 1 and later carry their own unit. Older ones use the
+				// channel's unit.
+				if (alarmCondition.AlarmCondVersion >= 1)
+				{
+					streamWriter.Write(this.spr + alarmCondition.PrefixUnit + alarmCondition.DefaultUnit);
+				}
+				else
+				{
+					streamWriter.Write(this.spr + s._Value._UnitPrefix + s._Value._Unit);
+				}
+
+				if (alarmCondition.LoValue != -3.4E+38)
+				{
+					streamWriter.Write(this.spr + string.Format(this.csvFormatter, format, alarmCondition.LoValue));
+				}
+				else
+				{
+					streamWriter.Write(this.spr);
+				}
+
+				if (alarmCondition.HiValue != 3.4E+38)
+				{
+					streamWriter.Write(this.spr + string.Format(this.csvFormatter, format, alarmCondition.HiValue));
+				}
+				else
+				{
+					streamWriter.Write(this.spr);
+				}
+
+				AlarmConditionType conditionType = alarmCondition.ConditionType;
+				switch (conditionType)
+				{
+					case AlarmConditionType.ComError:
+						streamWriter.Write(this.spr + "COMERROR");
+						break;
+
+					case AlarmConditionType.Meas:
+						streamWriter.Write(this.spr + "MEAS");
+						break;
+
+					case AlarmConditionType.Trigger:
+						streamWriter.Write(this.spr + "TRIGGER");
+						break;
+				}
+				if (alarmCondition.RecognizedTime == text)
+				{
+					streamWriter.Write(this.spr + "-");
+				}
+				else
+				{
+					streamWriter.Write(this.spr + alarmCondition.RecognizedTime);
+				}
+
+				streamWriter.WriteLine();
+			}
+		}
+
+		private string GetTimeValue_Relative_Auto_100ps_999999900ps(double value, bool min_kaigyou)
+		{
+			string stringValue = string.Empty;
+			if (value < 0)
+			{
+				value *= -1;
+				stringValue += "-";
+			}
+
+			double temp_value = value;
+			////値の加工 小数点以下丸め処理
+			double temp_relative = temp_value % 1.0;
+			// Half of one 100 ps unit is added before scaling so that the ulong truncation below
+			// rounds to the nearest 100 ps.
+			temp_relative = temp_relative + 0.000000000050000000;
+			temp_relative *= 10000000000;
+
+			int temp_tmp = (int)(temp_value);
+
+			int tempD = temp_tmp / 86400;
+			int temp2 = temp_tmp % 86400;
+
+			int tempH = temp2 / 3600;
+			int temp3 = temp2 % 3600;
+
+			int tempM = temp3 / 60;
+			int tempS = (temp3 % 60) / (1);
+
+			unchecked
+			{
+				// The fraction is now an integer count of 100 ps units below one second. For
+				// example, value 1.0023 gives 23000000: 2 ms, then 300 µs, and no ns or ps, so the
+				// result is "1.002300s".
+				ulong temp = (UInt64)(temp_relative);
+
+				// Digit groups: tempS0 holds milliseconds (÷10,000,000), tempS1 microseconds
+				// (÷10,000), tempS2 nanoseconds (÷10). tempS3 is the last 100 ps digit scaled to
+				// picoseconds, so one unit becomes 100.
+				ulong tempS0 = temp / 10000000;
+				ulong temp2S0 = temp % 10000000;
+
+				ulong tempS1 = temp2S0 / 10000;
+				ulong temp2S1 = temp2S0 % 10000;
+
+				ulong tempS2 = temp2S1 / 10;
+				ulong tempS3 = (temp2S1 % 10) * 100;
+
+
+
+				// Only the largest non-zero unit and the units below it are printed, and trailing
+				// all-zero sub-second groups are dropped. A value under one second is shown in ms,
+				// µs, ns or ps instead of as "0.xxx s".
+				if (tempD > 0)
+				{
+					stringValue += tempD.ToString() + "d";    ////Day
+				}
+				if (tempD > 0 || tempH > 0)
+				{
+					stringValue += tempH.ToString() + "h";    ////Hour
+				}
+				if (tempD > 0 || tempH > 0 || tempM > 0)
+				{
+					stringValue += tempM.ToString() + "m";    ////Minute
+				}
+				if (tempD > 0 || tempH > 0 || tempM > 0 || tempS > 0)
+				{
+					if (min_kaigyou)
+					{
+						if (tempD > 0 || tempH > 0 || tempM > 0)
+						{
+							stringValue += "\r\n";
+						}
+					}
+					stringValue += tempS.ToString();                        //秒数
+
+					if (tempS0 > 0 || tempS1 > 0 || tempS2 > 0 || tempS3 > 0)    //0.000が続かないかチェック 
+					{
+						stringValue += ".";
+						stringValue += tempS0.ToString("D3");         //ms
+						if (tempS1 > 0 || tempS2 > 0 || tempS3 > 0)    //マイクロが続かないかチェック 
+						{
+							stringValue += tempS1.ToString("D3");     //us
+						}
+						if (tempS2 > 0 || tempS3 > 0)     //ナノが続かないかチェック
+						{
+							stringValue += tempS2.ToString("D3");     //ns
+						}
+						if (tempS3 > 0)    //ピコが続かないかチェック
+						{
+							stringValue += tempS3.ToString("D3");     //ps
+						}
+					}
+					stringValue += "s";             //秒
+				}
+				else if (tempS0 > 0)
+				{
+					stringValue += tempS0.ToString();     //ms
+
+					if (tempS1 > 0 || tempS2 > 0 || tempS3 > 0)    //マイクロが続かないかチェック 
+					{
+						stringValue += ".";
+						stringValue += tempS1.ToString("D3");     //us
+					}
+					if (tempS2 > 0 || tempS3 > 0)     //ナノが続かないかチェック
+					{
+						stringValue += tempS2.ToString("D3");     //ns
+					}
+					if (tempS3 > 0)    //ピコが続かないかチェック
+					{
+						stringValue += tempS3.ToString("D3");     //ps
+					}
+					stringValue += "ms";            //ms
+				}
+				else if (tempS1 > 0)
+				{
+					stringValue += tempS1.ToString();     //us
+
+					if (tempS2 > 0 || tempS3 > 0)     //ナノが続かないかチェック
+					{
+						stringValue += ".";
+						stringValue += tempS2.ToString("D3");     //ns
+					}
+					if (tempS3 > 0)    //ピコが続かないかチェック
+					{
+						stringValue += tempS3.ToString("D3");     //ps
+					}
+					stringValue += "us";            //us
+				}
+				else if (tempS2 > 0)
+				{
+					stringValue += tempS2.ToString();     //ns
+
+					if (tempS3 > 0)    //ピコが続かないかチェック
+					{
+						stringValue += ".";
+						stringValue += tempS3.ToString("D3");     //ps
+					}
+					stringValue += "ns";            //ns
+				}
+				else
+				{
+					// Here every part is zero, so a zero value prints as "0s". Any non-zero
+					// remainder is a picosecond figure.
+					stringValue += tempS3.ToString();     //ps
+					if (tempS3 != 0)    ////psが0か
+					{
+						stringValue += "ps";           //ps
+					}
+					else
+					{
+						stringValue += "s";
+					}
+				}
+			}
+
+			return stringValue;
+		}
+		private string GetTimeValue_Relative_Sec_100ps_999999900ps(double value, bool s_flag)
+		{
+			string stringValue = string.Empty;
+
+			if (value < 0)
+			{
+				value *= -1;
+				stringValue += "-";
+			}
+
+			double temp_value = value;
+			////値の加工 小数点以下丸め処理
+			double temp_relative = temp_value % 1.0;
+			temp_relative = temp_relative + 0.000000000050000000;
+			temp_relative = temp_relative * 10000000000;
+
+			int temp_tmp = (int)(temp_value);
+
+			unchecked
+			{
+				ulong temp = (UInt64)(temp_relative);
+
+				ulong tempS0 = temp / 10000000;
+				ulong temp2S0 = temp % 10000000;
+
+				ulong tempS1 = temp2S0 / 10000;
+				ulong temp2S1 = temp2S0 % 10000;
+				ulong tempS2 = temp2S1 / 10;
+
+				ulong tempS3 = (temp2S1 % 10) * 100;
+
+				// The whole seconds are always printed. Fraction groups follow only while some
+				// lower group is non-zero. For example, 1.0023 gives "1.002300", and the "s"
+				// suffix is added only when s_flag is set.
+				stringValue += temp_tmp.ToString();
+
+				if (tempS0 > 0 || tempS1 > 0 || tempS2 > 0 || tempS3 > 0)
+				{
+					stringValue += ".";
+					stringValue += tempS0.ToString("D3");         //ms
+					if (tempS1 > 0 || tempS2 > 0 || tempS3 > 0)    //マイクロが続かないかチェック 
+					{
+						stringValue += tempS1.ToString("D3");     //us
+					}
+					if (tempS2 > 0 || tempS3 > 0)     //ナノが続かないかチェック
+					{
+						stringValue += tempS2.ToString("D3");     //ns
+					}
+					if (tempS3 > 0)    //ピコが続かないかチェック
+					{
+						stringValue += tempS3.ToString("D3");     //ps
+					}
+				}
+				if (s_flag)
+				{
+					stringValue += "s";    //秒
+				}
+			}
+
+			return stringValue;
+
+		}
+
+		/// <summary>
+		/// Per-channel cursor. Time holds ticks and the sub-field holds the sub-millisecond
+		/// remainder in 100 ps units. Time_Top is the channel's first time, and Csv_Count counts
+		/// the samples read so far.
+		/// </summary>
+		private class CSVObject
+		{
+			public long Time { get; set; }
+			public int IntervalCount { get; set; }
+			public ChannelMetaData MetaData { get; set; }
+			public long Time_100ps_999999900ps { get; set; }
+			public long Csv_Count { get; set; }
+			public long Time_Top { get; set; }
+			public long Time_Top_100ps_999999900ps { get; set; }
+			public double Value { get; set; } = double.NaN;
+			public double Value_Max { get; set; } = double.NaN;
+			public double Value_Min { get; set; } = double.NaN;
+
+			public bool IsValidateValue()
+			{
+				return !double.IsNaN(this.Value);
+			}
+
+			public bool IsValidateValue_Max()
+			{
+				return !double.IsNaN(this.Value_Max);
+			}
+
+			public bool IsValidateValue_Min()
+			{
+				return !double.IsNaN(this.Value_Min);
+			}
+
+			public bool IsValidateTime(AxisMode axisMode, long time, long time_100ps_999999900ps, TimeRelativeZeroPos axisRelativeZeroPos)
+			{
+				// The cursor answers only at exactly its own pending time. When its data has run
+				// out it marks itself exhausted with long.MaxValue.
+				if (this.Time != time || this.Time_100ps_999999900ps != time_100ps_999999900ps)
+				{
+					return false;
+				}
+
+				if (axisMode == AxisMode.Absolute)
+				{
+					if (time > this.MetaData._Time._Stop)
+					{
+						this.Time = long.MaxValue;
+						return false;
+					}
+				}
+				else
+				{
+					bool isStart = axisRelativeZeroPos == TimeRelativeZeroPos.Start;
+					if (this.MetaData.Time2Index(this.Time, this.Time_100ps_999999900ps, isStart) >= this.MetaData._Data._Count)
+					{
+						this.Time = long.MaxValue;
+						return false;
+					}
+				}
+				return true;
+			}
+
+			public void UpdateValue(AxisMode axisMode, TimeRelativeZeroPos axisRelativeZeroPos)
+			{
+				if (this.Time == long.MaxValue)
+				{
+					return;
+				}
+
+				long index;
+				if (axisMode == AxisMode.Absolute)
+				{
+					index = this.MetaData.DateTime2Index(this.Time);
+				}
+				else
+				{
+					bool isStart = axisRelativeZeroPos == TimeRelativeZeroPos.Start;
+					index = this.MetaData.Time2Index(this.Time, this.Time_100ps_999999900ps, isStart);
+				}
+
+				bool isArea = this.MetaData._PlotType == "LINE_AREA" || this.MetaData._PlotType == "STEP_AREA_LOG" || this.MetaData._PlotType == "STEP_AREA_ANA";
+				// An index past the data count marks the channel exhausted and clears its values.
+				// Complement mode then has nothing to repeat.
+				if (index >= this.MetaData._Data._Count)
+				{
+					this.Time = long.MaxValue;
+					if (isArea)
+					{
+						this.Value_Max = double.NaN;
+						this.Value_Min = double.NaN;
+					}
+					else
+					{
+						this.Value = double.NaN;
+					}
+					return;
+				}
+
+				if (isArea)
+				{
+					this.Value_Max = this.MetaData.GetValue_Envelope_Max(index);
+					this.Value_Min = this.MetaData.GetValue_Envelope_Min(index);
+				}
+				else
+				{
+					this.Value = this.MetaData.GetValue(index);
+				}
+
+				this.Csv_Count += 1L;
+				// The next sample time is always rebuilt from Time_Top and the sample count rather
+				// than by adding one interval to the previous time. This keeps rounding error from
+				// piling up over millions of rows.
+				double elapsed = this.MetaData._Time._Interval._Interval * this.IntervalCount * this.Csv_Count;
+				// Add half of the smallest 100 ps unit, away from zero, so the truncating casts
+				// below round to the nearest 100 ps instead of dropping a unit when the double
+				// lands just below it.
+				if (elapsed >= 0.0)
+				{
+					elapsed += 0.000000000050000000;
+				}
+				else
+				{
+					elapsed -= 0.000000000050000000;
+				}
+
+				// Split the elapsed time into whole milliseconds, held as ticks, and a remainder
+				// in 100 ps units. For example, interval 0.000001 s, IntervalCount 1 and Csv_Count
+				// 3 give elapsed 3.00005e-6 s. That yields milliseconds 0, ticks 0 and fraction
+				// 30000, so the next sample sits 30000 × 100 ps = 3 µs past Time_Top.
+				long milliseconds = (long)(elapsed * 1000.0);
+				long ticks = milliseconds * 10000L;
+				long fraction = (long)((elapsed - milliseconds / 1000.0) * 10000000000.0);
+				this.Time_100ps_999999900ps = this.Time_Top_100ps_999999900ps + fraction;
+				this.Time = this.Time_Top + ticks;
+				// Carry whole milliseconds out of the sub-field: 10,000,000 units of 100 ps are 1
+				// ms, which is 10,000 ticks. After the modulo the sub-field stays in 0..9,999,999.
+				this.Time += this.Time_100ps_999999900ps / 10000000L * 10000L;
+				this.Time_100ps_999999900ps %= 10000000L;
+			}
+		}
+	}
+}

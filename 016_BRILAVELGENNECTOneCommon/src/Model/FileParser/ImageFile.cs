@@ -1,0 +1,45 @@
+using BRILAVEL.GENNECT.One.Common.Utilities;
+using BRILAVEL.GENNECT.One.Common.Properties;
+
+namespace BRILAVEL.GENNECT.One.Common.Model.FileParser
+{
+    /// <summary>
+    ///  ロガーのBmpファイルをパースします
+    /// </summary>
+    public class ImageFile : Parser
+    {
+        #region コンストラクタ/デストラクタ
+
+        /// <summary>
+        /// コンストラクタです。
+        /// </summary>
+        /// <param name="file">対象ファイル</param>
+        public ImageFile(string file, string serial, string model)
+            : base(file, serial, model)
+        {
+        }
+
+        #endregion
+
+        #region メソッド
+
+        /// <summary>
+        /// ロガー入力データファイルのヘッダ情報を解析します。
+        /// </summary>
+        /// <returns>シリアルコード、Model、タイトル、日付、時刻を含むParse結果</returns>
+        public override CommonHeader Parse()
+        {
+            CommonHeader result = base.Parse();
+
+            //ファイルが存在しない場合アップロード対象から外す
+            if (!System.IO.File.Exists(this.filePath)) { return result; }
+
+            // Images get a fixed, localised title and no date from the file.
+            result.Title = Resources.Txt_Title_image;
+
+            return result;
+        }
+
+        #endregion
+    }
+}

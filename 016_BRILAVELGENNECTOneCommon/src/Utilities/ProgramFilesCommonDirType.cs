@@ -1,0 +1,17 @@
+namespace BRILAVEL.GENNECT.One.Common.Utilities
+{
+    /// <summary>
+    /// GENNECTで利用するフォルダ
+    /// Program Files\BRILAVEL\PumpkinUSB 配下で利用するフォルダ
+    /// </summary>
+    public enum ProgramFilesCommonDirType
+    {
+        /// <summary>
+        /// Values follow declaration order, so new members go at the end to keep the existing
+        /// numbers.
+        /// </summary>
+        Common, Data, Image, Pdf, Temporary, Database, Plugin,
+        PluginImport, PluginViewer, PluginDeviceSetting, PluginSetting,
+        PluginData
+    }
+}
