@@ -28,7 +28,7 @@ namespace PTimeSeries
 
             // The result comes only from the out flag; the message returned is always a new, empty
             // one.
-            ExportCSVOutputWithImport.ExportCSVFile(root, commonHeaderFolder, saveFilePath, commonHeader, commonOption.Dict, false, out result);
+            new ExportCSVOutputWithImport(root, commonHeaderFolder, saveFilePath, commonHeader, commonOption.Dict, false, out result);
 
             return result;
         }

@@ -54,7 +54,7 @@ namespace PLoggingV2
 
                 // Only the first logging directory is read; CreateAutoGenerateCsv always sets
                 // exactly one.
-                List<ChannelMetaData> channelList = ChannelStructure.LoadChannelStructure(autoGenerateCsv.LoggingDirs[0], CommandMode.NONE).ChannelMetaData;
+                List<ChannelMetaData> channelList = ChannelStructure.LoadChannelStructure(autoGenerateCsv.LoggingDirs[0], CommandMode.None).ChannelMetaData;
 
                 /* Commonの設定から値取得 */
                 GennectOneCommonUserSetting setting = GennectOneCommonUserSetting.LoadSetting();
@@ -83,7 +83,7 @@ namespace PLoggingV2
                 /* Export Channel Data */
                 var channelCSVOutput = new ChannelCSVOutput();
                 string outputMessage = null;
-                if (!channelCSVOutput.CSVOutput(dict, ref outputMessage))
+                if (!channelCSVOutput.CSVOutput(dict, out outputMessage))
                 {
                     createMessage = outputMessage ?? string.Empty;
                     // Returning from inside the try still runs the finally block, which turns the
@@ -145,7 +145,7 @@ namespace PLoggingV2
                     AutoGenerateCsv autoGenerateCsv = Utility.CreateAutoGenerateCsv(commonHeader, csvName, targetFilePath);
 
                     /* Channel Info */
-                    List<ChannelMetaData> channelList = ChannelStructure.LoadChannelStructure(autoGenerateCsv.LoggingDirs[0], CommandMode.NONE).ChannelMetaData;
+                    List<ChannelMetaData> channelList = ChannelStructure.LoadChannelStructure(autoGenerateCsv.LoggingDirs[0], CommandMode.None).ChannelMetaData;
 
                     /* Commonの設定から値取得 */
                     GennectOneCommonUserSetting setting = GennectOneCommonUserSetting.LoadSetting();
@@ -170,7 +170,7 @@ namespace PLoggingV2
                     /* Export Channel Data */
                     var channelCSVOutput = new ChannelCSVOutput();
                     string createMessage = null;
-                    if (!channelCSVOutput.CSVOutput(dict, ref createMessage))
+                    if (!channelCSVOutput.CSVOutput(dict, out createMessage))
                     {
                         message = createMessage ?? string.Empty;
                         // continue still runs the finally block, so the failure message is

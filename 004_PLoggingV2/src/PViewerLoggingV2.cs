@@ -17,7 +17,7 @@ namespace PLoggingV2
     [InheritedExport(typeof(PluginContract.IPViewer))]
     [ExportMetadata("Type", "viewer")]
     [ExportMetadata("Name", "logging_v2")]
-    [ExportMetadata("ExecutableType", PluginContract.EExecutableType.ptExe)]
+    [ExportMetadata("ExecutableType", PluginContract.EExecutableType.EXE)]
     [ExportMetadata("Executable", @"BRILAVEL.GENNECT.One.TimeSeries.exe")]
     [ExportMetadata("InstallName", @"")]
     [ExportMetadata("MinExecutableVersion", @"1.0.1.0", IsMultiple = true)]

@@ -42,7 +42,7 @@ namespace PLR5000Series
             CommonUtility.SaveToTmp(sdirID, activeCmH);
 
             //一旦IMPORTして中間ファイルを作成
-            new ExportCSVOutputWithImport(program_files_directory, sdirID, saveFilePath, commonHeader, commonOption.Dict.GetValue(), true, ref isOver1000);
+            new ExportCSVOutputWithImport(program_files_directory, sdirID, saveFilePath, commonHeader, commonOption.Dict, true, out isOver1000);
             return isOver1000;
         }
 

@@ -23,7 +23,7 @@ namespace PPowerAnalyzer
         /// <returns>処理結果-true:成功/false:失敗</returns>
         public bool Export(string saveFilePath, CommonHeader commonHeader, PCommonOpt commonOption, out PMessagePlugin message)
         {
-            // Stays false unless the exporter sets it through the ref argument; a failed export
+            // Set by the exporter through the out argument; a failed export
             // leaves it false.
             bool isFinished = false;
             message = new PMessagePlugin();
@@ -39,9 +39,9 @@ namespace PPowerAnalyzer
             CommonUtility.SaveToTmp(tmpFoldername, commonHeaders);
             string tmpFolder = tmpFoldername;
 
-            // The constructor does the whole export; the final true and the ref flag report
+            // The constructor does the whole export; the final true and the out flag report
             // success back into isFinished.
-            new ExportCSVOutputWithImport(folder, tmpFolder, saveFilePath, commonHeader, commonOption.Dict, true, ref isFinished);
+            new ExportCSVOutputWithImport(folder, tmpFolder, saveFilePath, commonHeader, commonOption.Dict, true, out isFinished);
 
             return isFinished;
 
