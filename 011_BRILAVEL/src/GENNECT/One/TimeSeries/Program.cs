@@ -57,7 +57,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries
 
             // Direct import: choose how a folder's data is read, build channel data through a
             // loading dialog, then open the viewer on the result.
-            if (CommandArg.GetInstance().CommandMode == CommandMode.DIRECT_IMPORT)
+            if (CommandArg.GetInstance().CommandMode == CommandMode.Import)
             {
                 // PW8001.BINから作成した工程だった場合の読み込みファイル削除用となる。
                 bool isChannelImport = false;
@@ -154,7 +154,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries
                     }
                     Application.Run(new FormMain(obj));
 
-                    CommonHeaderUpdate.GetInstance().SendCommonHeader(mode: CommandMode.COMMAND_DIALOG);
+                    CommonHeaderUpdate.GetInstance().SendCommonHeader(mode: CommandMode.Viewer);
 
                     {
                         // This path returns early, so the operation log is saved here as well.
@@ -221,7 +221,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries
                     // After an all-channel load the header is not sent back.
                     if (isAllChannelLoad == false)
                     {
-                        CommonHeaderUpdate.GetInstance().SendCommonHeader(mode: CommandMode.DIRECT_IMPORT);     // SetCommonHeaderの後ならばアプリが更新出来る。
+                        CommonHeaderUpdate.GetInstance().SendCommonHeader(mode: CommandMode.Import);     // SetCommonHeaderの後ならばアプリが更新出来る。
                     }
                 }
                 else
@@ -235,7 +235,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries
                     return;
                 }
             }
-            else if (CommandArg.GetInstance().CommandMode == CommandMode.COMMAND_DIALOG)
+            else if (CommandArg.GetInstance().CommandMode == CommandMode.Viewer)
             {
                 // Dialog mode opens existing data named by the shared header. Without a header
                 // there is nothing to show, so it exits.
@@ -255,9 +255,9 @@ namespace BRILAVEL.GENNECT.One.TimeSeries
                 }
                 Application.Run(new FormMain());
 
-                CommonHeaderUpdate.GetInstance().SendCommonHeader(mode: CommandMode.COMMAND_DIALOG);     // SetCommonHeaderの後ならばアプリが更新出来る
+                CommonHeaderUpdate.GetInstance().SendCommonHeader(mode: CommandMode.Viewer);     // SetCommonHeaderの後ならばアプリが更新出来る
             }
-            else if (CommandArg.GetInstance().CommandMode == CommandMode.LOGGING)
+            else if (CommandArg.GetInstance().CommandMode == CommandMode.Logging)
             {
                 // Logging mode connects to instruments live and feeds the viewer through proc
                 // instead of reading from disk.

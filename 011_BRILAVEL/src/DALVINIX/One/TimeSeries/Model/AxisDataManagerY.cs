@@ -3,10 +3,10 @@ using System.Collections.Generic;
 using System.Linq;
 using OxyPlot;
 using OxyPlot.Axes;
-using BRILAVEL.DALVINIX.One.TimeSeries.Model.Utility;
-using BRILAVEL.DALVINIX.One.TimeSeries.Utility;
+using BRILAVEL.GENNECT.One.TimeSeries.Model.Utility;
+using BRILAVEL.GENNECT.One.TimeSeries.Utility;
 
-namespace BRILAVEL.DALVINIX.One.TimeSeries.Model
+namespace BRILAVEL.GENNECT.One.TimeSeries.Model
 {
     /// <summary>
     /// Y軸データ管理
@@ -640,7 +640,7 @@ namespace BRILAVEL.DALVINIX.One.TimeSeries.Model
                         big = -1;
                         small = 1;
                     }
-                    else if (global::BRILAVEL.DALVINIX.One.Common.Utilities.CommonUtility.IsEquals(big, small, 1e-18))
+                    else if (global::BRILAVEL.GENNECT.One.Common.Utilities.CommonUtility.IsEquals(big, small, 1e-18))
                     {
                         big = big - 1;
                         small = small + 1;

@@ -1,4 +1,4 @@
-namespace BRILAVEL.DALVINIX.One.TimeSeries.View
+namespace BRILAVEL.GENNECT.One.TimeSeries.View
 {
     partial class ButtonMenuControl
     {
@@ -38,7 +38,7 @@ namespace BRILAVEL.DALVINIX.One.TimeSeries.View
             // 
             this.btnDown.Anchor = ((System.Windows.Forms.AnchorStyles)(((System.Windows.Forms.AnchorStyles.Top | System.Windows.Forms.AnchorStyles.Bottom)
             | System.Windows.Forms.AnchorStyles.Right)));
-            this.btnDown.Image = global::BRILAVEL.DALVINIX.One.TimeSeries.Properties.Resources.ReverseAngle;
+            this.btnDown.Image = global::BRILAVEL.GENNECT.One.TimeSeries.Properties.Resources.ReverseAngle;
             this.btnDown.Location = new System.Drawing.Point(56, 0);
             this.btnDown.Margin = new System.Windows.Forms.Padding(3, 4, 3, 4);
             this.btnDown.Name = "btnDown";

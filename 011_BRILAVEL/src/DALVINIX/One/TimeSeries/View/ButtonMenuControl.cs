@@ -1,7 +1,7 @@
 using System;
 using System.Windows.Forms;
 
-namespace BRILAVEL.DALVINIX.One.TimeSeries.View
+namespace BRILAVEL.GENNECT.One.TimeSeries.View
 {
     public partial class ButtonMenuControl : UserControl
     {

@@ -1,4 +1,4 @@
-namespace BRILAVEL.DALVINIX.One.TimeSeries.View
+namespace BRILAVEL.GENNECT.One.TimeSeries.View
 {
     partial class ChannelAxisInfoPanel
     {
@@ -30,7 +30,7 @@ namespace BRILAVEL.DALVINIX.One.TimeSeries.View
         {
             System.ComponentModel.ComponentResourceManager resources = new System.ComponentModel.ComponentResourceManager(typeof(ChannelAxisInfoPanel));
             this.lblTitle = new System.Windows.Forms.Label();
-            this.epbPanels = new BRILAVEL.DALVINIX.One.TimeSeries.Panels.ChannelAxisPanels();
+            this.epbPanels = new BRILAVEL.GENNECT.One.TimeSeries.Panels.ChannelAxisPanels();
             this.SuspendLayout();
             // 
             // lblTitle
@@ -60,6 +60,6 @@ namespace BRILAVEL.DALVINIX.One.TimeSeries.View
         #endregion
 
         private System.Windows.Forms.Label lblTitle;
-        private BRILAVEL.DALVINIX.One.TimeSeries.Panels.ChannelAxisPanels epbPanels;
+        private BRILAVEL.GENNECT.One.TimeSeries.Panels.ChannelAxisPanels epbPanels;
     }
 }

@@ -1,11 +1,11 @@
 using System.Collections.Generic;
 using System.Linq;
 using System.Windows.Forms;
-using BRILAVEL.DALVINIX.One.TimeSeries.ViewModel;
-using BRILAVEL.DALVINIX.One.TimeSeries.Model;
-using BRILAVEL.DALVINIX.One.TimeSeries.Panels;
+using BRILAVEL.GENNECT.One.TimeSeries.ViewModel;
+using BRILAVEL.GENNECT.One.TimeSeries.Model;
+using BRILAVEL.GENNECT.One.TimeSeries.Panels;
 
-namespace BRILAVEL.DALVINIX.One.TimeSeries.View
+namespace BRILAVEL.GENNECT.One.TimeSeries.View
 {
     /// <summary>
     /// 各チャンネルのスケール設定

@@ -1,4 +1,4 @@
-namespace BRILAVEL.DALVINIX.One.TimeSeries.View
+namespace BRILAVEL.GENNECT.One.TimeSeries.View
 {
     partial class ChannelInfoPanel
     {
@@ -36,7 +36,7 @@ namespace BRILAVEL.DALVINIX.One.TimeSeries.View
             this.toolTip = new System.Windows.Forms.ToolTip(this.components);
             this.lblCursorValue = new System.Windows.Forms.Label();
             this.tbxSearch = new System.Windows.Forms.TextBox();
-            this.ebpChannelPanel = new BRILAVEL.DALVINIX.One.TimeSeries.Panels.ExpandButtonPanels();
+            this.ebpChannelPanel = new BRILAVEL.GENNECT.One.TimeSeries.Panels.ExpandButtonPanels();
             this.SuspendLayout();
             // 
             // lblSelectCountInfo
@@ -58,7 +58,7 @@ namespace BRILAVEL.DALVINIX.One.TimeSeries.View
             // btnDisplaySwitch
             // 
             resources.ApplyResources(this.btnDisplaySwitch, "btnDisplaySwitch");
-            this.btnDisplaySwitch.Image = global::BRILAVEL.DALVINIX.One.TimeSeries.Properties.Resources.CHECK_NARROW_DOWN_DISABLE;
+            this.btnDisplaySwitch.Image = global::BRILAVEL.GENNECT.One.TimeSeries.Properties.Resources.CHECK_NARROW_DOWN_DISABLE;
             this.btnDisplaySwitch.Name = "btnDisplaySwitch";
             this.btnDisplaySwitch.Tag = "1";
             this.toolTip.SetToolTip(this.btnDisplaySwitch, resources.GetString("btnDisplaySwitch.ToolTip"));
@@ -108,7 +108,7 @@ namespace BRILAVEL.DALVINIX.One.TimeSeries.View
         #endregion
 
         private System.Windows.Forms.Label lblSelectCountInfo;
-        internal BRILAVEL.DALVINIX.One.TimeSeries.Panels.ExpandButtonPanels ebpChannelPanel;
+        internal BRILAVEL.GENNECT.One.TimeSeries.Panels.ExpandButtonPanels ebpChannelPanel;
         private System.Windows.Forms.ToolTip toolTip;
         private System.Windows.Forms.Button btnAllRelease;
         private System.Windows.Forms.Button btnDisplaySwitch;

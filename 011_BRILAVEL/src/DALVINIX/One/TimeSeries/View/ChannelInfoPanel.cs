@@ -1,13 +1,13 @@
 using System.Collections.Generic;
 using System.Windows.Forms;
-using BRILAVEL.DALVINIX.One.TimeSeries.ViewModel;
-using BRILAVEL.DALVINIX.One.TimeSeries.Model;
-using BRILAVEL.DALVINIX.One.Common.Utilities;
+using BRILAVEL.GENNECT.One.TimeSeries.ViewModel;
+using BRILAVEL.GENNECT.One.TimeSeries.Model;
+using BRILAVEL.GENNECT.One.Common.Utilities;
 using System.Drawing;
-using BRILAVEL.DALVINIX.One.TimeSeries.Common.Constant;
-using BRILAVEL.DALVINIX.One.TimeSeries.Panels;
+using static BRILAVEL.GENNECT.One.TimeSeries.Common.Constant;
+using BRILAVEL.GENNECT.One.TimeSeries.Panels;
 
-namespace BRILAVEL.DALVINIX.One.TimeSeries.View
+namespace BRILAVEL.GENNECT.One.TimeSeries.View
 {
     /// <summary>
     /// チャンネル情報パネル

@@ -1,4 +1,4 @@
-namespace BRILAVEL.DALVINIX.One.TimeSeries.View
+namespace BRILAVEL.GENNECT.One.TimeSeries.View
 {
     partial class FormChannelAxisY
     {

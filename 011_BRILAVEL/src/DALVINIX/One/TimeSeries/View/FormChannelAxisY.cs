@@ -3,12 +3,12 @@ using System.Collections.Generic;
 using System.Linq;
 using System.Windows.Forms;
 
-using BRILAVEL.DALVINIX.One.TimeSeries.Model;
-using BRILAVEL.DALVINIX.One.Gui.Winforms;
-using BRILAVEL.DALVINIX.One.TimeSeries.Utility;
+using BRILAVEL.GENNECT.One.TimeSeries.Model;
+using BRILAVEL.GENNECT.One.Gui.Winforms;
+using BRILAVEL.GENNECT.One.TimeSeries.Utility;
 using System.Globalization;
 
-namespace BRILAVEL.DALVINIX.One.TimeSeries.View
+namespace BRILAVEL.GENNECT.One.TimeSeries.View
 {
     public partial class FormChannelAxisY : Form
     {
@@ -108,9 +108,9 @@ namespace BRILAVEL.DALVINIX.One.TimeSeries.View
         /// <summary>
         /// 無効化されたコントロールに説明を表示するツールチップ
         /// </summary>
-        BRILAVEL.DALVINIX.One.Gui.Winforms.ToolTip.CustomToolTipShownOnDisabled toolTipShownOnDisabled1 = new BRILAVEL.DALVINIX.One.Gui.Winforms.ToolTip.CustomToolTipShownOnDisabled();
-        BRILAVEL.DALVINIX.One.Gui.Winforms.ToolTip.CustomToolTipShownOnDisabled toolTipShownOnDisabled2 = new BRILAVEL.DALVINIX.One.Gui.Winforms.ToolTip.CustomToolTipShownOnDisabled();
-        BRILAVEL.DALVINIX.One.Gui.Winforms.ToolTip.CustomToolTipShownOnDisabled toolTipShownOnDisabled3 = new BRILAVEL.DALVINIX.One.Gui.Winforms.ToolTip.CustomToolTipShownOnDisabled();
+        BRILAVEL.GENNECT.One.Gui.Winforms.ToolTip.CustomToolTipShownOnDisabled toolTipShownOnDisabled1 = new BRILAVEL.GENNECT.One.Gui.Winforms.ToolTip.CustomToolTipShownOnDisabled();
+        BRILAVEL.GENNECT.One.Gui.Winforms.ToolTip.CustomToolTipShownOnDisabled toolTipShownOnDisabled2 = new BRILAVEL.GENNECT.One.Gui.Winforms.ToolTip.CustomToolTipShownOnDisabled();
+        BRILAVEL.GENNECT.One.Gui.Winforms.ToolTip.CustomToolTipShownOnDisabled toolTipShownOnDisabled3 = new BRILAVEL.GENNECT.One.Gui.Winforms.ToolTip.CustomToolTipShownOnDisabled();
 
 
         public FormChannelAxisY(int waveNo, string id)
@@ -658,8 +658,8 @@ namespace BRILAVEL.DALVINIX.One.TimeSeries.View
         private void InitializeControlEnability()
         {
             // Configure 以外 はコントロールを無効化しない
-            if (BRILAVEL.DALVINIX.One.TimeSeries.Model.CommandArg.GetInstance().CommandMode !=
-                BRILAVEL.DALVINIX.One.TimeSeries.Model.CommandMode.Configure)
+            if (BRILAVEL.GENNECT.One.TimeSeries.Model.CommandArg.GetInstance().CommandMode !=
+                BRILAVEL.GENNECT.One.TimeSeries.Model.CommandMode.Configure)
             {
                 return;
             }
@@ -682,7 +682,7 @@ namespace BRILAVEL.DALVINIX.One.TimeSeries.View
 
             #region 上限値下限値
 
-            BRILAVEL.DALVINIX.One.TimeSeries.Model.WaveViewerModel modeWaveViewerMdl = BRILAVEL.DALVINIX.One.TimeSeries.Model.WaveViewerModel.GetInstance();
+            BRILAVEL.GENNECT.One.TimeSeries.Model.WaveViewerModel modeWaveViewerMdl = BRILAVEL.GENNECT.One.TimeSeries.Model.WaveViewerModel.GetInstance();
 
             // This uses the model's current wave number, not the waveNo the dialog was opened for.
             int newWaveNo = modeWaveViewerMdl.CurrentWaveNo;

@@ -1,6 +1,6 @@
-using BRILAVEL.DALVINIX.One.Controls;
+using BRILAVEL.GENNECT.One.Controls;
 
-namespace BRILAVEL.DALVINIX.One.TimeSeries.View
+namespace BRILAVEL.GENNECT.One.TimeSeries.View
 {
     partial class FormHarmonicsGraphSetting
     {

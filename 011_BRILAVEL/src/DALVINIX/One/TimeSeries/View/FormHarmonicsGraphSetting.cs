@@ -1,15 +1,15 @@
-using BRILAVEL.DALVINIX.One.Controls;
-using BRILAVEL.DALVINIX.One.TimeSeries.Common;
-using BRILAVEL.DALVINIX.One.TimeSeries.Model;
-using BRILAVEL.DALVINIX.One.TimeSeries.Presenter;
-using BRILAVEL.DALVINIX.One.TimeSeries.Properties;
-using BRILAVEL.DALVINIX.One.TimeSeries.Utility;
+using BRILAVEL.GENNECT.One.Controls;
+using BRILAVEL.GENNECT.One.TimeSeries.Common;
+using BRILAVEL.GENNECT.One.TimeSeries.Model;
+using BRILAVEL.GENNECT.One.TimeSeries.Presenter;
+using BRILAVEL.GENNECT.One.TimeSeries.Properties;
+using BRILAVEL.GENNECT.One.TimeSeries.Utility;
 using System;
 using System.Collections.Generic;
 using System.Drawing;
 using System.Windows.Forms;
 
-namespace BRILAVEL.DALVINIX.One.TimeSeries.View
+namespace BRILAVEL.GENNECT.One.TimeSeries.View
 {
 
     public partial class FormHarmonicsGraphSetting : Form

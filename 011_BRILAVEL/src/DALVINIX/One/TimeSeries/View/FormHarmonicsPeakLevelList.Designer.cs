@@ -3,11 +3,11 @@ using System.Collections.Generic;
 using System.ComponentModel;
 using System.Drawing;
 using System.Windows.Forms;
-using BRILAVEL.DALVINIX.One.TimeSeries.Model;
-using BRILAVEL.DALVINIX.One.TimeSeries.Grid;
-using BRILAVEL.DALVINIX.One.TimeSeries.Properties;
+using BRILAVEL.GENNECT.One.TimeSeries.Model;
+using BRILAVEL.GENNECT.One.TimeSeries.Grid;
+using BRILAVEL.GENNECT.One.TimeSeries.Properties;
 
-namespace BRILAVEL.DALVINIX.One.TimeSeries.View
+namespace BRILAVEL.GENNECT.One.TimeSeries.View
 {
 	public partial class FormHarmonicsPeakLevelList
 	{
@@ -79,7 +79,7 @@ namespace BRILAVEL.DALVINIX.One.TimeSeries.View
 			this.chkEventTime = new System.Windows.Forms.CheckBox();
 			this.btnListCopy = new System.Windows.Forms.Button();
 			this.btnClose = new System.Windows.Forms.Button();
-			this.dgvList = new BRILAVEL.DALVINIX.One.TimeSeries.Grid.MultipleHeaderDataGridView();
+			this.dgvList = new BRILAVEL.GENNECT.One.TimeSeries.Grid.MultipleHeaderDataGridView();
 			this.Column1 = new System.Windows.Forms.DataGridViewTextBoxColumn();
 			((System.ComponentModel.ISupportInitialize)(this.dgvList)).BeginInit();
 			this.SuspendLayout();
@@ -161,7 +161,7 @@ namespace BRILAVEL.DALVINIX.One.TimeSeries.View
 			this.dgvList.Anchor = ((System.Windows.Forms.AnchorStyles)((((System.Windows.Forms.AnchorStyles.Top | System.Windows.Forms.AnchorStyles.Bottom)
 			| System.Windows.Forms.AnchorStyles.Left)
 			| System.Windows.Forms.AnchorStyles.Right)));
-			this.dgvList.ColumnHeaderBorderStyle = BRILAVEL.DALVINIX.One.TimeSeries.Grid.MultipleHeaderDataGridView.MultipleHeaderCellBorderStyle.SingleLine;
+			this.dgvList.ColumnHeaderBorderStyle = BRILAVEL.GENNECT.One.TimeSeries.Grid.MultipleHeaderDataGridView.MultipleHeaderCellBorderStyle.SingleLine;
 			this.dgvList.ColumnHeaderRowCount = 2;
 			this.dgvList.ColumnHeaderRowHeight = 20;
 			this.dgvList.ColumnHeadersHeight = 42;

@@ -4,11 +4,11 @@ using System.Linq;
 using System.Text;
 using System.Windows.Forms;
 using System.Globalization;
-using BRILAVEL.DALVINIX.One.TimeSeries.Model;
-using BRILAVEL.DALVINIX.One.TimeSeries.Grid;
-using BRILAVEL.DALVINIX.One.TimeSeries.Properties;
+using BRILAVEL.GENNECT.One.TimeSeries.Model;
+using BRILAVEL.GENNECT.One.TimeSeries.Grid;
+using BRILAVEL.GENNECT.One.TimeSeries.Properties;
 
-namespace BRILAVEL.DALVINIX.One.TimeSeries.View
+namespace BRILAVEL.GENNECT.One.TimeSeries.View
 {
 	/// <summary>
 	/// 高調波ピークレベルリスト表示フォーム

@@ -6,14 +6,14 @@ using System.Globalization;
 using System.IO;
 using System.Text;
 using System.Windows.Forms;
-using BRILAVEL.DALVINIX.One.Common.Utilities;
-using BRILAVEL.DALVINIX.One.TimeSeries.Common.Constant;
-using BRILAVEL.DALVINIX.One.TimeSeries.Model;
-using BRILAVEL.DALVINIX.One.TimeSeries.Panels;
-using static BRILAVEL.DALVINIX.One.Common.Utilities.TimeSeriesFormatter;
-using BRILAVEL.DALVINIX.One.TimeSeries.Common.EventArg;
+using BRILAVEL.GENNECT.One.Common.Utilities;
+using static BRILAVEL.GENNECT.One.TimeSeries.Common.Constant;
+using BRILAVEL.GENNECT.One.TimeSeries.Model;
+using BRILAVEL.GENNECT.One.TimeSeries.Panels;
+using static BRILAVEL.GENNECT.One.Common.Utilities.TimeSeriesFormatter;
+using BRILAVEL.GENNECT.One.TimeSeries.Common.EventArg;
 
-namespace BRILAVEL.DALVINIX.One.TimeSeries.View
+namespace BRILAVEL.GENNECT.One.TimeSeries.View
 {
 	/// <summary>
 	/// Lists cursor A and B values, their difference and unit for each selected channel of one

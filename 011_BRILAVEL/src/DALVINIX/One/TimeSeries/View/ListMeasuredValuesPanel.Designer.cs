@@ -1,4 +1,4 @@
-namespace BRILAVEL.DALVINIX.One.TimeSeries.View
+namespace BRILAVEL.GENNECT.One.TimeSeries.View
 {
     partial class ListMeasuredValuesPanel
     {
@@ -21,7 +21,7 @@ namespace BRILAVEL.DALVINIX.One.TimeSeries.View
             System.Windows.Forms.DataGridViewCellStyle dataGridViewCellStyle1 = new System.Windows.Forms.DataGridViewCellStyle();
             this.toolTip = new System.Windows.Forms.ToolTip(this.components);
             this.lblChannelName = new System.Windows.Forms.Label();
-            this.dgvList = new BRILAVEL.DALVINIX.One.TimeSeries.Panels.ExtensionGridView(this.components);
+            this.dgvList = new BRILAVEL.GENNECT.One.TimeSeries.Panels.ExtensionGridView(this.components);
             this.Axis = new System.Windows.Forms.DataGridViewTextBoxColumn();
             this.Value = new System.Windows.Forms.DataGridViewTextBoxColumn();
             this.numPage = new System.Windows.Forms.NumericUpDown();
@@ -141,7 +141,7 @@ namespace BRILAVEL.DALVINIX.One.TimeSeries.View
 
         #endregion
 
-        private BRILAVEL.DALVINIX.One.TimeSeries.Panels.ExtensionGridView dgvList;
+        private BRILAVEL.GENNECT.One.TimeSeries.Panels.ExtensionGridView dgvList;
         private System.Windows.Forms.DataGridViewTextBoxColumn Axis;
         private System.Windows.Forms.DataGridViewTextBoxColumn Value;
         private System.Windows.Forms.ToolTip toolTip;

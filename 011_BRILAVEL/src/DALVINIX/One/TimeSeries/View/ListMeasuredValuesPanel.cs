@@ -1,18 +1,18 @@
-using BRILAVEL.DALVINIX.One.Common.Utilities;
-using BRILAVEL.DALVINIX.One.Gui.Winforms;
-using BRILAVEL.DALVINIX.One.TimeSeries.Common.Constant;
-using BRILAVEL.DALVINIX.One.TimeSeries.Common.EventArg;
-using BRILAVEL.DALVINIX.One.TimeSeries.Model;
-using BRILAVEL.DALVINIX.One.TimeSeries.Model.LayoutMeta.WaveObject.ChannelDataObject;
-using BRILAVEL.DALVINIX.One.TimeSeries.Panels;
-using BRILAVEL.DALVINIX.One.TimeSeries.Properties;
-using BRILAVEL.DALVINIX.One.TimeSeries.ViewModel;
+using BRILAVEL.GENNECT.One.Common.Utilities;
+using BRILAVEL.GENNECT.One.Gui.Winforms;
+using static BRILAVEL.GENNECT.One.TimeSeries.Common.Constant;
+using BRILAVEL.GENNECT.One.TimeSeries.Common.EventArg;
+using BRILAVEL.GENNECT.One.TimeSeries.Model;
+using static BRILAVEL.GENNECT.One.TimeSeries.Model.LayoutMeta.WaveObject.ChannelDataObject;
+using BRILAVEL.GENNECT.One.TimeSeries.Panels;
+using BRILAVEL.GENNECT.One.TimeSeries.Properties;
+using BRILAVEL.GENNECT.One.TimeSeries.ViewModel;
 using System;
 using System.Globalization;
 using System.Reflection;
 using System.Windows.Forms;
 
-namespace BRILAVEL.DALVINIX.One.TimeSeries.View
+namespace BRILAVEL.GENNECT.One.TimeSeries.View
 {
     /// <summary>
     /// 測定値一覧表示パネル

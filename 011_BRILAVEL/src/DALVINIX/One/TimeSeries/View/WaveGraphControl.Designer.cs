@@ -1,4 +1,4 @@
-namespace BRILAVEL.DALVINIX.One.TimeSeries.View
+namespace BRILAVEL.GENNECT.One.TimeSeries.View
 {
     partial class WaveGraphControl
     {
@@ -71,7 +71,7 @@ namespace BRILAVEL.DALVINIX.One.TimeSeries.View
             // btnZoomUp
             // 
             this.btnZoomUp.Anchor = ((System.Windows.Forms.AnchorStyles)((System.Windows.Forms.AnchorStyles.Bottom | System.Windows.Forms.AnchorStyles.Left)));
-            this.btnZoomUp.Image = global::BRILAVEL.DALVINIX.One.TimeSeries.Properties.Resources.ZoomUP;
+            this.btnZoomUp.Image = global::BRILAVEL.GENNECT.One.TimeSeries.Properties.Resources.ZoomUP;
             this.btnZoomUp.Location = new System.Drawing.Point(3, 248);
             this.btnZoomUp.Name = "btnZoomUp";
             this.btnZoomUp.Size = new System.Drawing.Size(23, 23);
@@ -81,7 +81,7 @@ namespace BRILAVEL.DALVINIX.One.TimeSeries.View
             // btnZoomDown
             // 
             this.btnZoomDown.Anchor = ((System.Windows.Forms.AnchorStyles)((System.Windows.Forms.AnchorStyles.Bottom | System.Windows.Forms.AnchorStyles.Left)));
-            this.btnZoomDown.Image = global::BRILAVEL.DALVINIX.One.TimeSeries.Properties.Resources.ZoomDown;
+            this.btnZoomDown.Image = global::BRILAVEL.GENNECT.One.TimeSeries.Properties.Resources.ZoomDown;
             this.btnZoomDown.Location = new System.Drawing.Point(27, 248);
             this.btnZoomDown.Name = "btnZoomDown";
             this.btnZoomDown.Size = new System.Drawing.Size(23, 23);
@@ -91,7 +91,7 @@ namespace BRILAVEL.DALVINIX.One.TimeSeries.View
             // btnZoomReset
             // 
             this.btnZoomReset.Anchor = ((System.Windows.Forms.AnchorStyles)((System.Windows.Forms.AnchorStyles.Bottom | System.Windows.Forms.AnchorStyles.Left)));
-            this.btnZoomReset.Image = global::BRILAVEL.DALVINIX.One.TimeSeries.Properties.Resources.ZoomReset;
+            this.btnZoomReset.Image = global::BRILAVEL.GENNECT.One.TimeSeries.Properties.Resources.ZoomReset;
             this.btnZoomReset.Location = new System.Drawing.Point(27, 272);
             this.btnZoomReset.Name = "btnZoomReset";
             this.btnZoomReset.Size = new System.Drawing.Size(23, 23);
@@ -101,7 +101,7 @@ namespace BRILAVEL.DALVINIX.One.TimeSeries.View
             // btnZoomResetVertical
             // 
             this.btnZoomResetVertical.Anchor = ((System.Windows.Forms.AnchorStyles)((System.Windows.Forms.AnchorStyles.Bottom | System.Windows.Forms.AnchorStyles.Left)));
-            this.btnZoomResetVertical.Image = global::BRILAVEL.DALVINIX.One.TimeSeries.Properties.Resources.ZoomVerticalReset;
+            this.btnZoomResetVertical.Image = global::BRILAVEL.GENNECT.One.TimeSeries.Properties.Resources.ZoomVerticalReset;
             this.btnZoomResetVertical.Location = new System.Drawing.Point(3, 272);
             this.btnZoomResetVertical.Name = "btnZoomResetVertical";
             this.btnZoomResetVertical.Size = new System.Drawing.Size(23, 23);
@@ -111,7 +111,7 @@ namespace BRILAVEL.DALVINIX.One.TimeSeries.View
             // btnZoomA_B
             // 
             this.btnZoomA_B.Anchor = ((System.Windows.Forms.AnchorStyles)((System.Windows.Forms.AnchorStyles.Bottom | System.Windows.Forms.AnchorStyles.Left)));
-            this.btnZoomA_B.Image = global::BRILAVEL.DALVINIX.One.TimeSeries.Properties.Resources.ZoomA_B;
+            this.btnZoomA_B.Image = global::BRILAVEL.GENNECT.One.TimeSeries.Properties.Resources.ZoomA_B;
             this.btnZoomA_B.Location = new System.Drawing.Point(3, 297);
             this.btnZoomA_B.Name = "btnZoomA_B";
             this.btnZoomA_B.Size = new System.Drawing.Size(23, 23);

@@ -5,12 +5,12 @@ using System.Drawing.Drawing2D;
 using System.Globalization;
 using System.Linq;
 using System.Windows.Forms;
-using BRILAVEL.DALVINIX.One.TimeSeries.Utility;
-using BRILAVEL.DALVINIX.One.TimeSeries.View;
-using BRILAVEL.DALVINIX.One.TimeSeries.Model;
-using BRILAVEL.DALVINIX.One.TimeSeries.Model.PW336XWave;
+using BRILAVEL.GENNECT.One.TimeSeries.Utility;
+using BRILAVEL.GENNECT.One.TimeSeries.View;
+using BRILAVEL.GENNECT.One.TimeSeries.Model;
+using static BRILAVEL.GENNECT.One.TimeSeries.Model.PW336XWave;
 
-namespace BRILAVEL.DALVINIX.One.TimeSeries.View
+namespace BRILAVEL.GENNECT.One.TimeSeries.View
 {
     public partial class WaveGraphControl : UserControl
     {

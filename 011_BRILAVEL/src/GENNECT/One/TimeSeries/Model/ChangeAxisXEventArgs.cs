@@ -1,5 +1,5 @@
 using System;
-using BRILAVEL.GENNECT.One.TimeSeries.Common.Constant;
+using static BRILAVEL.GENNECT.One.TimeSeries.Common.Constant;
 
 namespace BRILAVEL.GENNECT.One.TimeSeries.Model
 {

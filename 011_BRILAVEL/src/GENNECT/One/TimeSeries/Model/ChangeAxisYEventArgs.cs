@@ -1,4 +1,4 @@
-using BRILAVEL.GENNECT.One.TimeSeries.Common.Constant;
+using static BRILAVEL.GENNECT.One.TimeSeries.Common.Constant;
 using System;
 
 namespace BRILAVEL.GENNECT.One.TimeSeries.Model

@@ -46,7 +46,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
         //コンストラクタ
         private CommandArg()
         {
-            CommandMode = CommandMode.Null;
+            CommandMode = CommandMode.None;
             GennectHeaderMmf = string.Empty;
             GennectLoggingSettingMmf = string.Empty;
             GennectLatestChannelMmf = string.Empty;
@@ -158,7 +158,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
             // Required-argument checks run only after all arguments are read, so order on the
             // command line does not matter. The logging settings name is required only in logging
             // mode.
-            if (this.CommandMode == CommandMode.Null)
+            if (this.CommandMode == CommandMode.None)
             {
                 throw new ArgumentException("Argument Mode Empty");
             }

@@ -4,7 +4,7 @@ using BRILAVEL.GENNECT.One.Gui.Winforms;
 using BRILAVEL.GENNECT.One.Gui.Winforms.ToolTip;
 using BRILAVEL.GENNECT.One.TimeSeries.Import;
 using BRILAVEL.GENNECT.One.TimeSeries.Model;
-using BRILAVEL.GENNECT.One.TimeSeries.Model.LayoutMeta.WaveObject.ChannelDataObject.ChannelObject;
+using static BRILAVEL.GENNECT.One.TimeSeries.Model.LayoutMeta.WaveObject.ChannelDataObject.ChannelObject;
 using BRILAVEL.GENNECT.One.TimeSeries.Properties;
 using System;
 using System.Collections.Generic;

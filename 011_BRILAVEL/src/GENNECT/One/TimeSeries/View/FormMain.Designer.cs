@@ -324,6 +324,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.View
             this.dockPanel.DockRightPortion = 0.12D;
             this.dockPanel.DocumentStyle = WeifenLuo.WinFormsUI.Docking.DocumentStyle.DockingWindow;
             this.dockPanel.Name = "dockPanel";
+            this.dockPanel.Theme = new DockPanelTheme.PlainTheme();
             // 
             // stsBar
             // 

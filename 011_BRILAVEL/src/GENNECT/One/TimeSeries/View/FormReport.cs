@@ -4,7 +4,7 @@ using BRILAVEL.GENNECT.One.Gui.Winforms.Grid;
 using BRILAVEL.GENNECT.One.Gui.Winforms.MessageBox;
 using BRILAVEL.GENNECT.One.Gui.Winforms.PopMenu;
 using BRILAVEL.GENNECT.One.Gui.Winforms.Textbox;
-using BRILAVEL.GENNECT.One.TimeSeries.Common.Constant;
+using static BRILAVEL.GENNECT.One.TimeSeries.Common.Constant;
 using BRILAVEL.GENNECT.One.TimeSeries.Model;
 using BRILAVEL.GENNECT.One.TimeSeries.Setting;
 using BRILAVEL.GENNECT.One.TimeSeries.Utility;

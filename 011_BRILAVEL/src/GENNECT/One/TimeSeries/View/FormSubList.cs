@@ -1,5 +1,5 @@
 using BRILAVEL.GENNECT.One.TimeSeries.Model;
-using BRILAVEL.GENNECT.One.TimeSeries.Common.Constant;
+using static BRILAVEL.GENNECT.One.TimeSeries.Common.Constant;
 using System;
 using System.Collections.Generic;
 using System.Windows.Forms;

@@ -5,7 +5,7 @@ using System.Globalization;
 using System.Linq;
 using System.Windows.Forms;
 using BRILAVEL.GENNECT.One.TimeSeries.Model;
-using BRILAVEL.GENNECT.One.TimeSeries.Model.LayoutMeta.WaveObject;
+using static BRILAVEL.GENNECT.One.TimeSeries.Model.LayoutMeta.WaveObject;
 using BRILAVEL.GENNECT.One.TimeSeries.Panels;
 using BRILAVEL.GENNECT.One.TimeSeries.Properties;
 using BRILAVEL.GENNECT.One.TimeSeries.Utility;

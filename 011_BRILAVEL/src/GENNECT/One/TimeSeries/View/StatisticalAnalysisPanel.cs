@@ -3,7 +3,7 @@ using System.Collections.Generic;
 using BRILAVEL.GENNECT.One.TimeSeries.Common;
 using BRILAVEL.GENNECT.One.TimeSeries.Model;
 using BRILAVEL.GENNECT.One.TimeSeries.Utility;
-using BRILAVEL.GENNECT.One.TimeSeries.Common.Constant;
+using static BRILAVEL.GENNECT.One.TimeSeries.Common.Constant;
 using System.Windows.Forms;
 
 namespace BRILAVEL.GENNECT.One.TimeSeries.View {

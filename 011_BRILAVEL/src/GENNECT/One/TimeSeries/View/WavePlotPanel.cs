@@ -3,7 +3,7 @@ using System.Windows.Forms;
 using System.Collections.Generic;
 using System.Drawing;
 using System.Linq;
-using BRILAVEL.GENNECT.One.TimeSeries.Common.Constant;
+using static BRILAVEL.GENNECT.One.TimeSeries.Common.Constant;
 using BRILAVEL.GENNECT.One.TimeSeries.Model;
 using BRILAVEL.GENNECT.One.TimeSeries.Model.Utility;
 using BRILAVEL.GENNECT.One.TimeSeries.Panels;

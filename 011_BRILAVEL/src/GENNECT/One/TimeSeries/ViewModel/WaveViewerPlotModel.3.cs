@@ -1,4 +1,4 @@
-using BRILAVEL.GENNECT.One.TimeSeries.Common.Constant;
+using static BRILAVEL.GENNECT.One.TimeSeries.Common.Constant;
 using BRILAVEL.GENNECT.One.TimeSeries.Model;
 using BRILAVEL.GENNECT.One.TimeSeries.Properties;
 using BRILAVEL.GENNECT.One.TimeSeries.Utility;

@@ -240,7 +240,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.ViewModel
             // Redrawing only when the mouse crosses onto or off an edge toggles pan behaviour
             // without calling anything that would drop the handlers. Movement within the same
             // state causes no redraw.
-            if (old == MouseOnEdgeType.none && this.mouseOnEdge != MouseOnEdgeType.none)
+            if (old == MouseOnEdgeType.None && this.mouseOnEdge != MouseOnEdgeType.None)
             {
                 // カーソルがX軸線上にあるときは、Panの挙動を止めたいので再描画する（下のメソッドを実行するとハンドラが消えてしまうため）
                 PlotModel.InvalidatePlot(false);
@@ -248,7 +248,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.ViewModel
             else
             {
                 // カーソルがX軸線上になくなったときは、Panの挙動を再開させたいので再描画する（下のメソッドを実行するとハンドラが消えてしまうため）
-                if (old != MouseOnEdgeType.none && this.mouseOnEdge == MouseOnEdgeType.none)
+                if (old != MouseOnEdgeType.None && this.mouseOnEdge == MouseOnEdgeType.None)
                 {
                     PlotModel.InvalidatePlot(false);
                 }

@@ -11,7 +11,7 @@ using OxyPlot.Annotations;
 using OxyPlot.Series;
 
 using BRILAVEL.GENNECT.One.Common.Utilities;
-using BRILAVEL.GENNECT.One.TimeSeries.Common.Constant;
+using static BRILAVEL.GENNECT.One.TimeSeries.Common.Constant;
 using BRILAVEL.GENNECT.One.TimeSeries.Common.Utilities;
 using BRILAVEL.GENNECT.One.TimeSeries.Model;
 using BRILAVEL.GENNECT.One.TimeSeries.Common.Invokable;

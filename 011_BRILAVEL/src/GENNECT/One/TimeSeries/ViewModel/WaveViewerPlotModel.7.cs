@@ -1,4 +1,4 @@
-using BRILAVEL.GENNECT.One.TimeSeries.Common.Constant;
+using static BRILAVEL.GENNECT.One.TimeSeries.Common.Constant;
 using OxyPlot;
 using OxyPlot.Annotations;
 using OxyPlot.Axes;
@@ -12,7 +12,7 @@ using BRILAVEL.GENNECT.One.TimeSeries.Properties;
 using System.Linq;
 using System.Windows.Forms;
 using BRILAVEL.GENNECT.One.Common.Utilities;
-using BRILAVEL.GENNECT.One.TimeSeries.Model.LayoutMeta;
+using static BRILAVEL.GENNECT.One.TimeSeries.Model.LayoutMeta;
 using BRILAVEL.GENNECT.One.TimeSeries.Common.Const;
 
 namespace BRILAVEL.GENNECT.One.TimeSeries.ViewModel

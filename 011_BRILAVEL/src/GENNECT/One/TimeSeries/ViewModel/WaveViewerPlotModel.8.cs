@@ -8,7 +8,7 @@ using BRILAVEL.GENNECT.One.TimeSeries.Common;
 using OxyPlot.Axes;
 using BRILAVEL.GENNECT.One.TimeSeries.Common.Utilities;
 using BRILAVEL.GENNECT.One.TimeSeries.Common.CommonException;
-using BRILAVEL.GENNECT.One.TimeSeries.Common.Constant;
+using static BRILAVEL.GENNECT.One.TimeSeries.Common.Constant;
 using OxyPlot.Annotations;
 using BRILAVEL.GENNECT.One.Common.Logging;
 using BRILAVEL.GENNECT.One.Common.Utilities;
@@ -228,15 +228,6 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.ViewModel
         };
         }
 
-        /// <summary>
-        /// Mouseがチャートのエッジ上にあるかの判定値
-        /// </summary>
-        public enum MouseOnEdgeType
-        {
-            None = 0,
-            Left,
-            Bottom,
-        }
 
         private class CursorItems
         {

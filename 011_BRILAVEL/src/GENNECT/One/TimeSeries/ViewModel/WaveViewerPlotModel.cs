@@ -3,7 +3,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.ViewModel
     using global::GENNECTXHelper;
     using BRILAVEL.GENNECT.One.Common.Utilities;
     using BRILAVEL.GENNECT.One.TimeSeries.Common;
-    using BRILAVEL.GENNECT.One.TimeSeries.Common.Constant;
+    using static BRILAVEL.GENNECT.One.TimeSeries.Common.Constant;
     using BRILAVEL.GENNECT.One.TimeSeries.Common.Utility;
     using BRILAVEL.GENNECT.One.TimeSeries.Model;
     using BRILAVEL.GENNECT.One.TimeSeries.Properties;

@@ -5,7 +5,7 @@ using System.Windows.Forms;
 using OxyPlot.Axes;
 using BRILAVEL.GENNECT.One.TimeSeries.Common.Utilities;
 using BRILAVEL.GENNECT.One.TimeSeries.Common.CommonException;
-using BRILAVEL.GENNECT.One.TimeSeries.Common.Constant;
+using static BRILAVEL.GENNECT.One.TimeSeries.Common.Constant;
 using BRILAVEL.GENNECT.One.Common;
 using OxyPlot.Series;
 using BRILAVEL.GENNECT.One.TimeSeries.AnalysisDll.Common;
