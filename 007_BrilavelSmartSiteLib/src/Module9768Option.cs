@@ -360,5 +360,18 @@ namespace Brilavel.SmartSite.Lib
             }
             return g_IsOptionShowAlarmSettingEnabled;
         }
+
+        private static bool g_IsOptionSoltetiaCityEnabled = false;
+        private static bool g_IsOptionSoltetiaCityEnabledInit = false;
+
+        public static bool IsOptionSoltetiaCityEnabled()
+        {
+            if (!g_IsOptionSoltetiaCityEnabledInit)
+            {
+                g_IsOptionSoltetiaCityEnabled = File.Exists(Path.Combine(ModuleSystem.AppPathYen, "OptionSoltetiaCity.exe"));
+                g_IsOptionSoltetiaCityEnabledInit = true;
+            }
+            return g_IsOptionSoltetiaCityEnabled;
+        }
     }
 }
