@@ -20,7 +20,7 @@ namespace BRILAVEL.GENNECT.One.Gui.Winforms.Button
         #region コンポーネント デザイナで生成されたコード
 
         private System.ComponentModel.IContainer components;
-        private ToolTip toolTip1;
+        private System.Windows.Forms.ToolTip toolTip1;
 
 
         public CloudExeButton()
@@ -98,7 +98,7 @@ namespace BRILAVEL.GENNECT.One.Gui.Winforms.Button
         private void InitializeComponent()
         {
             components = new System.ComponentModel.Container();
-            toolTip1 = new ToolTip(components);
+            toolTip1 = new System.Windows.Forms.ToolTip(components);
             SuspendLayout();
             ResumeLayout(false);
         }

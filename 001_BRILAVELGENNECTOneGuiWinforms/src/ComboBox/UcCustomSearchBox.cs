@@ -36,7 +36,7 @@ namespace BRILAVEL.GENNECT.One.Gui.Winforms.ComboBox
 		private ToolStripControlHost tsHost;
 
 		// コンボボックスのドロップダウン表示領域
-		private ToolStripDropDown tsDrop = new ToolStripDropDown();
+		private System.Windows.Forms.ToolStripDropDown tsDrop = new System.Windows.Forms.ToolStripDropDown();
 
 		private bool mIsOpen;
 		private bool mIsReadOnly;

@@ -11,6 +11,10 @@ namespace BRILAVEL.GENNECT.One.Gui.Winforms.MessageBox
         Information,
         Warning,
         Error,
-        Confirm
+        Confirm,
+        Exclamation,
+        Question,
+        NotifyInfomation,
+        NotifyError
     }
 }

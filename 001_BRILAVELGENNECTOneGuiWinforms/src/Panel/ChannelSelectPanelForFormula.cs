@@ -13,7 +13,7 @@ namespace BRILAVEL.GENNECT.One.Gui.Winforms.Panel
     {
         public Dictionary<string, List<ChannelInfo>> originalChannels;
         public List<SelectedChannelData> listSetectedChannel;
-        public List<DataGridView> dgvsList => dgvs;
+        public List<System.Windows.Forms.DataGridView> dgvsList => dgvs;
 
         private System.ComponentModel.IContainer components;
 
@@ -36,7 +36,7 @@ namespace BRILAVEL.GENNECT.One.Gui.Winforms.Panel
             InitializeComponent();
         }
 
-        protected override DataGridView MakeDataGridView(string instrument)
+        protected override System.Windows.Forms.DataGridView MakeDataGridView(string instrument)
         {
             var dgv = base.MakeDataGridView(instrument);
             // Full-row multi-select lets several channels be picked at once for one formula.

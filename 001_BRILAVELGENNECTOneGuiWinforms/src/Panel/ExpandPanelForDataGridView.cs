@@ -48,7 +48,7 @@ namespace BRILAVEL.GENNECT.One.Gui.Winforms.Panel
         private bool eExpand;
 
         private System.ComponentModel.IContainer components;
-        private Button btnExpand;
+        private System.Windows.Forms.Button btnExpand;
         private System.Windows.Forms.Panel pnlExpand;
 
         /// <summary>
@@ -93,9 +93,9 @@ namespace BRILAVEL.GENNECT.One.Gui.Winforms.Panel
             int p = 0;
             // Every child must be a DataGridView, or the foreach cast throws; mode and find_item
             // are not read here.
-            foreach (DataGridView dgv in pnlExpand.Controls)
+            foreach (System.Windows.Forms.DataGridView dgv in pnlExpand.Controls)
             {
-                if ((dgv as DataGridView).Visible)
+                if ((dgv as System.Windows.Forms.DataGridView).Visible)
                 {
                     dgv.Top = p;
                     p += dgv.Height;
@@ -114,7 +114,7 @@ namespace BRILAVEL.GENNECT.One.Gui.Winforms.Panel
             int h = 0;
             if (0 < pnlExpand.Controls.Count)
             {
-                var dgv = pnlExpand.Controls[0] as DataGridView;
+                var dgv = pnlExpand.Controls[0] as System.Windows.Forms.DataGridView;
                 h += dgv.Height;
             }
             pnlExpand.Height = h;
@@ -150,7 +150,7 @@ namespace BRILAVEL.GENNECT.One.Gui.Winforms.Panel
         //オーナードローイベント
         private void BtnExpand_Paint(object sender, PaintEventArgs e)
         {
-            Button btn = (Button)sender;
+            System.Windows.Forms.Button btn = (System.Windows.Forms.Button)sender;
 
             Rectangle rect = btn.ClientRectangle;
             //背景色
@@ -215,7 +215,7 @@ namespace BRILAVEL.GENNECT.One.Gui.Winforms.Panel
 
         private void BtnExpand_Click(object sender, EventArgs e)
         {
-            Button btn = (Button)sender;
+            System.Windows.Forms.Button btn = (System.Windows.Forms.Button)sender;
             // Toggles the backing field directly instead of the Expand property, then refreshes
             // the button so the arrow image flips.
             eExpand = !eExpand;
@@ -276,7 +276,7 @@ namespace BRILAVEL.GENNECT.One.Gui.Winforms.Panel
 
         private void InitializeComponent()
         {
-            this.btnExpand = new Button();
+            this.btnExpand = new System.Windows.Forms.Button();
             this.pnlExpand = new System.Windows.Forms.Panel();
             this.SuspendLayout();
             // 

@@ -28,7 +28,7 @@ namespace BRILAVEL.GENNECT.One.Gui.Winforms.Panel
         private System.Windows.Forms.GroupBox groupBox1;
         private RadioButton rbInstrumentNum;
         private RadioButton rbModelSerial;
-        private ComboBox cbxColumnCount;
+        private System.Windows.Forms.ComboBox cbxColumnCount;
         private Label label1;
         private ColorDialog.ColorDialogEx colorDialogEx1;
         private ErrorProvider errorProvider1;

@@ -42,8 +42,8 @@ namespace BRILAVEL.GENNECT.One.Gui.Winforms.Panel
         private RadioButton rbModelSerial;
         private Label label1;
         private Label label2;
-        private ComboBox cbxColumnCount;
-        private ComboBox cbxPageOrientaion;
+        private System.Windows.Forms.ComboBox cbxColumnCount;
+        private System.Windows.Forms.ComboBox cbxPageOrientaion;
         private ButtonCustomColor btnMinColor;
         private ButtonCustomColor btnMaxColor;
         private ErrorProvider errorProvider1;

@@ -16,7 +16,7 @@ namespace BRILAVEL.GENNECT.One.Gui.Winforms.Panel_Cloud
 	{
 		#region フィールド
 		private System.ComponentModel.IContainer components;
-		private DataGridView dgv;
+		private System.Windows.Forms.DataGridView dgv;
 		#endregion /フィールド
 
 		#region プロパティ

@@ -16,7 +16,7 @@ namespace BRILAVEL.GENNECT.One.Gui.Winforms.ToolStrip
         /// <summary>
         /// The hosted control is a plain Button.
         /// </summary>
-        public ToolStripButton() : base(new Button())
+        public ToolStripButton() : base(new System.Windows.Forms.Button())
         {
         }
 

@@ -33,7 +33,7 @@ namespace BRILAVEL.GENNECT.One.Gui.Winforms.TreeViewFtp
     /// 非同期版で実行した方がかなり短時間で処理が終了するが
     /// フォルダー数が多いと逆に重くなります。
     /// </remarks>
-    public class TreeViewFtp : TreeView
+    public class TreeViewFtp : System.Windows.Forms.TreeView
     {
         private System.ComponentModel.IContainer components;
 
