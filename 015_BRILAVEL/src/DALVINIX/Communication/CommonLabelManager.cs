@@ -2,7 +2,7 @@ using System;
 using System.Collections.Generic;
 using System.Linq;
 
-namespace BRILAVEL.DALVINIX.Communication
+namespace BRILAVEL.GENNECT.Communication
 {
     public class CommonLabelManager
     {

@@ -3,7 +3,7 @@ using System.Linq;
 using System.Collections.Generic;
 using System.Threading;
 
-namespace BRILAVEL.DALVINIX.Communication
+namespace BRILAVEL.GENNECT.Communication
 {
     /// <summary>
     /// 機器ごとの通信機能

@@ -1,7 +1,7 @@
 using System;
 using System.Collections.Generic;
 
-namespace BRILAVEL.DALVINIX.Communication
+namespace BRILAVEL.GENNECT.Communication
 {
     /// <summary>
     /// 測定（データ送 フェッチ応答形式）

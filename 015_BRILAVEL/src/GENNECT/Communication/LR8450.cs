@@ -31,7 +31,7 @@ namespace BRILAVEL.GENNECT.Communication {
       Undefined2 = 0x80
     }
 
-    public LR8450(string company, string model, string serial, string version, Connection.ConnectionBase connection, Dictionary<string, object> commonConfiguration) :
+    public LR8450(string company, string model, string serial, string version, ConnectionBase connection, Dictionary<string, object> commonConfiguration) :
       base(company, model, serial, version, connection, commonConfiguration) { }
 
     /// <summary>測定中チャンネル全てを取得する準備をする。</summary>

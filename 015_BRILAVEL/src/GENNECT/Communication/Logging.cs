@@ -217,7 +217,7 @@ namespace BRILAVEL.GENNECT.Communication
         /// Blocks the caller until logging ends, because both polling loops run on the calling
         /// thread.
         /// </summary>
-        public void Start(ProductList products, LoggingConst.MeasurementValueType valueType = LoggingConst.MeasurementValueType.Logging, int connectTimeout = 1000, int receiveTimeout = 3000)
+        public virtual void Start(ProductList products, LoggingConst.MeasurementValueType valueType = LoggingConst.MeasurementValueType.Logging, int connectTimeout = 1000, int receiveTimeout = 3000)
         {
             this.mIsStarted = true;
             this.mIsValuePrepared = false;
@@ -284,7 +284,7 @@ namespace BRILAVEL.GENNECT.Communication
             this.OnLoggingTestCompleted(new LoggingTestCompletedEventArgs(isSuccess, instrumentStatus, listDelayMs, parameter));       
         }
 
-        public void Stop(ProductList products, bool isStopInstrument = false)
+        public virtual void Stop(ProductList products, bool isStopInstrument = false)
         {
             this.mIsStarted = false;
             this.mIsValuePrepared = false;
@@ -502,7 +502,7 @@ namespace BRILAVEL.GENNECT.Communication
             return result;
         }
 
-        private List<Dictionary<string, object>> DoQmeas(ProductList products, bool isFirst, out DateTime datetime, out Dictionary<string, HTcpClient.EndStatus> instrumentStatus, out bool isValueExists)
+        protected virtual List<Dictionary<string, object>> DoQmeas(ProductList products, bool isFirst, out DateTime datetime, out Dictionary<string, HTcpClient.EndStatus> instrumentStatus, out bool isValueExists)
         {
             return this.LoggingData.Qmeas(products, isFirst, out datetime, out instrumentStatus, out isValueExists);
         }

@@ -23,7 +23,11 @@ namespace BRILAVEL.GENNECT.Communication
         public enum MeasurementValueType
         {
             Logging = 0, 
-            Monitoring = 1
+            Monitoring = 1,
+            Plain = 2,
+            Measure = 3,
+            Value = 4,
+            PhysicalTransform = 5
         }
 
 

@@ -50,7 +50,7 @@ namespace BRILAVEL.GENNECT.Communication
         /// Sets every row to the first row's time, rounded down to the interval and capped at one
         /// minute. isValueExists is true when any value is a string other than "--".
         /// </summary>
-        private void RoundDatetime(ref List<Dictionary<string, object>> qmeas, bool isFirst, out DateTime datetime, out bool isValueExists)
+        internal void RoundDatetime(ref List<Dictionary<string, object>> qmeas, bool isFirst, out DateTime datetime, out bool isValueExists)
         {
             isValueExists = false;
             if (qmeas.Count == 0)
