@@ -1,4 +1,3 @@
-using BRILAVEL.GENNECT.One.TimeSeries.Common.Language;
 using Newtonsoft.Json;
 using System.ComponentModel;
 

@@ -1,5 +1,4 @@
 using BRILAVEL.GENNECT.One.Common.Utilities;
-using BRILAVEL.GENNECT.One.TimeSeries.Common.Extensions;
 using BRILAVEL.GENNECT.One.TimeSeries.Model.Constant;
 using OxyPlot;
 using OxyPlot.Axes;

@@ -1,6 +1,7 @@
 using System;
 using System.IO;
 using System.Threading;
+using BRILAVEL.GENNECT.One.TimeSeries.Model;
 
 namespace BRILAVEL.GENNECT.One.TimeSeries.Common
 {

@@ -1,9 +1,9 @@
-namespace BRILAVEL.DALVINIX.One.TimeSeries.Import.Utility
+namespace BRILAVEL.GENNECT.One.TimeSeries.Import.Utility
 {
     using System;
     using System.Globalization;
     using System.Linq;
-    using BRILAVEL.DALVINIX.One.TimeSeries.Model;
+    using BRILAVEL.GENNECT.One.TimeSeries.Model;
 
     /// <summary>
     /// Filter Utility

@@ -1,4 +1,4 @@
-namespace BRILAVEL.DALVINIX.One.TimeSeries.Import.View
+namespace BRILAVEL.GENNECT.One.TimeSeries.Import.View
 {
     using System.Windows.Forms;
 

@@ -3,7 +3,7 @@ using System.Collections.Generic;
 using System.IO;
 using System.Text;
 
-namespace BRILAVEL.DALVINIX.One.TimeSeries.Import.Filter.Logger
+namespace BRILAVEL.GENNECT.One.TimeSeries.Import.Filter.Logger
 {
     /// <summary>
     /// LR841x0x　ヘッダ情報読み込みクラス

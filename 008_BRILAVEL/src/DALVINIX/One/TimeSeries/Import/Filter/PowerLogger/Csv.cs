@@ -1,5 +1,5 @@
-using BRILAVEL.DALVINIX.One.TimeSeries.Common;
-using BRILAVEL.DALVINIX.One.Common.Utilities;
+using BRILAVEL.GENNECT.One.TimeSeries.Common;
+using BRILAVEL.GENNECT.One.Common.Utilities;
 using System;
 using System.Collections.Generic;
 using System.Globalization;
@@ -7,7 +7,7 @@ using System.IO;
 using System.Linq;
 using System.Text;
 
-namespace BRILAVEL.DALVINIX.One.TimeSeries.Import.Filter.PowerLogger
+namespace BRILAVEL.GENNECT.One.TimeSeries.Import.Filter.PowerLogger
 {
     /// <summary>
     /// Parses one exported measurement file up front: header, interval, start and stop times, row

@@ -5,7 +5,7 @@ using System.IO;
 using System.Linq;
 using System.Text;
 
-namespace BRILAVEL.DALVINIX.One.TimeSeries.Import.Filter.PowerLogger
+namespace BRILAVEL.GENNECT.One.TimeSeries.Import.Filter.PowerLogger
 {
     /// <summary>
     /// Reads the key/value lines before the data. It stops after the first line whose first field

@@ -3,7 +3,7 @@ using System.Linq;
 using System.Runtime.CompilerServices;
 using System.Runtime.Serialization;
 
-namespace BRILAVEL.DALVINIX.One.TimeSeries.Import.Filter.PowerLogger
+namespace BRILAVEL.GENNECT.One.TimeSeries.Import.Filter.PowerLogger
 {
     /**
      * @file	DAccumulated.cs

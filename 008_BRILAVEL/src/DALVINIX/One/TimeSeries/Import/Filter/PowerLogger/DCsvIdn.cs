@@ -2,7 +2,7 @@ using System;
 using System.Linq;
 using System.Text.RegularExpressions;
 
-namespace BRILAVEL.DALVINIX.One.TimeSeries.Import.Filter.PowerLogger
+namespace BRILAVEL.GENNECT.One.TimeSeries.Import.Filter.PowerLogger
 {
     /// <summary>
     /// Instrument identity parsed from the header's identification line, or built from separate
