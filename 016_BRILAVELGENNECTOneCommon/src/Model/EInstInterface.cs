@@ -11,6 +11,13 @@ namespace BRILAVEL.GENNECT.One.Common.Model
         Lan,
         Bt,
         Gpib,
-        All
+        All,
+        LanOption,
+        /// <summary> 別名 </summary>
+        LAN = Lan,
+        EInstInterface_LAN = Lan,
+        RS = Rs,
+        BT = Bt,
+        GPIB = Gpib
     };
 }

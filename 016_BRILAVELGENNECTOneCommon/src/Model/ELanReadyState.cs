@@ -20,6 +20,13 @@ namespace BRILAVEL.GENNECT.One.Common.Model
         /// <summary>
         /// 接続状態
         /// </summary>
-        CONNECTED =3
+        CONNECTED =3,
+        Ready = 4,
+        Current = 5,
+        /// <summary> 別名 </summary>
+        Disconnected = NOT_CONNECTED,
+        Discovered = DISCOVERED,
+        Connected = CONNECTED,
+        ELanReadyState_Ready = Ready
     }
 }

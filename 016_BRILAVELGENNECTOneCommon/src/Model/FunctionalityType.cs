@@ -36,6 +36,24 @@ namespace BRILAVEL.GENNECT.One.Common.Model
         /// <summary>
         /// ファイル取得機能
         /// </summary>
-        FileAcquisition
+        FileAcquisition,
+        /// <summary> Monitoring の別名 </summary>
+        Monitor = Monitoring,
+        Alert = FileAcquisition + 1,
+        Analyze,
+        AutomaticFileConversion,
+        Dashboard,
+        Detail,
+        Editing,
+        Editor,
+        Graph,
+        Initialize,
+        Logger,
+        ManualFileGet,
+        MapEditor,
+        ModbusRtu,
+        ModbusTcp,
+        Replace,
+        Search
     };
 }

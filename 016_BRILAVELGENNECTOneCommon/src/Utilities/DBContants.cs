@@ -78,7 +78,10 @@ namespace BRILAVEL.GENNECT.One.Common.Utilities
         /// <summary>
         /// UUID
         /// </summary>
-        Uuid
+        Uuid,
+        /// <summary> 別名 </summary>
+        UUID = Uuid,
+        ID = Type
     }
 
     /// <summary>
@@ -129,7 +132,11 @@ namespace BRILAVEL.GENNECT.One.Common.Utilities
         /// <summary>
         /// UUID
         /// </summary>
-        Uuid
+        Uuid,
+        /// <summary> 別名（種別） </summary>
+        DataType = Type,
+        /// <summary> 別名（データフォルダ） </summary>
+        FileGuid = Folder
     }
 
     /// <summary>
@@ -285,6 +292,14 @@ namespace BRILAVEL.GENNECT.One.Common.Utilities
         /// <summary>
         /// グループリスト テーブル
         /// </summary>
-        GroupList
+        GroupList,
+        SIGNAL,
+        SIGNAL_CH,
+        CHANNEL,
+        CHANNEL_SET,
+        LED_SET,
+        REC_DATA,
+        REC_CH,
+        COMMENT
     }
 }

@@ -1,6 +1,3 @@
-using System.Data.SQLite;
-using System.Management;
-using System.Security.Cryptography;
 
 namespace BRILAVEL.GENNECT.One.Common.Utilities
 {
@@ -16,6 +13,14 @@ namespace BRILAVEL.GENNECT.One.Common.Utilities
         /// <summary> プラグイン独自データ:予約領域 </summary>
         PluginSpecific,
         /// <summary> 不明なグループ登録用 </summary>
-        Unknown
+        Unknown,
+        /// <summary> モニタリング（ダッシュボード）のロギングデータ </summary>
+        Monitoring,
+        /// <summary> モニタリング（ウィンドウ）のロギングデータ </summary>
+        MonitoringWindow,
+        /// <summary> 演算データ </summary>
+        Calculation,
+        /// <summary> Data の別名 </summary>
+        Gennect = Data
     };
 }

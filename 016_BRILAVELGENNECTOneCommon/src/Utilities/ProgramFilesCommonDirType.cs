@@ -12,6 +12,14 @@ namespace BRILAVEL.GENNECT.One.Common.Utilities
         /// </summary>
         Common, Data, Image, Pdf, Temporary, Database, Plugin,
         PluginImport, PluginViewer, PluginDeviceSetting, PluginSetting,
-        PluginData
+        PluginData,
+        Monitoring,
+        FromTEMP,
+        GENNECT_ONE_CONFIG,
+        BATT_THRESHOLD_WORK,
+        BRILAVEL,
+        /// <summary> 別名 </summary>
+        GennectTimeSeriesDb = Data,
+        full = Data
     }
 }
