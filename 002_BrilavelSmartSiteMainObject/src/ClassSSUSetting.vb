@@ -85,7 +85,7 @@ Public Class ClassSSUSetting
     ''' is on by default.
     ''' </summary>
     Sub New()
-        LastModuleListName = My.Resources.Res_Common.Res_Standard
+        LastModuleListName = Global.My.Resources.Res_Common.Res_Standard
         With FormModuleListSetting
             .ModuleListVisible = True
             .SplitterDistance = 280
@@ -252,7 +252,7 @@ Public Module ModuleAppSetting
             ' read.
             Dim oldName As String = HiLib.ModuleSystem.AppPathYen & "SSUtil.ini"
             If IO.File.Exists(oldName) Then '従来のファイル
-                SSUSetting.LastModuleListName = HiLib.ModuleSystem.ReadIniFile(oldName, "System", "LastConfiguration", My.Resources.Res_Common.Res_Standard)
+                SSUSetting.LastModuleListName = HiLib.ModuleSystem.ReadIniFile(oldName, "System", "LastConfiguration", Global.My.Resources.Res_Common.Res_Standard)
             End If
         End If
 

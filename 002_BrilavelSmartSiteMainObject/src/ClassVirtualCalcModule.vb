@@ -145,7 +145,7 @@ Public Class ClassVirtualCalcModule
                 Dim obj As ModuleCALC.StructSaveCALC = DirectCast(data, ModuleCALC.StructSaveCALC)
                 Identity = obj.Identity
                 SettingCALC = obj.SettingCALC
-                MeasMemberSetting = obj.MemberSetting  'System.Xml.Serialization.XmlIgnore属性をつけているので、ロードされない
+                MeasMemberSetting = obj.MemberSetting
                 If SettingCALC Is Nothing OrElse MeasMemberSetting Is Nothing Then
                     ' The parent ID is shown as "00" and this ID as "-00". For example, parent
                     ' 1 and ID 3 give "01" and "-03".
@@ -167,7 +167,7 @@ Public Class ClassVirtualCalcModule
         Dim obj As ModuleCALC.StructSaveCALC
         obj.Identity = Identity
         obj.SettingCALC = SettingCALC
-        obj.MemberSetting = MeasMemberSetting  'System.Xml.Serialization.XmlIgnore属性をつけているので、セーブされない
+        obj.MemberSetting = MeasMemberSetting
         Return MyManager.SerializeSetting(Me, obj)
     End Function
     ''' <summary>
@@ -338,6 +338,23 @@ Public Class ClassVirtualCalcModule
     Public Overrides Function GetSettingFromRealModule(ByVal CommRes As Object) As Integer
         Return 1
     End Function
+
+    ''' <summary>
+    ''' Computes each channel that has an RPN expression from the values of the other members
+    ''' (named by their IDString). A channel whose expression cannot be computed gets NaN; a
+    ''' channel without an expression keeps the value handed to it from outside.
+    ''' </summary>
+    Public Sub Calculate(ByVal Values As IDictionary(Of String, Double), ByVal IntAlarmWatchMode As Boolean)
+        For i As Integer = 0 To MeasMember.GetUpperBound(0)
+            If i >= SettingCALC.Expressions.Count OrElse String.IsNullOrWhiteSpace(SettingCALC.Expressions(i)) Then Continue For
+            Dim result As Double
+            If CLassRPN.Calc(SettingCALC.Expressions(i), Values, result) Then
+                MeasMember(i).SetMeasValue(CSng(result), IntAlarmWatchMode)
+            Else
+                MeasMember(i).SetMeasValue(Single.NaN, IntAlarmWatchMode)
+            End If
+        Next
+    End Sub
 
     Public Function CreateMeasMemberSetting() As ModuleMeasMember.ClassMeasMemberSetting()
         ' A count of 0 yields an empty array.

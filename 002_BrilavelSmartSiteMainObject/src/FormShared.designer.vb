@@ -1,3 +1,4 @@
+Namespace Forms
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class FormShared
     Inherits System.Windows.Forms.Form
@@ -174,3 +175,4 @@ Partial Class FormShared
     Friend WithEvents ImageList16x16Module As ImageList
     Friend WithEvents ImageList32x32Module As ImageList
 End Class
+End Namespace

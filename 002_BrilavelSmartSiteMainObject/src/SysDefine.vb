@@ -224,7 +224,7 @@ Partial Public Module SysDefine
 
         Public ReadOnly Property ModuleComment As String
             Get
-                Return My.Resources.Res_Common.Res_PC
+                Return Global.My.Resources.Res_Common.Res_PC
             End Get
         End Property
 
