@@ -51,6 +51,7 @@ namespace BRILAVEL.GENNECT.Communication
         {
             instrumentStatus = new Dictionary<string, HTcpClient.EndStatus>();
             var qmeas = new List<Dictionary<string, object>>();
+            var positions = new List<KeyValuePair<int, int>>();
             DateTime now = DateTime.Now;
             if (mProducts != null)
             {
@@ -60,6 +61,7 @@ namespace BRILAVEL.GENNECT.Communication
                     for (int i = 0; i < channels.Count; i++)
                     {
                         string text = CalcValue(now, i, channels.Count).ToString("E4", CultureInfo.InvariantCulture);
+                        positions.Add(new KeyValuePair<int, int>(i, channels.Count));
                         qmeas.Add(new Dictionary<string, object>()
                         {
                             { "datetime", now },
@@ -74,6 +76,13 @@ namespace BRILAVEL.GENNECT.Communication
                 }
             }
             this.LoggingData.RoundDatetime(ref qmeas, isFirst, out datetime, out isValueExists);
+            // 値は丸めた測定時刻で計算しなおす
+            for (int i = 0; i < qmeas.Count; i++)
+            {
+                string text = CalcValue(datetime, positions[i].Key, positions[i].Value).ToString("E4", CultureInfo.InvariantCulture);
+                qmeas[i]["value"] = text;
+                qmeas[i]["exp"] = text;
+            }
             return qmeas;
         }
 

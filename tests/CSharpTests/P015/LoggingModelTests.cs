@@ -1,0 +1,183 @@
+using System;
+using System.CodeDom.Compiler;
+using System.Collections.Generic;
+using System.Diagnostics;
+using System.IO;
+using System.Linq;
+using System.Text;
+using System.Threading.Tasks;
+using BRILAVEL.GENNECT.Communication;
+using BRILAVEL.GENNECT.Communication.XLogging;
+using Xunit;
+
+namespace CSharpTests.P015
+{
+    public class LoggingModelTests
+    {
+        [Fact]
+        public void ProductIoManagerSavedToTmpLoadsTheSameInAnotherProcess()
+        {
+            var config = new ProductIoManager.LoggingConfiguration()
+            {
+                IntervalMs = 5000,
+                IntervalMonitorMs = 1000,
+                TimeoutConnectMs = 1500,
+                TimeoutReceiveMs = 2500,
+                Duration = TimeSpan.FromHours(2),
+                IsDivision = true,
+                SpanDivision = new ProductIoManager.LoggingConfiguration.Division(0, 12, 30),
+                LoggingDir = Path.Combine(Path.GetTempPath(), "p015-logging"),
+                SpecialValueConvertTable = new Dictionary<string, string>() { { "OVER", "9.9999E+99" } },
+                ChannelToIdConvertTable = new Dictionary<string, Dictionary<string, string>>() { { "LR8450#1", new Dictionary<string, string>() { { "CH1__U1", "id-1" } } } },
+                AutoGenerateCsvSetting = new AutoGenerateCsv() { IsEnabled = true, TargetDir = "/tmp/csv" },
+                LoggingConfigExtSetting = new ProductIoManager.LoggingConfiguration.LoggingConfigExt()
+                {
+                    SpecifyingStart = ProductIoManager.LoggingConfiguration.StartStopOperation.Time,
+                    StartTime = new DateTime(2026, 1, 2, 3, 4, 5),
+                },
+            };
+            var info = new ProductIoManager.ProductInfo("BRILAVEL", "LR8450", "1", "1.00", new ConnectionLan("127.0.0.1", "8802", "u", "m", "LR8450", false),
+                new Dictionary<string, string>() { { "CH1__U1", "Temp" } }, 5000, 1000, TimeSpan.FromHours(2));
+            string name = "p015-" + Guid.NewGuid().ToString("N");
+            Assert.True(new ProductIoManager(config, new List<ProductIoManager.ProductInfo>() { info }).SaveToTmp(name));
+
+            string printed = RunLoader(name);
+
+            File.Delete(Path.Combine(Path.GetTempPath(), name + ".tmp"));
+            Assert.Equal("5000|1000|1500|2500|02:00:00|True|0/12/30|OVER=9.9999E+99|id-1|True /tmp/csv|Time 2026-01-02 03:04:05|LR8450 1 127.0.0.1:8802 CH1__U1=Temp 5000", printed);
+        }
+
+        /// <summary>
+        /// Compiles and runs a small program that loads the manager with ProductIoManager.LoadFromTmp.
+        /// </summary>
+        private static string RunLoader(string name)
+        {
+            string dir = Path.Combine(Path.GetTempPath(), "p015-" + Guid.NewGuid().ToString("N"));
+            Directory.CreateDirectory(dir);
+            string dll = typeof(ProductIoManager).Assembly.Location;
+            File.Copy(dll, Path.Combine(dir, Path.GetFileName(dll)));
+            string exe = Path.Combine(dir, "loader.exe");
+            string source = @"
+using System; using System.Linq; using BRILAVEL.GENNECT.Communication.XLogging;
+class P { static void Main(string[] a) {
+  var m = ProductIoManager.LoadFromTmp(a[0]); var c = m.LoggingConfig; var p = m.ProductInfoList[0];
+  Console.Write(string.Join(""|"", new object[] { c.IntervalMs, c.IntervalMonitorMs, c.TimeoutConnectMs, c.TimeoutReceiveMs, c.Duration, c.IsDivision,
+    c.SpanDivision.Day + ""/"" + c.SpanDivision.Hour + ""/"" + c.SpanDivision.Minute,
+    string.Join("","", c.SpecialValueConvertTable.Select(kv => kv.Key + ""="" + kv.Value)), c.ChannelToIdConvertTable[""LR8450#1""][""CH1__U1""],
+    c.AutoGenerateCsvSetting.IsEnabled + "" "" + c.AutoGenerateCsvSetting.TargetDir,
+    c.LoggingConfigExtSetting.SpecifyingStart + "" "" + c.LoggingConfigExtSetting.StartTime.ToString(""yyyy-MM-dd HH:mm:ss""),
+    p.Model + "" "" + p.Serial + "" "" + p.Connection.Ip + "":"" + p.Connection.Port + "" "" + string.Join("","", p.Channels.Select(kv => kv.Key + ""="" + kv.Value)) + "" "" + p.CommonConfiguration[""intervalMs""] }));
+} }";
+            var parameters = new CompilerParameters(new[] { "System.dll", "System.Core.dll", dll }, exe) { GenerateExecutable = true };
+            var compiled = new Microsoft.CSharp.CSharpCodeProvider().CompileAssemblyFromSource(parameters, source);
+            Assert.False(compiled.Errors.HasErrors, string.Join("\n", compiled.Errors.Cast<CompilerError>().Select(e => e.ToString())));
+            bool onMono = Type.GetType("Mono.Runtime") != null;
+            var start = new ProcessStartInfo(onMono ? "mono" : exe, (onMono ? "\"" + exe + "\" " : "") + name)
+            {
+                UseShellExecute = false,
+                RedirectStandardOutput = true,
+            };
+            using (var process = Process.Start(start))
+            {
+                string output = process.StandardOutput.ReadToEnd();
+                process.WaitForExit();
+                Directory.Delete(dir, true);
+                return output;
+            }
+        }
+
+        [Fact]
+        public void LoggingMonDeliversRowsWithTheAskedAmplitudeAndInterval()
+        {
+            var products = new ProductList();
+            products.AddProduct("BRILAVEL", "LR8450", "7", "1.00", new ConnectionLan("127.0.0.1", "1", "u", "m", "LR8450", false),
+                new Dictionary<string, object>() { { "channels", new Dictionary<string, string>() { { "CH1__U1", "a" }, { "CH1__U2", "b" } } } });
+            var logging = new LoggingMon(1000, 1000, TimeSpan.Zero, 0, 2.5);
+            var events = new List<QmeasCompletedEventArgs>();
+            logging.QmeasCompleted += (s, e) =>
+            {
+                events.Add(e);
+                if (events.Count == 4)
+                {
+                    logging.Stop(products, true);
+                }
+            };
+
+            Assert.True(Task.Run(() => logging.Start(products)).Wait(20000));
+
+            Assert.Equal(4, events.Count);
+            var values = events.SelectMany(e => e.Qmeas).Select(r => double.Parse((string)r["value"], System.Globalization.CultureInfo.InvariantCulture)).ToList();
+            Assert.All(values, v => Assert.InRange(Math.Abs(v), 0.0, 2.5));
+            Assert.True(values.Distinct().Count() > 2);
+            foreach (var e in events)
+            {
+                Assert.Equal(new[] { "CH1__U1", "CH1__U2" }, e.Qmeas.Select(r => ((Dictionary<string, string>)r["sensor"])["ch"]));
+                Assert.Equal(0, e.MeasurementTime.Millisecond);
+                foreach (var row in e.Qmeas)
+                {
+                    // The row holds the sine of its own (rounded) time.
+                    double expected = logging.CalcValue((DateTime)row["datetime"], e.Qmeas.IndexOf(row), 2);
+                    Assert.Equal(expected, double.Parse((string)row["value"], System.Globalization.CultureInfo.InvariantCulture), 3);
+                }
+            }
+            // Logged samples (after the first, pre-start one) are one interval apart.
+            var logged = events.Where(e => e.IsLogging).Select(e => e.MeasurementTime).ToList();
+            Assert.True(logged.Count >= 2);
+            for (int i = 1; i < logged.Count; i++)
+            {
+                Assert.Equal(1000, (logged[i] - logged[i - 1]).TotalMilliseconds);
+            }
+        }
+
+        [Fact]
+        public void AutoGenerateSettingsRoundTripThroughTheCallersJson()
+        {
+            var report = new AutoGenerateReportMonthly()
+            {
+                IsEnabled = true,
+                TargetType = AutoGenerateBase.OutputLocationType.USER,
+                TargetDir = "/tmp/report",
+                DisplayItem = AutoGenerateReport.ReportDisplayItemType.DataList | AutoGenerateReport.ReportDisplayItemType.表示_警報発令有無,
+                StartMonthlyReport = 21,
+            };
+            report.Channels.Add(new AutoGenerateReport.ReportChannelInfo() { Model = "LR8450", Serial = "1", IdName = "CH1__U1", DisplayChannelItemType = AutoGenerateReport.ReportDisplayChannelItemType.Avg | AutoGenerateReport.ReportDisplayChannelItemType.Max });
+            report.SettingList.AggrInterval = AutoGenerateReport.AggrIntervalType.Hour1;
+            report.SettingList.ResultDisplayItem = AutoGenerateReport.AggrResultDispayItem.Average | AutoGenerateReport.AggrResultDispayItem.MaxTime;
+            report.SettingDemandCalc.ListTimeZoneInfo[5].DivisionHour = 22;
+            report.SettingDemandCalc.ListTimeZoneInfo[5].EcostCoef = 1.25;
+            report.AlarmChannels["/tmp/a"] = new List<string>() { "x" };
+            var csv = new AutoGenerateCsv() { IsEnabled = true, OutputChannelRange = AutoGenerateCsv.OutputChannelRangeType.SelectedChannels, CsvChName = AutoGenerateCsv.CsvChNameType.InsNameWithUnit };
+            csv.LoggingDirs.Add("/tmp/log");
+
+            var report2 = CommonUtil.JsonDeserialize<AutoGenerateReportMonthly>(CommonUtil.JsonSerialize(report, Encoding.UTF8), Encoding.UTF8);
+            var csv2 = CommonUtil.JsonDeserialize<AutoGenerateCsv>(CommonUtil.JsonSerialize(csv, Encoding.UTF8), Encoding.UTF8);
+
+            Assert.True(report2.IsEnabled);
+            Assert.Equal(AutoGenerateBase.OutputLocationType.Custom, report2.TargetType);
+            Assert.Equal("/tmp/report", report2.TargetDir);
+            Assert.Equal(report.DisplayItem, report2.DisplayItem);
+            Assert.Equal(21, report2.StartMonthlyReport);
+            Assert.Equal(AutoGenerateReport.ReportType.Monthly, report2.Type);
+            Assert.Equal("CH1__U1", report2.Channels.Single().IdName);
+            Assert.Equal(report.Channels[0].DisplayChannelItemType, report2.Channels[0].DisplayChannelItemType);
+            Assert.Equal(AutoGenerateReport.AggrIntervalType.HOUR, report2.SettingList.AggrInterval);
+            Assert.Equal(report.SettingList.ResultDisplayItem, report2.SettingList.ResultDisplayItem);
+            Assert.Equal(22, report2.SettingDemandCalc.ListTimeZoneInfo[5].DivisionHour);
+            Assert.Equal(1.25, report2.SettingDemandCalc.ListTimeZoneInfo[5].EcostCoef);
+            Assert.Equal(6, report2.SettingDemandCalc.ListTimeZoneInfo.Count);
+            Assert.Equal("x", report2.AlarmChannels["/tmp/a"].Single());
+            Assert.Equal(AutoGenerateCsv.OutputChannelRangeType.SelectedChannels, csv2.OutputChannelRange);
+            Assert.Equal(AutoGenerateCsv.CsvChNameType.InsNameWithUnit, csv2.CsvChName);
+            Assert.Equal(new[] { "/tmp/log" }, csv2.LoggingDirs);
+
+            // A weekly setting built from the daily one keeps its own period fields.
+            var weekly = new AutoGenerateReportWeekly() { StartWeeklyReport = DayOfWeek.Wednesday };
+            weekly.CopyAutoGenerateReport(report2);
+            Assert.Equal(DayOfWeek.Wednesday, weekly.StartWeeklyReport);
+            Assert.Equal(AutoGenerateReport.ReportType.Monthly, weekly.Type);
+            Assert.Equal("CH1__U1", weekly.Channels.Single().IdName);
+            weekly.Channels[0].IdName = "other";
+            Assert.Equal("CH1__U1", report2.Channels[0].IdName);
+        }
+    }
+}
