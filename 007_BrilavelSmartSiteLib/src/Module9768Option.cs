@@ -1,5 +1,6 @@
 using System;
 using System.IO;
+using Microsoft.VisualBasic.CompilerServices;
 
 namespace Brilavel.SmartSite.Lib
 {
@@ -8,6 +9,7 @@ namespace Brilavel.SmartSite.Lib
     /// runs once per process and caches its answer, so installing or removing a file only takes
     /// effect after a restart.
     /// </summary>
+    [StandardModule]
     public static class Module9768Option
     {
         /// <summary>

@@ -36,6 +36,11 @@ namespace Brilavel.SmartSite.Lib
             return ret;
         }
 
+        public static bool IsNullOrEmpty(string s)
+        {
+            return string.IsNullOrEmpty(s);
+        }
+
         /// <summary>
         /// True when the text box holds a usable comment. Otherwise False, with a message when
         /// ShowMessage is set.
