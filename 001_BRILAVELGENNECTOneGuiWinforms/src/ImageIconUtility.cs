@@ -7,7 +7,7 @@ using System.Reflection;
 namespace BRILAVEL.GENNECT.One.Gui.Winforms
 {
     /// <summary>
-    /// Images embedded in this assembly (files under Images/ built as EmbeddedResource).
+    /// Images embedded in this assembly (files under Resources/ built as EmbeddedResource).
     /// </summary>
     public static class ImageIconUtility
     {

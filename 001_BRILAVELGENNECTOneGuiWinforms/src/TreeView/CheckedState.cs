@@ -9,6 +9,9 @@ namespace BRILAVEL.GENNECT.One.Gui.Winforms.TreeView
         UnInitialized = -1,
         UnChecked = 0,
         Checked = 1,
-        Mixed = 2
+        Mixed = 2,
+        // spellings the import dialogs (008) use
+        Unchecked = UnChecked,
+        CHECKED = Checked
     }
 }

@@ -1,0 +1,47 @@
+using System.Collections.Generic;
+using BRILAVEL.GENNECT.One.Gui.Winforms.TreeView;
+using Xunit;
+
+namespace CSharpTests.P001
+{
+    public class TreeViewExTests
+    {
+        private class Item : SourceItemBase
+        {
+        }
+
+        [Fact]
+        public void CheckingNodesCascadesTheTriStateDownAndUp()
+        {
+            var ch1 = new Item { Id = "1", DisplayName = "CH1" };
+            var ch2 = new Item { Id = "2", DisplayName = "CH2" };
+            var root = new Item { Id = "r", DisplayName = "Instrument", IsGroup = true, SubItems = new List<SourceItemBase> { ch1, ch2 } };
+            using (var tree = new TreeViewEx())
+            {
+                tree.CreateControl();
+                tree.LoadSourceItems(new List<SourceItemBase> { root });
+                TreeNodeEx rootNode = tree.Nodes[0];
+                TreeNodeEx node1 = rootNode.Nodes[0];
+                TreeNodeEx node2 = rootNode.Nodes[1];
+
+                // one child checked: the parent shows the mixed box
+                node1.Checked = true;
+                Assert.Equal(2, rootNode.StateImageIndex);
+                Assert.Equal(CheckedState.Mixed, root.CheckState);
+                Assert.Equal(1, tree.GetCheckedItemCount());
+
+                // the parent checked: every child follows
+                rootNode.Checked = true;
+                Assert.True(node2.Checked);
+                Assert.Equal(CheckedState.Checked, ch2.CheckState);
+                Assert.Equal(1, rootNode.StateImageIndex);
+                Assert.Equal(new Dictionary<string, bool> { { "1", true }, { "2", true } }, tree.GetChannelSelectionDictionary());
+
+                // one child unchecked again: the parent is mixed again
+                node2.Checked = false;
+                Assert.Equal(2, rootNode.StateImageIndex);
+                Assert.Equal(CheckedState.Mixed, root.CheckState);
+            }
+        }
+    }
+}
