@@ -26,7 +26,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries
         /// </summary>
         /// <param name="parameter">Command line arguments.</param>
         /// <param name="completion">UI callback method.</param>
-        public void Execute(Dictionary<string, object> parameter, Action<object> completion)
+        public void Execute(Dictionary<string, object> parameter, Action<object> completion = null)
         {
             Dictionary<string, object> execArgument = new Dictionary<string, object>();
             ProductIoManager productIoManager = parameter["ProductIoManager"] as ProductIoManager;

@@ -1,7 +1,6 @@
 using BRILAVEL.GENNECT.One.Controls;
 using BRILAVEL.GENNECT.One.TimeSeries.Common;
 using BRILAVEL.GENNECT.One.TimeSeries.Model;
-using BRILAVEL.GENNECT.One.TimeSeries.Presenter;
 using BRILAVEL.GENNECT.One.TimeSeries.Properties;
 using BRILAVEL.GENNECT.One.TimeSeries.Utility;
 using System;

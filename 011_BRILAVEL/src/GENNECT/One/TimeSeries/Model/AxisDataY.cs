@@ -1,8 +1,8 @@
 using System.Collections.Generic;
 using System.Text.RegularExpressions;
 using BRILAVEL.GENNECT.One.TimeSeries.Common;
-using LayoutMeta.WaveObject.ChannelDataObject.ChannelObject;
-using MetaInfoObject = LayoutMeta.WaveObject.ChannelDataObject.ChannelObject.MetaInfoObject;
+using static BRILAVEL.GENNECT.One.TimeSeries.Model.LayoutMeta.WaveObject.ChannelDataObject.ChannelObject;
+using MetaInfoObject = BRILAVEL.GENNECT.One.TimeSeries.Model.LayoutMeta.WaveObject.ChannelDataObject.ChannelObject.MetaInfoObject;
 
 namespace BRILAVEL.GENNECT.One.TimeSeries.Model
 {

@@ -1,5 +1,5 @@
-using LayoutMeta.WaveObject.ChannelDataObject.ChannelObject;
-using MetaInfoObject = LayoutMeta.WaveObject.ChannelDataObject.ChannelObject.MetaInfoObject;
+using static BRILAVEL.GENNECT.One.TimeSeries.Model.LayoutMeta.WaveObject.ChannelDataObject.ChannelObject;
+using MetaInfoObject = BRILAVEL.GENNECT.One.TimeSeries.Model.LayoutMeta.WaveObject.ChannelDataObject.ChannelObject.MetaInfoObject;
 
 namespace BRILAVEL.GENNECT.One.TimeSeries.Model
 {

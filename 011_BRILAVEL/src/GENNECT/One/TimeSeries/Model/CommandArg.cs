@@ -35,6 +35,12 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
         public string GennectLoggingTitle { get; set; }
 
         /// <summary>
+        /// Trace log file of a command dialog run; empty (the default) sends traces to the
+        /// application's trace log.
+        /// </summary>
+        public string CommandDialogPath { get; set; } = string.Empty;
+
+        /// <summary>
         /// シングルトンインスタンスを取得する
         /// </summary>
         /// <returns></returns>

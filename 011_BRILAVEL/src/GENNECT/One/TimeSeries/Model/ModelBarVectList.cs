@@ -586,6 +586,21 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
     /// </summary>
     public class AppGlobalVariable
     {
+        /// <summary>The current time as text, at the head of each trace line.</summary>
+        public static string DATE_FORMAT_STR
+        {
+            get { return DateTime.Now.ToString("yyyy/MM/dd HH:mm:ss.fff"); }
+        }
+
+        /// <summary>Trace log file without its ".txt" extension; older logs get ".txt.1" and up.</summary>
+        public static string TRACELOG_FILENAME = System.IO.Path.Combine(System.IO.Path.GetTempPath(), "BRILAVEL.GENNECT.One.TimeSeries.trace");
+
+        /// <summary>Size at which the trace log is rotated.</summary>
+        public static long TRACELOG_MAX_SIZE = 1024 * 1024;
+
+        /// <summary>Number of rotated trace logs kept.</summary>
+        public static int TRACELOG_MAX_CNT = 5;
+
         //アプリケーションで使用するロギングログを管理するクラス
         public One.Common.Model.LoggingLogManager LoggingLogManager
         {

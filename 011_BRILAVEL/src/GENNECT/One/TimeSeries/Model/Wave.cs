@@ -1,5 +1,4 @@
 using BRILAVEL.GENNECT.One.TimeSeries.Common;
-using BRILAVEL.GENNECT.One.TimeSeries.Model.DAO;
 
 namespace BRILAVEL.GENNECT.One.TimeSeries.Model
 {

@@ -1,5 +1,4 @@
 using OxyPlot;
-using ScaleAngleType = BRILAVEL.GENNECT.One.TimeSeries.Common.Settings.Enumerators.ScaleAngleType;
 
 namespace BRILAVEL.GENNECT.One.TimeSeries.Utility {
     /// <summary>

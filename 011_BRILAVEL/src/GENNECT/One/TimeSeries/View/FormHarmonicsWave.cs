@@ -19,6 +19,8 @@ using BRILAVEL.GENNECT.One.TimeSeries.Properties;
 using BRILAVEL.GENNECT.One.TimeSeries.Utility;
 using OxyPlot;
 using OxyPlot.WindowsForms;
+using IView = GENNECTXHelper.IView;
+using IController = GENNECTXHelper.IController;
 
 namespace BRILAVEL.GENNECT.One.TimeSeries.View
 {

@@ -2,7 +2,6 @@ using GENNECTXHelper;
 using static BRILAVEL.GENNECT.One.TimeSeries.Common.Constant;
 using BRILAVEL.GENNECT.One.Common.Utilities;
 using BRILAVEL.GENNECT.One.Gui.Winforms.Button;
-using BRILAVEL.GENNECT.One.TimeSeries.Container;
 using BRILAVEL.GENNECT.One.TimeSeries.Controller;
 using BRILAVEL.GENNECT.One.TimeSeries.Helper;
 using BRILAVEL.GENNECT.One.TimeSeries.Model;

@@ -1,5 +1,4 @@
 using BRILAVEL.GENNECT.One.Gui.CustomControl;
-using BRILAVEL.GENNECT.One.TimeSeries.Common.Utility;
 using BRILAVEL.GENNECT.One.TimeSeries.Controller;
 using BRILAVEL.GENNECT.One.TimeSeries.Model;
 using BRILAVEL.GENNECT.One.TimeSeries.Properties;

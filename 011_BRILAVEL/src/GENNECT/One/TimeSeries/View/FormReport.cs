@@ -8,8 +8,6 @@ using static BRILAVEL.GENNECT.One.TimeSeries.Common.Constant;
 using BRILAVEL.GENNECT.One.TimeSeries.Model;
 using BRILAVEL.GENNECT.One.TimeSeries.Setting;
 using BRILAVEL.GENNECT.One.TimeSeries.Utility;
-using BRILAVEL.GENNECT.One.TimeSeries.View.Control;
-using BRILAVEL.GENNECT.One.TimeSeries.View.MessageBox;
 using BRILAVEL.GENNECT.One.TimeSeries.ReportSource;
 using OxyPlot;
 using OxyPlot.WindowsForms;

@@ -7,6 +7,7 @@ using System.Windows.Forms;
 using BRILAVEL.GENNECT.One.TimeSeries.Model;
 using static BRILAVEL.GENNECT.One.TimeSeries.Model.LayoutMeta.WaveObject;
 using BRILAVEL.GENNECT.One.TimeSeries.Panels;
+using BRILAVEL.GENNECT.One.Gui.Winforms.ColorDialog;
 using BRILAVEL.GENNECT.One.TimeSeries.Properties;
 using BRILAVEL.GENNECT.One.TimeSeries.Utility;
 
@@ -760,7 +761,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.View {
             if (cbxChannelCommonChannel.SelectedIndex == -1) { return; }
 
             (cbxChannelCommonChannel.Items[cbxChannelCommonChannel.SelectedIndex] as ComboboxModelItem)
-            .ChannelColor = (sender as Panels.ButtonCustomColor).ColorText;
+            .ChannelColor = (sender as ButtonCustomColor).ColorText;
         }
 
         /// <summary>

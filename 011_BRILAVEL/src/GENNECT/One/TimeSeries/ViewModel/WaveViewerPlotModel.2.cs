@@ -1,6 +1,5 @@
 using BRILAVEL.GENNECT.One.Common;
 using BRILAVEL.GENNECT.One.TimeSeries.Common;
-using BRILAVEL.GENNECT.One.TimeSeries.Interface;
 using BRILAVEL.GENNECT.One.TimeSeries.Model;
 using BRILAVEL.GENNECT.One.TimeSeries.Model.Utility;
 using BRILAVEL.GENNECT.One.TimeSeries.Properties;

@@ -12,9 +12,7 @@ using OxyPlot.Series;
 
 using BRILAVEL.GENNECT.One.Common.Utilities;
 using static BRILAVEL.GENNECT.One.TimeSeries.Common.Constant;
-using BRILAVEL.GENNECT.One.TimeSeries.Common.Utilities;
 using BRILAVEL.GENNECT.One.TimeSeries.Model;
-using BRILAVEL.GENNECT.One.TimeSeries.Common.Invokable;
 using System.Threading;
 using System.Resources;
 

@@ -13,7 +13,6 @@ using System.Linq;
 using System.Windows.Forms;
 using BRILAVEL.GENNECT.One.Common.Utilities;
 using static BRILAVEL.GENNECT.One.TimeSeries.Model.LayoutMeta;
-using BRILAVEL.GENNECT.One.TimeSeries.Common.Const;
 
 namespace BRILAVEL.GENNECT.One.TimeSeries.ViewModel
 {

@@ -6,8 +6,6 @@ using OxyPlot;
 using BRILAVEL.GENNECT.One.TimeSeries.Model;
 using BRILAVEL.GENNECT.One.TimeSeries.Common;
 using OxyPlot.Axes;
-using BRILAVEL.GENNECT.One.TimeSeries.Common.Utilities;
-using BRILAVEL.GENNECT.One.TimeSeries.Common.CommonException;
 using static BRILAVEL.GENNECT.One.TimeSeries.Common.Constant;
 using OxyPlot.Annotations;
 using BRILAVEL.GENNECT.One.Common.Logging;

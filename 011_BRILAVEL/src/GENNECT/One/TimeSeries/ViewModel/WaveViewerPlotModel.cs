@@ -4,7 +4,6 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.ViewModel
     using BRILAVEL.GENNECT.One.Common.Utilities;
     using BRILAVEL.GENNECT.One.TimeSeries.Common;
     using static BRILAVEL.GENNECT.One.TimeSeries.Common.Constant;
-    using BRILAVEL.GENNECT.One.TimeSeries.Common.Utility;
     using BRILAVEL.GENNECT.One.TimeSeries.Model;
     using BRILAVEL.GENNECT.One.TimeSeries.Properties;
     using BRILAVEL.GENNECT.One.TimeSeries.Utility;

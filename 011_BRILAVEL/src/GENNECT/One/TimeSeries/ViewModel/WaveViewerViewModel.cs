@@ -3,16 +3,11 @@ using BRILAVEL.GENNECT.One.TimeSeries.Common;
 using BRILAVEL.GENNECT.One.TimeSeries.View;
 using System.Windows.Forms;
 using OxyPlot.Axes;
-using BRILAVEL.GENNECT.One.TimeSeries.Common.Utilities;
-using BRILAVEL.GENNECT.One.TimeSeries.Common.CommonException;
 using static BRILAVEL.GENNECT.One.TimeSeries.Common.Constant;
 using BRILAVEL.GENNECT.One.Common;
 using OxyPlot.Series;
-using BRILAVEL.GENNECT.One.TimeSeries.AnalysisDll.Common;
-using BRILAVEL.GENNECT.One.TimeSeries.AnalysisDll.Common.Logging;
 using OxyPlot.Annotations;
 using BRILAVEL.GENNECT.One.Common.Logging;
-using BRILAVEL.GENNECT.One.TimeSeries.Common.Logging;
 
 namespace BRILAVEL.GENNECT.One.TimeSeries.ViewModel
 {
