@@ -16,8 +16,8 @@ namespace BRILAVEL.GENNECT.One.Common.Model
         public List<ChannelCalcUsedInfo> CalcUsedChannels { get; set; } = new List<ChannelCalcUsedInfo>();
 
         /// <summary> 単位 </summary>
-        [DataMember(Name = "unit")]
-        public string Unit { get; set; } = string.Empty;
+        [DataMember(Name = "calc_unit")]
+        public string CalcUnit { get; set; } = string.Empty;
 
         /// <summary> 演算式 </summary>
         [DataMember(Name = "formula")]
@@ -41,7 +41,7 @@ namespace BRILAVEL.GENNECT.One.Common.Model
             : base(model, serial, id, name, isChecked)
         {
             this.CalcUsedChannels = calcUsedChannels ?? new List<ChannelCalcUsedInfo>();
-            this.Unit = unit;
+            this.CalcUnit = unit;
             this.Formula = formula;
             this.AlarmHiValue = alarmHiValue;
             this.AlarmLoValue = alarmLoValue;
@@ -53,7 +53,7 @@ namespace BRILAVEL.GENNECT.One.Common.Model
         public ChannelCalcInfo(ChannelCalcInfo other) : base(other)
         {
             this.CalcUsedChannels = new List<ChannelCalcUsedInfo>(other.CalcUsedChannels ?? new List<ChannelCalcUsedInfo>());
-            this.Unit = other.Unit;
+            this.CalcUnit = other.CalcUnit;
             this.Formula = other.Formula;
             this.AlarmHiValue = other.AlarmHiValue;
             this.AlarmLoValue = other.AlarmLoValue;

@@ -8,12 +8,8 @@ namespace BRILAVEL.GENNECT.One.Common.Model
     /// </summary>
     [Serializable]
     [DataContract]
-    public class ChannelCalcUsedInfo
+    public class ChannelCalcUsedInfo : ChannelInfo
     {
-        /// <summary> 使用するチャンネル </summary>
-        [DataMember(Name = "channel")]
-        public ChannelInfo Channel { get; set; }
-
         /// <summary> 式の中での別名 </summary>
         [DataMember(Name = "alias")]
         public string Alias { get; set; } = string.Empty;
@@ -22,9 +18,8 @@ namespace BRILAVEL.GENNECT.One.Common.Model
         {
         }
 
-        public ChannelCalcUsedInfo(ChannelInfo channel, string alias)
+        public ChannelCalcUsedInfo(ChannelInfo channel, string alias) : base(channel)
         {
-            this.Channel = channel;
             this.Alias = alias;
         }
     }

@@ -9,6 +9,7 @@ namespace BRILAVEL.GENNECT.One.Common.Model
     [Serializable]
     [DataContract]
     [KnownType(typeof(ChannelCalcInfo))]
+    [KnownType(typeof(ChannelCalcUsedInfo))]
     public class ChannelInfo
     {
         /// <summary> 機種 </summary>

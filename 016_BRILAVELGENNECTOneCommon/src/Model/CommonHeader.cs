@@ -94,9 +94,9 @@ namespace BRILAVEL.GENNECT.One.Common.Model
             string uuid = string.IsNullOrEmpty(this.Uuid) ? Guid.NewGuid().ToString() : this.Uuid;
 
             signalData = signalData ?? new Dictionary<string, object>();
-            signalData[DBFieldManager.GetFieldName(DBFieldGrid.Uuid)] = uuid;
+            signalData[DBFieldManager.GetFieldName(DBFieldGrid.UUID)] = uuid;
             signalData[DBFieldManager.GetFieldName(DBFieldGrid.Check)] = this.Check;
-            signalData[DBFieldManager.GetFieldName(DBFieldGrid.Type)] = this.Type;
+            signalData[DBFieldManager.GetFieldName(DBFieldGrid.ID)] = this.Type;
             signalData[DBFieldManager.GetFieldName(DBFieldGrid.Date)] = this.Datetime;
             signalData[DBFieldManager.GetFieldName(DBFieldGrid.Title)] = this.Title;
             signalData[DBFieldManager.GetFieldName(DBFieldGrid.Comment)] = this.Comment;
@@ -108,7 +108,7 @@ namespace BRILAVEL.GENNECT.One.Common.Model
             signalData[DBFieldManager.GetFieldName(DBFieldGrid.CoFolders)] = Join(this.CoFolders);
 
             signalChData = signalChData ?? new Dictionary<string, object>();
-            signalChData[DBFieldManager.GetFieldName(DBFieldGrid.Uuid)] = uuid;
+            signalChData[DBFieldManager.GetFieldName(DBFieldGrid.UUID)] = uuid;
             signalChData[DBFieldManager.GetFieldName(DBFieldGrid.Model)] = Join(this.Model);
             signalChData[DBFieldManager.GetFieldName(DBFieldGrid.Serial)] = Join(this.Serial);
             signalChData[DBFieldManager.GetFieldName(DBFieldGrid.Instrument)] = Join(this.Instrument);

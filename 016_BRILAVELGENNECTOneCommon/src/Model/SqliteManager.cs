@@ -1,7 +1,11 @@
 using System;
 using System.Collections.Generic;
 using System.Data;
-using System.Data.SQLite;
+using SQLiteConnection = Mono.Data.Sqlite.SqliteConnection;
+using SQLiteTransaction = Mono.Data.Sqlite.SqliteTransaction;
+using SQLiteDataReader = Mono.Data.Sqlite.SqliteDataReader;
+using SQLiteCommand = Mono.Data.Sqlite.SqliteCommand;
+using SQLiteParameter = Mono.Data.Sqlite.SqliteParameter;
 
 using Ionic.Zip;
 using BRILAVEL.GENNECT.One.Common.Utilities;

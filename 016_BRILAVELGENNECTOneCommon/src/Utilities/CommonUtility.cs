@@ -193,7 +193,7 @@ namespace BRILAVEL.GENNECT.One.Common.Utilities
         /// <summary>
         /// 誤差 epsilon 以内で等しいか
         /// </summary>
-        public static bool IsEquals(double a, double b, double epsilon)
+        public static bool IsEquals(this double a, double b, double epsilon)
         {
             return Math.Abs(a - b) <= epsilon;
         }

@@ -81,7 +81,8 @@ namespace BRILAVEL.GENNECT.One.Common.Utilities
         Uuid,
         /// <summary> 別名 </summary>
         UUID = Uuid,
-        ID = Type
+        /// <summary> 種別ID（プラグインのデータ種別） </summary>
+        ID = Uuid + 1
     }
 
     /// <summary>
