@@ -30,10 +30,31 @@ Public MustInherit Class ClassInstrumentModule
         MyBase.New(Manager, ModuleType, ModuleID, ComModule, fNewCreate)
         Identity.InternalID = (Now().ToBinary And &HFFFFFFFFFF000000L) + (ComModule.ComID << 16) + (ModuleID << 8) + ModuleType
         If fNewCreate OrElse Not MyManager.IsExistXmlSettingFile(Me) OrElse Not Me.LoadFile() Then
-            LowPower.Comment = SysDefine.GetDefaultModuleName(ModuleType)
             MeasMemberSetting = CreateMeasMemberSetting(Manager.GetSystemManager.GetChCountModel(ComModule.ComID, ModuleID))
+            SetDefaultValue()
             SetMeasMember(MeasMemberSetting)
         End If
+    End Sub
+
+    ''' <summary>
+    ''' A new module takes the instrument and channels the system manager was given last
+    ''' (SetModuleChannel): model and serial, "model#serial" as its comment, and each channel's ID,
+    ''' name, unit and alarm limits.
+    ''' </summary>
+    Private Sub SetDefaultValue()
+        Dim sm As ClassSystemManager = GetSystemManager()
+        m_Model = sm.GetDefaultModel()
+        m_Serial = sm.GetDefaultSerial()
+        LowPower.Comment = If(m_Model = "", SysDefine.GetDefaultModuleName(ModuleType), sm.GetDefaultModuleComment())
+        For i As Integer = 0 To MeasMemberSetting.Length - 1
+            With MeasMemberSetting(i)
+                .Name = sm.GetDefaultChId(i)
+                .Comment = sm.GetDefaultChComment(i)
+                .Disp.UnitWithoutExp = sm.GetDefaultUnit(i)
+                .Disp.DefUnitWithoutExp = .Disp.UnitWithoutExp
+                .Alarm.Enabled = sm.GetAlarmLowHigh(i, .Alarm.LoValue, .Alarm.HiValue)
+            End With
+        Next
     End Sub
 
     ''' <summary>

@@ -100,13 +100,13 @@ Public Class ClassMeasMember
         End Get
     End Property
     Private Function GetFullName() As String
-        Return String.Format("{0}#{1} #{2:D2} ({3} - {4})", ModuleHelper.GetModelName(Parent), ModuleHelper.GetSerialName(Parent), (MemberIndex + 1).ToString(), Comment, Parent.ModuleComment)
+        Return String.Format("{0}#{1} #{2:D2} ({3} - {4})", ModuleHelper.GetModelName(Parent), ModuleHelper.GetSerialName(Parent), (MemberIndex + 1), Comment, Parent.ModuleComment)
     End Function
     Private Function GetHalfName() As String
         Return String.Format("{0} - {1}", Comment, Parent.ModuleComment)
     End Function
     Private Function GetStringID() As String
-        Return String.Format("{0}#{1}#{2:D2}", ModuleHelper.GetModelName(Parent), ModuleHelper.GetSerialName(Parent), (MemberIndex + 1).ToString())
+        Return String.Format("{0}#{1}#{2:D2}", ModuleHelper.GetModelName(Parent), ModuleHelper.GetSerialName(Parent), (MemberIndex + 1))
     End Function
     Public ReadOnly Property DigitNumber As Integer
         Get

@@ -16,6 +16,10 @@ Public Class ClassModuleManager
     ''' </summary>
     Public Class ModuleListSave
         Public ComModules As New List(Of ComModuleSave)
+        ''' <summary>
+        ''' The com IDs of the LAN instruments in the map, in the map's order.
+        ''' </summary>
+        Public MapComIDs As New List(Of Integer)
     End Class
     Public Class ComModuleSave
         Public ComID As Integer
@@ -32,6 +36,7 @@ Public Class ClassModuleManager
     Public Event InitializeCompleted(ByVal sender As ClassModuleManager)
 
     Private SystemManager As ClassSystemManager
+    Private MapComIDs As New List(Of Integer)
     Private ComModules As New SortedList(Of Integer, ClassComModule)
     Private RouteNode As TreeNode
 
@@ -164,7 +169,7 @@ Public Class ClassModuleManager
 #End Region
 
 #Region "ファイル"
-    Private Function GetSettingFileName(ByVal m As ClassMeasModule) As String
+    Public Function GetSettingFileName(ByVal m As ClassMeasModule) As String
         Return Path.Combine(SystemManager.GetConfigurationPath(), String.Format("M{0:000}_{1:000}.xml", m.ComID, m.ModuleID))
     End Function
 
@@ -219,6 +224,7 @@ Public Class ClassModuleManager
                 Brilavel.SmartSite.Lib.ModuleSystem.LogException(f & ": " & ex.Message)
             End Try
             If data IsNot Nothing Then
+                If data.MapComIDs IsNot Nothing Then MapComIDs = data.MapComIDs
                 For Each cs As ComModuleSave In data.ComModules
                     Dim c As ClassComModule = AddComModule(cs.ModuleType, cs.ComID, False)
                     If c Is Nothing Then Continue For
@@ -239,6 +245,7 @@ Public Class ClassModuleManager
     ''' </summary>
     Public Function Save() As Boolean
         Dim data As New ModuleListSave
+        data.MapComIDs = New List(Of Integer)(MapComIDs)
         Dim ok As Boolean = True
         For Each c As ClassComModule In ComModules.Values
             Dim cs As New ComModuleSave With {.ComID = c.ComID, .ModuleType = c.ModuleType, .Comment = c.ModuleComment}
@@ -259,6 +266,18 @@ Public Class ClassModuleManager
             Return False
         End Try
         Return ok
+    End Function
+
+    ''' <summary>
+    ''' Keeps the com IDs of the map's instruments (in the map's order) and writes the list file.
+    ''' </summary>
+    Public Function SaveMapSetting(ByVal ComIDs As Integer()) As Boolean
+        MapComIDs = If(ComIDs Is Nothing, New List(Of Integer), New List(Of Integer)(ComIDs))
+        Return Save()
+    End Function
+
+    Public Function GetMapSetting() As Integer()
+        Return MapComIDs.ToArray()
     End Function
 
     ''' <summary>

@@ -89,6 +89,13 @@ Public Class ClassSystemManager
         Return SubPath("Alarm", fYen)
     End Function
 
+    ''' <summary>
+    ''' Where the map editor keeps the list's instruments and selected channels.
+    ''' </summary>
+    Public Function GetModelChSettingsPath(ByVal fYen As Boolean) As String
+        Return SubPath("ModelCh", fYen)
+    End Function
+
     Public Function GetAlarmLogPath(ByVal fYen As Boolean) As String
         Return SubPath("AlarmLog", fYen)
     End Function
@@ -194,9 +201,11 @@ Public Class ClassSystemManager
 #End Region
 
 #Region "モジュール"
-    Public Function GetModuleManager() As ClassModuleManager
-        Return ModuleManager
-    End Function
+    Public ReadOnly Property GetModuleManager() As ClassModuleManager
+        Get
+            Return ModuleManager
+        End Get
+    End Property
 
     Public Function GetAlarmManager() As ClassAlarmManager
         Return AlarmManager

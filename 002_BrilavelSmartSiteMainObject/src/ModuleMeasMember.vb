@@ -1,6 +1,6 @@
 Imports Brilavel.SmartSite.Lib
 
-Public Module ModuleMeasMember
+Namespace ModuleMeasMember
 
     ''' <summary>
     ''' 測定項目の設定: name, comment, display digits and units, scaling and the PC and internal
@@ -144,4 +144,4 @@ Public Module ModuleMeasMember
         End Function
     End Class
 
-End Module
+End Namespace
