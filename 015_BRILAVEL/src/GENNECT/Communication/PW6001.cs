@@ -1,4 +1,3 @@
-using Log4NetCSharp;
 using System;
 using System.Collections.Generic;
 using System.Linq;
