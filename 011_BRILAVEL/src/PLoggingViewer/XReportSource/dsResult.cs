@@ -1,9 +1,9 @@
-namespace PLoggingViewer.XReportSource
+namespace BRILAVEL.GENNECT.One.TimeSeries.ReportSource
 {
     /// <summary>
     /// データセット（印刷用）
     /// </summary>
-    public class dsResult
+    public partial class dsResult
     {
 
     }
