@@ -47,6 +47,17 @@ Public MustInherit Class ClassComModule
         End Set
     End Property
 
+    Public ReadOnly Property FullName As String Implements SysDefine.ISaveLoadObject.FullName
+        Get
+            Return SysDefine.MakeViewText(Me)
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' True while the com module has lost its instruments.
+    ''' </summary>
+    Public Property IsInCommError As Boolean
+
     Public Function GetModuleManager() As ClassModuleManager
         Return MyManager
     End Function
@@ -95,6 +106,7 @@ Public MustInherit Class ClassComModule
     Public Sub MonitorSetValue(ByVal lis As List(Of Dictionary(Of String, Object)))
         If lis Is Nothing Then Return
         Dim IntAlarmWatchMode As Boolean = GetSystemManager.IsIntAlarmWatchMode
+        Dim Updated As New List(Of ClassMeasModule)
         For Each d As Dictionary(Of String, Object) In lis
             If Not d.ContainsKey("ComID") OrElse CInt(d("ComID")) <> ComID Then Continue For
             Dim mm As ClassMeasModule = GetMeasModule(CInt(d("ModID")))
@@ -112,8 +124,12 @@ Public MustInherit Class ClassComModule
                 v = Single.NaN
             End If
             member.SetMeasValueDashboard(v, strValue, expValue, subUnit, IntAlarmWatchMode, mm.UnitType)
+            If Not Updated.Contains(mm) Then Updated.Add(mm)
         Next
         GetSystemManager.CalcVirtualModules()
+        For Each mm As ClassMeasModule In Updated
+            mm.RaiseUpdateMeasValue()
+        Next
     End Sub
 
     Public Function ShowSettingForm() As DialogResult Implements SysDefine.IModule.ShowSettingForm

@@ -219,14 +219,32 @@ Public Class Class2321
         Return s
     End Function
 End Class
+''' <summary>
+''' A power module: Wiring 0 measures one circuit per class of members, otherwise the classes
+''' take two members each.
+''' </summary>
 Public Class Class2331
     Inherits ClassInstrumentModule
+    Public Wiring As Integer
     Public Sub New(ByVal Manager As ClassModuleManager, ByVal ModuleType As Integer, ByVal ModuleID As Integer, ByVal ComModule As ClassComModule, ByVal fNewCreate As Boolean)
         MyBase.New(Manager, ModuleType, ModuleID, ComModule, fNewCreate)
     End Sub
+
+    ''' <summary>
+    ''' The member indexes of one class of measurement items for the wiring.
+    ''' </summary>
+    Public Shared Function GetMemberIndex(ByVal ClassIndex As Integer, ByVal Wiring As Integer) As Integer()
+        If Wiring = 0 Then Return New Integer() {ClassIndex}
+        Return New Integer() {ClassIndex * 2, ClassIndex * 2 + 1}
+    End Function
 End Class
+''' <summary>
+''' A power module with Circuit circuits; Wiring 0 allows six of them, otherwise three.
+''' </summary>
 Public Class Class2332
     Inherits ClassInstrumentModule
+    Public Wiring As Integer
+    Public Circuit As Integer
     Public Sub New(ByVal Manager As ClassModuleManager, ByVal ModuleType As Integer, ByVal ModuleID As Integer, ByVal ComModule As ClassComModule, ByVal fNewCreate As Boolean)
         MyBase.New(Manager, ModuleType, ModuleID, ComModule, fNewCreate)
     End Sub

@@ -84,7 +84,7 @@ Public Class ClassMeasMember
         End Get
     End Property
 
-    Public ReadOnly Property FullName As String
+    Public ReadOnly Property FullName As String Implements SysDefine.ISaveLoadObject.FullName
         Get
             Return GetFullName()
         End Get

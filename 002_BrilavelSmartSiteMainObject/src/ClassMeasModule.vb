@@ -28,8 +28,13 @@ Public MustInherit Class ClassMeasModule
         Logic
     End Enum
 
+    Public Event UpdateMeasValue(ByVal sender As ClassMeasModule)
+    Public Event UpdateSetting(ByVal sender As ClassMeasModule, ByVal fMemberChanged As Boolean)
+    Public Event Removing(ByVal sender As ClassMeasModule)
+
     Protected MyManager As ClassModuleManager
     Private m_ComModule As ClassComModule
+    Private m_Exist As Boolean = True
     Private m_ModuleType As Integer
     Private m_ModuleID As Integer
     Protected MeasMemberSetting As ModuleMeasMember.ClassMeasMemberSetting()
@@ -93,10 +98,22 @@ Public MustInherit Class ClassMeasModule
         End Get
     End Property
 
-    Public ReadOnly Property FullName As String
+    Public ReadOnly Property FullName As String Implements SysDefine.ISaveLoadObject.FullName
         Get
             Return GetFullName()
         End Get
+    End Property
+
+    ''' <summary>
+    ''' False once the module has stopped answering (its values are no longer valid).
+    ''' </summary>
+    Public Property IsExist As Boolean
+        Get
+            Return m_Exist
+        End Get
+        Set(value As Boolean)
+            m_Exist = value
+        End Set
     End Property
 
     Public Function ToStringID() As String
@@ -182,6 +199,14 @@ Public MustInherit Class ClassMeasModule
             OldList(i).Remove()
         Next
         m_MeasMember = NewList
+        RaiseEvent UpdateSetting(Me, OldList.Length <> NewList.Length)
+    End Sub
+
+    ''' <summary>
+    ''' Tells the module's listeners that its members took new values.
+    ''' </summary>
+    Friend Sub RaiseUpdateMeasValue()
+        ExecMainThread(Sub() RaiseEvent UpdateMeasValue(Me), False)
     End Sub
 #End Region
 
@@ -229,6 +254,7 @@ Public MustInherit Class ClassMeasModule
     ''' Takes the module out of the tree: the module's own clean-up, then its members.
     ''' </summary>
     Public Sub Remove()
+        RaiseEvent Removing(Me)
         RemoveFunc()
         For Each m As ClassMeasMember In m_MeasMember
             m.Remove()
@@ -248,6 +274,21 @@ Public MustInherit Class ClassMeasModule
 
     Protected Overridable Sub DisposeFunc()
     End Sub
+#End Region
+
+#Region "モニター"
+    ''' <summary>
+    ''' Opens the module's monitor window (through the application's creator slot) on the layout
+    ''' at the place the layout stored.
+    ''' </summary>
+    Public Function ShowMonitor(ByVal Save As HiLibBridge.MonitorSave) As UserControl
+        If HiLibBridge.ClassBridge.MonitorWindowCreator Is Nothing Then Return Nothing
+        Dim w As UserControl = HiLibBridge.ClassBridge.MonitorWindowCreator(Me, Save)
+        If w Is Nothing Then Return Nothing
+        If Save IsNot Nothing Then w.Location = Save.Point
+        SystemManager.AddMonitorForm(w)
+        Return w
+    End Function
 #End Region
 
 #Region "集録"

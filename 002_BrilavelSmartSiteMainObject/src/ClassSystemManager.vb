@@ -37,12 +37,19 @@ Public Class ClassSystemManager
     Private m_IntAlarmWatchMode As Boolean
     Private fBackGroundFunction As Boolean = True
     Private Refresher As RefresherDelegate
+    Private DispObjects As New Dictionary(Of Integer, SysDefine.IDispObject)
+    Private MonitorForms As New List(Of UserControl)
 
     Public _IsMonitoring As Boolean
     Public InMapEditor As Boolean
     Public LayoutOwnerControl As Control
     Public LayoutPictureBox As PictureBox
     Public MonitorSetting As New ClassMonitorSetting
+    ''' <summary>
+    ''' What the monitor was started with (the monitor command's parameters) and its interval.
+    ''' </summary>
+    Public MonitorParam As Dictionary(Of String, Object)
+    Public IntervalMs As Integer
     Public UseLanWan As Boolean
     Public WanMode As Boolean
 
@@ -231,6 +238,58 @@ Public Class ClassSystemManager
         Return ModuleManager.GetMeasModule(ComID, ModuleID)
     End Function
 
+    Public Function GetAllMeasMember() As ClassMeasMember()
+        Return GetAllMeasModule().SelectMany(Function(m) m.MeasMember).ToArray()
+    End Function
+
+    ''' <summary>
+    ''' The member a stored key names (Nothing when the module or the index is gone, or the
+    ''' module's type differs).
+    ''' </summary>
+    Public Function GetMeasMember(ByVal key As SysDefine.MeasMemberSaveLoad) As ClassMeasMember
+        Dim m As ClassMeasModule = GetMeasModule_Monitor(key)
+        If m Is Nothing Then Return Nothing
+        Return m.GetMeasMember(key.MemberIndex)
+    End Function
+
+    ''' <summary>
+    ''' The module a stored monitor key names, when its type still matches.
+    ''' </summary>
+    Public Function GetMeasModule_Monitor(ByVal key As SysDefine.MeasMemberSaveLoad) As ClassMeasModule
+        Dim m As ClassMeasModule = GetMeasModule(key.ComID, key.ModuleID)
+        If m Is Nothing OrElse m.ModuleType <> key.ModuleType Then Return Nothing
+        Return m
+    End Function
+
+    ''' <summary>
+    ''' No display objects are registered in a module list, so every ID gives Nothing.
+    ''' </summary>
+    Public Function GetDispObject(ByVal ObjectID As Integer) As SysDefine.IDispObject
+        Dim o As SysDefine.IDispObject = Nothing
+        DispObjects.TryGetValue(ObjectID, o)
+        Return o
+    End Function
+
+    ''' <summary>
+    ''' The monitor windows open on the layout.
+    ''' </summary>
+    Public Function GetAllMonitorFormList() As List(Of UserControl)
+        Return New List(Of UserControl)(MonitorForms)
+    End Function
+
+    ''' <summary>
+    ''' Puts a module's monitor window on the layout and keeps it until it is disposed.
+    ''' </summary>
+    Friend Sub AddMonitorForm(ByVal w As UserControl)
+        MonitorForms.Add(w)
+        AddHandler w.Disposed, Sub(sender, e) MonitorForms.Remove(DirectCast(sender, UserControl))
+        If LayoutPictureBox IsNot Nothing Then
+            LayoutPictureBox.Controls.Add(w)
+        ElseIf LayoutOwnerControl IsNot Nothing Then
+            LayoutOwnerControl.Controls.Add(w)
+        End If
+    End Sub
+
     ''' <summary>
     ''' The object a stored key names: the member, the module (MemberIndex -1) or the com module.
     ''' </summary>
@@ -382,6 +441,8 @@ Public Class ClassSystemManager
     ''' ClassComModule.MonitorSetValue.
     ''' </summary>
     Public Sub StartMonitor(ByVal IntervalMs As Integer, ByVal Param As Dictionary(Of String, Object))
+        Me.IntervalMs = IntervalMs
+        MonitorParam = Param
         For Each m As ClassMeasModule In GetAllMeasModule()
             For Each mm As ClassMeasMember In m.MeasMember
                 mm.InitAlarm()

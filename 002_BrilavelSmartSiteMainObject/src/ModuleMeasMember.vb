@@ -1,6 +1,6 @@
 Imports Brilavel.SmartSite.Lib
 
-Namespace ModuleMeasMember
+Public Module ModuleMeasMember
 
     ''' <summary>
     ''' 測定項目の設定: name, comment, display digits and units, scaling and the PC and internal
@@ -9,6 +9,14 @@ Namespace ModuleMeasMember
     ''' </summary>
     <Serializable()>
     Public Class ClassMeasMemberSetting
+
+        Public Enum CheckAlarmStringResult
+            Success = 0
+            ERRMIN = 1
+            MinError = 1
+            ERRMAX = 2
+            MaxError = 2
+        End Enum
 
         Public Enum eScaleMode
             None = 0
@@ -136,6 +144,56 @@ Namespace ModuleMeasMember
         Public Shared Function ToAlarmHiValue(ByVal str As String, ByVal ExpIndex As Integer) As Single
             Return ToAlarmValue(str, ExpIndex, Single.MaxValue)
         End Function
+        ''' <summary>
+        ''' The exponent text ("E-03" ...) a sub-unit key stands for; "E+00" for any other key.
+        ''' </summary>
+        Public Shared Function GetSubUnitValueString(ByVal KeyChar As Char) As String
+            Dim c As String = If(KeyChar = "u"c, "μ", CStr(KeyChar))
+            Dim i As Integer = Array.IndexOf(ModuleValue.ExpStringArray, c)
+            If i < 0 OrElse c.Trim() = "" Then Return "E+00"
+            Return "E" & ModuleValue.ToExpReal(i).ToString("+00;-00")
+        End Function
+
+        ''' <summary>
+        ''' Tidies two typed limits: a number is written back in plain invariant form, a text that
+        ''' is no number stays as typed.
+        ''' </summary>
+        Public Shared Sub FormatInputValue(ByVal MinBox As TextBox, ByVal MaxBox As TextBox, ByRef MinStr As String, ByRef MaxStr As String)
+            MinStr = FormatInput(MinBox.Text)
+            MaxStr = FormatInput(MaxBox.Text)
+            MinBox.Text = MinStr
+            MaxBox.Text = MaxStr
+        End Sub
+        Private Shared Function FormatInput(ByVal str As String) As String
+            Dim t As String = If(str, "").Trim()
+            Dim v As Double
+            If Double.TryParse(t, Globalization.NumberStyles.Float, Globalization.CultureInfo.InvariantCulture, v) Then
+                Return v.ToString("G", Globalization.CultureInfo.InvariantCulture)
+            End If
+            Return t
+        End Function
+
+        ''' <summary>
+        ''' Both limits must be numbers within Single and the low one not above the high one.
+        ''' </summary>
+        Public Shared Function CheckAlarmString_Monitoring(ByVal MinStr As String, ByVal MaxStr As String, ByRef Msg As String) As CheckAlarmStringResult
+            Dim lo As Double, hi As Double
+            Msg = ""
+            If Not Double.TryParse(MinStr, Globalization.NumberStyles.Float, Globalization.CultureInfo.InvariantCulture, lo) OrElse Math.Abs(lo) > Single.MaxValue Then
+                Msg = My.Resources.Res_ClassFuncAlarm.Res_InputLoError
+                Return CheckAlarmStringResult.ERRMIN
+            End If
+            If Not Double.TryParse(MaxStr, Globalization.NumberStyles.Float, Globalization.CultureInfo.InvariantCulture, hi) OrElse Math.Abs(hi) > Single.MaxValue Then
+                Msg = My.Resources.Res_ClassFuncAlarm.Res_InputHiError
+                Return CheckAlarmStringResult.ERRMAX
+            End If
+            If lo > hi Then
+                Msg = My.Resources.Res_ClassFuncAlarm.Res_InputLoHiError
+                Return CheckAlarmStringResult.ERRMAX
+            End If
+            Return CheckAlarmStringResult.Success
+        End Function
+
         Private Shared Function ToAlarmValue(ByVal str As String, ByVal ExpIndex As Integer, ByVal Unset As Single) As Single
             If String.IsNullOrWhiteSpace(str) Then Return Unset
             Dim v As Double
@@ -144,4 +202,4 @@ Namespace ModuleMeasMember
         End Function
     End Class
 
-End Namespace
+End Module

@@ -237,5 +237,32 @@ Namespace My.Resources
             End Get
         End Property
 
+        '''<summary>
+        '''  Looks up a localized string similar to The low value is not a number..
+        '''</summary>
+        Friend Shared ReadOnly Property Res_InputLoError() As String
+            Get
+                Return ResourceManager.GetString("Res_InputLoError", resourceCulture)
+            End Get
+        End Property
+
+        '''<summary>
+        '''  Looks up a localized string similar to The high value is not a number..
+        '''</summary>
+        Friend Shared ReadOnly Property Res_InputHiError() As String
+            Get
+                Return ResourceManager.GetString("Res_InputHiError", resourceCulture)
+            End Get
+        End Property
+
+        '''<summary>
+        '''  Looks up a localized string similar to The low value is above the high value..
+        '''</summary>
+        Friend Shared ReadOnly Property Res_InputLoHiError() As String
+            Get
+                Return ResourceManager.GetString("Res_InputLoHiError", resourceCulture)
+            End Get
+        End Property
+
     End Class
 End Namespace

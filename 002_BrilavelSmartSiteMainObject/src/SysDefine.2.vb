@@ -5,6 +5,19 @@ Partial Public Module SysDefine
     ''' key (com module, measurement module or member).
     ''' </summary>
     Public Interface ISaveLoadObject
+        ReadOnly Property FullName As String
+    End Interface
+
+    ''' <summary>
+    ''' A display object (an item group shown on the layout by ClassDispObject): its name, and
+    ''' per item a name, a text, a colour and an action.
+    ''' </summary>
+    Public Interface IDispObject
+        ReadOnly Property ObjectName As String
+        Function ItemName(ByVal Index As Integer) As String
+        Function ItemText(ByVal Index As Integer) As String
+        Function ItemColor(ByVal Index As Integer) As Color
+        Sub ItemMethod(ByVal Index As Integer)
     End Interface
 
     ''' <summary>
