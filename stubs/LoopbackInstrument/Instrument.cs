@@ -23,8 +23,12 @@ namespace LoopbackInstrument
             Channels = channels;
         }
 
-        public static Instrument Create(string model, string serial, List<string> channels)
+        public static Instrument Create(string model, string serial, List<string> channels, bool garble)
         {
+            if (model.StartsWith("PW") || model.StartsWith("PQ3100") || model.StartsWith("3390"))
+            {
+                return new PowerInstrument(model, serial, channels, garble);
+            }
             return new HokInstrument(model, serial, channels);
         }
 

@@ -4,9 +4,10 @@
 // from the clock, so no reply is canned.
 //
 // Usage: LoopbackInstrument.exe --model LR8450 --serial 123456789 --port 8802
-//            --channels CH1__U1,CH1__U2,CH2__U1 [--mute]
+//            --channels CH1__U1,CH1__U2,CH2__U1 [--mute] [--garble]
 //   --port 0 picks a free port. The first stdout line is "LISTENING <port>".
 //   --mute accepts connections but never answers (an instrument that hangs).
+//   --garble makes a power instrument answer its measurement queries with "ERROR".
 //   Every reply is also written to stdout as "REPLY <query> => <reply>".
 using System;
 using System.Collections.Generic;
@@ -30,8 +31,9 @@ namespace LoopbackInstrument
             int port = int.Parse(Get(options, "port", "0"));
             var channels = new List<string>(Get(options, "channels", "CH1__U1").Split(new[] { ',' }, StringSplitOptions.RemoveEmptyEntries));
             bool mute = options.ContainsKey("mute");
+            bool garble = options.ContainsKey("garble");
 
-            Instrument instrument = Instrument.Create(model, serial, channels);
+            Instrument instrument = Instrument.Create(model, serial, channels, garble);
 
             var listener = new TcpListener(IPAddress.Loopback, port);
             listener.Start();

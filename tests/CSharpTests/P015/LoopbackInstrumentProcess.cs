@@ -18,11 +18,11 @@ namespace CSharpTests.P015
 
         public int Port { get; private set; }
 
-        public LoopbackInstrumentProcess(string model, string serial, string channels, bool mute = false)
+        public LoopbackInstrumentProcess(string model, string serial, string channels, bool mute = false, bool garble = false)
         {
             string exe = Path.Combine(FindRoot(), "stubs", "LoopbackInstrument", "bin", "Debug", "LoopbackInstrument.exe");
             Assert.True(File.Exists(exe), "build stubs/LoopbackInstrument first: " + exe);
-            string args = string.Format("--model {0} --serial {1} --port 0 --channels {2}{3}", model, serial, channels, mute ? " --mute" : "");
+            string args = string.Format("--model {0} --serial {1} --port 0 --channels {2}{3}{4}", model, serial, channels, mute ? " --mute" : "", garble ? " --garble" : "");
             bool onMono = Type.GetType("Mono.Runtime") != null;
             var info = new ProcessStartInfo(onMono ? "mono" : exe, onMono ? "\"" + exe + "\" " + args : args)
             {

@@ -75,20 +75,30 @@ namespace BRILAVEL.GENNECT.Communication
         /// <summary>
         /// チャンネル名に含まれる文字列→単位(先に見つかったものを使う)
         /// </summary>
-        public Dictionary<string, string> DEFAULT_UNIT = new Dictionary<string, string>()
+        public Dictionary<string, string> DEFAULT_UNIT = CreateDefaultUnit();
+
+        private static Dictionary<string, string> CreateDefaultUnit()
         {
-            { "THD", "%" },
-            { "FREQ", "Hz" },
-            { "Freq", "Hz" },
-            { "PF", "" },
-            { "WP", "Wh" },
-            { "Eff", "%" },
-            { "U", "V" },
-            { "I", "A" },
-            { "P", "W" },
-            { "S", "VA" },
-            { "Q", "var" },
-        };
+            // 高調波・周波数・力率などを先に、その後にチャンネル番号付きの電圧・電流・電力
+            var units = new Dictionary<string, string>()
+            {
+                { "THD", "%" },
+                { "FREQ", "Hz" },
+                { "Freq", "Hz" },
+                { "PF", "" },
+                { "WP", "Wh" },
+                { "Eff", "%" },
+            };
+            foreach (var ch in new[] { "1", "2", "3", "4", "sum", "SUM" })
+            {
+                units["U" + ch] = "V";
+                units["I" + ch] = "A";
+                units["P" + ch] = "W";
+                units["S" + ch] = "VA";
+                units["Q" + ch] = "var";
+            }
+            return units;
+        }
 
         protected char[] m_separators = new char[] { '\t', '\r', '\n', '\f', '\v', ' ' };
 
