@@ -117,7 +117,8 @@ class P { static void Main(string[] a) {
                 {
                     // The row holds the sine of its own (rounded) time.
                     double expected = logging.CalcValue((DateTime)row["datetime"], e.Qmeas.IndexOf(row), 2);
-                    Assert.Equal(expected, double.Parse((string)row["value"], System.Globalization.CultureInfo.InvariantCulture), 3);
+                    double actual = double.Parse((string)row["value"], System.Globalization.CultureInfo.InvariantCulture);
+                    Assert.True(Math.Abs(expected - actual) < 0.001, expected + " != " + actual);
                 }
             }
             // Logged samples (after the first, pre-start one) are one interval apart.
