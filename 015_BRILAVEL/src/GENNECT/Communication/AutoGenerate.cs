@@ -471,7 +471,7 @@ namespace BRILAVEL.GENNECT.Communication
             public int ColumnCount { get; set; }
 
             [DataMember]
-            public int ColumnWidth { get; set; }
+            public double ColumnWidth { get; set; }
 
             [DataMember]
             public int PageBreakLine { get; set; }
@@ -542,7 +542,7 @@ namespace BRILAVEL.GENNECT.Communication
             public int UnitLetterLimit { get; set; }
 
             [DataMember]
-            public int DemandListColumnWidth { get; set; }
+            public double DemandListColumnWidth { get; set; }
         }
 
         /// <summary>
