@@ -11,6 +11,11 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
     public class AlarmEvent : ChannelEventBase
     {
         /// <summary>
+        /// Value of "type" that marks this class in the JSON files.
+        /// </summary>
+        public const string TypeString = "AlarmEvent";
+
+        /// <summary>
         /// タイプ
         /// </summary>
         [JsonProperty(PropertyName = "type", Order = 0)]

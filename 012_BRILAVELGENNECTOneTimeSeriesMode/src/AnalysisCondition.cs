@@ -37,5 +37,6 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
     {
         In = 0,
         Out = 1,
+        Outside = Out,
     }
 }

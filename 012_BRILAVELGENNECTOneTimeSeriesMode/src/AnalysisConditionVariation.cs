@@ -12,6 +12,11 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
     public class AnalysisConditionVariation : IAnalysisCondition
     {
         /// <summary>
+        /// Value of "type" that marks this class in the JSON files.
+        /// </summary>
+        public const string TypeString = "AnalysisConditionVariation";
+
+        /// <summary>
         /// タイプ
         /// </summary>
         [JsonProperty(PropertyName = "type", Order = 0)]

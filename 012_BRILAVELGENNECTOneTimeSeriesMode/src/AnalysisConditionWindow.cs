@@ -12,6 +12,11 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
     public class AnalysisConditionWindow : IAnalysisCondition
     {
         /// <summary>
+        /// Value of "type" that marks this class in the JSON files.
+        /// </summary>
+        public const string TypeString = "AnalysisConditionWindow";
+
+        /// <summary>
         /// タイプ
         /// </summary>
         [JsonProperty(PropertyName = "type", Order = 0)]

@@ -13,6 +13,11 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
     public class ArbitralEvent : EventBase
     {
         /// <summary>
+        /// Value of "type" that marks this class in the JSON files.
+        /// </summary>
+        public const string TypeString = "ArbitralEvent";
+
+        /// <summary>
         /// タイプ
         /// </summary>
         [JsonProperty(PropertyName = "type", Order = 0)]

@@ -4,7 +4,7 @@ using System.Globalization;
 using System.Linq;
 using System.Runtime.Serialization;
 using BRILAVEL.GENNECT.One.Common.Setting;
-using BRILAVEL.GENNECT.One.TimeSeries.Model.Constant;
+using BRILAVEL.GENNECT.One.TimeSeries.Model.Tables;
 
 namespace BRILAVEL.GENNECT.One.TimeSeries.Model
 {
@@ -127,7 +127,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
         void Init()
         {
             // 特殊値辞書設定
-            SpecialValueToString = Constant.Constant.TimeSeriesSpecialValueDictReverse.ToDictionary(kv => kv.Value, kv => kv.Key);
+            SpecialValueToString = Tables.Constant.TimeSeriesSpecialValueDictReverse.ToDictionary(kv => kv.Value, kv => kv.Key);
         }
 
         /// <summary>

@@ -1,5 +1,5 @@
 using BRILAVEL.GENNECT.One.Common.Utilities;
-using BRILAVEL.GENNECT.One.TimeSeries.Model.Constant;
+using BRILAVEL.GENNECT.One.TimeSeries.Model.Tables;
 using OxyPlot;
 using OxyPlot.Axes;
 using System;
@@ -1337,7 +1337,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
                         // for it.
                         if (metaSpecial.ContainsKey(strResultFLOAT))
                         {
-                            resultValue = double.Parse(Constant.Constant.TimeSeriesSpecialValueDictReverse[metaSpecial[strResultFLOAT]], NumberStyles.Float, CultureInfo.InvariantCulture);
+                            resultValue = double.Parse(Tables.Constant.TimeSeriesSpecialValueDictReverse[metaSpecial[strResultFLOAT]], NumberStyles.Float, CultureInfo.InvariantCulture);
                         }
                         else if (metaValue._Scaling._IsScaling)
                         {
@@ -1354,7 +1354,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
                         string strResultDOUBLE = resultDOUBLE.ToString("G", CultureInfo.InvariantCulture);
                         if (metaSpecial.ContainsKey(strResultDOUBLE))
                         {
-                            resultValue = double.Parse(Constant.Constant.TimeSeriesSpecialValueDictReverse[metaSpecial[strResultDOUBLE]], NumberStyles.Float, CultureInfo.InvariantCulture);
+                            resultValue = double.Parse(Tables.Constant.TimeSeriesSpecialValueDictReverse[metaSpecial[strResultDOUBLE]], NumberStyles.Float, CultureInfo.InvariantCulture);
                         }
                         else if (metaValue._Scaling._IsScaling)
                         {
@@ -1374,7 +1374,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
                         // type exactly.
                         if (metaRawSpecial.ContainsKey(resultSHORT))
                         {
-                            resultValue = double.Parse(Constant.Constant.TimeSeriesSpecialValueDictReverse[metaRawSpecial[resultSHORT]], NumberStyles.Float, CultureInfo.InvariantCulture);
+                            resultValue = double.Parse(Tables.Constant.TimeSeriesSpecialValueDictReverse[metaRawSpecial[resultSHORT]], NumberStyles.Float, CultureInfo.InvariantCulture);
                         }
                         else if (metaValue._Scaling._IsScaling)
                         {
@@ -1390,7 +1390,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
 
                         if (metaRawSpecial.ContainsKey(resultUSHORT))
                         {
-                            resultValue = double.Parse(Constant.Constant.TimeSeriesSpecialValueDictReverse[metaRawSpecial[resultUSHORT]], NumberStyles.Float, CultureInfo.InvariantCulture);
+                            resultValue = double.Parse(Tables.Constant.TimeSeriesSpecialValueDictReverse[metaRawSpecial[resultUSHORT]], NumberStyles.Float, CultureInfo.InvariantCulture);
                         }
                         else if (metaValue._Scaling._IsScaling)
                         {
@@ -1406,7 +1406,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
 
                         if (metaRawSpecial.ContainsKey(resultINT))
                         {
-                            resultValue = double.Parse(Constant.Constant.TimeSeriesSpecialValueDictReverse[metaRawSpecial[resultINT]], NumberStyles.Float, CultureInfo.InvariantCulture);
+                            resultValue = double.Parse(Tables.Constant.TimeSeriesSpecialValueDictReverse[metaRawSpecial[resultINT]], NumberStyles.Float, CultureInfo.InvariantCulture);
                         }
                         else if (metaValue._Scaling._IsScaling)
                         {
@@ -1422,7 +1422,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
 
                         if (metaRawSpecial.ContainsKey(resultUINT))
                         {
-                            resultValue = double.Parse(Constant.Constant.TimeSeriesSpecialValueDictReverse[metaRawSpecial[resultUINT]], NumberStyles.Float, CultureInfo.InvariantCulture);
+                            resultValue = double.Parse(Tables.Constant.TimeSeriesSpecialValueDictReverse[metaRawSpecial[resultUINT]], NumberStyles.Float, CultureInfo.InvariantCulture);
                         }
                         else if (metaValue._Scaling._IsScaling)
                         {
@@ -1438,7 +1438,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
 
                         if (metaRawSpecial.ContainsKey(resultLONG))
                         {
-                            resultValue = double.Parse(Constant.Constant.TimeSeriesSpecialValueDictReverse[metaRawSpecial[resultLONG]], NumberStyles.Float, CultureInfo.InvariantCulture);
+                            resultValue = double.Parse(Tables.Constant.TimeSeriesSpecialValueDictReverse[metaRawSpecial[resultLONG]], NumberStyles.Float, CultureInfo.InvariantCulture);
                         }
                         else if (metaValue._Scaling._IsScaling)
                         {
@@ -1454,7 +1454,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
 
                         if (metaRawSpecial.ContainsKey(resultULONG))
                         {
-                            resultValue = double.Parse(Constant.Constant.TimeSeriesSpecialValueDictReverse[metaRawSpecial[resultULONG]], NumberStyles.Float, CultureInfo.InvariantCulture);
+                            resultValue = double.Parse(Tables.Constant.TimeSeriesSpecialValueDictReverse[metaRawSpecial[resultULONG]], NumberStyles.Float, CultureInfo.InvariantCulture);
                         }
                         else if (metaValue._Scaling._IsScaling)
                         {

@@ -74,7 +74,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
 				: (TimeSeriesFormatter.CsvDecimalPeriod);
 
             this.isLogging = this.autoGenerateCsv.IsLogging;
-			this.axisMode = this.autoGenerateCsv.TimeFormat;
+			this.axisMode = (AxisMode)this.autoGenerateCsv.TimeFormat;
 
 			// Absolute time columns only reach millisecond resolution, so sub-millisecond data is
 			// always written on a relative axis. The channel list must not be empty:
@@ -84,9 +84,9 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
 				this.axisMode = AxisMode.Relative;
 			}
 
-			this.axisRelativeMode = this.autoGenerateCsv.TimeRelativeFormat;
-			this.axisRelativeZeroPos = this.autoGenerateCsv.TimeRelativeZeroPos;
-			this.axisCsvChName = this.autoGenerateCsv.CsvChName;
+			this.axisRelativeMode = (AxisRelativeMode)this.autoGenerateCsv.TimeRelativeFormat;
+			this.axisRelativeZeroPos = (TimeRelativeZeroPos)this.autoGenerateCsv.TimeRelativeZeroPos;
+			this.axisCsvChName = (CsvChNameType)this.autoGenerateCsv.CsvChName;
 
 			bool isRangeStart = false;
 			string status = string.Empty;

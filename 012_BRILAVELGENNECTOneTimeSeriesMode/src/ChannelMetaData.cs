@@ -2,7 +2,7 @@ using System;
 using System.Collections.Generic;
 using System.Linq;
 using TimeSeriesConstant = BRILAVEL.GENNECT.One.TimeSeries.Common.Constant;
-using TimeSeriesModelConstant = BRILAVEL.GENNECT.One.TimeSeries.Model.Constant.Constant;
+using TimeSeriesModelConstant = BRILAVEL.GENNECT.One.TimeSeries.Model.Tables.Constant;
 using Runtime = System.Runtime.Serialization;
 using System.Threading.Tasks;
 using System.IO;

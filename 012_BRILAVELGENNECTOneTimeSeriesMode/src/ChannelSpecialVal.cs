@@ -123,7 +123,7 @@ public static class ChannelSpecialVal
         {
 			// A special value replaces the sample outright and skips scaling; the dictionary entry
 			// is parsed with the invariant culture.
-			ret = double.Parse( Model.Constant.Constant.TimeSeriesSpecialValueDictReverse[ metaSpecial[ key ] ], NumberStyles.Float, CultureInfo.InvariantCulture );
+			ret = double.Parse( Model.Tables.Constant.TimeSeriesSpecialValueDictReverse[ metaSpecial[ key ] ], NumberStyles.Float, CultureInfo.InvariantCulture );
 		}
         else if( metaValue._Scaling._IsScaling )
         {
@@ -152,7 +152,7 @@ public static class ChannelSpecialVal
         var key = value.ToString( "G", CultureInfo.InvariantCulture );
         if( metaSpecial.ContainsKey( key ) )
 		{
-			ret = double.Parse( Model.Constant.Constant.TimeSeriesSpecialValueDictReverse[ metaSpecial[ key ] ], NumberStyles.Float, CultureInfo.InvariantCulture );
+			ret = double.Parse( Model.Tables.Constant.TimeSeriesSpecialValueDictReverse[ metaSpecial[ key ] ], NumberStyles.Float, CultureInfo.InvariantCulture );
         }
 		else if( metaValue._Scaling._IsScaling )
         {
@@ -188,7 +188,7 @@ public static class ChannelSpecialVal
         // when it is boxed as the same type.
         if( metaRawSpecial.ContainsKey( value ) )
 		{
-			ret = double.Parse( Model.Constant.Constant.TimeSeriesSpecialValueDictReverse[ metaRawSpecial[ value ] ], NumberStyles.Float, CultureInfo.InvariantCulture );
+			ret = double.Parse( Model.Tables.Constant.TimeSeriesSpecialValueDictReverse[ metaRawSpecial[ value ] ], NumberStyles.Float, CultureInfo.InvariantCulture );
 		}
 		else if( metaValue._Scaling._IsScaling )
 		{
@@ -219,7 +219,7 @@ public static class ChannelSpecialVal
         }
         if( metaRawSpecial.ContainsKey( value ) )
         {
-            ret = double.Parse( Model.Constant.Constant.TimeSeriesSpecialValueDictReverse[ metaRawSpecial[ value ] ], NumberStyles.Float, CultureInfo.InvariantCulture );
+            ret = double.Parse( Model.Tables.Constant.TimeSeriesSpecialValueDictReverse[ metaRawSpecial[ value ] ], NumberStyles.Float, CultureInfo.InvariantCulture );
         }
         else if( metaValue._Scaling._IsScaling )
         {
@@ -252,7 +252,7 @@ public static class ChannelSpecialVal
 
 		if( metaRawSpecial.ContainsKey( value ) )
 		{
-			ret = double.Parse( Model.Constant.Constant.TimeSeriesSpecialValueDictReverse[ metaRawSpecial[ value ] ], NumberStyles.Float, CultureInfo.InvariantCulture );
+			ret = double.Parse( Model.Tables.Constant.TimeSeriesSpecialValueDictReverse[ metaRawSpecial[ value ] ], NumberStyles.Float, CultureInfo.InvariantCulture );
 		}
         else if( metaValue._Scaling._IsScaling )
         {
@@ -285,7 +285,7 @@ public static class ChannelSpecialVal
 
         if( metaRawSpecial.ContainsKey( value ) )
         {
-            ret = double.Parse( Model.Constant.Constant.TimeSeriesSpecialValueDictReverse[ metaRawSpecial[ value ] ], NumberStyles.Float, CultureInfo.InvariantCulture );
+            ret = double.Parse( Model.Tables.Constant.TimeSeriesSpecialValueDictReverse[ metaRawSpecial[ value ] ], NumberStyles.Float, CultureInfo.InvariantCulture );
         }
         else if( metaValue._Scaling._IsScaling )
         {
@@ -318,7 +318,7 @@ public static class ChannelSpecialVal
 
         if( metaRawSpecial.ContainsKey( value ) )
         {
-            ret = double.Parse( Model.Constant.Constant.TimeSeriesSpecialValueDictReverse[ metaRawSpecial[ value ] ], NumberStyles.Float, CultureInfo.InvariantCulture );
+            ret = double.Parse( Model.Tables.Constant.TimeSeriesSpecialValueDictReverse[ metaRawSpecial[ value ] ], NumberStyles.Float, CultureInfo.InvariantCulture );
         }
         else if( metaValue._Scaling._IsScaling )
         {
@@ -354,7 +354,7 @@ public static class ChannelSpecialVal
 
         if( metaRawSpecial.ContainsKey( value ) )
         {
-            ret = double.Parse( Model.Constant.Constant.TimeSeriesSpecialValueDictReverse[ metaRawSpecial[ value ] ], NumberStyles.Float, CultureInfo.InvariantCulture );
+            ret = double.Parse( Model.Tables.Constant.TimeSeriesSpecialValueDictReverse[ metaRawSpecial[ value ] ], NumberStyles.Float, CultureInfo.InvariantCulture );
         }
         else if( metaValue._Scaling._IsScaling )
         {

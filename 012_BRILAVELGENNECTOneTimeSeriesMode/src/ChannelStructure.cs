@@ -3,7 +3,6 @@ using System.Collections.Generic;
 using System.IO;
 using System.Linq;
 using System.Threading;
-using BRILAVEL.GENNECT.One.Common.Property;
 using BRILAVEL.GENNECT.One.Common.Setting;
 
 namespace BRILAVEL.GENNECT.One.TimeSeries.Model;

@@ -36,12 +36,24 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
             THD_R
         }
 
+        /// <summary>
+        /// Quantity read from a harmonic record. Original is the level that PW336XManager scales
+        /// into the unit of the CSV; the other names are the spellings the views use.
+        /// </summary>
         public enum Unit
         {
             Level,
             Content,
             Angle,
-            THD
+            THD,
+            Original,
+            Voltage = Level,
+            Meas = Level,
+            Measure = Level,
+            Percent = Content,
+            PercentnOfV1 = Content,
+            Phase = Angle,
+            AngleFrommV1 = Angle
         }
 
         public enum WIRING
@@ -339,6 +351,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
         /// </summary>
         private long GetPW3360Offset(Channel channel, Unit unit)
         {
+            unit = unit == Unit.Original ? Unit.Level : unit;
             long o = 0x00;
             switch (channel)
             {
@@ -546,6 +559,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
         /// </summary>
         private long GetPW3365Offset(Channel channel, Unit unit)
         {
+            unit = unit == Unit.Original ? Unit.Level : unit;
             long o = 0x00;
             switch (channel)
             {

@@ -1,4 +1,4 @@
-using BRILAVEL.GENNECT.One.TimeSeries.Model.Constant;
+using BRILAVEL.GENNECT.One.TimeSeries.Model.Tables;
 using System;
 using System.Collections.Generic;
 using System.Globalization;
@@ -55,11 +55,11 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model.CalcFormula
             // the constant table. Infinity from overflow is mapped the same way.
             if (ret > 9.9999E+99)
             {
-                ret = double.Parse(Constant.Constant.TimeSeriesSpecialValueDictReverse["OVER"]);
+                ret = double.Parse(Tables.Constant.TimeSeriesSpecialValueDictReverse["OVER"]);
             }
             else if (ret < -9.9999E+99)
             {
-                ret = double.Parse(Constant.Constant.TimeSeriesSpecialValueDictReverse["MINUSOVER"]);
+                ret = double.Parse(Tables.Constant.TimeSeriesSpecialValueDictReverse["MINUSOVER"]);
             }
             return ret;
         }

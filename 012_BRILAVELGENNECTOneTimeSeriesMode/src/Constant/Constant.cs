@@ -2,7 +2,7 @@ using BRILAVEL.GENNECT.One.TimeSeries.Model.Properties;
 using System.Collections.Generic;
 
 
-namespace BRILAVEL.GENNECT.One.TimeSeries.Model.Constant
+namespace BRILAVEL.GENNECT.One.TimeSeries.Model.Tables
 {
     /// <summary>
     /// Holds static lookup tables shared by the time-series model. The two special-value

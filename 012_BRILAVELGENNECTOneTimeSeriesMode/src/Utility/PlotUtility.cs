@@ -133,7 +133,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model.Utility
         public static bool IsOADateMaxMinValid(double min, double max)
         {
             //OADate 録録録
-            if (min <= Constant.Constant.NET_OADATE_MIN || min >= Constant.Constant.NET_OADATE_MAX || max <= Constant.Constant.NET_OADATE_MIN || max >= Constant.Constant.NET_OADATE_MAX) {
+            if (min <= Tables.Constant.NET_OADATE_MIN || min >= Tables.Constant.NET_OADATE_MAX || max <= Tables.Constant.NET_OADATE_MIN || max >= Tables.Constant.NET_OADATE_MAX) {
                 return false;
             }
             return true;
@@ -147,7 +147,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model.Utility
         public static bool IsOADateValid(double value)
         {
             //OADate 録録録
-            if (value <= Constant.Constant.NET_OADATE_MIN || value >= Constant.Constant.NET_OADATE_MAX) {
+            if (value <= Tables.Constant.NET_OADATE_MIN || value >= Tables.Constant.NET_OADATE_MAX) {
                 return false;
             }
             return true;

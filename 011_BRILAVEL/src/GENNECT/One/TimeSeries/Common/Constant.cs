@@ -54,6 +54,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Common
             Relative = 1,
             _Relative = 1,
             TimeRelative = 1,
+            Start_0 = 1,
             Raw = 2,
             Real = 2,
             TimeInterval = 3,
@@ -109,7 +110,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Common
         /// <summary>Axis placement.</summary>
         public enum AxisPositionTier
         {
-            Tier = 0,
+            Tier0 = 0,
         }
 
         /// <summary>Number display of a channel value.</summary>
@@ -149,6 +150,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Common
             CurA = 1,
             _B = 1,
             Double = 1,
+            Cursor1 = 1,
             B = 2,
             BCursor = 2,
             CursorB = 2,
@@ -156,16 +158,19 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Common
             CURSOR_B = 2,
             CurB = 2,
             _HorizontalABCursor = 2,
-            Double_Plus = 2,
+            Double_Plus1 = 2,
+            Cursor2 = 2,
             AyCursor = 3,
             HorizontalA = 3,
             HorizontalACursor = 3,
             VerticalA = 3,
+            Cursor3 = 3,
             HF = 3,
             ByCursor = 4,
             HorizontalB = 4,
             HorizontalBCursor = 4,
             VerticalB = 4,
+            Cursor4 = 4,
             VF = 4,
             LEFT = 5,
             RIGHT = 6,

@@ -3,7 +3,7 @@ using BRILAVEL.GENNECT.One.Gui.Constant;
 using BRILAVEL.GENNECT.One.Gui.Model;
 using BRILAVEL.GENNECT.One.Gui.Utility;
 using BRILAVEL.GENNECT.One.TimeSeries.Model;
-using BRILAVEL.GENNECT.One.TimeSeries.Model.Constant;
+using BRILAVEL.GENNECT.One.TimeSeries.Model.Tables;
 using OxyPlot;
 using OxyPlot.Axes;
 using System;
