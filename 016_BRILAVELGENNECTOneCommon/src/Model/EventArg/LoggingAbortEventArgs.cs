@@ -1,0 +1,23 @@
+using System;
+
+namespace BRILAVEL.GENNECT.One.Common.Model.EventArg
+{
+    /// <summary>
+    /// ロギングが使用者の操作以外で終わったときの理由
+    /// </summary>
+    public class LoggingAbortEventArgs : EventArgs
+    {
+        public enum ABORT_TYPE
+        {
+            /// <summary> 中断なし </summary>
+            None = 0,
+            /// <summary> 保存先の空き容量が足りない </summary>
+            NotEnoughStorage,
+            /// <summary> 測定器から応答が無い </summary>
+            Timeout,
+        }
+
+        /// <summary> 理由 </summary>
+        public ABORT_TYPE Type { get; set; }
+    }
+}
