@@ -202,6 +202,29 @@ Public MustInherit Class ClassMeasModule
         RaiseEvent UpdateSetting(Me, OldList.Length <> NewList.Length)
     End Sub
 
+    Private Function FindMember(ByVal Name As String) As ClassMeasMember
+        For Each m As ClassMeasMember In m_MeasMember
+            If m.GetMemberSetting().Name = Name Then Return m
+        Next
+        Return Nothing
+    End Function
+
+    ''' <summary>
+    ''' Gives the member named Name the whole display setting.
+    ''' </summary>
+    Public Sub UpdateMemberDisplaySetting(ByVal Disp As ModuleMeasMember.ClassMeasMemberSetting.StructDisp, ByVal Name As String)
+        Dim m As ClassMeasMember = FindMember(Name)
+        If m IsNot Nothing Then m.SetMemberDisplaySetting(Disp)
+    End Sub
+
+    ''' <summary>
+    ''' Gives the member named Name the default unit of the display setting.
+    ''' </summary>
+    Public Sub UpdateMemberDisplaySettingUnit(ByVal Disp As ModuleMeasMember.ClassMeasMemberSetting.StructDisp, ByVal Name As String)
+        Dim m As ClassMeasMember = FindMember(Name)
+        If m IsNot Nothing Then m.SetMemberDefaultUnitDisplaySetting(Disp.DefUnitWithoutExp)
+    End Sub
+
     ''' <summary>
     ''' Tells the module's listeners that its members took new values.
     ''' </summary>
@@ -340,6 +363,17 @@ Public MustInherit Class ClassMeasModule
         Next
         Return ret
     End Function
+
+    ''' <summary>
+    ''' How many members the module records.
+    ''' </summary>
+    Public ReadOnly Property RecMemberCount As Integer
+        Get
+            Dim l As New List(Of ClassMeasMember)
+            GetRecMember(l, New List(Of EnumRecAttribute), 0)
+            Return l.Count
+        End Get
+    End Property
 
     Public Sub GetRecordMember(ByVal MemberList As List(Of ClassMeasMember), ByVal AttrList As List(Of EnumRecAttribute), ByVal RecordMode As Integer, Optional ByVal fEnabledOnly As Boolean = True)
         GetRecMember(MemberList, AttrList, RecordMode, fEnabledOnly)

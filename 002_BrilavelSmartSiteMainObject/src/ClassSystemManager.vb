@@ -208,6 +208,21 @@ Public Class ClassSystemManager
 #End Region
 
 #Region "モジュール"
+    ''' <summary>
+    ''' The main window the list was opened for.
+    ''' </summary>
+    Public Function GetMainForm() As Form
+        Return OwnerForm
+    End Function
+
+    ''' <summary>
+    ''' The Modbus server function of the Modbus option (ModbusServer.exe); this build holds none,
+    ''' so there is none to hand over.
+    ''' </summary>
+    Public Function GetFuncModbusServer() As Object
+        Return Nothing
+    End Function
+
     Public ReadOnly Property GetModuleManager() As ClassModuleManager
         Get
             Return ModuleManager
