@@ -246,7 +246,9 @@ namespace BRILAVEL.GENNECT.Communication
             }
             catch (Exception)
             {
+                // 応答を解釈できなかった
                 prepared = false;
+                mEndStatus = HTcpClient.EndStatus.InvalidDataEnd;
             }
             AddRows(filterChannels, mapQmeas, datetime, prepared, false);
         }
@@ -264,7 +266,9 @@ namespace BRILAVEL.GENNECT.Communication
             }
             catch (Exception)
             {
+                // 応答を解釈できなかった
                 prepared = false;
+                mEndStatus = HTcpClient.EndStatus.InvalidDataEnd;
             }
             AddRows(filterChannels, mapQmeas, datetime, prepared, true);
         }
