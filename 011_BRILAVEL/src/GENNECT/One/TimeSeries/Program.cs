@@ -1,7 +1,7 @@
 using BRILAVEL.GENNECT.Communication;
 using BRILAVEL.GENNECT.Communication.XLogging;
 using BRILAVEL.GENNECT.One.Common.Model;
-using BRILAVEL.GENNECT.One.Common.Model.Log;
+using static BRILAVEL.GENNECT.One.Common.Model.Log;
 using BRILAVEL.GENNECT.One.TimeSeries.Common;
 using BRILAVEL.GENNECT.One.TimeSeries.Import.View;
 using BRILAVEL.GENNECT.One.TimeSeries.Model;

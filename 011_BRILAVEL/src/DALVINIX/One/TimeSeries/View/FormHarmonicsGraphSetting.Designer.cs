@@ -1,4 +1,3 @@
-using BRILAVEL.GENNECT.One.Controls;
 
 namespace BRILAVEL.GENNECT.One.TimeSeries.View
 {

@@ -1,4 +1,3 @@
-using BRILAVEL.GENNECT.One.Controls;
 using BRILAVEL.GENNECT.One.TimeSeries.Common;
 using BRILAVEL.GENNECT.One.TimeSeries.Model;
 using BRILAVEL.GENNECT.One.TimeSeries.Properties;

@@ -1,4 +1,3 @@
-using BRILAVEL.GENNECT.One.Gui.CustomControl;
 using BRILAVEL.GENNECT.One.TimeSeries.Controller;
 using BRILAVEL.GENNECT.One.TimeSeries.Model;
 using BRILAVEL.GENNECT.One.TimeSeries.Properties;
