@@ -107,8 +107,17 @@ namespace LoopbackInstrument
                 case ":MEAS?":
                     if (argument.Length > 0)
                     {
+                        // Items asked by name are all answered, in the order asked.
                         var asked = argument.Split(',').Select(a => a.Trim()).ToList();
-                        return Records(c => asked.Contains(c), same);
+                        if (mGarble)
+                        {
+                            return "ERROR";
+                        }
+                        return string.Join(",", asked.Select((a, i) =>
+                        {
+                            string value = Exp(Reading(Channels.Contains(a) ? Channels.IndexOf(a) : Channels.Count + i));
+                            return mHeader ? a + " " + value : value;
+                        }));
                     }
                     return Records(c => !IsHarmonic(c) && !IsNoise(c) && !IsDemand(c), same);
                 case ":MEASURE:POWER?":

@@ -23,6 +23,43 @@ namespace BRILAVEL.GENNECT.Communication
         {
         }
 
+        private static readonly Dictionary<ESendCommandKind, string> StatisticsQueries = new Dictionary<ESendCommandKind, string>()
+        {
+            { ESendCommandKind.MEASURE_POWER_AVG, "query_meas_power_avg" },
+            { ESendCommandKind.MEASURE_POWER_MAX, "query_meas_power_max" },
+            { ESendCommandKind.MEASURE_POWER_MIN, "query_meas_power_min" },
+            { ESendCommandKind.MEASURE_HARMONIC_AVG, "query_meas_harmonic_avg" },
+            { ESendCommandKind.MEASURE_HARMONIC_MAX, "query_meas_harmonic_max" },
+            { ESendCommandKind.MEASURE_HARMONIC_MIN, "query_meas_harmonic_min" },
+        };
+
+        /// <summary>
+        /// 電力・デマンド・(対応する版なら)統計値のチャンネル名
+        /// </summary>
+        protected override void Measure_channelNames()
+        {
+            var names = new Dictionary<string, object>();
+            var queries = new List<string>() { "query_meas_power", "query_meas_power_dem" };
+            if (Iswith_statistics_command())
+            {
+                queries.AddRange(StatisticsQueries.Values);
+            }
+            foreach (var query in queries)
+            {
+                ReadRecords(COMMAND_MAP[query], names);
+            }
+            m_Measure_Channels.AddRange(names.Keys);
+        }
+
+        protected override void Harm_ChannelNames()
+        {
+            var names = new Dictionary<string, object>();
+            if (ReadRecords(COMMAND_MAP["query_meas_harmonic"], names))
+            {
+                m_Measure_Channels.AddRange(names.Keys);
+            }
+        }
+
         protected override bool Measure_values()
         {
             if (IsCommandSend(ESendCommandKind.MEASURE_POWER) && !ReadRecords(COMMAND_MAP["query_meas_power"], m_measures))
@@ -35,16 +72,7 @@ namespace BRILAVEL.GENNECT.Communication
             }
             if (Iswith_statistics_command())
             {
-                var statistics = new Dictionary<ESendCommandKind, string>()
-                {
-                    { ESendCommandKind.MEASURE_POWER_AVG, "query_meas_power_avg" },
-                    { ESendCommandKind.MEASURE_POWER_MAX, "query_meas_power_max" },
-                    { ESendCommandKind.MEASURE_POWER_MIN, "query_meas_power_min" },
-                    { ESendCommandKind.MEASURE_HARMONIC_AVG, "query_meas_harmonic_avg" },
-                    { ESendCommandKind.MEASURE_HARMONIC_MAX, "query_meas_harmonic_max" },
-                    { ESendCommandKind.MEASURE_HARMONIC_MIN, "query_meas_harmonic_min" },
-                };
-                foreach (var pair in statistics)
+                foreach (var pair in StatisticsQueries)
                 {
                     if (IsCommandSend(pair.Key) && !ReadRecords(COMMAND_MAP[pair.Value], m_measures))
                     {

@@ -527,6 +527,11 @@ namespace BRILAVEL.GENNECT.Communication
             {
                 return false;
             }
+            // 空の応答はその種類の測定項目がないだけ
+            if (string.IsNullOrWhiteSpace(reply))
+            {
+                return true;
+            }
             foreach (string record in reply.Split(RecordSeparator))
             {
                 string[] items = record.Split(m_separators, StringSplitOptions.RemoveEmptyEntries);
