@@ -47,12 +47,13 @@ Partial Public Module SysDefine
     End Enum
 
     ''' <summary>
-    ''' How a com module reaches its measurement modules.
+    ''' How a module is reached: MM_GPIB is a LAN instrument under its own HUB com module,
+    ''' MM_CALC a calculation module (FormMDI.NewComModule hands it on as the module type).
     ''' </summary>
     Public Enum E_MODULEMODE
-        MM_NORMAL = 0
-        MM_GPIB
-        MM_CALC
+        MM_NORMAL = MODULE_2351
+        MM_GPIB = MODULE_HUB
+        MM_CALC = MODULE_CALC
     End Enum
 
     ''' <summary>

@@ -102,12 +102,8 @@ Namespace P002
         Public Sub CalculationModuleComputesItsChannelsFromOtherMembersThroughRpn()
             Dim sm As New ClassSystemManager(ListName, True)
             Dim m As ClassMeasModule = AddInstrument(sm, "LR8450", "5", SysDefine.MODULE_LR8450, {"V", "V"}, Nothing)
-            ' As FormMDI.NewComModule does for the calculation channels.
-            Dim root As TreeNode = sm.GetModuleManager.GetRouteTreeNode()
-            Dim vc As ClassComModule = sm.GetModuleManager.AddModuleCom(SysDefine.E_MODULEMODE.MM_CALC, root)
-            sm.SetChCountModel(vc.ComID, 1, 1)
-            sm.SetModuleChannel(New Dictionary(Of String, String), "CALC", "999999999", New List(Of String) From {"C1"}, New List(Of String) From {"Sum"}, New List(Of String) From {"V"}, Nothing)
-            Dim calc As ClassVirtualCalcModule = DirectCast(sm.GetModuleManager.AddModuleMeas(SysDefine.MODULE_CALC, SysDefine.SearchTreeNode(root, vc)), ClassVirtualCalcModule)
+            ' As FormMDI.NewComModule does for the calculation channels (E_MODULEMODE.MM_CALC as the module type).
+            Dim calc As ClassVirtualCalcModule = DirectCast(AddInstrument(sm, "CALC", "999999999", SysDefine.E_MODULEMODE.MM_CALC, {"V"}, Nothing), ClassVirtualCalcModule)
             Dim c As ModuleCALC.ClassSettingCALC = Nothing, ms As ModuleMeasMember.ClassMeasMemberSetting() = Nothing
             calc.GetSetting(c, ms)
             c.Expressions.Add("LR8450#5#01 LR8450#5#02 + 2 /")
@@ -115,7 +111,15 @@ Namespace P002
 
             sm.GetComModule(m.ComID).MonitorSetValue(New List(Of Dictionary(Of String, Object)) From {Entry(m, 0, 3.0), Entry(m, 1, 7.0)})
             Assert.Equal(5.0!, calc.MeasMember(0).MeasValue)
-            Assert.Equal("Sum", calc.MeasMember(0).Comment)
+            Assert.Equal("Name CH1", calc.MeasMember(0).Comment)
+
+            ' The expression and the channel come back with the saved list.
+            sm.SaveSetting()
+            sm = New ClassSystemManager(ListName, True)
+            calc = DirectCast(sm.GetMeasModule(calc.ComID, 1), ClassVirtualCalcModule)
+            Assert.Equal("Name CH1", calc.MeasMember(0).Comment)
+            sm.GetComModule(m.ComID).MonitorSetValue(New List(Of Dictionary(Of String, Object)) From {Entry(m, 0, 1.0), Entry(m, 1, -7.0)})
+            Assert.Equal(-3.0!, calc.MeasMember(0).MeasValue)
         End Sub
 
         <Fact>
