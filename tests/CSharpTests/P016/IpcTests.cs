@@ -1,0 +1,93 @@
+using System;
+using System.Collections.Generic;
+using System.Diagnostics;
+using System.Text;
+using System.Threading;
+using BRILAVEL.GENNECT.One.Common.IpcCommunication.Dispatchers;
+using BRILAVEL.GENNECT.One.Common.IpcCommunication.Guids;
+using BRILAVEL.GENNECT.One.Common.IpcCommunication.Messages;
+using BRILAVEL.GENNECT.One.Common.IpcCommunication.Receivers;
+using BRILAVEL.GENNECT.One.Common.Model;
+using BRILAVEL.GENNECT.One.Common.Utilities.Serializer;
+using Xunit;
+
+namespace CSharpTests.P016
+{
+    public class IpcTests
+    {
+        private static CommonHeader Header(string folder)
+        {
+            var h = new CommonHeader("logging_v2", "2024-05-17 10:20:30", folder, "Title " + folder, "2024-05-17 10:20:30 - 2024-05-17 11:00:00",
+                new List<string> { "LR8450" }, new List<string> { "123456789" }, new List<string> { "LR8450#123456789" },
+                new List<string>(), new List<string> { "ＡＢＣ" }, new List<string>(), new List<string>(), "");
+            h.Uuid = folder;
+            return h;
+        }
+
+        [Fact]
+        public void CommonHeaderMessage_reaches_the_parent_in_another_process_whole()
+        {
+            using (var peer = PeerProcess.Start(""))
+            {
+                try
+                {
+                    string ready = peer.StandardOutput.ReadLine();
+                    Assert.StartsWith("READY pid=", ready);
+                    int pid = int.Parse(ready.Substring("READY pid=".Length).Split(' ')[0]);
+
+                    // As 011 CommonHeaderUpdate.InitializeIpcService / SendCommonHeader do it.
+                    var dispatcherId = new IpcGuidDispatcher("TimeSeriesViewer");
+                    var dispatcher = new Dispatcher("TimeSeriesViewer", new IpcGuidReceiver(pid, "GennectOne"));
+                    dispatcher.Start();
+                    var headers = new List<CommonHeader> { Header("f1"), Header("f2") };
+                    dispatcher.SendMessage(new IpcCommonHeaderMessage(dispatcherId, headers));
+
+                    string line = peer.StandardOutput.ReadLine();
+                    string prefix = "COMMONHEADER " + dispatcherId.Value + " ";
+                    Assert.StartsWith(prefix, line);
+                    var received = JsonSerializer.Deserialize<List<CommonHeader>>(line.Substring(prefix.Length), Encoding.UTF8);
+                    Assert.Equal(headers, received);
+                    dispatcher.Stop();
+                }
+                finally
+                {
+                    peer.StandardInput.WriteLine("quit");
+                    if (!peer.WaitForExit(10000)) peer.Kill();
+                }
+            }
+        }
+
+        [Fact]
+        public void NormalStop_from_the_parent_raises_the_viewers_command_event()
+        {
+            // As 011 FormMain does in logging mode.
+            var receiver = new Receiver("TimeSeriesViewer");
+            string command = null;
+            var got = new ManualResetEventSlim();
+            receiver.ClientMessageReceivedCommand += (connection, message) => { command = message.CommandData; got.Set(); };
+            receiver.Start();
+            try
+            {
+                int exit = PeerProcess.Run("--send NORMAL_STOP --to " + Process.GetCurrentProcess().Id);
+                Assert.Equal(0, exit);
+                Assert.True(got.Wait(10000));
+                Assert.Equal("NORMAL_STOP", command);
+            }
+            finally
+            {
+                receiver.Stop();
+            }
+        }
+
+        [Fact]
+        public void Sending_to_a_receiver_that_is_not_running_fails_without_hanging()
+        {
+            var dispatcher = new Dispatcher("TimeSeriesViewer", new IpcGuidReceiver(int.MaxValue - 7, "GennectOne"));
+            dispatcher.Start();
+            var watch = Stopwatch.StartNew();
+            Assert.ThrowsAny<Exception>(() =>
+                dispatcher.SendMessage(new IpcCommandMessage(new IpcGuidDispatcher("TimeSeriesViewer"), "TERMINATION")));
+            Assert.True(watch.ElapsedMilliseconds < 10000);
+        }
+    }
+}
