@@ -74,8 +74,10 @@ namespace BRILAVEL.GENNECT.One.Gui.Winforms.DataGridView
 
 		protected override void Paint(Graphics graphics, Rectangle clipBounds, Rectangle cellBounds, int rowIndex, DataGridViewElementStates cellState, object value, object formattedValue, string errorText, DataGridViewCellStyle cellStyle, DataGridViewAdvancedBorderStyle advancedBorderStyle, DataGridViewPaintParts paintParts)
 		{
+			// The content is drawn below; the base cell is asked for no content (Mono's base cell would
+			// draw the bool as text and fails on it).
 			base.Paint(graphics, clipBounds, cellBounds, rowIndex, cellState, value, formattedValue, errorText,
-						cellStyle, advancedBorderStyle, paintParts);
+						cellStyle, advancedBorderStyle, paintParts & ~(DataGridViewPaintParts.ContentForeground | DataGridViewPaintParts.ContentBackground));
 
 			// Background paints.
 			if ((paintParts & DataGridViewPaintParts.Background) == DataGridViewPaintParts.Background)

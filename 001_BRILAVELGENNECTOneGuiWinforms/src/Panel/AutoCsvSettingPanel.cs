@@ -222,7 +222,7 @@ namespace BRILAVEL.GENNECT.One.Gui.Winforms.Panel
             // Permission check 1: Input 1-byte or more
             if (text == string.Empty)
             {
-                MessageBox.Show(Winforms.Properties.Resources.Msg_EnterFileName);
+                System.Windows.Forms.MessageBox.Show(Winforms.Properties.Resources.Msg_EnterFileName);
                 // An empty name is replaced with the default rather than left blank, and the user
                 // is returned to the box with the text selected.
                 tbxFileName.Text = "AutoCsv";
@@ -238,7 +238,7 @@ namespace BRILAVEL.GENNECT.One.Gui.Winforms.Panel
             // among them, so the body cannot name a subfolder.
             if (text.IndexOfAny(invalidChars) >= 0)
             {
-                MessageBox.Show(Winforms.Properties.Resources.Msg_Warning_FileNameContains);
+                System.Windows.Forms.MessageBox.Show(Winforms.Properties.Resources.Msg_Warning_FileNameContains);
                 tbxFileName.Focus();
                 tbxFileName.SelectAll();
                 return;
@@ -252,7 +252,7 @@ namespace BRILAVEL.GENNECT.One.Gui.Winforms.Panel
             {
                 // A name with a leading or trailing space or dot is rejected. For example, "data."
                 // and " data" both fail, while "da.ta" passes.
-                MessageBox.Show(Winforms.Properties.Resources.Msg_Warning_FileNameError);
+                System.Windows.Forms.MessageBox.Show(Winforms.Properties.Resources.Msg_Warning_FileNameError);
                 tbxFileName.Focus();
                 tbxFileName.SelectAll();
                 return;

@@ -464,7 +464,7 @@ namespace BRILAVEL.GENNECT.One.Gui.Winforms.Panel
         /// <param name="e"></param>
         private void DgvCalcChannels_SelectionChanged(object sender, EventArgs e)
         {
-            var dgv = sender as DataGridView;
+            var dgv = sender as System.Windows.Forms.DataGridView;
             if (dgv == null)
             {
                 return;
@@ -508,7 +508,7 @@ namespace BRILAVEL.GENNECT.One.Gui.Winforms.Panel
                 return;
             }
 
-            var grabbed = sender as DataGridView;
+            var grabbed = sender as System.Windows.Forms.DataGridView;
             if (grabbed == null || grabbed.Columns.Count <= columnIndex)
             {
                 return;

@@ -5,7 +5,7 @@ using System.Drawing;
 using System.Linq;
 using System.Text.RegularExpressions;
 using System.Windows.Forms;
-using BRILAVEL.GENNECT.Communication.AutoGenerateReport;
+using static BRILAVEL.GENNECT.Communication.AutoGenerateReport;
 using BRILAVEL.GENNECT.One.Common.Model;
 using BRILAVEL.GENNECT.One.Common.Setting;
 using BRILAVEL.GENNECT.One.Common.Utilities;

@@ -1,5 +1,5 @@
 using System.Windows.Forms;
-using BRILAVEL.GENNECT.Communication.AutoGenerateReport;
+using static BRILAVEL.GENNECT.Communication.AutoGenerateReport;
 
 namespace BRILAVEL.GENNECT.One.Gui.Winforms.Panel
 {

@@ -1,4 +1,4 @@
-using BRILAVEL.GENNECT.Communication.AutoGenerateReport;
+using static BRILAVEL.GENNECT.Communication.AutoGenerateReport;
 using BRILAVEL.GENNECT.One.Gui.Winforms.Properties;
 using BRILAVEL.GENNECT.One.Gui.Winforms.ToolTip;
 using System;

@@ -1,4 +1,4 @@
-using BRILAVEL.GENNECT.Communication.AutoGenerateReport;
+using static BRILAVEL.GENNECT.Communication.AutoGenerateReport;
 using System.Windows.Forms;
 
 namespace BRILAVEL.GENNECT.One.Gui.Winforms.Panel

@@ -2,7 +2,7 @@ using System;
 using System.ComponentModel;
 using System.Drawing;
 using System.Windows.Forms;
-using BRILAVEL.GENNECT.Communication.AutoGenerateReport;
+using static BRILAVEL.GENNECT.Communication.AutoGenerateReport;
 using BRILAVEL.GENNECT.One.Gui.Winforms.ColorDialog;
 using BRILAVEL.GENNECT.One.Gui.Winforms.Properties;
 using BRILAVEL.GENNECT.One.Gui.Winforms.ToolTip;
@@ -829,7 +829,7 @@ namespace BRILAVEL.GENNECT.One.Gui.Winforms.Panel
         /// </summary>
         private void InitializeComponent()
         {
-            this.components = new Container();
+            this.components = new System.ComponentModel.Container();
             ComponentResourceManager resources = new ComponentResourceManager(typeof(ReportSettingDataListPanel));
             this.groupBox5 = new GroupBox();
             this.btnMinColor = new ButtonCustomColor();
@@ -858,8 +858,8 @@ namespace BRILAVEL.GENNECT.One.Gui.Winforms.Panel
             this.rbModelSerial = new RadioButton();
             this.label1 = new Label();
             this.label2 = new Label();
-            this.cbxColumnCount = new ComboBox();
-            this.cbxPageOrientaion = new ComboBox();
+            this.cbxColumnCount = new System.Windows.Forms.ComboBox();
+            this.cbxPageOrientaion = new System.Windows.Forms.ComboBox();
             this.errorProvider1 = new ErrorProvider(this.components);
             this.groupBox5.SuspendLayout();
             this.groupBox4.SuspendLayout();

@@ -531,7 +531,7 @@ namespace BRILAVEL.GENNECT.One.Gui.Winforms.Panel {
                             this.textBox1.Text = ofd.FileName;
                         } else {
                             // インポート対象ファイルかのチェック
-                            MessageBox.Show(Resources.Msg_SelectFileNotUseForLogo);
+                            System.Windows.Forms.MessageBox.Show(Resources.Msg_SelectFileNotUseForLogo);
                             // If the file is rejected, index 2 stays selected and textBox1 keeps
                             // its previous path, which may be empty.
                             return;
@@ -674,7 +674,7 @@ namespace BRILAVEL.GENNECT.One.Gui.Winforms.Panel {
                         this.textBox1.Text = ofd.FileName;
                     } else {
                         // インポート対象ファイルかのチェック
-                        MessageBox.Show(Resources.Msg_SelectFileNotUseForLogo);
+                        System.Windows.Forms.MessageBox.Show(Resources.Msg_SelectFileNotUseForLogo);
                     }
                 }
             }
@@ -691,7 +691,7 @@ namespace BRILAVEL.GENNECT.One.Gui.Winforms.Panel {
             // Nullチェック
             if (name == string.Empty) {
                 // メッセージ表示
-                MessageBox.Show(Resources.Msg_EnterFileName);
+                System.Windows.Forms.MessageBox.Show(Resources.Msg_EnterFileName);
                 this.tbxFileNameBody.Text = "AutoReport";
                 this.tbxFileNameBody.Focus();
                 this.tbxFileNameBody.SelectAll();
@@ -705,7 +705,7 @@ namespace BRILAVEL.GENNECT.One.Gui.Winforms.Panel {
             // 確認
             if (name.IndexOfAny(chars) >= 0) {
                 // メッセージ表示
-                MessageBox.Show(Resources.Msg_Warning_FileNameContains);
+                System.Windows.Forms.MessageBox.Show(Resources.Msg_Warning_FileNameContains);
                 this.tbxFileNameBody.Focus();
                 this.tbxFileNameBody.SelectAll();
             } else if (name.StartsWith(" ") ||
@@ -714,7 +714,7 @@ namespace BRILAVEL.GENNECT.One.Gui.Winforms.Panel {
                        name.EndsWith(".")) {
                 // 文字列末尾に「.」があると無効になるのと、二重拡張子になるのを防ぐ
                 // メッセージ表示
-                MessageBox.Show(Resources.Msg_Warning_FileNameError);
+                System.Windows.Forms.MessageBox.Show(Resources.Msg_Warning_FileNameError);
                 this.tbxFileNameBody.Focus();
                 this.tbxFileNameBody.SelectAll();
             }

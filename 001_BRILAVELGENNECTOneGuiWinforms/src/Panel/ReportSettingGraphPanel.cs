@@ -1,5 +1,5 @@
-using BRILAVEL.GENNECT.Communication.AutoGenerateBase;
-using BRILAVEL.GENNECT.Communication.AutoGenerateReport;
+using static BRILAVEL.GENNECT.Communication.AutoGenerateBase;
+using static BRILAVEL.GENNECT.Communication.AutoGenerateReport;
 using System.Collections.Generic;
 using System.ComponentModel;
 using System.Drawing;

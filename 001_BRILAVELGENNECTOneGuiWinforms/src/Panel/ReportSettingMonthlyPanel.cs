@@ -361,7 +361,7 @@ namespace BRILAVEL.GENNECT.One.Gui.Winforms.Panel
 
             if (!bRet)
             {
-                MessageBox.Show(Properties.Resources.Msg_OutputReport_CheckNG);
+                System.Windows.Forms.MessageBox.Show(Properties.Resources.Msg_OutputReport_CheckNG);
             }
 
             return bRet;

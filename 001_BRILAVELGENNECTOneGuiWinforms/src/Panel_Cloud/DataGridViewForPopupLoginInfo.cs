@@ -4,7 +4,7 @@ using System.ComponentModel;
 using System.Drawing;
 using System.Reflection;
 using System.Windows.Forms;
-using BRILAVEL.GENNECT.One.Common.Setting.GennectOneCommonUserSetting.CloudSetting;
+using static BRILAVEL.GENNECT.One.Common.Setting.GennectOneCommonUserSetting.CloudSetting;
 
 namespace BRILAVEL.GENNECT.One.Gui.Winforms.Panel_Cloud
 {
@@ -57,7 +57,7 @@ namespace BRILAVEL.GENNECT.One.Gui.Winforms.Panel_Cloud
 
 		private void Dgv_CellDoubleClick(object? sender, DataGridViewCellEventArgs e)
 		{
-			var dgv = (DataGridView)sender!;
+			var dgv = (System.Windows.Forms.DataGridView)sender!;
 			// A double click on either link column raises nothing, so a click on the select link
 			// does not fire the selected event a second time through CellContentClick.
 			if (dgv.Columns[e.ColumnIndex].Name != "LinkSelect" && dgv.Columns[e.ColumnIndex].Name != "LinkDelete")
@@ -105,7 +105,7 @@ namespace BRILAVEL.GENNECT.One.Gui.Winforms.Panel_Cloud
 
 		private void DataGridView1_CellContentClick(object? sender, DataGridViewCellEventArgs e)
 		{
-			var dgv = (DataGridView)sender!;
+			var dgv = (System.Windows.Forms.DataGridView)sender!;
 			// The row selection colour is set again on every click.
 			dgv.DefaultCellStyle.SelectionBackColor = SystemColors.GradientInactiveCaption;
 

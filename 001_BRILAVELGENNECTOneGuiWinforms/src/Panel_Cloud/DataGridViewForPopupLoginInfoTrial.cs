@@ -4,7 +4,7 @@ using System.ComponentModel;
 using System.Drawing;
 using System.Reflection;
 using System.Windows.Forms;
-using BRILAVEL.GENNECT.One.Common.Setting.GennectOneCommonUserSetting.CloudSetting;
+using static BRILAVEL.GENNECT.One.Common.Setting.GennectOneCommonUserSetting.CloudSetting;
 
 namespace BRILAVEL.GENNECT.One.Gui.Winforms.Panel_Cloud
 {
@@ -56,7 +56,7 @@ namespace BRILAVEL.GENNECT.One.Gui.Winforms.Panel_Cloud
 
 		private void Dgv_CellDoubleClick(object? sender, DataGridViewCellEventArgs e)
 		{
-			var dgv = (DataGridView)sender!;
+			var dgv = (System.Windows.Forms.DataGridView)sender!;
 			// A double click on a link column raises nothing, so a select link click is reported
 			// once.
 			if (dgv.Columns[e.ColumnIndex].Name != "LinkSelect" && dgv.Columns[e.ColumnIndex].Name != "LinkDelete")
@@ -99,7 +99,7 @@ namespace BRILAVEL.GENNECT.One.Gui.Winforms.Panel_Cloud
 
 		private void DataGridView1_CellContentClick(object? sender, DataGridViewCellEventArgs e)
 		{
-			var dgv = (DataGridView)sender!;
+			var dgv = (System.Windows.Forms.DataGridView)sender!;
 			dgv.DefaultCellStyle.SelectionBackColor = SystemColors.GradientInactiveCaption;
 
 			// LinkSelect列がクリックされたときの処理

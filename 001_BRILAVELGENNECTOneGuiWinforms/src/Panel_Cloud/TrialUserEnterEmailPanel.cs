@@ -3,10 +3,8 @@ using System.Diagnostics;
 using System.Windows.Forms;
 using BRILAVEL.GENNECT.One.Common;
 using BRILAVEL.GENNECT.One.Gui.Winforms.Button;
-using BRILAVEL.GENNECT.One.Gui.Winforms.Common;
 using BRILAVEL.GENNECT.One.Gui.Winforms.Properties;
 using BRILAVEL.GENNECT.One.Gui.Winforms.Textbox;
-using BRILAVEL.GENNECT.One.Gui.Winforms.Forms;
 
 
 namespace BRILAVEL.GENNECT.One.Gui.Winforms.Panel_Cloud
