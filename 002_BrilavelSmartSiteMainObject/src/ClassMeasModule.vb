@@ -210,6 +210,17 @@ Public MustInherit Class ClassMeasModule
     End Function
 
     ''' <summary>
+    ''' The module's record, module and member settings (as ModuleHelper.GetSetting gives them).
+    ''' </summary>
+    Public Sub GetSettings(ByRef r As H2300.ClassRecord, ByRef l As Module230x.ClassLowPower, ByRef m() As ModuleMeasMember.ClassMeasMemberSetting)
+        ModuleHelper.GetSetting(Me, r, l, m)
+    End Sub
+
+    Public Sub SetSettings(ByVal r As H2300.ClassRecord, ByVal l As Module230x.ClassLowPower, ByVal m() As ModuleMeasMember.ClassMeasMemberSetting, ByVal ModuleID As Integer)
+        ModuleHelper.SetSetting(Me, r, l, m, ModuleID)
+    End Sub
+
+    ''' <summary>
     ''' Gives the member named Name the whole display setting.
     ''' </summary>
     Public Sub UpdateMemberDisplaySetting(ByVal Disp As ModuleMeasMember.ClassMeasMemberSetting.StructDisp, ByVal Name As String)
