@@ -8,6 +8,7 @@ using System.Text;
 using System.Threading.Tasks;
 using BRILAVEL.GENNECT.Communication;
 using BRILAVEL.GENNECT.Communication.XLogging;
+using BRILAVEL.GENNECT.One.Common.Utilities.Serializer;
 using Xunit;
 
 namespace CSharpTests.P015
@@ -39,7 +40,8 @@ namespace CSharpTests.P015
             var info = new ProductIoManager.ProductInfo("BRILAVEL", "LR8450", "1", "1.00", new ConnectionLan("127.0.0.1", "8802", "u", "m", "LR8450", false),
                 new Dictionary<string, string>() { { "CH1__U1", "Temp" } }, 5000, 1000, TimeSpan.FromHours(2));
             string name = "p015-" + Guid.NewGuid().ToString("N");
-            Assert.True(new ProductIoManager(config, new List<ProductIoManager.ProductInfo>() { info }).SaveToTmp(name));
+            // Saved as the dashboard saves it for the viewer.
+            Assert.True(BRILAVEL.GENNECT.One.Common.Utilities.CommonUtility.SaveToTmp(name, new ProductIoManager(config, new List<ProductIoManager.ProductInfo>() { info })));
 
             string printed = RunLoader(name);
 
@@ -48,17 +50,22 @@ namespace CSharpTests.P015
         }
 
         /// <summary>
-        /// Compiles and runs a small program that loads the manager with ProductIoManager.LoadFromTmp.
+        /// Compiles and runs a small program that loads the manager with ProductIoManager.LoadFromTmp,
+        /// as the viewer does.
         /// </summary>
         private static string RunLoader(string name)
         {
             string dir = Path.Combine(Path.GetTempPath(), "p015-" + Guid.NewGuid().ToString("N"));
             Directory.CreateDirectory(dir);
             string dll = typeof(ProductIoManager).Assembly.Location;
-            File.Copy(dll, Path.Combine(dir, Path.GetFileName(dll)));
+            foreach (string assembly in new[] { dll, typeof(BRILAVEL.GENNECT.One.Common.Utilities.CommonUtility).Assembly.Location })
+            {
+                File.Copy(assembly, Path.Combine(dir, Path.GetFileName(assembly)));
+            }
             string exe = Path.Combine(dir, "loader.exe");
             string source = @"
 using System; using System.Linq; using BRILAVEL.GENNECT.Communication.XLogging;
+using BRILAVEL.GENNECT.One.Common.Utilities.Serializer;
 class P { static void Main(string[] a) {
   var m = ProductIoManager.LoadFromTmp(a[0]); var c = m.LoggingConfig; var p = m.ProductInfoList[0];
   Console.Write(string.Join(""|"", new object[] { c.IntervalMs, c.IntervalMonitorMs, c.TimeoutConnectMs, c.TimeoutReceiveMs, c.Duration, c.IsDivision,
@@ -150,8 +157,9 @@ class P { static void Main(string[] a) {
             var csv = new AutoGenerateCsv() { IsEnabled = true, OutputChannelRange = AutoGenerateCsv.OutputChannelRangeType.SelectedChannels, CsvChName = AutoGenerateCsv.CsvChNameType.InsNameWithUnit };
             csv.LoggingDirs.Add("/tmp/log");
 
-            var report2 = CommonUtil.JsonDeserialize<AutoGenerateReportMonthly>(CommonUtil.JsonSerialize(report, Encoding.UTF8), Encoding.UTF8);
-            var csv2 = CommonUtil.JsonDeserialize<AutoGenerateCsv>(CommonUtil.JsonSerialize(csv, Encoding.UTF8), Encoding.UTF8);
+            // The callers' JSON: 016 Serializer.JsonSerializer (settings files, deep copies).
+            var report2 = JsonSerializer.Deserialize<AutoGenerateReportMonthly>(JsonSerializer.Serialize(report, Encoding.UTF8), Encoding.UTF8);
+            var csv2 = JsonSerializer.Deserialize<AutoGenerateCsv>(JsonSerializer.Serialize(csv, Encoding.UTF8), Encoding.UTF8);
 
             Assert.True(report2.IsEnabled);
             Assert.Equal(AutoGenerateBase.OutputLocationType.Custom, report2.TargetType);

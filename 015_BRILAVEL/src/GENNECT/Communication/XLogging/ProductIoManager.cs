@@ -1,8 +1,7 @@
 using System;
 using System.Collections.Generic;
-using System.IO;
 using System.Runtime.Serialization;
-using System.Text;
+using BRILAVEL.GENNECT.One.Common.Utilities;
 
 namespace BRILAVEL.GENNECT.Communication.XLogging
 {
@@ -31,53 +30,11 @@ namespace BRILAVEL.GENNECT.Communication.XLogging
         }
 
         /// <summary>
-        /// 名前付きの一時ファイル(%TEMP%\{name}.tmp、UTF-8 JSON)に保存する
-        /// </summary>
-        public bool SaveToTmp(string name)
-        {
-            try
-            {
-                string json = CommonUtil.JsonSerialize<ProductIoManager>(this, Encoding.UTF8);
-                using (var sw = new StreamWriter(GetTmpPath(name), false, new UTF8Encoding(false)))
-                {
-                    sw.Write(json);
-                }
-                return true;
-            }
-            catch (Exception)
-            {
-                return false;
-            }
-        }
-
-        /// <summary>
-        /// 名前付きの一時ファイルから読み込む。無い・読めない場合はnull
+        /// 名前付きの一時ファイル(CommonUtility.SaveToTmpで保存したもの)から読み込む。無い・読めない場合はnull
         /// </summary>
         public static ProductIoManager LoadFromTmp(string name)
         {
-            try
-            {
-                string tmp = GetTmpPath(name);
-                if (!File.Exists(tmp))
-                {
-                    return null;
-                }
-                string json;
-                using (var sr = new StreamReader(tmp, Encoding.UTF8))
-                {
-                    json = sr.ReadToEnd();
-                }
-                return CommonUtil.JsonDeserialize<ProductIoManager>(json, Encoding.UTF8);
-            }
-            catch (Exception)
-            {
-                return null;
-            }
-        }
-
-        private static string GetTmpPath(string name)
-        {
-            return Path.Combine(Path.GetTempPath(), string.Format("{0}.tmp", name));
+            return CommonUtility.LoadFromTmp<ProductIoManager>(name);
         }
 
         /// <summary>
