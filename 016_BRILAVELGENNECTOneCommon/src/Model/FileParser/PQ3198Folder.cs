@@ -26,7 +26,8 @@ namespace BRILAVEL.GENNECT.One.Common.Model.FileParser
             {
                 var evt = new PQ3198Event(filePath, serial, model);
                 evt.Parse();
-                DateTime eventTime = evt.EventTime.ToLocalTime();
+                // 測定器の時計の時刻（タイムゾーンの変換はしません）
+                DateTime eventTime = evt.EventTime;
                 header.Date = eventTime.ToString("yyyy-MM-dd");
                 header.Time = eventTime.ToString("HH:mm:ss");
                 header.Datetime = header.Date + " " + header.Time;

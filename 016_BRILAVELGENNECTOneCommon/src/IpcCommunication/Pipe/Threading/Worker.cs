@@ -30,6 +30,10 @@ namespace BRILAVEL.GENNECT.One.Common.IpcCommunication.Pipe.Threading
                 action();
                 this.Succeeded?.Invoke();
             }
+            catch (ThreadAbortException)
+            {
+                // プロセスの終了で止められた場合はエラーとしません。
+            }
             catch (Exception e)
             {
                 this.Error?.Invoke(e);
