@@ -65,7 +65,6 @@ namespace CSharpTests.P015
             string exe = Path.Combine(dir, "loader.exe");
             string source = @"
 using System; using System.Linq; using BRILAVEL.GENNECT.Communication.XLogging;
-using BRILAVEL.GENNECT.One.Common.Utilities.Serializer;
 class P { static void Main(string[] a) {
   var m = ProductIoManager.LoadFromTmp(a[0]); var c = m.LoggingConfig; var p = m.ProductInfoList[0];
   Console.Write(string.Join(""|"", new object[] { c.IntervalMs, c.IntervalMonitorMs, c.TimeoutConnectMs, c.TimeoutReceiveMs, c.Duration, c.IsDivision,
