@@ -12,6 +12,15 @@ namespace BRILAVEL.GENNECT.One.Common.Model
     [KnownType(typeof(ChannelCalcUsedInfo))]
     public class ChannelInfo
     {
+        /// <summary>
+        /// チャンネルの種別（一覧の絞り込み用）
+        /// </summary>
+        public enum ChannelType
+        {
+            /// <summary> すべて </summary>
+            All
+        }
+
         /// <summary> 機種 </summary>
         [DataMember(Name = "model")]
         public string Model { get; set; } = string.Empty;
