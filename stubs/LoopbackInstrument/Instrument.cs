@@ -80,9 +80,20 @@ namespace LoopbackInstrument
             return (index + 1) * Math.Sin(2 * Math.PI * t / 10.0 + index * Math.PI / 4);
         }
 
+        /// <summary>
+        /// Engineering notation as the instruments send it: the exponent is a multiple of 3
+        /// (0.15236 is "+152.3600E-03").
+        /// </summary>
         protected static string Exp(double value)
         {
-            return value.ToString("+0.0000E+00;-0.0000E+00", CultureInfo.InvariantCulture);
+            int exponent = value == 0 ? 0 : (int)Math.Floor(Math.Log10(Math.Abs(value)) / 3) * 3;
+            double mantissa = Math.Round(value / Math.Pow(10, exponent), 4);
+            if (Math.Abs(mantissa) >= 1000)
+            {
+                exponent += 3;
+                mantissa = Math.Round(value / Math.Pow(10, exponent), 4);
+            }
+            return mantissa.ToString("+0.0000;-0.0000", CultureInfo.InvariantCulture) + "E" + exponent.ToString("+00;-00", CultureInfo.InvariantCulture);
         }
     }
 
