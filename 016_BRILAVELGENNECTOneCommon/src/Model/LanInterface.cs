@@ -156,6 +156,11 @@ namespace BRILAVEL.GENNECT.One.Common.Model
         }
 
         /// <summary>
+        /// 置き換え（マップ上の機器を別の LAN 機器に替える）の対象に選ばれているか（保存しません）
+        /// </summary>
+        public bool IsReplaceLAN { get; set; }
+
+        /// <summary>
         /// Formats as "Instrument#Serial,Version", for example "LR8450#123,V1.00". It is empty only
         /// when both Instrument and Serial are empty.
         /// </summary>
