@@ -158,6 +158,15 @@ namespace BRILAVEL.GENNECT.One.Common.Properties {
         }
         
         /// <summary>
+        ///   Looks up a localized string similar to Power analyzer binary waveform data.
+        /// </summary>
+        public static string Txt_Title_PowerAnalyzerBinary {
+            get {
+                return ResourceManager.GetString("Txt_Title_PowerAnalyzerBinary", resourceCulture);
+            }
+        }
+        
+        /// <summary>
         ///   Looks up a localized string similar to Power analyzer waveform data.
         /// </summary>
         public static string Txt_Title_PW3390WaveData {

@@ -82,8 +82,8 @@ namespace CSharpTests.P016
             Assert.Equal("2024/05/17 09:00:00", pw336x.Datetime);
             Assert.Equal("2024/05/17 09:00:00～2024/05/17 09:10:00", pw336x.Comment);
 
-            // PW3390 and PW6001 .csv (Date,Time,Status layout; the end time read from the last row)
-            foreach (var model in new[] { "PW3390", "PW6001" })
+            // PW3390, PW6001 and PW8001 .csv (Date,Time,Status layout; the end time read from the last row)
+            foreach (var model in new[] { "PW3390", "PW6001", "PW8001" })
             {
                 var h = Factory.createParser(Write(model + "_data.csv", DateTimeStatusCsv), "222222222", model).Parse();
                 Assert.Equal("PowerAnalyzer", h.Type);
@@ -114,6 +114,7 @@ namespace CSharpTests.P016
             // A CSV that is not the model's: the power analyser parsers mark it, so 014 skips the model.
             Assert.Contains("Parse_Error", Factory.createParser(Write("other.csv", "hello,world\r\n1,2\r\n"), "", "PW3390", false).Parse().Additional);
             Assert.Contains("Parse_Error", Factory.createParser(Write("other6.csv", "hello,world\r\n1,2\r\n"), "", "PW6001", false).Parse().Additional);
+            Assert.Contains("Parse_Error", Factory.createParser(Write("other8.csv", "hello,world\r\n1,2\r\n"), "", "PW8001", false).Parse().Additional);
             // The Date,Time,Status layout cut after its first data row has no end time to read.
             Assert.Contains("Parse_Error", Factory.createParser(Write("cut.csv", "Date,Time,Status\r\n2024/05/17"), "", "PW3390", false).Parse().Additional);
             // A wave text without its REC line.

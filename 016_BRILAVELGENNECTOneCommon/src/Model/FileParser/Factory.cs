@@ -68,6 +68,10 @@ namespace BRILAVEL.GENNECT.One.Common.Model.FileParser
                 {
                     return new PW6001csv(fileName, serial, model);
                 }
+                else if (model.StartsWith("PW8001") || model.StartsWith("PW4001"))
+                {
+                    return new PW8001Csv(fileName, serial, model);
+                }
                 else if (model.StartsWith("MR6000"))
                 {
                     // Opens and scans the whole file as code page 932 to tell sampled wave text
@@ -161,6 +165,13 @@ namespace BRILAVEL.GENNECT.One.Common.Model.FileParser
                 else if (model.StartsWith("PQ31") || model.StartsWith("PW336"))
                 {
                     return new HiddenContent(fileName, serial, model);
+                }
+            }
+            else if (fileExtension == ".bin")
+            {
+                if (model.StartsWith("PW8001") || model.StartsWith("PW4001"))
+                {
+                    return new PowerAnalyzerBinary(fileName, serial, model);
                 }
             }
             else if (fileExtension == ".ini")

@@ -7,11 +7,15 @@ namespace BRILAVEL.GENNECT.One.Common.Model.FileParser
 {
     /// <summary>
     /// PW3390 の CSV（波形データ、または Date,Time,Status... の測定データ）のパーサ。
-    /// 読めない・PW3390 のファイルでない場合は Additional の最後に "Parse_Error" を入れます。
+    /// 読めない・その機種のファイルでない場合は Additional の最後に "Parse_Error" を入れます。
     /// </summary>
     public class PW3390Csv : Parser
     {
-        private const string ModelKeyword = "PW3390";
+        /// <summary> 見出し行で探す機種名（"PW3390" など、機種の先頭6文字） </summary>
+        private string ModelKeyword { get; }
+
+        /// <summary> 手動保存のファイル名に含まれる文字列（"M3390" など） </summary>
+        private string ManualSaveKeyword { get; }
 
         private string[] KeyHeader { get; set; }
         private string Title { get; set; }
@@ -27,6 +31,8 @@ namespace BRILAVEL.GENNECT.One.Common.Model.FileParser
             StartTime = string.Empty;
             EndTime = string.Empty;
             DeleteFlag = string.Empty;
+            ModelKeyword = model.Length > 6 ? model.Substring(0, 6) : model;
+            ManualSaveKeyword = "M" + System.Text.RegularExpressions.Regex.Match(model, @"\d{4}").Value;
         }
 
         public override CommonHeader Parse()
@@ -104,7 +110,7 @@ namespace BRILAVEL.GENNECT.One.Common.Model.FileParser
                         EndTime = endTimeLine.Split(type)[0] + ' ' + endTimeLine.Split(type)[1];
                     }
 
-                    if (Path.GetFileName(filePath).Contains("M3390"))
+                    if (Path.GetFileName(filePath).Contains(ManualSaveKeyword))
                     {
                         Title = Resources.Txt_Title_ManualSaveData;
                     }

@@ -69,7 +69,8 @@ namespace BRILAVEL.GENNECT.One.Common.Model.FileParser
             {
                 header.Type = "Memory";
             }
-            else if (model.StartsWith("PW3390") || model.StartsWith("PW6001") || model.StartsWith("3390"))
+            else if (model.StartsWith("PW3390") || model.StartsWith("PW6001") || model.StartsWith("3390") ||
+                     model.StartsWith("PW8001") || model.StartsWith("PW4001"))
             {
                 header.Type = "PowerAnalyzer";
             }
