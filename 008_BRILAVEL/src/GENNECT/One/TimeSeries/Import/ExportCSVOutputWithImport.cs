@@ -1,7 +1,7 @@
 using BRILAVEL.GENNECT.One.Common.Model;
 using BRILAVEL.GENNECT.One.Common.Setting;
 using BRILAVEL.GENNECT.One.Gui.Winforms.TreeView;
-using BRILAVEL.GENNECT.One.TimeSeries.Common.Constant;
+using static BRILAVEL.GENNECT.One.TimeSeries.Common.Constant;
 using BRILAVEL.GENNECT.One.TimeSeries.Import.Manager;
 using BRILAVEL.GENNECT.One.TimeSeries.Import.Model;
 using BRILAVEL.GENNECT.One.TimeSeries.Import.View;
@@ -15,6 +15,7 @@ using System.IO;
 using System.Linq;
 using System.Threading;
 using System.Threading.Tasks;
+using AppGlobalVariable = BRILAVEL.GENNECT.One.TimeSeries.Import.Model.AppGlobalVariable;
 
 namespace BRILAVEL.GENNECT.One.TimeSeries.Import
 {
@@ -536,17 +537,17 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Import
 
             // TimeSeries_Series
             // 時刻軸(絶対時刻・相対時刻)
-            autoGenerateCsv.TimeFormat = axisMode;
+            autoGenerateCsv.TimeFormat = (AutoGenerateCsv.TimeFormatType)axisMode;
             // 時刻表示形式(数値・hh:mm:ss)
-            autoGenerateCsv.TimeRelativeFormat = axisRelativeMode;
+            autoGenerateCsv.TimeRelativeFormat = (AutoGenerateCsv.TimeRelativeFormatType)axisRelativeMode;
             // ファイル名の付加情報
             autoGenerateCsv.FileNamePostfix = AutoGenerateCsv.FileNamePostfixType.None;
             // 起点（開始）
-            autoGenerateCsv.TimeRelativeZeroPos = axisRelativeZeroPos;
+            autoGenerateCsv.TimeRelativeZeroPos = (AutoGenerateCsv.TimeRelativeZeroPosType)axisRelativeZeroPos;
 
             // ------ 共通設定項目
             // チャンネル名
-            autoGenerateCsv.CsvChName = axisCommonCsvChName;
+            autoGenerateCsv.CsvChName = (AutoGenerateCsv.CsvChNameType)axisCommonCsvChName;
 
             // In the import path this is the temporary-store header created in Import_DoWork;
             // otherwise it is the caller's header. A null header throws at commonHeader.Title.

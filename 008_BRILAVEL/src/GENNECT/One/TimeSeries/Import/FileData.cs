@@ -2,7 +2,7 @@ using System.Collections.Generic;
 using System.ComponentModel;
 using System.Linq;
 using System.Runtime.Serialization;
-using BRILAVEL.GENNECT.One.TimeSeries.Import.Model.ImportTypeConverter;
+using static BRILAVEL.GENNECT.One.TimeSeries.Import.Model.ImportTypeConverter;
 
 namespace BRILAVEL.GENNECT.One.TimeSeries.Import
 {

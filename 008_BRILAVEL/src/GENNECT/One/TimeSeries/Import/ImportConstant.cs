@@ -389,6 +389,28 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Import
         }
 
         /// <summary>
+        /// Image indexes of the PW8001 channel tree (from the tree image list, see IconType) by
+        /// which its filter tells instrument nodes from channel nodes.
+        /// </summary>
+        public enum SortTreeImageListSortIndex
+        {
+            Insturment = IconType.InstrumentGroup,
+            ChannelOff = IconType.HarmonicChannel,
+            ChannelOn = IconType.NormalChannel
+        }
+
+        /// <summary>
+        /// Order of the four PW8001 source trees (primary/secondary x decimation/scaling).
+        /// </summary>
+        public enum OriginalRepositoryIndex
+        {
+            FIRST_DECIMATION = 0,
+            SECOND_DECIMATION = 1,
+            FIRST_SCALING = 2,
+            SECOND_SCALING = 3
+        }
+
+        /// <summary>
         /// Progress type
         /// </summary>
         public enum ProgressType

@@ -100,6 +100,18 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Common
             InsNameWithUnit = 1,
         }
 
+        /// <summary>Thinning of CSV output (user setting CsvDataThining); above None it is the step.</summary>
+        public enum DataThining
+        {
+            None = 0,
+        }
+
+        /// <summary>Filling of missing samples in CSV output (user setting CsvDataCompletion).</summary>
+        public enum CsvDataCompletion
+        {
+            CsvOff = 0,
+        }
+
         /// <summary>Y axis per channel or one axis for all channels.</summary>
         public enum ChannelAxisMode
         {

@@ -54,7 +54,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Import.Utility
         /// <param name="b"></param>
         /// <param name="delta"></param>
         /// <returns></returns>
-        public static bool IsGreaterThan(double a, double b, double delta)
+        public static bool IsGreaterThan(double a, double b, double delta = 1e-9)
         {
             // Values within the tolerance count as equal, so neither of them is greater.
             if (IsEqual(a, b, delta))
@@ -71,7 +71,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Import.Utility
         /// <param name="b"></param>
         /// <param name="delta"></param>
         /// <returns></returns>
-        public static bool IsGreaterThan(float a, float b, float delta)
+        public static bool IsGreaterThan(float a, float b, float delta = 1e-6f)
         {
             if (IsEqual(a, b, delta))
             {
@@ -87,7 +87,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Import.Utility
         /// <param name="b"></param>
         /// <param name="delta"></param>
         /// <returns></returns>
-        public static bool IsGreaterOrEqualThan(double a, double b, double delta)
+        public static bool IsGreaterOrEqualThan(double a, double b, double delta = 1e-9)
         {
             // Tolerance equality counts as satisfying "or equal", even when a is slightly below b.
             if (IsEqual(a, b, delta))
@@ -104,7 +104,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Import.Utility
         /// <param name="b"></param>
         /// <param name="delta"></param>
         /// <returns></returns>
-        public static bool IsGreaterOrEqualThan(float a, float b, float delta)
+        public static bool IsGreaterOrEqualThan(float a, float b, float delta = 1e-6f)
         {
             if (IsEqual(a, b, delta))
             {
@@ -120,7 +120,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Import.Utility
         /// <param name="b"></param>
         /// <param name="delta"></param>
         /// <returns></returns>
-        public static bool IsSmallerThan(double a, double b, double delta)
+        public static bool IsSmallerThan(double a, double b, double delta = 1e-9)
         {
             // Values within the tolerance count as equal, so neither of them is smaller.
             if (IsEqual(a, b, delta))
@@ -137,7 +137,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Import.Utility
         /// <param name="b"></param>
         /// <param name="delta"></param>
         /// <returns></returns>
-        public static bool IsSmallerThan(float a, float b, float delta)
+        public static bool IsSmallerThan(float a, float b, float delta = 1e-6f)
         {
             if (IsEqual(a, b, delta))
             {
@@ -153,7 +153,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Import.Utility
         /// <param name="b"></param>
         /// <param name="delta"></param>
         /// <returns></returns>
-        public static bool IsSmallerOrEqualThan(double a, double b, double delta)
+        public static bool IsSmallerOrEqualThan(double a, double b, double delta = 1e-9)
         {
             // Tolerance equality counts as satisfying "or equal", even when a is slightly above b.
             if (IsEqual(a, b, delta))
@@ -170,7 +170,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Import.Utility
         /// <param name="b"></param>
         /// <param name="delta"></param>
         /// <returns></returns>
-        public static bool IsSmallerOrEqualThan(float a, float b, float delta)
+        public static bool IsSmallerOrEqualThan(float a, float b, float delta = 1e-6f)
         {
             if (IsEqual(a, b, delta))
             {
@@ -186,7 +186,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Import.Utility
         /// <param name="b"></param>
         /// <param name="delta"></param>
         /// <returns></returns>
-        public static bool IsEqual(double a, double b, double delta)
+        public static bool IsEqual(double a, double b, double delta = 1e-9)
         {
             double absA = Math.Abs(a);
             double absB = Math.Abs(b);
@@ -208,9 +208,9 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Import.Utility
             }
             else
             {
-                // In every other case the difference is divided by the smaller of (|a|+|b|) and
-                // the smallest normal double, then compared with delta.
-                return diff / Math.Min((absA + absB), 2.2250738585072014e-308) < delta;
+                // In every other case the difference relative to |a|+|b| (capped at the largest
+                // double) is compared with delta.
+                return diff / Math.Min((absA + absB), double.MaxValue) < delta;
             }
         }
 
@@ -221,7 +221,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Import.Utility
         /// <param name="b"></param>
         /// <param name="delta"></param>
         /// <returns></returns>
-        public static bool IsEqual(float a, float b, float delta)
+        public static bool IsEqual(float a, float b, float delta = 1e-6f)
         {
             float absA = Math.Abs(a);
             float absB = Math.Abs(b);
@@ -243,7 +243,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Import.Utility
             }
             else
             {
-                return diff / Math.Min((absA + absB), 1.1754944e-38f) < delta;
+                return diff / Math.Min((absA + absB), float.MaxValue) < delta;
             }
         }
 

@@ -80,7 +80,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Import.Model
 		/// Always returns true; with no channels maxTimeSec stays at Double.MinValue, so callers
 		/// must check Channels themselves.
 		/// </summary>
-		public bool GetMinMaxTimeSec(out double minTimeSec, out double maxTimeSec, bool isRelativeZeroPosTrig)
+		public bool GetMinMaxTimeSec(out double minTimeSec, out double maxTimeSec, bool isRelativeZeroPosTrig = false)
 		{
 			minTimeSec = 0.0;
 			maxTimeSec = Double.MinValue; ;

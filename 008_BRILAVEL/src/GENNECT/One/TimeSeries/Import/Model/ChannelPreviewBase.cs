@@ -1,9 +1,7 @@
 using BRILAVEL.GENNECT.One.Common.Utilities;
-using BRILAVEL.GENNECT.One.Gui.Constant;
-using BRILAVEL.GENNECT.One.Gui.Model;
-using BRILAVEL.GENNECT.One.Gui.Utility;
 using BRILAVEL.GENNECT.One.TimeSeries.Model;
 using BRILAVEL.GENNECT.One.TimeSeries.Model.Tables;
+using DataBox = BRILAVEL.GENNECT.One.TimeSeries.Common.DataBox;
 using OxyPlot;
 using OxyPlot.Axes;
 using System;
@@ -1150,7 +1148,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Import.Model
         /// is 0, or minus the trigger offset times the interval when the trigger is used as zero.
         /// For example, interval 0.001 and trigger start 500 give -0.5.
         /// </summary>
-        public double GetDoubleStartX(bool isAbs,bool isRelativeZeroPosTrig)
+        public double GetDoubleStartX(bool isAbs = false, bool isRelativeZeroPosTrig = false)
         {
             if (isAbs)
             {
@@ -1171,7 +1169,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Import.Model
                 }
             }
         }
-        public double GetDoubleStopX(bool isAbs, bool isRelativeZeroPosTrig)
+        public double GetDoubleStopX(bool isAbs = false, bool isRelativeZeroPosTrig = false)
         {
             if (isAbs) 
             { 

@@ -10,7 +10,6 @@ using System.Linq;
 using System.Threading;
 using System.Threading.Tasks;
 using System.Windows.Forms;
-using BRILAVEL.GENNECT.One.Common.Gui;
 using BRILAVEL.GENNECT.One.Common.Model;
 using BRILAVEL.GENNECT.One.Gui.Winforms.MessageBox;
 using BRILAVEL.GENNECT.One.Gui.Winforms.TreeView;
@@ -21,6 +20,7 @@ using BRILAVEL.GENNECT.One.TimeSeries.Import.Model;
 using BRILAVEL.GENNECT.One.TimeSeries.Model;
 using BRILAVEL.GENNECT.One.TimeSeries.Import.Properties;
 using TreeNodeEx = BRILAVEL.GENNECT.One.Gui.Winforms.TreeView.TreeNodeEx;
+using AppGlobalVariable = BRILAVEL.GENNECT.One.TimeSeries.Import.Model.AppGlobalVariable;
 
 #endregion
 

@@ -1,5 +1,4 @@
 #region Imports
-using CommunicationGennectLib.FileSystem;
 using BRILAVEL.GENNECT.One.Gui.Winforms.MessageBox;
 using BRILAVEL.GENNECT.One.Gui.Winforms.TreeView;
 using BRILAVEL.GENNECT.One.TimeSeries.Common;
@@ -17,6 +16,7 @@ using System.Threading.Tasks;
 using System.Windows.Forms;
 using IO = System.IO;
 using Thread = System.Threading.Thread;
+using AppGlobalVariable = BRILAVEL.GENNECT.One.TimeSeries.Import.Model.AppGlobalVariable;
 #endregion
 namespace BRILAVEL.GENNECT.One.TimeSeries.Import.View {
 	/// <summary>

@@ -18,6 +18,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Import.View
     using global::BRILAVEL.GENNECT.One.TimeSeries.Import.Model;
     using global::BRILAVEL.GENNECT.One.TimeSeries.Model;
     using global::System.Globalization;
+    using AppGlobalVariable = BRILAVEL.GENNECT.One.TimeSeries.Import.Model.AppGlobalVariable;
 
     /// <summary>
     /// チャンネル読込設定フォームクラス
@@ -713,7 +714,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Import.View
                 return fileGroupSelectedChannelsDict;
             }
 
-            foreach (var item in this.tvExMain.Nodes)
+            foreach (TreeNodeEx item in this.tvExMain.Nodes)
             {
                 if (item != null && item.Nodes != null && item.Nodes.Count != 0)
                 {
@@ -729,7 +730,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Import.View
         /// </summary>
         private void GetFileGroupSelectedChannelsDictionary(TreeNodeCollectionEx nodes, Dictionary<string, List<FileGroupData.ChannelData>> dict)
         {
-            foreach (var item in nodes)
+            foreach (TreeNodeEx item in nodes)
             {
                 if (item == null)
                 {

@@ -2,6 +2,7 @@ using BRILAVEL.GENNECT.One.Common.Utilities;
 using BRILAVEL.GENNECT.One.TimeSeries.Import.Model;
 using BRILAVEL.GENNECT.One.TimeSeries.Model;
 using BRILAVEL.GENNECT.One.TimeSeries.Model.Utility;
+using BRILAVEL.GENNECT.One.TimeSeries.Common;
 using OxyPlot;
 using OxyPlot.Axes;
 using OxyPlot.Series;
@@ -10,6 +11,7 @@ using System;
 using System.Collections.Generic;
 using System.Linq;
 using System.Windows.Forms;
+using TickStyle = OxyPlot.Axes.TickStyle;
 using static BRILAVEL.GENNECT.One.TimeSeries.Import.ImportConstant;
 
 namespace BRILAVEL.GENNECT.One.TimeSeries.Import.View

@@ -462,6 +462,19 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Import.Filter.Logger
             };
 
         /// <summary>
+        /// EnumChDataType codes as FileImportCommon compares them with ChDataTypeInt_Use.
+        /// </summary>
+        public const int LOGINFO_0_SENYOU_1 = (int)EnumChDataType.TYPE_AD_VALUE_SIGNED;
+        public const int LOGINFO_2 = (int)EnumChDataType.TYPE_FLOAT;
+        public const int LOGINFO_3 = (int)EnumChDataType.TYPE_DOUBLE;
+        public const int LOGINFO_4 = (int)EnumChDataType.TYPE_LOGIC;
+        public const int LOGINFO_5_SENYOU_MINUS_1 = (int)EnumChDataType.TYPE_INTEGER_SIGNED;
+        public const int LOGINFO_7 = (int)EnumChDataType.TYPE_TIME_STAMP_REF_INT;
+        public const int LOGINFO_8 = (int)EnumChDataType.TYPE_TIME_STAMP_ABS_T;
+        public const int LOGINFO_9 = (int)EnumChDataType.TYPE_TIME_STAMP_REF_T;
+        public const int LOGINFO_10 = (int)EnumChDataType.TYPE_STRUCT;
+
+        /// <summary>
         /// データタイプの列挙定義
         /// </summary>
         public enum EnumChDataType

@@ -1,4 +1,3 @@
-using BRILAVEL.GENNECT.One.TimeSeries.Common.ChannelConfiguration.Model;
 using System;
 using System.Collections.Generic;
 using System.IO;

@@ -4,9 +4,6 @@ using System.Text;
 using System.IO;
 using System.Windows.Forms;
 
-using BRILAVEL.GENNECT.One.TimeSeries.Model.Extensions;
-using BRILAVEL.GENNECT.One.TimeSeries.Model.TimeSeriesObjects;
-using BRILAVEL.GENNECT.One.TimeSeries.Common.Language;
 
 namespace BRILAVEL.GENNECT.One.TimeSeries.Import.Filter.Logger
 {

@@ -1,7 +1,5 @@
 using System.IO;
 
-using BRILAVEL.GENNECT.One.TimeSeries.Model.Extensions;
-using BRILAVEL.GENNECT.One.TimeSeries.Model.TimeSeriesObjects;
 
 namespace BRILAVEL.GENNECT.One.TimeSeries.Import.Filter.Logger
 {

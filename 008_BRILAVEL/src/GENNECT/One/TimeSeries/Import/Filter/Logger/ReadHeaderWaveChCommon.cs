@@ -1,4 +1,3 @@
-using BRILAVEL.GENNECT.One.TimeSeries.Common.ChannelConfiguration.Model;
 using System.Collections.Generic;
 
 namespace BRILAVEL.GENNECT.One.TimeSeries.Import.Filter.Logger

@@ -94,12 +94,14 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Import.Filter.PowerLogger
         Max,
         Min,
         Avg,
+        Average = Avg,
 
     }
 
     public enum StorageType : byte
     {
         Avg,
+        Average = Avg,
         All
     }
 
