@@ -6,7 +6,6 @@ Public Class ClassRecordManager
     Public Event CollectCompleted(ByVal sender As ClassRecordManager)
 
     Private SystemManager As ClassSystemManager
-    Private m_Collecting As Boolean
 
     Public AutoCollect As Boolean
     Public NextCollectDate As Date
@@ -25,30 +24,22 @@ Public Class ClassRecordManager
         End Get
     End Property
 
+    ''' <summary>
+    ''' A collection completes within DataCollect (see there), so none runs in the background.
+    ''' </summary>
     Public ReadOnly Property IsCollecting As Boolean
         Get
-            Return m_Collecting
+            Return False
         End Get
     End Property
 
     ''' <summary>
     ''' Collects what the recording modules hold. Only the modules of the 2300 series keep data to
-    ''' collect; the LAN instruments are logged while monitoring. Returns False when a collection
-    ''' is already running.
+    ''' collect, over their wireless com modules, and this build has no driver for those; the LAN
+    ''' instruments are logged while monitoring. So a collection finds nothing to fetch and
+    ''' completes at once.
     ''' </summary>
     Public Function DataCollect(ByVal fBlockCollect As Boolean) As Boolean
-        If m_Collecting Then Return False
-        m_Collecting = True
-        Try
-            For Each m As ClassMeasModule In SystemManager.GetAllMeasModule()
-                If Not m.IsRecording OrElse Not SysDefine.Is2300MeasModule(m.ModuleType) Then Continue For
-                Dim c As ModuleRecord.ClassCollectionSetting = m.GetCollectionSetting()
-                c.NextDate = Now
-                m.SetCollectionSetting(c)
-            Next
-        Finally
-            m_Collecting = False
-        End Try
         RaiseEvent CollectCompleted(Me)
         Return True
     End Function

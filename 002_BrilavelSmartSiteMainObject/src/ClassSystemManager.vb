@@ -37,6 +37,7 @@ Public Class ClassSystemManager
     Private m_IntAlarmWatchMode As Boolean
     Private fBackGroundFunction As Boolean = True
     Private Refresher As RefresherDelegate
+    Private PendingShutDown As ShutDownFuncDelegate
     Private DispObjects As New Dictionary(Of Integer, SysDefine.IDispObject)
     Private MonitorForms As New List(Of UserControl)
 
@@ -144,7 +145,11 @@ Public Class ClassSystemManager
     ''' background work is allowed again.
     ''' </summary>
     Public Sub ReserveShutDown(ByVal Func As ShutDownFuncDelegate)
-        Func()
+        If fBackGroundFunction Then
+            Func()
+        Else
+            PendingShutDown = Func
+        End If
     End Sub
 
     Public Shared Function GetConfigurationList() As String()
@@ -490,8 +495,17 @@ Public Class ClassSystemManager
         Next
     End Sub
 
+    ''' <summary>
+    ''' False while a function (a dialog, a collection) runs in the foreground; a shut-down
+    ''' reserved meanwhile runs when it is set back to True.
+    ''' </summary>
     Public Sub SetBackGroundFunction(ByVal fEnabled As Boolean)
         fBackGroundFunction = fEnabled
+        If fEnabled AndAlso PendingShutDown IsNot Nothing Then
+            Dim f As ShutDownFuncDelegate = PendingShutDown
+            PendingShutDown = Nothing
+            f()
+        End If
     End Sub
 
     ''' <summary>
