@@ -91,6 +91,7 @@ namespace CSharpTests.P016
                 Assert.Equal(new[] { model + "#222222222" }, h.Instrument);
                 Assert.Equal("2024-05-17", h.Date);
                 Assert.Equal("10:20:30", h.Time);
+                Assert.Equal("2024-05-17 10:20:30", h.Datetime);
                 Assert.Equal("2024/05/17 10:20:30～2024/05/17 10:30:30", h.Comment);
                 Assert.Equal(string.Empty, h.Additional.Last());
             }

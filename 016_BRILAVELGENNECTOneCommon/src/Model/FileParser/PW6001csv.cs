@@ -46,6 +46,10 @@ namespace BRILAVEL.GENNECT.One.Common.Model.FileParser
 
             header.Date = Date;
             header.Time = Time;
+            if (DeleteFlag == string.Empty)
+            {
+                header.Datetime = header.Date + " " + header.Time;
+            }
             header.Title = Title;
             // A start–end comment is only built when both ends were read, that is, only for the
             // Date/Time/Status layout.

@@ -91,6 +91,10 @@ namespace BRILAVEL.GENNECT.One.Common.Model.FileParser
 
             result.Date = this.Date;
             result.Time = this.Time;
+            if (this.DeleteFlag == string.Empty)
+            {
+                result.Datetime = result.Date + " " + result.Time;
+            }
             result.Title = this.Title;
 
             // A range comment is added only when an end time was read and it differs from the
