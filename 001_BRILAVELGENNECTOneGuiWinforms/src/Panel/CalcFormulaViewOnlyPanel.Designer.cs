@@ -48,6 +48,11 @@ namespace BRILAVEL.GENNECT.One.Gui.Winforms.Panel
             // tlpFrame
             // 
             resources.ApplyResources(this.tlpFrame, "tlpFrame");
+            // Mono takes no cell styles from the .resx (LayoutSettings), so the rows are set here: the
+            // calc channels on top (UpdateTopFrameHeight sets its height), the used channels below.
+            this.tlpFrame.ColumnStyles.Add(new System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 100F));
+            this.tlpFrame.RowStyles.Add(new System.Windows.Forms.RowStyle(System.Windows.Forms.SizeType.Absolute, 150F));
+            this.tlpFrame.RowStyles.Add(new System.Windows.Forms.RowStyle(System.Windows.Forms.SizeType.Percent, 100F));
             this.tlpFrame.Controls.Add(this.pnlTop, 0, 0);
             this.tlpFrame.Controls.Add(this.pnlMain, 0, 1);
             this.tlpFrame.Name = "tlpFrame";

@@ -4,6 +4,8 @@ using Xunit;
 
 namespace CSharpTests.P001
 {
+    // GUI tests of 001 run one after another (WinForms under Mono is single-threaded)
+    [Collection("P001")]
     public class TreeViewExTests
     {
         private class Item : SourceItemBase

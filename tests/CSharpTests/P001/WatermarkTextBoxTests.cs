@@ -5,6 +5,8 @@ using Xunit;
 
 namespace CSharpTests.P001
 {
+    // GUI tests of 001 run one after another (WinForms under Mono is single-threaded)
+    [Collection("P001")]
     public class WatermarkTextBoxTests
     {
         // Counts the pixels of the watermark colour (pure red) drawn in the box on the screen.
