@@ -96,6 +96,15 @@ Namespace P002
             Assert.Same(member, a.AlarmMember)
             Assert.Equal(10.0!, a.HiValue)
             Assert.Equal(12.5!, a.Value)
+            Assert.Equal("Measurement", a.rpAlarmType)
+            Assert.Equal(ClassAlarmManager.EnumAlarmStatus.AlarmStatus_Occur Or ClassAlarmManager.EnumAlarmStatus.AlarmStatus_UnRecognized, sm.GetAlarmManager.GetAlarmStatus(member, 0))
+
+            ' Back within the limits the alarm recovers; it stays unrecognized until recognized.
+            sm.GetComModule(m.ComID).MonitorSetValue(New List(Of Dictionary(Of String, Object)) From {Entry(m, 0, 9.0)})
+            Assert.False(member.IsAlarm)
+            Assert.Equal(ClassAlarmManager.EnumAlarmStatus.AlarmStatus_UnRecognized, sm.GetAlarmManager.GetAlarmStatus(member, 0))
+            sm.GetAlarmManager.AlarmRecognize(member)
+            Assert.Equal(ClassAlarmManager.EnumAlarmStatus.AlarmStatus_None, sm.GetAlarmManager.GetAlarmStatus(member, 0))
         End Sub
 
         <Fact>
