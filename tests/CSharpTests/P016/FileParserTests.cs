@@ -73,6 +73,17 @@ namespace CSharpTests.P016
             Assert.Equal(new[] { "000123456789" }, ini.Serial);
             Assert.Equal("2024-05-17 08:00:00", ini.Datetime);
 
+            // LR5000 .hrp2: the module files in <name>/SET/Module are combined
+            string moduleDir = Path.Combine(dir, "REC0001", "SET", "Module");
+            Directory.CreateDirectory(moduleDir);
+            File.WriteAllBytes(Path.Combine(moduleDir, "000123456789_001.ini"), Lr5000Ini("LR5041", "000123456789", new DateTime(2024, 5, 17, 8, 0, 0)));
+            File.WriteAllBytes(Path.Combine(moduleDir, "000987654321_002.ini"), Lr5000Ini("LR5042", "000987654321", new DateTime(2024, 5, 16, 7, 0, 0)));
+            var hrp2 = Factory.createParser(Write("REC0001.hrp2", new byte[16]), "000000000", "LR5000").Parse();
+            Assert.Equal("LR5000Series", hrp2.Type);
+            Assert.Equal(new[] { "LR5041", "LR5042" }, hrp2.Model.OrderBy(m => m));
+            Assert.Equal(new[] { "000123456789", "000987654321" }, hrp2.Serial.OrderBy(m => m));
+            Assert.Equal("2024-05-16 07:00:00", hrp2.Datetime);
+
             // PW3360 measurement .csv (START ... STOP)
             var pw336x = Factory.createParser(Write("PW3360.csv",
                 "2024-05-17 09:00:00,START\r\nDate,Time,U1\r\n2024-05-17 09:00:00,0,100\r\n2024-05-17 09:10:00,STOP\r\n"), "111111111", "PW3360").Parse();
