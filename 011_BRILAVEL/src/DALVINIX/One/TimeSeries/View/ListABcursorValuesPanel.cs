@@ -10,7 +10,7 @@ using BRILAVEL.GENNECT.One.Common.Utilities;
 using static BRILAVEL.GENNECT.One.TimeSeries.Common.Constant;
 using BRILAVEL.GENNECT.One.TimeSeries.Model;
 using BRILAVEL.GENNECT.One.TimeSeries.Panels;
-using static BRILAVEL.GENNECT.One.TimeSeries.Common.TimeSeriesFormatter;
+using static BRILAVEL.GENNECT.One.Common.Utilities.TimeSeriesFormatter;
 using BRILAVEL.GENNECT.One.TimeSeries.Common.EventArg;
 
 namespace BRILAVEL.GENNECT.One.TimeSeries.View

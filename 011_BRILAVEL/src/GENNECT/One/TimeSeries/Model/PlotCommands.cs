@@ -334,11 +334,9 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
                     // is the lowest 20 px.
                     var rate = 0.05;
                     var height = plotArea.Height * rate;
-                    bottomRect.Top = plotArea.Bottom - height;
-                    bottomRect.Height = height;
+                    bottomRect = new OxyRect(bottomRect.Left, plotArea.Bottom - height, bottomRect.Width, height);
                     var width = plotArea.Width * rate;
-                    leftRect.Right = width;
-                    leftRect.Width = width;
+                    leftRect = new OxyRect(leftRect.Left, leftRect.Top, width, leftRect.Height);
                 }
 
                 // The bottom band is tested first, so a point in both bands counts as bottom.
@@ -549,11 +547,9 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
                     {
                         var rate = 0.05;
                         var height = plotArea.Height * rate;
-                        bottomRect.Top = plotArea.Bottom - height;
-                        bottomRect.Height = height;
+                        bottomRect = new OxyRect(bottomRect.Left, plotArea.Bottom - height, bottomRect.Width, height);
                         var width = plotArea.Width * rate;
-                        leftRect.Right = width;
-                        leftRect.Width = width;
+                        leftRect = new OxyRect(leftRect.Left, leftRect.Top, width, leftRect.Height);
                     }
 
                     // The band and priority rules match the step zoom: the bottom band means
@@ -687,7 +683,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
             {
                 if (axis != null)
                 {
-                    axis.ActualOldExist = false;
+                    axis.SetActualOldExist(false);
                 }
             }
             this.PlotView.SetCursorType(CursorType.Default);
@@ -866,11 +862,9 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
                 {
                     var rate = 0.05;
                     var height = plotArea.Height * rate;
-                    bottomRect.Top = plotArea.Bottom - height;
-                    bottomRect.Height = height;
+                    bottomRect = new OxyRect(bottomRect.Left, plotArea.Bottom - height, bottomRect.Width, height);
                     var width = plotArea.Width * rate;
-                    leftRect.Right = width;
-                    leftRect.Width = width;
+                    leftRect = new OxyRect(leftRect.Left, leftRect.Top, width, leftRect.Height);
                 }
 
                 // プロットエリア下側
@@ -915,10 +909,10 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
                     var x1 = axis.InverseTransform(zoomRectangle.Right);
                     // The range before zooming is stored before Zoom changes it, and the flag is
                     // set after.
-                    axis.ActualOldMaximum = axis.ActualMaximum;
-                    axis.ActualOldMinimum = axis.ActualMinimum;
+                    axis.SetActualOldMaximum(axis.ActualMaximum);
+                    axis.SetActualOldMinimum(axis.ActualMinimum);
                     axis.Zoom(x0, x1);
-                    axis.ActualOldExist = true;
+                    axis.SetActualOldExist(true);
                 }
                 else if (axis.IsVertical())
                 {
@@ -926,10 +920,10 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
                     // less than y1 on a normal axis.
                     var y0 = axis.InverseTransform(zoomRectangle.Bottom);
                     var y1 = axis.InverseTransform(zoomRectangle.Top);
-                    axis.ActualOldMaximum = axis.ActualMaximum;
-                    axis.ActualOldMinimum = axis.ActualMinimum;
+                    axis.SetActualOldMaximum(axis.ActualMaximum);
+                    axis.SetActualOldMinimum(axis.ActualMinimum);
                     axis.Zoom(y0, y1);
-                    axis.ActualOldExist = true;
+                    axis.SetActualOldExist(true);
                 }
             }
         }

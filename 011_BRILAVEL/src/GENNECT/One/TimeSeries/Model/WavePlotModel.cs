@@ -45,6 +45,34 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
         }
 
         /// <summary>
+        /// Resets the horizontal axes only (zoom and pan back to their range).
+        /// </summary>
+        public void ResetAllHorizontalAxes()
+        {
+            foreach (var axis in this.Axes)
+            {
+                if (axis.IsHorizontal())
+                {
+                    axis.Reset();
+                }
+            }
+        }
+
+        /// <summary>
+        /// Resets the vertical axes only (zoom and pan back to their range).
+        /// </summary>
+        public void ResetAllVertialAxes()
+        {
+            foreach (var axis in this.Axes)
+            {
+                if (axis.IsVertical())
+                {
+                    axis.Reset();
+                }
+            }
+        }
+
+        /// <summary>
         /// The render override.
         /// </summary>
         /// <param name="rc">

@@ -19,7 +19,6 @@ using OxyPlot.Series;
 using static BRILAVEL.GENNECT.One.TimeSeries.Model.LayoutMeta;
 using static BRILAVEL.GENNECT.One.TimeSeries.Model.Utility.PlotUtility;
 using System.IO;
-using fg = FuzzyGesPackage;
 using BRILAVEL.GENNECT.One.TimeSeries.Properties;
 using BRILAVEL.GENNECT.One.Common.Utilities.Serializer;
 using BRILAVEL.GENNECT.One.Common.Setting;
@@ -222,7 +221,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
                 var file_path = Path.Combine(root_path, Constant.LayoutMetaFileName);
 
                 var cMode = CommandArg.GetInstance().CommandMode;
-                FuzzyGesPackage.LatestChannel latestChannel = null;
+                LatestChannel latestChannel = null;
                 if (cMode == CommandMode._LoggingLatest && loggingProc != null)
                 {
                     latestChannel = loggingProc.LatestChannel;
@@ -349,7 +348,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
             var path = Path.Combine(WaveRootFolder, Constant.LayoutMetaFileName);
             if (!LayoutMeta.SaveFromJson(LayoutMeta, path))
             {
-                MsgBox.Warning(MessageBoxButtons.OK, Properties.Resources.TS_MSG_WARN_SAVE_LAYOUT);
+                MsgBox.Warning(MessageBoxButtons.OK, TimeSeries.Properties.Resources.TS_MSG_WARN_SAVE_LAYOUT);
 
                 return false;
             }
@@ -370,7 +369,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
                     }
                     catch (Exception)
                     {
-                        MsgBox.Warning(MessageBoxButtons.OK, Properties.Resources.TS_MSG_WARN_SAVE_EVENT_FILE, Path.GetFileName(path));
+                        MsgBox.Warning(MessageBoxButtons.OK, TimeSeries.Properties.Resources.TS_MSG_WARN_SAVE_EVENT_FILE, Path.GetFileName(path));
                         return false;
                     }
                 }
@@ -398,7 +397,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
                     }
                     catch (Exception)
                     {
-                        MsgBox.Warning(MessageBoxButtons.OK, Properties.Resources.TS_MSG_WARN_SAVE_EVENT_FILE, Path.GetFileName(path));
+                        MsgBox.Warning(MessageBoxButtons.OK, TimeSeries.Properties.Resources.TS_MSG_WARN_SAVE_EVENT_FILE, Path.GetFileName(path));
                         return false;
                     }
 
@@ -621,7 +620,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
 
         }
 
-        public double GetCursorValue(int wave_no, CursorMode mode, AxisMode axisMode, string id)
+        public double GetCursorValue(int wave_no, CursorMode mode, AxisMode axisMode, string id = "")
         {
             switch (mode)
             {
@@ -1238,7 +1237,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
         /// Builds a default layout for each wave when no layout file exists. Wave 0 shows channels
         /// up to SELECT_CHANNEL_MAX, and the other waves show only the first channel.
         /// </summary>
-        private void InitLayout(FuzzyGesPackage.LatestChannel latestChannel)
+        private void InitLayout(LatestChannel latestChannel)
         {
             this.LayoutMeta = new LayoutMeta();
 
@@ -1561,7 +1560,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
         /// <param name="latestChannel"></param>
         /// <param name="isExistLatestChannel">Use latest channelファイルが存在するか</param>
         /// <returns></returns>
-        private int GetInitialVisibleCount(FuzzyGesPackage.LatestChannel latestChannel, out bool isExistLatestChannel)
+        private int GetInitialVisibleCount(LatestChannel latestChannel, out bool isExistLatestChannel)
         {      
             int initialVisibleCount = 0;
             isExistLatestChannel = false;

@@ -360,7 +360,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Setting
         /// <returns>設定</returns>
         private GennectOneCommonAppSettingBase Load(string fullPath)
         {
-            GennectOneCommonAppSettingBase instance = null;
+            WireDataSetting instance = null;
             // FullPath is set before the read so File.Exists checks the requested path.
             SetFileInfo(fullPath);
             try

@@ -275,7 +275,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Utility
         /// to whole steps and sets dGridVal, iGridNum and iPixPerGrid. It returns false, without
         /// setting iPixPerGrid, when the span is at most 0.05 or the bounds cannot be placed.
         /// </summary>
-        public Boolean GetGridNumGridVal(UInt32 uiAxis)
+        public Boolean GetGridNumGridVal(UInt32 uiAxis = 0)
         {
             Boolean   bIsEqual = false;
             Single   fRange  = 1.0f;

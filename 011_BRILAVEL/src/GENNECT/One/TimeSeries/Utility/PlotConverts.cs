@@ -10,7 +10,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Utility {
         /// </summary>
         /// <param name="color">RGBが16進数の形で連なった色コード(文字列)</param>
         /// <returns>指定された色。色コードが不当な場合は、黒になります。</returns>
-        public static OxyColor GetColor(string color) {
+        public static OxyColor GetColor(this string color) {
             // Only a bare six-digit RRGGBB code is parsed, e.g. "FF8000" gives (255, 128, 0). Any
             // other length, including one with a leading '#', returns black, and non-hex digits
             // make byte.Parse throw a FormatException.

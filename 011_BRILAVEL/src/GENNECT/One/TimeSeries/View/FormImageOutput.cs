@@ -1,9 +1,9 @@
 using System;
 using System.Drawing;
-using System.Drawing.Imaging;
 using System.Windows.Forms;
 using BRILAVEL.GENNECT.One.TimeSeries.Model;
 using BRILAVEL.GENNECT.One.TimeSeries.Properties;
+using BRILAVEL.GENNECT.One.TimeSeries.ViewModel;
 using OxyPlot;
 using OxyPlot.WindowsForms;
 
@@ -78,7 +78,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.View
                     ((IPlotModel)model).Update(false);
                     ((IPlotModel)model).Render(rc, width, height);
                 }
-                bitmap.Save(filePath, ImageFormat.Png);
+                bitmap.Save(filePath, System.Drawing.Imaging.ImageFormat.Png);
             }
             // The view draws itself again at its own size.
             model.InvalidatePlot(false);

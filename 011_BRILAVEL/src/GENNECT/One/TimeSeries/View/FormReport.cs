@@ -1,8 +1,5 @@
-using BRILAVEL.GENNECT.One.Common.Languages;
 using BRILAVEL.GENNECT.One.Common.Utilities;
-using BRILAVEL.GENNECT.One.Gui.Winforms.Grid;
 using BRILAVEL.GENNECT.One.Gui.Winforms.MessageBox;
-using BRILAVEL.GENNECT.One.Gui.Winforms.PopMenu;
 using BRILAVEL.GENNECT.One.Gui.Winforms.Textbox;
 using static BRILAVEL.GENNECT.One.TimeSeries.Common.Constant;
 using BRILAVEL.GENNECT.One.TimeSeries.Model;
@@ -1508,34 +1505,34 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.View
             string waveRootFolder = WaveViewerModel.GetInstance().WaveRootFolder;
             int channelsCount = channelMetas.Count;
             if (channelsCount == 0) return;
-            string fileCH1 = Path.Combine(waveRootFolder, Common.Constant.Constant.ChannelDataRootFolderName,
+            string fileCH1 = Path.Combine(waveRootFolder, Common.Constant.ChannelDataRootFolderName,
                             channelsCount > 0 ? channelMetas[0]._Data._Id : "NONE",
-                            TimeSeries.Common.Constant.Constant.ChannelDataFileName);
+                            TimeSeries.Common.Constant.ChannelDataFileName);
             // Channels that were not passed in reuse the last channel's file, so all eight streams
             // can be opened unconditionally. Those readers are never read from, because
             // channelExist has no key for their index. Opening the same file more than once works
             // because every open is read-only and shares read access.
-            string fileCH2 = Path.Combine(waveRootFolder, Common.Constant.Constant.ChannelDataRootFolderName,
+            string fileCH2 = Path.Combine(waveRootFolder, Common.Constant.ChannelDataRootFolderName,
                             channelsCount > 1 ? channelMetas[1]._Data._Id : channelMetas[channelsCount - 1]._Data._Id,
-                            TimeSeries.Common.Constant.Constant.ChannelDataFileName);
-            string fileCH3 = Path.Combine(waveRootFolder, Common.Constant.Constant.ChannelDataRootFolderName,
+                            TimeSeries.Common.Constant.ChannelDataFileName);
+            string fileCH3 = Path.Combine(waveRootFolder, Common.Constant.ChannelDataRootFolderName,
                             channelsCount > 2 ? channelMetas[2]._Data._Id : channelMetas[channelsCount - 1]._Data._Id,
-                            TimeSeries.Common.Constant.Constant.ChannelDataFileName);
-            string fileCH4 = Path.Combine(waveRootFolder, Common.Constant.Constant.ChannelDataRootFolderName,
+                            TimeSeries.Common.Constant.ChannelDataFileName);
+            string fileCH4 = Path.Combine(waveRootFolder, Common.Constant.ChannelDataRootFolderName,
                             channelsCount > 3 ? channelMetas[3]._Data._Id : channelMetas[channelsCount - 1]._Data._Id,
-                            TimeSeries.Common.Constant.Constant.ChannelDataFileName);
-            string fileCH5 = Path.Combine(waveRootFolder, Common.Constant.Constant.ChannelDataRootFolderName,
+                            TimeSeries.Common.Constant.ChannelDataFileName);
+            string fileCH5 = Path.Combine(waveRootFolder, Common.Constant.ChannelDataRootFolderName,
                             channelsCount > 4 ? channelMetas[4]._Data._Id : channelMetas[channelsCount - 1]._Data._Id,
-                            TimeSeries.Common.Constant.Constant.ChannelDataFileName);
-            string fileCH6 = Path.Combine(waveRootFolder, Common.Constant.Constant.ChannelDataRootFolderName,
+                            TimeSeries.Common.Constant.ChannelDataFileName);
+            string fileCH6 = Path.Combine(waveRootFolder, Common.Constant.ChannelDataRootFolderName,
                             channelsCount > 5 ? channelMetas[5]._Data._Id : channelMetas[channelsCount - 1]._Data._Id,
-                            TimeSeries.Common.Constant.Constant.ChannelDataFileName);
-            string fileCH7 = Path.Combine(waveRootFolder, Common.Constant.Constant.ChannelDataRootFolderName,
+                            TimeSeries.Common.Constant.ChannelDataFileName);
+            string fileCH7 = Path.Combine(waveRootFolder, Common.Constant.ChannelDataRootFolderName,
                             channelsCount > 6 ? channelMetas[6]._Data._Id : channelMetas[channelsCount - 1]._Data._Id,
-                            TimeSeries.Common.Constant.Constant.ChannelDataFileName);
-            string fileCH8 = Path.Combine(waveRootFolder, Common.Constant.Constant.ChannelDataRootFolderName,
+                            TimeSeries.Common.Constant.ChannelDataFileName);
+            string fileCH8 = Path.Combine(waveRootFolder, Common.Constant.ChannelDataRootFolderName,
                             channelsCount > 7 ? channelMetas[7]._Data._Id : channelMetas[channelsCount - 1]._Data._Id,
-                            TimeSeries.Common.Constant.Constant.ChannelDataFileName);
+                            TimeSeries.Common.Constant.ChannelDataFileName);
             // A missing or locked channel file throws from here. The exception is not caught in
             // this method and reaches the catch in UpdateReport.
             using (FileStream fs_ch1 = new FileStream(fileCH1, FileMode.Open, FileAccess.Read))

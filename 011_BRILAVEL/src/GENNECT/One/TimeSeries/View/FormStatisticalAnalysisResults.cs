@@ -569,7 +569,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.View
       }
 
       // 数値と補助単位の表示書式を変更
-      if (channelObject.MetaInfo.DisplayType == Constant.FigureDisplayStyle.AutoType && !exceptionalLargeValue)  // 通常表示(e.g. 1.23μA, 500kA, 3.45K, 1200)
+      if ((Constant.FigureDisplayStyle)channelObject.MetaInfo.DisplayType == Constant.FigureDisplayStyle.AutoType && !exceptionalLargeValue)  // 通常表示(e.g. 1.23μA, 500kA, 3.45K, 1200)
       {
         // Builds a format such as "{0:G4k}" from Resolution 4 and AuxUnit "k".
         var format = "{0:" + string.Format("{0}{1}{2}", "G", channelObject.MetaInfo.Resolution, channelObject.MetaInfo.AuxUnit) + "}";  // 補助単位付き

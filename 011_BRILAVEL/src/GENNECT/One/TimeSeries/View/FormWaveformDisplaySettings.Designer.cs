@@ -235,7 +235,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.View {
 
             base.WndProc(ref m);
 
-            if (m.Msg == Win32.WM_NCHITTEST) {
+            if (m.Msg == Win32.User32.WM_NCHITTEST) {
                 var hittest = (Win32.HITTEST)m.Result.ToInt32();
                 /* 表示設定ダイアログのサイズを縦調整可能にする */
                 if (hittest == Win32.HITTEST.HTLEFT || hittest == Win32.HITTEST.HTRIGHT) {

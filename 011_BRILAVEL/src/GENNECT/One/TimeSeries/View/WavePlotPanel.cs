@@ -532,14 +532,11 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.View
             // height tall. Example: a plot top of 50 and height of 200 give a band from 30 to 50.
             OxyRect between_comment_area = plot_area;
             double height = plot_area.Height * 0.1;
-            between_comment_area.Top -= height;
-            between_comment_area.Height = height;
+            between_comment_area = new OxyRect(between_comment_area.Left, between_comment_area.Top - height, between_comment_area.Width, height);
             // The Y-axis strip runs from the left edge of PlotAndAxisArea to the left edge of the
             // plot, over the plot's vertical extent.
             OxyRect y_axis_area = between_area;
-            y_axis_area.Top = plot_area.Top;
-            y_axis_area.Height = plot_area.Height;
-            y_axis_area.Width = Math.Abs(plot_area.Left - between_area.Left);
+            y_axis_area = new OxyRect(y_axis_area.Left, plot_area.Top, Math.Abs(plot_area.Left - between_area.Left), plot_area.Height);
             if (between_comment_area.Contains(cScreenPoint) || y_axis_area.Contains(cScreenPoint))
             {
                 tsmiEventMenu.Show(MousePosition);
@@ -619,9 +616,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.View
             // This is the same Y-axis strip as in PlotView_MouseUp. Both must change together, or
             // the menu contents stop matching the click areas.
             OxyRect y_axis_area = between_area;
-            y_axis_area.Top = plot_area.Top;
-            y_axis_area.Height = plot_area.Height;
-            y_axis_area.Width = Math.Abs(plot_area.Left - between_area.Left);
+            y_axis_area = new OxyRect(y_axis_area.Left, plot_area.Top, Math.Abs(plot_area.Left - between_area.Left), plot_area.Height);
             //印刷画面からラベル移動。
             if (CommandArg.GetInstance().CommandMode == CommandMode.printer)
             {
@@ -688,14 +683,14 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.View
                 {
                     if (axis.IsHorizontal())
                     {
-                        if (axis.ActualOldExist)
+                        if (axis.ActualOldExist())
                         {
                             res = true;
                         }
                     }
                     else if (axis.IsVertical())
                     {
-                        if (axis.ActualOldExist)
+                        if (axis.ActualOldExist())
                         {
                             res = true;
                         }

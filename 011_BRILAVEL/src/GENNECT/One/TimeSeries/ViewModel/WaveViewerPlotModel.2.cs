@@ -91,7 +91,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.ViewModel
                 {
                     // In relative mode the range is in seconds. When the zero position is an
                     // event, isEvent shifts it to be relative to that event.
-                    exp.ChannelRepositorys.GetMinMaxTimeSec(ref newValue1, ref newValue2, isEvent);
+                    exp.ChannelRepositorys.GetMinMaxTimeSec(out newValue1, out newValue2, isEvent);
                 }
 
                 // Single throws if the model has no horizontal axis or has more than one, so the
@@ -625,6 +625,15 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.ViewModel
             }
         }
 
+
+        /// <summary>
+        /// After the axes were reset: the cursors are put back on the plot from the layout and the
+        /// plot is redrawn.
+        /// </summary>
+        private void ResetTraceCursor(PlotRangeData plotRangeData)
+        {
+            this.SetTraceCursor(true);
+        }
 
         public void SetTraceCursor(bool redraw = false)
         {

@@ -1,3 +1,4 @@
+using BRILAVEL.GENNECT.One.TimeSeries.Common;
 using static BRILAVEL.GENNECT.One.TimeSeries.Common.Constant;
 using BRILAVEL.GENNECT.One.TimeSeries.Model;
 using BRILAVEL.GENNECT.One.TimeSeries.Properties;
@@ -621,26 +622,26 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.ViewModel
                 }
                 if (axis.IsHorizontal())
                 {
-                    if (axis.ActualOldExist)
+                    if (axis.ActualOldExist())
                     {
-                        double min = axis.ActualOldMinimum;
-                        double max = axis.ActualOldMaximum;
+                        double min = axis.ActualOldMinimum();
+                        double max = axis.ActualOldMaximum();
                         // Restores the range saved before the last rectangle zoom. The flag is
                         // cleared so that a second undo does nothing until another rectangle zoom
                         // saves a range again.
                         axis.Zoom(min, max);
-                        axis.ActualOldExist = false;
+                        axis.SetActualOldExist(false);
                     }
 
                 }
                 else if (axis.IsVertical())
                 {
-                    if (axis.ActualOldExist)
+                    if (axis.ActualOldExist())
                     {
-                        double min = axis.ActualOldMinimum;
-                        double max = axis.ActualOldMaximum;
+                        double min = axis.ActualOldMinimum();
+                        double max = axis.ActualOldMaximum();
                         axis.Zoom(min, max);
-                        axis.ActualOldExist = false;
+                        axis.SetActualOldExist(false);
                     }
                 }
             }

@@ -503,8 +503,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.ViewModel
 
 			//領域を設定する
 			double loggingRectWidth = p.Width * 0.1;
-			p.Left = p.Right - loggingRectWidth;
-			p.Width = loggingRectWidth;
+			p = new OxyRect(p.Right - loggingRectWidth, p.Top, loggingRectWidth, p.Height);
 
 			//背景部分(最終追記以降のデータ未取得範囲を表わす)を描画する
 			e.Rc.DrawRectangle(p, OxyColor.FromArgb(0xB0, 255, 255, 255), OxyColors.Aqua, 1);
@@ -540,15 +539,13 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.ViewModel
 			{
 				//登録ボタン
 				double height = p.Height * 0.05;
-				p.Top = p.Bottom - height;
-				p.Height = height;
+				p = new OxyRect(p.Left, p.Bottom - height, p.Width, height);
 			}
 			else if (mouseOnEdge == MouseOnEdgeType.Left)
 			{
 				//アラーム登録ボタン
 				double width = p.Width * 0.05;
-				p.Right = width;
-				p.Width = width;
+				p = new OxyRect(p.Left, p.Top, width, p.Height);
 			}
 
 			e.Rc.DrawRectangle(p, OxyColor.FromArgb(0xB0, 255, 255, 255), OxyColors.Aqua, 1);
@@ -573,13 +570,11 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.ViewModel
 			OxyRect bottomRectValid = p;
 			// The bottom band is 5% of the plot height. A 400 px tall area gives a 20 px band.
 			double height_bottom = p.Height * 0.05;
-			bottomRectValid.Top = p.Bottom - height_bottom;
-			bottomRectValid.Height = height_bottom;
+			bottomRectValid = new OxyRect(bottomRectValid.Left, p.Bottom - height_bottom, bottomRectValid.Width, height_bottom);
 
 			OxyRect leftRectValid = p;
 			double width_left = p.Width * 0.05;
-			leftRectValid.Right = width_left;
-			leftRectValid.Width = width_left;
+			leftRectValid = new OxyRect(leftRectValid.Left, leftRectValid.Top, width_left, leftRectValid.Height);
 
 			// 任意イベント追加ボタンの判定
 			if (bottomRectValid.Contains(e.Position))

@@ -8,7 +8,6 @@ using BRILAVEL.GENNECT.One.TimeSeries.Common;
 using OxyPlot.Axes;
 using static BRILAVEL.GENNECT.One.TimeSeries.Common.Constant;
 using OxyPlot.Annotations;
-using BRILAVEL.GENNECT.One.Common.Logging;
 using BRILAVEL.GENNECT.One.Common.Utilities;
 
 namespace BRILAVEL.GENNECT.One.TimeSeries.ViewModel

@@ -225,11 +225,11 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.ViewModel
             // Drop every existing horizontal axis before building the new one, so that repeated
             // calls leave exactly one X axis; the array copy lets the collection be modified while
             // iterating it.
-            foreach (OxyPlot.Axes.Axis axis in this.PlotModel.Axes.ToArray())
+            foreach (OxyPlot.Axes.Axis oldAxis in this.PlotModel.Axes.ToArray())
             {
-                if (axis.IsHorizontal())
+                if (oldAxis.IsHorizontal())
                 {
-                    this.PlotModel.Axes.Remove(axis);
+                    this.PlotModel.Axes.Remove(oldAxis);
                 }
             }
 
@@ -384,7 +384,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.ViewModel
             {
                 // Relative mode takes its range in seconds, measured from the start or another
                 // zero point according to isStartPos.
-                model.ChannelRepositorys.GetMinMaxTimeSec(ref minXAxis, ref maxXAxis, isStartPos);
+                model.ChannelRepositorys.GetMinMaxTimeSec(out minXAxis, out maxXAxis, isStartPos);
                 Func<double, string> func = this.LinearAxisTimeSecond;
                 // RelativeTimeDisplayFormat 0 selects automatic units, 2 selects point-based
                 // labels, and any other value selects seconds; ResetXAxis repeats this same

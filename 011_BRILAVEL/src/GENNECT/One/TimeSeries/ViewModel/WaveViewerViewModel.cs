@@ -7,7 +7,6 @@ using static BRILAVEL.GENNECT.One.TimeSeries.Common.Constant;
 using BRILAVEL.GENNECT.One.Common;
 using OxyPlot.Series;
 using OxyPlot.Annotations;
-using BRILAVEL.GENNECT.One.Common.Logging;
 
 namespace BRILAVEL.GENNECT.One.TimeSeries.ViewModel
 {
