@@ -31,8 +31,8 @@ namespace CSharpTests.P016
             {
                 try
                 {
-                    string ready = peer.StandardOutput.ReadLine();
-                    Assert.StartsWith("READY pid=", ready);
+                    string ready = PeerProcess.ReadLineStartingWith(peer, "READY pid=");
+                    Assert.NotNull(ready);
                     int pid = int.Parse(ready.Substring("READY pid=".Length).Split(' ')[0]);
 
                     // As 011 CommonHeaderUpdate.InitializeIpcService / SendCommonHeader do it.
@@ -42,9 +42,9 @@ namespace CSharpTests.P016
                     var headers = new List<CommonHeader> { Header("f1"), Header("f2") };
                     dispatcher.SendMessage(new IpcCommonHeaderMessage(dispatcherId, headers));
 
-                    string line = peer.StandardOutput.ReadLine();
                     string prefix = "COMMONHEADER " + dispatcherId.Value + " ";
-                    Assert.StartsWith(prefix, line);
+                    string line = PeerProcess.ReadLineStartingWith(peer, prefix);
+                    Assert.NotNull(line);
                     var received = JsonSerializer.Deserialize<List<CommonHeader>>(line.Substring(prefix.Length), Encoding.UTF8);
                     Assert.Equal(headers, received);
                     dispatcher.Stop();

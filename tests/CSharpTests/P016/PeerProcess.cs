@@ -40,6 +40,22 @@ namespace CSharpTests.P016
         }
 
         /// <summary>
+        /// Reads the peer's output up to the first line that starts with prefix (null if it does not come in time).
+        /// </summary>
+        public static string ReadLineStartingWith(Process p, string prefix, int timeoutMs = 20000)
+        {
+            var task = System.Threading.Tasks.Task.Run(() =>
+            {
+                string line;
+                while ((line = p.StandardOutput.ReadLine()) != null && !line.StartsWith(prefix))
+                {
+                }
+                return line;
+            });
+            return task.Wait(timeoutMs) ? task.Result : null;
+        }
+
+        /// <summary>
         /// Runs the peer to the end and returns its exit code.
         /// </summary>
         public static int Run(string arguments, int timeoutMs = 30000)

@@ -5,6 +5,16 @@ using Xunit;
 
 namespace CSharpTests.P016
 {
+    /// <summary>
+    /// The settings test points the application-data folder at a temp folder for the whole
+    /// process, so it runs alone.
+    /// </summary>
+    [CollectionDefinition("P016 settings", DisableParallelization = true)]
+    public class P016SettingsCollection
+    {
+    }
+
+    [Collection("P016 settings")]
     public class SettingTests
     {
         [Fact]
