@@ -32,7 +32,11 @@ namespace CSharpTests.P015
             };
             mProcess = Process.Start(info);
             string first = mProcess.StandardOutput.ReadLine();
-            Assert.StartsWith("LISTENING ", first);
+            if (first == null || !first.StartsWith("LISTENING "))
+            {
+                Dispose();
+                Assert.StartsWith("LISTENING ", first ?? string.Empty);
+            }
             Port = int.Parse(first.Substring("LISTENING ".Length));
             var reader = new System.Threading.Thread(() =>
             {
