@@ -24,6 +24,10 @@ namespace BRILAVEL.GENNECT.One.TimeSeries
             /// Exec means StartTime and EndTime hold the range the calculation should use.
             /// </summary>
             Exec = 1,
+            /// <summary>
+            /// The previous result is used again (another spelling of Prev).
+            /// </summary>
+            CalcOnly = Prev,
         }
 
         /// <summary>

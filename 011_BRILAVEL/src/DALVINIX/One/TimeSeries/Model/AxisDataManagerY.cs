@@ -868,11 +868,11 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
         {
             switch (mode)
             {
-                case LayoutMeta.WaveObject.DisplaySetObject.AxisBase.ScaleLineObject.TargetScaleLine.POSITION_OUTSIDE:
+                case LayoutMeta.WaveObject.DisplaySetObject.ScaleLineObject.TargetScaleLine.POSITION_OUTSIDE:
                     return TickStyle.Outside;
-                case LayoutMeta.WaveObject.DisplaySetObject.AxisBase.ScaleLineObject.TargetScaleLine.POSITION_INSIDE:
+                case LayoutMeta.WaveObject.DisplaySetObject.ScaleLineObject.TargetScaleLine.POSITION_INSIDE:
                     return TickStyle.Inside;
-                case LayoutMeta.WaveObject.DisplaySetObject.AxisBase.ScaleLineObject.TargetScaleLine.POSITION_BOTH:
+                case LayoutMeta.WaveObject.DisplaySetObject.ScaleLineObject.TargetScaleLine.POSITION_BOTH:
                     return TickStyle.Crossing;
                 // Unknown position values draw ticks outside.
                 default:

@@ -1708,6 +1708,17 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
                 /// </summary>
                 public class ScaleLineObject
                 {
+                    /// <summary>
+                    /// Values of Position: where the scale lines are drawn (the order of the
+                    /// display settings' position lists).
+                    /// </summary>
+                    public static class TargetScaleLine
+                    {
+                        public const int POSITION_OUTSIDE = 0;
+                        public const int POSITION_INSIDE = 1;
+                        public const int POSITION_BOTH = 2;
+                    }
+
                     [DataMember(Order = 0, Name = "display")]
                     public bool Display { get; set; } = true;
 

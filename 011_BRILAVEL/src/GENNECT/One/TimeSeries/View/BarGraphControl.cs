@@ -30,6 +30,13 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.View
 
         #endregion
 
+        /// <summary>Y axis scale of the bar graph, in the order of the scale lists.</summary>
+        public enum BarGraphControlType
+        {
+            Linear = 0,
+            Logarithm = 1,
+        };
+
         public enum ZoomControlType
         {
             ZOOM_PLUS,

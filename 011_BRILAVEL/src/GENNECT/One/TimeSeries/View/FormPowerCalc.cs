@@ -67,12 +67,12 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.View
             // index conversion and the cursor range all use it. An empty channel list fails here
             // with an index exception.
             var meta1 = mController.Model.ChannelMetaDataDirectAllCh[(int)ch1];
-            if (meta1.Data.Direct.DataChannelType == ChannelTypeSameFile)
+            if (meta1._Data._Direct._DataChannelType == ChannelTypeSameFile)
             {
                 // For a same-file channel, the data file path is RootDir, a backslash, then the
                 // stored file name. It must be set before PowerCalcOpen, which receives this
                 // metadata.
-                meta1.ChannelDataFile = mController.Model.ChannelStructure.RootDir + @"\" + meta1.Data.Direct.DataFileName;
+                meta1.ChannelDataFile = mController.Model.ChannelStructure.RootDir + @"\" + meta1._Data._Direct._DataFileName;
                 ChannelSameIO.PowerCalcOpen(meta1);
             }
 
@@ -89,10 +89,10 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.View
             string wire_info = string.Empty;
             // Primary wiring comes from the first channel whose name does not end in "SC". If
             // there is none, an empty string is passed to UpdateWire.
-            ChannelMetaData meta = mController.Model.ChannelMetaDataDirectAllCh.Find(x => { return x.Name.EndsWith("SC") == false; });
+            ChannelMetaData meta = mController.Model.ChannelMetaDataDirectAllCh.Find(x => { return x._Name.EndsWith("SC") == false; });
             if(meta != null)
             {
-                wire_info = meta.Data.Direct.WireInfo;
+                wire_info = meta._Data._Direct._WireInfo;
             }
             wireDataSetting.UpdateWire(PowerDegreeManager.InstrumentPrimary, wire_info);
 
@@ -105,10 +105,10 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.View
                 // Secondary wiring is read only when the manager reports a secondary instrument.
                 // It comes from the first channel whose name ends in "SC", or an empty string if
                 // none matches.
-                meta = mController.Model.ChannelMetaDataDirectAllCh.Find(x => { return x.Name.EndsWith("SC") == true; });
+                meta = mController.Model.ChannelMetaDataDirectAllCh.Find(x => { return x._Name.EndsWith("SC") == true; });
                 if (meta != null)
                 {
-                    wire_info = meta.Data.Direct.WireInfo;
+                    wire_info = meta._Data._Direct._WireInfo;
                 }
                 wireDataSetting.UpdateWire(PowerDegreeManager.InstrumentSecondary, wire_info);
             }
@@ -129,7 +129,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.View
         {
             long ch1 = 0;
             var meta1 = mController.Model.ChannelMetaDataDirectAllCh[(int)ch1];
-            if (meta1.Data.Direct.DataChannelType == ChannelTypeSameFile)
+            if (meta1._Data._Direct._DataChannelType == ChannelTypeSameFile)
             {
                 ChannelSameIO.PowerCalcClose();
             }
@@ -530,7 +530,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.View
                 // The valid range is 0 to Count-1 of channel 0. A step that leaves the range is
                 // ignored. For example, with Count 1000 and point 999, +1 gives 1000 and nothing
                 // moves.
-                long max = mController.Model.ChannelMetaDataDirectAllCh[ch1].Data.Count - 1;
+                long max = mController.Model.ChannelMetaDataDirectAllCh[ch1]._Data._Count - 1;
                 long newPoint = mController.Model.CursorPoint + cursorLeftRight;
                 if (min <= newPoint && newPoint <= max)
                 {
@@ -556,7 +556,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.View
             {
                 return null;
             }
-            var id = meta.Id;
+            var id = meta._Id;
             return WaveViewerModel.GetInstance().GetChannelObject(mController.Model.WaveNo, id, true);
         }
 
@@ -604,7 +604,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.View
             double value_abs = Math.Abs(value);
             // The switch to exponent form happens only when there is no unit prefix and |value| is
             // 1E10 or more. A prefixed value never switches here.
-            if (metaData.Value.UnitPrefix == string.Empty)
+            if (metaData._Value._UnitPrefix == string.Empty)
             {
                 if (value_abs >= 1E10)
                 {
@@ -615,15 +615,15 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.View
             // DisplayType 0 uses general format with Resolution significant digits. All other
             // display types, and the large-value case, use E format with DecimalPlaceNumber
             // digits.
-            if (metaData.Value.DisplayType == 0 && !isEncodeExponentChange)
+            if (metaData._Value._DisplayType == 0 && !isEncodeExponentChange)
             {
-                var formatString = "{0:" + $"G{metaData.Value.Resolution}{metaData.Value.UnitPrefix}" + "}";
+                var formatString = "{0:" + $"G{metaData._Value._Resolution}{metaData._Value._UnitPrefix}" + "}";
                 strValue = string.Format(TimeSeriesFormatter.Default, formatString, value);
             }
 
             else
             {
-                var formatString = "{0:" + $"E{metaData.Value.DecimalPlaceNumber}{metaData.Value.UnitPrefix}" + "}";
+                var formatString = "{0:" + $"E{metaData._Value._DecimalPlaceNumber}{metaData._Value._UnitPrefix}" + "}";
                 strValue = string.Format(TimeSeriesFormatter.Default, formatString, value);
             }
 

@@ -35,6 +35,16 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.View
             /// EMF画像クリップボードコピー
             /// </summary>
             EMF_COPY = 3,
+
+            // Other spellings of the same four modes in the views that save screenshots.
+            IMAGE_FILE = PNG_FILE,
+            PNG_CLIPBOARD = PNG_COPY,
+            IMAGE_CLIPBOARD = PNG_COPY,
+            CLIPBOARD = PNG_COPY,
+            CLIPBOARD_BMP_FILE = PNG_COPY,
+            CLIPBOARD_EMF_FILE = EMF_FILE,
+            EMF_CLIPBOARD = EMF_COPY,
+            CLIPBOARD_WMF_FILE = EMF_COPY,
         }
 
         /// <summary>

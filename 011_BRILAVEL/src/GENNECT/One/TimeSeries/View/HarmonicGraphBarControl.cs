@@ -8,6 +8,7 @@ using System.Collections.Generic;
 using System.Drawing;
 using System.Linq;
 using System.Windows.Forms;
+using TickStyle = OxyPlot.Axes.TickStyle;
 
 namespace BRILAVEL.GENNECT.One.TimeSeries.View
 {
@@ -282,11 +283,11 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.View
                     // The dragged line is kept within the axis limits, not just the visible range.
                     if (point.X < AxisX.Minimum)
                     {
-                        point.X = AxisX.Minimum;
+                        point = new DataPoint(AxisX.Minimum, point.Y);
                     }
                     else if (point.X > AxisX.Maximum)
                     {
-                        point.X = AxisX.Maximum;
+                        point = new DataPoint(AxisX.Maximum, point.Y);
                     }
                     traceCursor.X = point.X;
                     traceCursor.Y = point.Y;

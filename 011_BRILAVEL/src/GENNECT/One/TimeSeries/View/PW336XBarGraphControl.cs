@@ -381,7 +381,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.View
                 }
                 else
                 {
-                    var type = AutoScaleRange.AutoScaleType.AUTOSCALE_MINMAX;
+                    var type = AutoScaleRange.AutoScaleType.SmallMargin;
                     // With manual scaling the user's high value replaces the data extreme on the
                     // dominant side; a high value of 0 gives a tiny ±0.001 span instead of an
                     // empty one.
