@@ -9,10 +9,20 @@ using BRILAVEL.GENNECT.One.Common.IpcCommunication.Messages;
 using BRILAVEL.GENNECT.One.Common.IpcCommunication.Receivers;
 using BRILAVEL.GENNECT.One.Common.Model;
 using BRILAVEL.GENNECT.One.Common.Utilities.Serializer;
+using BRILAVEL.GENNECT.One.TimeSeries.Model;
 using Xunit;
 
 namespace CSharpTests.P016
 {
+    /// <summary>
+    /// The viewer's CommonHeaderUpdate is one instance per process: the tests that use it run one after another.
+    /// </summary>
+    [CollectionDefinition("P016 viewer headers", DisableParallelization = true)]
+    public class P016ViewerHeadersCollection
+    {
+    }
+
+    [Collection("P016 viewer headers")]
     public class IpcTests
     {
         private static CommonHeader Header(string folder)
@@ -35,19 +45,18 @@ namespace CSharpTests.P016
                     Assert.NotNull(ready);
                     int pid = int.Parse(ready.Substring("READY pid=".Length).Split(' ')[0]);
 
-                    // As 011 CommonHeaderUpdate.InitializeIpcService / SendCommonHeader do it.
-                    var dispatcherId = new IpcGuidDispatcher("TimeSeriesViewer");
-                    var dispatcher = new Dispatcher("TimeSeriesViewer", new IpcGuidReceiver(pid, "GennectOne"));
-                    dispatcher.Start();
+                    // The viewer's own path: Import mode always reports its headers to the parent.
                     var headers = new List<CommonHeader> { Header("f1"), Header("f2") };
-                    dispatcher.SendMessage(new IpcCommonHeaderMessage(dispatcherId, headers));
+                    var update = CommonHeaderUpdate.GetInstance();
+                    update.InitializeIpcService(pid);
+                    update.SetCommonHeaderForImport(headers);
+                    Assert.True(update.SendCommonHeader(CommandMode.Import));
 
-                    string prefix = "COMMONHEADER " + dispatcherId.Value + " ";
+                    string prefix = "COMMONHEADER " + new IpcGuidDispatcher("TimeSeriesViewer").Value + " ";
                     string line = PeerProcess.ReadLineStartingWith(peer, prefix);
                     Assert.NotNull(line);
                     var received = JsonSerializer.Deserialize<List<CommonHeader>>(line.Substring(prefix.Length), Encoding.UTF8);
                     Assert.Equal(headers, received);
-                    dispatcher.Stop();
                 }
                 finally
                 {
@@ -80,13 +89,13 @@ namespace CSharpTests.P016
         }
 
         [Fact]
-        public void Sending_to_a_receiver_that_is_not_running_fails_without_hanging()
+        public void Sending_to_a_parent_that_is_not_running_fails_without_hanging()
         {
-            var dispatcher = new Dispatcher("TimeSeriesViewer", new IpcGuidReceiver(int.MaxValue - 7, "GennectOne"));
-            dispatcher.Start();
+            var update = CommonHeaderUpdate.GetInstance();
+            update.InitializeIpcService(int.MaxValue - 7);
+            update.SetCommonHeaderForImport(new List<CommonHeader> { Header("f3") });
             var watch = Stopwatch.StartNew();
-            Assert.ThrowsAny<Exception>(() =>
-                dispatcher.SendMessage(new IpcCommandMessage(new IpcGuidDispatcher("TimeSeriesViewer"), "TERMINATION")));
+            Assert.False(update.SendCommonHeader(CommandMode.Import));
             Assert.True(watch.ElapsedMilliseconds < 10000);
         }
     }

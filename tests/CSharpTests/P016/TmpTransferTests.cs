@@ -5,10 +5,12 @@ using System.Text;
 using BRILAVEL.GENNECT.One.Common.Model;
 using BRILAVEL.GENNECT.One.Common.Utilities;
 using BRILAVEL.GENNECT.One.Common.Utilities.Serializer;
+using BRILAVEL.GENNECT.One.TimeSeries.Model;
 using Xunit;
 
 namespace CSharpTests.P016
 {
+    [Collection("P016 viewer headers")]
     public class TmpTransferTests
     {
         [Fact]
@@ -34,8 +36,12 @@ namespace CSharpTests.P016
                 // The stand-in parent hands the list over under a key, as GennectOne does before it starts the viewer.
                 Assert.Equal(0, PeerProcess.Run("--save-tmp " + key + " \"" + file + "\""));
 
-                var loaded = CommonUtility.LoadFromTmp<List<CommonHeader>>(key);
-                Assert.Equal(headers, loaded);
+                // The viewer reads them back under the key it is given (GennectHeaderMmf::key); it sets Uuid from Folder.
+                var update = CommonHeaderUpdate.GetInstance();
+                Assert.True(update.SetCommonHeader(key));
+                headers.ForEach(h => h.Uuid = h.Folder);
+                Assert.Equal(headers, update.CommonHeaders);
+                Assert.Equal(headers, update.SendCommonHeaders);
                 Assert.Null(CommonUtility.LoadFromTmp<List<CommonHeader>>(key + "-missing"));
             }
             finally
