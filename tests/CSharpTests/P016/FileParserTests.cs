@@ -57,6 +57,22 @@ namespace CSharpTests.P016
             return bytes;
         }
 
+        /// <summary>LR84xx .mem: 512-byte blocks of 12-character fields (header with the trigger date and time, then a HW-001 record).</summary>
+        private static byte[] Lr84Mem()
+        {
+            var bytes = new byte[1024];
+            Action<int, int, string> put = (block, field, text) => Encoding.ASCII.GetBytes(text).CopyTo(bytes, block * 512 + field * 12);
+            put(0, 0, "LR8450");
+            put(0, 1, "2");
+            put(0, 7, "24-05-17");
+            put(0, 8, "10:20:30");
+            put(1, 0, "HW-001");
+            put(1, 2, "1s");
+            put(1, 3, "600");
+            put(1, 6, "0");
+            return bytes;
+        }
+
         private const string DateTimeStatusCsv =
             "Date,Time,Status,U1,I1\r\n" +
             "2024/05/17,10:20:30,0,100.1,1.1\r\n" +
@@ -83,6 +99,15 @@ namespace CSharpTests.P016
             Assert.Equal(new[] { "LR5041", "LR5042" }, hrp2.Model.OrderBy(m => m));
             Assert.Equal(new[] { "000123456789", "000987654321" }, hrp2.Serial.OrderBy(m => m));
             Assert.Equal("2024-05-16 07:00:00", hrp2.Datetime);
+
+            // LR8450 .mem (start from the trigger time, end after 600 samples of 1 s) and .csv
+            var mem = Factory.createParser(Write("DATA0001.mem", Lr84Mem()), "555555555", "LR8450").Parse();
+            Assert.Equal("Logger", mem.Type);
+            Assert.Equal(new[] { "LR8450#555555555" }, mem.Instrument);
+            Assert.Equal("2024/05/17 10:20:30", mem.Datetime);
+            Assert.Equal("2024/05/17 10:20:30～2024/05/17 10:30:29", mem.Comment);
+            var lrCsv = Factory.createParser(Write("DATA0001.csv", "\"LR8450\"\r\n"), "555555555", "LR8450").Parse();
+            Assert.Equal("Logger text data", lrCsv.Title);
 
             // PW3360 measurement .csv (START ... STOP)
             var pw336x = Factory.createParser(Write("PW3360.csv",
