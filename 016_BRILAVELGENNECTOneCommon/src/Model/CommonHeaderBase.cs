@@ -78,5 +78,22 @@ namespace BRILAVEL.GENNECT.One.Common.Model
         /// <summary> グループパス </summary>
         [DataMember(Name = "group_path", Order = 16)]
         public string GroupPath { get; set; } = string.Empty;
+
+        /// <summary>
+        /// JSON に無い項目が null にならないよう、読み込みの前に既定値を入れます。
+        /// </summary>
+        [OnDeserializing]
+        private void OnDeserializing(StreamingContext context)
+        {
+            this.Uuid = this.Folder = this.Type = this.Title = this.Comment = string.Empty;
+            this.Datetime = this.Date = this.Time = this.GroupPath = string.Empty;
+            this.Model = new List<string>();
+            this.Serial = new List<string>();
+            this.Instrument = new List<string>();
+            this.Tag = new List<string>();
+            this.Additional = new List<string>();
+            this.CoFolders = new List<string>();
+            this.Gps = new List<string>();
+        }
     }
 }
