@@ -30,7 +30,8 @@ namespace BRILAVEL.GENNECT.One.Common.Utilities.Serializer
 
         public override bool CanConvert(Type objectType)
         {
-            return objectType == typeof(T);
+            // 既定の値が入った派生型のメンバーも、この変換で型を選び直します。
+            return typeof(T).IsAssignableFrom(objectType);
         }
 
         public override object ReadJson(JsonReader reader, Type objectType, object existingValue, Newtonsoft.Json.JsonSerializer serializer)
