@@ -147,7 +147,7 @@ Public Class DialogSettingElapsedTime
         ' this path, and DisplayMode keeps its previous values.
         If Not chkMode1.Checked And Not chkMode2.Checked And
            Not chkMode3.Checked And Not chkMode4.Checked Then
-            ModuleSystem.AppMsgBox(My.Resources.DialogSettingElapsedTime_Res.Res_DisplaySettingWarn,
+            ModuleSystem.AppMsgBox(Global.My.Resources.DialogSettingElapsedTime_Res.Res_DisplaySettingWarn,
                                    MsgBoxStyle.OkCancel Or MsgBoxStyle.Question)
             Return
         End If
@@ -204,43 +204,43 @@ Public Class DialogSettingElapsedTime
         My.Resources.FormMDI_Res.Culture = New CultureInfo(Settings.Default.Language)
 
         ' タイトル
-        Me.Text = My.Resources.DialogSettingElapsedTime_Res.Res_TitleName
+        Me.Text = Global.My.Resources.DialogSettingElapsedTime_Res.Res_TitleName
 
         ' 表示モード
-        GroupBox4.Text = My.Resources.DialogSettingElapsedTime_Res.Res_Groupbox_DispMode
-        chkMode1.Text = My.Resources.DialogSettingElapsedTime_Res.Res_Checkbox_Starttime
-        chkMode2.Text = My.Resources.DialogSettingElapsedTime_Res.Res_Checkbox_Stoptime
-        chkMode3.Text = My.Resources.DialogSettingElapsedTime_Res.Res_Checkbox_Elapsedtime
-        chkMode4.Text = My.Resources.DialogSettingElapsedTime_Res.Res_Checkbox_Layout
+        GroupBox4.Text = Global.My.Resources.DialogSettingElapsedTime_Res.Res_Groupbox_DispMode
+        chkMode1.Text = Global.My.Resources.DialogSettingElapsedTime_Res.Res_Checkbox_Starttime
+        chkMode2.Text = Global.My.Resources.DialogSettingElapsedTime_Res.Res_Checkbox_Stoptime
+        chkMode3.Text = Global.My.Resources.DialogSettingElapsedTime_Res.Res_Checkbox_Elapsedtime
+        chkMode4.Text = Global.My.Resources.DialogSettingElapsedTime_Res.Res_Checkbox_Layout
 
         '色
-        grpColor.Text = My.Resources.DialogSettingElapsedTime_Res.Res_Groupbox_Color
-        btnBackColor.Text = My.Resources.DialogSettingElapsedTime_Res.Res_Button_ColorBack
-        btnTextColor.Text = My.Resources.DialogSettingElapsedTime_Res.Res_Button_ColorText
+        grpColor.Text = Global.My.Resources.DialogSettingElapsedTime_Res.Res_Groupbox_Color
+        btnBackColor.Text = Global.My.Resources.DialogSettingElapsedTime_Res.Res_Button_ColorBack
+        btnTextColor.Text = Global.My.Resources.DialogSettingElapsedTime_Res.Res_Button_ColorText
 
         '文字の大きさ
-        GroupBox1.Text = My.Resources.DialogSettingElapsedTime_Res.Res_Groupbox_Charsize
-        radText0.Text = My.Resources.DialogSettingElapsedTime_Res.Res_Radio_Small
-        radText1.Text = My.Resources.DialogSettingElapsedTime_Res.Res_Radio_Medium
-        radText2.Text = My.Resources.DialogSettingElapsedTime_Res.Res_Radio_Large
+        GroupBox1.Text = Global.My.Resources.DialogSettingElapsedTime_Res.Res_Groupbox_Charsize
+        radText0.Text = Global.My.Resources.DialogSettingElapsedTime_Res.Res_Radio_Small
+        radText1.Text = Global.My.Resources.DialogSettingElapsedTime_Res.Res_Radio_Medium
+        radText2.Text = Global.My.Resources.DialogSettingElapsedTime_Res.Res_Radio_Large
 
         '経過時間表示方法
-        GroupBox2.Text = My.Resources.DialogSettingElapsedTime_Res.Res_Groupbox_FormatElapsedtime
-        radElapsedTime0.Text = My.Resources.DialogSettingElapsedTime_Res.Res_Radio_FormatElapsed_Days
-        radElapsedTime1.Text = My.Resources.DialogSettingElapsedTime_Res.Res_Radio_FormatElapsed_hours
+        GroupBox2.Text = Global.My.Resources.DialogSettingElapsedTime_Res.Res_Groupbox_FormatElapsedtime
+        radElapsedTime0.Text = Global.My.Resources.DialogSettingElapsedTime_Res.Res_Radio_FormatElapsed_Days
+        radElapsedTime1.Text = Global.My.Resources.DialogSettingElapsedTime_Res.Res_Radio_FormatElapsed_hours
 
         'その他時刻表示
-        GroupBox3.Text = My.Resources.DialogSettingElapsedTime_Res.Res_Groupbox_FormatTimedisplay
+        GroupBox3.Text = Global.My.Resources.DialogSettingElapsedTime_Res.Res_Groupbox_FormatTimedisplay
         ' radOtherTime1 gets its text in Load from the current culture instead.
-        radOtherTime0.Text = My.Resources.DialogSettingElapsedTime_Res.Res_Radio_FormatTime_Default
+        radOtherTime0.Text = Global.My.Resources.DialogSettingElapsedTime_Res.Res_Radio_FormatTime_Default
 
         '初期化
-        btnReset.Text = My.Resources.DialogSettingElapsedTime_Res.Res_Button_Reset
+        btnReset.Text = Global.My.Resources.DialogSettingElapsedTime_Res.Res_Button_Reset
 
         ' ボタン
-        btnOK.Text = My.Resources.DialogSettingElapsedTime_Res.Res_Button_OK
-        btnCancel.Text = My.Resources.DialogSettingElapsedTime_Res.Res_Button_Cancel
-        btnReset.Text = My.Resources.DialogSettingElapsedTime_Res.Res_Button_Reset
+        btnOK.Text = Global.My.Resources.DialogSettingElapsedTime_Res.Res_Button_OK
+        btnCancel.Text = Global.My.Resources.DialogSettingElapsedTime_Res.Res_Button_Cancel
+        btnReset.Text = Global.My.Resources.DialogSettingElapsedTime_Res.Res_Button_Reset
 
     End Sub
 
