@@ -251,6 +251,13 @@ namespace BRILAVEL.GENNECT.One.Gui.Winforms.Panel_Cloud
 			userId.HeaderText = "UserId";
 
 			DataGridViewLinkColumn linkSelect = new DataGridViewLinkColumn();
+			// The columns go into the grid before the link settings: Mono's link column sets them
+			// through its grid.
+			dgv.Columns.Add(userIcon);
+			dgv.Columns.Add(userName);
+			dgv.Columns.Add(accountId);
+			dgv.Columns.Add(userId);
+			dgv.Columns.Add(linkSelect);
 			linkSelect.Name = "LinkSelect";
 			// The link text comes from the column's Text, not from the bound data.
 			linkSelect.UseColumnTextForLinkValue = true;
@@ -262,6 +269,7 @@ namespace BRILAVEL.GENNECT.One.Gui.Winforms.Panel_Cloud
 			linkSelect.TrackVisitedState = false;
 
 			DataGridViewLinkColumn linkDelete = new DataGridViewLinkColumn();
+			dgv.Columns.Add(linkDelete);
 			linkDelete.Name = "LinkDelete";
 			linkDelete.UseColumnTextForLinkValue = true;
 			linkDelete.LinkColor = Color.Black;
@@ -273,12 +281,6 @@ namespace BRILAVEL.GENNECT.One.Gui.Winforms.Panel_Cloud
 			linkDelete.Width = 40;
 			linkDelete.MinimumWidth = 20;
 
-			dgv.Columns.Add(userIcon);
-			dgv.Columns.Add(userName);
-			dgv.Columns.Add(accountId);
-			dgv.Columns.Add(userId);
-			dgv.Columns.Add(linkSelect);
-			dgv.Columns.Add(linkDelete);
 			dgv.Columns["LinkSelect"].DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter;
 			dgv.Columns["LinkDelete"].DefaultCellStyle.Alignment = DataGridViewContentAlignment.TopCenter;
 		}

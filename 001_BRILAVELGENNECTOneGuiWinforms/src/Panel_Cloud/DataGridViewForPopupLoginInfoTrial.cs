@@ -210,6 +210,12 @@ namespace BRILAVEL.GENNECT.One.Gui.Winforms.Panel_Cloud
 			email.HeaderText = "Email";
 
 			DataGridViewLinkColumn linkSelect = new DataGridViewLinkColumn();
+			// The columns go into the grid before the link settings: Mono's link column sets them
+			// through its grid.
+			dgv.Columns.Add(userIcon);
+			dgv.Columns.Add(userName);
+			dgv.Columns.Add(email);
+			dgv.Columns.Add(linkSelect);
 			linkSelect.Name = "LinkSelect";
 			linkSelect.UseColumnTextForLinkValue = true;
 			linkSelect.LinkColor = Color.DodgerBlue;
@@ -220,6 +226,7 @@ namespace BRILAVEL.GENNECT.One.Gui.Winforms.Panel_Cloud
 			linkSelect.TrackVisitedState = false;
 
 			DataGridViewLinkColumn linkDelete = new DataGridViewLinkColumn();
+			dgv.Columns.Add(linkDelete);
 			linkDelete.Name = "LinkDelete";
 			linkDelete.UseColumnTextForLinkValue = true;
 			linkDelete.LinkColor = Color.Black;
@@ -231,11 +238,6 @@ namespace BRILAVEL.GENNECT.One.Gui.Winforms.Panel_Cloud
 			linkDelete.Width = 40;
 			linkDelete.MinimumWidth = 20;
 
-			dgv.Columns.Add(userIcon);
-			dgv.Columns.Add(userName);
-			dgv.Columns.Add(email);
-			dgv.Columns.Add(linkSelect);
-			dgv.Columns.Add(linkDelete);
 
 			// Long addresses wrap, but rows keep their template height because AutoSizeRowsMode is
 			// None.
