@@ -6,13 +6,13 @@ namespace MonitoringLibrary
     using System.Linq;
     using System.Text;
     using BRILAVEL.GENNECT.Communication;
-    using BRILAVEL.GENNECT.Communication.AutoGenerateReport;
+    using static BRILAVEL.GENNECT.Communication.AutoGenerateReport;
     using BRILAVEL.GENNECT.Communication.XLogging;
     using BRILAVEL.GENNECT.One.Common.Model;
     using BRILAVEL.GENNECT.One.Common.Utilities;
     using BRILAVEL.GENNECT.One.Common.Utilities.Serializer;
     using BRILAVEL.GENNECT.One.TimeSeries.Import;
-    using BRILAVEL.GENNECT.One.TimeSeries.Import.ImportConstant;
+    using static BRILAVEL.GENNECT.One.TimeSeries.Import.ImportConstant;
     using BRILAVEL.GENNECT.One.TimeSeries.Model;
     using Brilavel.SmartSite.MainObject;
     using MonitoringLibrary.XAccess;

@@ -4,7 +4,6 @@ using System.IO;
 using System.Linq;
 using System.Text;
 using BRILAVEL.GENNECT.Communication;
-using BRILAVEL.GENNECT.One.Common.Const;
 using BRILAVEL.GENNECT.One.Common.Model;
 using BRILAVEL.GENNECT.One.Common.Utilities;
 using BRILAVEL.GENNECT.One.Common.Utilities.Serializer;

@@ -1,6 +1,5 @@
 using System;
 using System.Collections.Generic;
-using BRILAVEL.GENNECT.One.Common.Const;
 using BRILAVEL.GENNECT.One.Common.Model;
 using BRILAVEL.GENNECT.One.Common.Utilities;
 using BRILAVEL.GENNECT.One.TimeSeries.Import;

@@ -6,7 +6,6 @@ using BRILAVEL.GENNECT.One.Common.Utilities;
 using Brilavel.SmartSite.MainObject;
 using MonitoringLibrary.Properties;
 using MonitoringLibrary.XAccess;
-using MonitoringLibrary.XGlobals;
 using MonitoringLibrary.XSetting;
 using MonitoringLibrary.XViews;
 using PluginContract.Helper;

@@ -6,7 +6,6 @@ using MonitoringLibrary.XView.Helpers;
 using System;
 using System.Collections.Generic;
 using System.Linq;
-using BRILAVEL.GENNECT.One.Common.Tools;
 using System.Windows.Forms;
 
 namespace MonitoringLibrary

@@ -1,6 +1,5 @@
 using System;
 using System.Collections.Generic;
-using MonitoringLibrary.XMemory;
 using PluginContract;
 using System.Drawing;
 using MonitoringLibrary.Properties;

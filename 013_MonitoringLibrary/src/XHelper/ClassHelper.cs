@@ -12,6 +12,15 @@ namespace MonitoringLibrary.XHelper
     public static class ClassHelper
     {
         /// <summary>
+        /// The module's record, low-power and member settings, as 002's ModuleHelper.GetSetting
+        /// reads them.
+        /// </summary>
+        public static void GetSetting(Brilavel.SmartSite.MainObject.ClassMeasModule mm, ref Brilavel.SmartSite.MainObject.H2300.ClassRecord r, ref Brilavel.SmartSite.MainObject.Module230x.ClassLowPower l, ref Brilavel.SmartSite.MainObject.ModuleMeasMember.ClassMeasMemberSetting[] m)
+        {
+            Brilavel.SmartSite.MainObject.ModuleHelper.GetSetting(mm, ref r, ref l, ref m);
+        }
+
+        /// <summary>
         /// Find the channels that contain input model serial number, then get it out
         /// </summary>
         /// <param name="myDic"></param>

@@ -1,4 +1,3 @@
-using Guifreaks.NavigationBar;
 using BRILAVEL.GENNECT.One.Common.Model;
 using BRILAVEL.GENNECT.One.Gui.Winforms;
 using System.Collections.Generic;

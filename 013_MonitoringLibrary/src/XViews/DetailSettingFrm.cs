@@ -4,7 +4,7 @@ using System.Linq;
 using System.ComponentModel;
 using System.Windows.Forms;
 using Brilavel.SmartSite.Lib;
-using Brilavel.SmartSite.MainObject.ModuleMeasMember;
+using static Brilavel.SmartSite.MainObject.ModuleMeasMember;
 using BRILAVEL.GENNECT.One.Common;
 using BRILAVEL.GENNECT.One.Common.Model;
 using MonitoringLibrary.XHelper;

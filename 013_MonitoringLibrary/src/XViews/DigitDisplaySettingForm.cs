@@ -1,5 +1,5 @@
 using Brilavel.SmartSite.MainObject;
-using Brilavel.SmartSite.MainObject.ModuleMeasMember;
+using static Brilavel.SmartSite.MainObject.ModuleMeasMember;
 using System;
 using System.Collections.Generic;
 using System.ComponentModel;

@@ -8,7 +8,7 @@ using MonitoringLibrary.XAccess;
 using MonitoringLibrary.XController;
 using MonitoringLibrary.XSetting;
 using BRILAVEL.GENNECT.Communication;
-using BRILAVEL.GENNECT.Communication.XLogging.ProductIoManager;
+using static BRILAVEL.GENNECT.Communication.XLogging.ProductIoManager;
 using BRILAVEL.GENNECT.One.Common.Model;
 using MonitoringLibrary.Properties;
 using System.Text;

@@ -1,5 +1,4 @@
 using MonitoringLibrary.XController;
-using Guifreaks.NavigationBar;
 using BRILAVEL.GENNECT.One.Common.Model;
 using BRILAVEL.GENNECT.One.Common.Utilities;
 using PluginContract.Helper;

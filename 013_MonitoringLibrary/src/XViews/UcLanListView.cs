@@ -3,7 +3,6 @@ using System.Collections.Generic;
 using System.ComponentModel;
 using System.Drawing;
 using System.Windows.Forms;
-using BRILAVEL.GENNECT.CommunicationLib;
 using BRILAVEL.GENNECT.One.Common.Model;
 using MonitoringLibrary.XComponents;
 using MonitoringLibrary.XController;

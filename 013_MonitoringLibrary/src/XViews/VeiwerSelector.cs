@@ -1,4 +1,3 @@
-using BRILAVEL.GENNECT.One.Common.Language;
 using System;
 using System.Collections.Generic;
 using System.Windows.Forms;
