@@ -71,24 +71,24 @@ Public MustInherit Class ClassFormControl
     Private Shared Menu1_String As String() =
         {
         My.Resources.Res_ClassLayout.Res_ChangeDispMeasItem,
-        My.Resources.Res_Common.Res_Dash,
+        Global.My.Resources.Res_Common.Res_Dash,
         My.Resources.Res_ClassLayout.Res_MemberSetting,
-        My.Resources.Res_Common.Res_Dash,
+        Global.My.Resources.Res_Common.Res_Dash,
         My.Resources.Res_ClassLayout.Res_DispEdit,
         My.Resources.Res_ClassLayout.Res_Align,
         My.Resources.Res_ClassLayout.Res_AutoSize,
-        My.Resources.Res_Common.Res_Dash,
+        Global.My.Resources.Res_Common.Res_Dash,
         My.Resources.Res_ClassLayout.Res_Font,
         My.Resources.Res_ClassLayout.Res_ForeColor,
         My.Resources.Res_ClassLayout.Res_BackColor,
         My.Resources.Res_ClassLayout.Res_DisplayDigitNumberSetting,
-       My.Resources.Res_Common.Res_Dash,
+       Global.My.Resources.Res_Common.Res_Dash,
         My.Resources.Res_ClassLayout.Res_Copy,
-    My.Resources.Res_Common.Res_Dash,
+    Global.My.Resources.Res_Common.Res_Dash,
     My.Resources.Res_ClassLayout.Res_TrendDisplay,
-    My.Resources.Res_Common.Res_Dash,
+    Global.My.Resources.Res_Common.Res_Dash,
     My.Resources.Res_ClassLayout.Res_MoveBackward,
-       My.Resources.Res_Common.Res_Dash,
+       Global.My.Resources.Res_Common.Res_Dash,
         My.Resources.Res_ClassLayout.Res_Quit}
 
     ''' <summary>
@@ -215,6 +215,12 @@ Public MustInherit Class ClassFormControl
         DisableAutoSize = 32 'サイズ自動調整不可
         EnableClickEvent = 64 'クリックイベントを有効にする。デフォルトでは使わない
         Disable2ForeColors = 128 '測定部品用2色設定不可 
+        FontSetEnable = 256
+        ForeColorSetEnable = 512
+        BackColorSetEnable = 1024
+        ColorBarSetEnable = 2048
+        DispPartsMenu = 4096
+        AutoSizeEnable = 8192
     End Enum
 
     Public Function GetControlType() As EnumLayoutPartsType

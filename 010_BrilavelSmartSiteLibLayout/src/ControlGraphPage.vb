@@ -17,45 +17,45 @@ Public Class ControlGraphPage
         IsRunning = running
         InitializeComponent()
 
-        CheckThisItem.Text = My.Resources.ControlGraphPage_Res.Res_SelectedItem                       '「この項目を選択する」
-        ButtonItemDelete.Text = My.Resources.ControlGraphPage_Res.Res_DeleteItem                        '「削除」
-        Group1.Text = My.Resources.ControlGraphPage_Res.Res_ItemName                             '「項目名」
-        GroupBox1.Text = My.Resources.ControlGraphPage_Res.Res_DisplayRange                            '「表示範囲設定」
-        LabelMax.Text = My.Resources.ControlGraphPage_Res.Res_DisplayRange_Maximum                           '「最大値」
-        LabelMin.Text = My.Resources.ControlGraphPage_Res.Res_DisplayRange_Minimum                           '「最小値」
-        LabelUpperLimit.Text = My.Resources.ControlGraphPage_Res.Res_DisplayRange_UpperLimit                       '「上限値」
-        LabelLowerLimit.Text = My.Resources.ControlGraphPage_Res.Res_DisplayRange_LowerLimit                       '「下限値」
-        Label1.Text = My.Resources.ControlGraphPage_Res.Res_DisplayRange_UnitPrefix                        '「補助単位」
-        Label2.Text = My.Resources.ControlGraphPage_Res.Res_DisplayRange_DecimalPlace                       '「小数点以下桁数」
-        Group3.Text = My.Resources.ControlGraphPage_Res.Res_VerticalAxis                              '「縦軸設定」
-        CheckGauge.Text = My.Resources.ControlGraphPage_Res.Res_VerticalAxis_DisplayGrid                       '「グリッド表示」
-        LabelDivisionNumber.Text = My.Resources.ControlGraphPage_Res.Res_VerticalAxis_DivScale                        '「目盛の分割数」
-        LabelSubDivisionNumber.Text = My.Resources.ControlGraphPage_Res.Res_VerticalAxis_DivAuxiliaryScale             '「補助目盛の分割数」
-        ButtonGaugeBackColor.Text = My.Resources.ControlGraphPage_Res.Res_VerticalAxis_ScaleColor                    '「目盛色」
-        ButtonGaugeLineColor.Text = My.Resources.ControlGraphPage_Res.Res_VerticalAxis_GridColor                     '「グリッド色」
-        Group4.Text = My.Resources.ControlGraphPage_Res.Res_HiLoLimit                                   '「上下限値設定」
-        CheckLimit.Text = My.Resources.ControlGraphPage_Res.Res_HiLoLimit_Display                             '「表示」
-        ButtonLimitColor.Text = My.Resources.ControlGraphPage_Res.Res_HiLoLimit_LineColor                       '「線色」
-        Group5.Text = My.Resources.ControlGraphPage_Res.Res_LineSetting                                 '「グラフ設定」
-        LabelDisplayType.Text = My.Resources.ControlGraphPage_Res.Res_LineSetting_DisplayValue                            '「表示値」
-        LabelLineThickness.Text = My.Resources.ControlGraphPage_Res.Res_LineSetting_Thickness                          '「線の太さ」
-        LabelLineType.Text = My.Resources.ControlGraphPage_Res.Res_LineSetting_Type                                '「線の種類」
-        LabelMarkType.Text = My.Resources.ControlGraphPage_Res.Res_LineSetting_MarkerType                           '「マーカーの種類」
-        LabelMarkerSize.Text = My.Resources.ControlGraphPage_Res.Res_LineSetting_MarkerSize                          '「マーカーの大きさ」
-        ButtonGraphLineColor.Text = My.Resources.ControlGraphPage_Res.Res_LineSetting_LineColor                      '「線色」
-        ButtonCopy.Text = My.Resources.ControlGraphPage_Res.Res_Txt_Btn_SettngCopy
+        CheckThisItem.Text = Global.My.Resources.ControlGraphPage_Res.Res_SelectedItem                       '「この項目を選択する」
+        ButtonItemDelete.Text = Global.My.Resources.ControlGraphPage_Res.Res_DeleteItem                        '「削除」
+        Group1.Text = Global.My.Resources.ControlGraphPage_Res.Res_ItemName                             '「項目名」
+        GroupBox1.Text = Global.My.Resources.ControlGraphPage_Res.Res_DisplayRange                            '「表示範囲設定」
+        LabelMax.Text = Global.My.Resources.ControlGraphPage_Res.Res_DisplayRange_Maximum                           '「最大値」
+        LabelMin.Text = Global.My.Resources.ControlGraphPage_Res.Res_DisplayRange_Minimum                           '「最小値」
+        LabelUpperLimit.Text = Global.My.Resources.ControlGraphPage_Res.Res_DisplayRange_UpperLimit                       '「上限値」
+        LabelLowerLimit.Text = Global.My.Resources.ControlGraphPage_Res.Res_DisplayRange_LowerLimit                       '「下限値」
+        Label1.Text = Global.My.Resources.ControlGraphPage_Res.Res_DisplayRange_UnitPrefix                        '「補助単位」
+        Label2.Text = Global.My.Resources.ControlGraphPage_Res.Res_DisplayRange_DecimalPlace                       '「小数点以下桁数」
+        Group3.Text = Global.My.Resources.ControlGraphPage_Res.Res_VerticalAxis                              '「縦軸設定」
+        CheckGauge.Text = Global.My.Resources.ControlGraphPage_Res.Res_VerticalAxis_DisplayGrid                       '「グリッド表示」
+        LabelDivisionNumber.Text = Global.My.Resources.ControlGraphPage_Res.Res_VerticalAxis_DivScale                        '「目盛の分割数」
+        LabelSubDivisionNumber.Text = Global.My.Resources.ControlGraphPage_Res.Res_VerticalAxis_DivAuxiliaryScale             '「補助目盛の分割数」
+        ButtonGaugeBackColor.Text = Global.My.Resources.ControlGraphPage_Res.Res_VerticalAxis_ScaleColor                    '「目盛色」
+        ButtonGaugeLineColor.Text = Global.My.Resources.ControlGraphPage_Res.Res_VerticalAxis_GridColor                     '「グリッド色」
+        Group4.Text = Global.My.Resources.ControlGraphPage_Res.Res_HiLoLimit                                   '「上下限値設定」
+        CheckLimit.Text = Global.My.Resources.ControlGraphPage_Res.Res_HiLoLimit_Display                             '「表示」
+        ButtonLimitColor.Text = Global.My.Resources.ControlGraphPage_Res.Res_HiLoLimit_LineColor                       '「線色」
+        Group5.Text = Global.My.Resources.ControlGraphPage_Res.Res_LineSetting                                 '「グラフ設定」
+        LabelDisplayType.Text = Global.My.Resources.ControlGraphPage_Res.Res_LineSetting_DisplayValue                            '「表示値」
+        LabelLineThickness.Text = Global.My.Resources.ControlGraphPage_Res.Res_LineSetting_Thickness                          '「線の太さ」
+        LabelLineType.Text = Global.My.Resources.ControlGraphPage_Res.Res_LineSetting_Type                                '「線の種類」
+        LabelMarkType.Text = Global.My.Resources.ControlGraphPage_Res.Res_LineSetting_MarkerType                           '「マーカーの種類」
+        LabelMarkerSize.Text = Global.My.Resources.ControlGraphPage_Res.Res_LineSetting_MarkerSize                          '「マーカーの大きさ」
+        ButtonGraphLineColor.Text = Global.My.Resources.ControlGraphPage_Res.Res_LineSetting_LineColor                      '「線色」
+        ButtonCopy.Text = Global.My.Resources.ControlGraphPage_Res.Res_Txt_Btn_SettngCopy
 
         ' The designer lists are replaced here. The SelectedIndex of ComboDisplayType,
         ' ComboLineType and ComboMarkerType is stored as is in PageItem, so the entries must keep
         ' their order.
         ComboUnit.Items.Clear()
-        ComboUnit.Items.AddRange(New Object() {"f", "p", "n", My.Resources.ControlGraphPage_Res.Res_DisplayRange_UnitPrefix_Combo_Micro, "m", My.Resources.ControlGraphPage_Res.Res_DisplayRange_UnitPrefix_Combo_None, "k", "M", "G", "T"})             '「μ」, 「なし」
+        ComboUnit.Items.AddRange(New Object() {"f", "p", "n", Global.My.Resources.ControlGraphPage_Res.Res_DisplayRange_UnitPrefix_Combo_Micro, "m", Global.My.Resources.ControlGraphPage_Res.Res_DisplayRange_UnitPrefix_Combo_None, "k", "M", "G", "T"})             '「μ」, 「なし」
         ComboDisplayType.Items.Clear()
-        ComboDisplayType.Items.AddRange(New Object() {My.Resources.ControlGraphPage_Res.Res_LineSetting_DisplayValue_Combo_Inst, My.Resources.ControlGraphPage_Res.Res_LineSetting_DisplayValue_Combo_Avg, My.Resources.ControlGraphPage_Res.Res_LineSetting_DisplayValue_Combo_Max, My.Resources.ControlGraphPage_Res.Res_LineSetting_DisplayValue_Combo_Min})     '「瞬時値」, 「平均値」, 「最大値」, 「最小値」
+        ComboDisplayType.Items.AddRange(New Object() {Global.My.Resources.ControlGraphPage_Res.Res_LineSetting_DisplayValue_Combo_Inst, Global.My.Resources.ControlGraphPage_Res.Res_LineSetting_DisplayValue_Combo_Avg, Global.My.Resources.ControlGraphPage_Res.Res_LineSetting_DisplayValue_Combo_Max, Global.My.Resources.ControlGraphPage_Res.Res_LineSetting_DisplayValue_Combo_Min})     '「瞬時値」, 「平均値」, 「最大値」, 「最小値」
         ComboMarkerType.Items.Clear()
         ' The marker index is also passed unchanged to ControlGraphicGraph.DrawMark. Index 0 means
         ' no marker, as PictureGraph_Paint checks.
-        ComboMarkerType.Items.AddRange(New Object() {My.Resources.ControlGraphPage_Res.Res_LineSetting_MarkerType_Combo_None, My.Resources.ControlGraphPage_Res.Res_LineSetting_MarkerType_Combo_Circle, My.Resources.ControlGraphPage_Res.Res_LineSetting_MarkerType_Combo_Square, My.Resources.ControlGraphPage_Res.Res_LineSetting_MarkerType_Combo_Triangle, My.Resources.ControlGraphPage_Res.Res_LineSetting_MarkerType_Combo_Cross, My.Resources.ControlGraphPage_Res.Res_LineSetting_MarkerType_Combo_Plus, My.Resources.ControlGraphPage_Res.Res_LineSetting_MarkerType_Combo_Star, My.Resources.ControlGraphPage_Res.Res_LineSetting_MarkerType_Combo_Line, My.Resources.ControlGraphPage_Res.Res_LineSetting_MarkerType_Combo_RevertTriangle, My.Resources.ControlGraphPage_Res.Res_LineSetting_MarkerType_Combo_Diamond, My.Resources.ControlGraphPage_Res.Res_LineSetting_MarkerType_Combo_Asterisk})        '「表示なし」, 「円」, 「四角」, 「三角」
+        ComboMarkerType.Items.AddRange(New Object() {Global.My.Resources.ControlGraphPage_Res.Res_LineSetting_MarkerType_Combo_None, Global.My.Resources.ControlGraphPage_Res.Res_LineSetting_MarkerType_Combo_Circle, Global.My.Resources.ControlGraphPage_Res.Res_LineSetting_MarkerType_Combo_Square, Global.My.Resources.ControlGraphPage_Res.Res_LineSetting_MarkerType_Combo_Triangle, Global.My.Resources.ControlGraphPage_Res.Res_LineSetting_MarkerType_Combo_Cross, Global.My.Resources.ControlGraphPage_Res.Res_LineSetting_MarkerType_Combo_Plus, Global.My.Resources.ControlGraphPage_Res.Res_LineSetting_MarkerType_Combo_Star, Global.My.Resources.ControlGraphPage_Res.Res_LineSetting_MarkerType_Combo_Line, Global.My.Resources.ControlGraphPage_Res.Res_LineSetting_MarkerType_Combo_RevertTriangle, Global.My.Resources.ControlGraphPage_Res.Res_LineSetting_MarkerType_Combo_Diamond, Global.My.Resources.ControlGraphPage_Res.Res_LineSetting_MarkerType_Combo_Asterisk})        '「表示なし」, 「円」, 「四角」, 「三角」
         ' While running, copying settings is blocked. Load also disables the display type and the
         ' delete button.
         If running Then
@@ -111,13 +111,13 @@ Public Class ControlGraphPage
 
         If String.IsNullOrWhiteSpace(TextRangeMax.Text) Then
             tabCtrl.SelectedTab = Me.Parent
-            MessageBox.Show(String.Format(My.Resources.ControlGraphPage_Res.Res_MaxSetting, tabTitle)) '「{0}\n最大値を空欄にすることはできません。他の設定を変更する際は値を入力してください。」
+            MessageBox.Show(String.Format(Global.My.Resources.ControlGraphPage_Res.Res_MaxSetting, tabTitle)) '「{0}\n最大値を空欄にすることはできません。他の設定を変更する際は値を入力してください。」
             TextRangeMax.Focus()
             Return False
 
         ElseIf String.IsNullOrWhiteSpace(TextRangeMin.Text) Then
             tabCtrl.SelectedTab = Me.Parent
-            MessageBox.Show(String.Format(My.Resources.ControlGraphPage_Res.Res_MinSetting, tabTitle)) '「{0}\n最小値を空欄にすることはできません。他の設定を変更する際は値を入力してください。」
+            MessageBox.Show(String.Format(Global.My.Resources.ControlGraphPage_Res.Res_MinSetting, tabTitle)) '「{0}\n最小値を空欄にすることはできません。他の設定を変更する際は値を入力してください。」
             TextRangeMin.Focus()
             Return False
         End If
@@ -172,7 +172,7 @@ Public Class ControlGraphPage
         '最小値が最大値以上の場合エラー
         If rMin >= rMax Then
             ' Equal values are rejected too, since the range would have no width.
-            MessageBox.Show(My.Resources.ControlGraphPage_Res.Res_MinMaxInvalid) '「最小値と最大値が異なる値ではありません。\n異なる値に変更してください。」
+            MessageBox.Show(Global.My.Resources.ControlGraphPage_Res.Res_MinMaxInvalid) '「最小値と最大値が異なる値ではありません。\n異なる値に変更してください。」
             tabCtrl.SelectedTab = Me.Parent
             TextRangeMax.Focus()
             Return False
@@ -434,23 +434,23 @@ Public Class ControlGraphPage
         ToolTip1.ShowAlways = True
 
         '削除ボタンのTooltip設定
-        ToolTip1.SetToolTip(ButtonItemDelete, My.Resources.ControlGraphPage_Res.Res_DeleteItem_ToolTip)
+        ToolTip1.SetToolTip(ButtonItemDelete, Global.My.Resources.ControlGraphPage_Res.Res_DeleteItem_ToolTip)
         '上限値テキストボックスのTooltip設定
-        ToolTip1.SetToolTip(TextUpperLimit, My.Resources.ControlGraphPage_Res.Res_DisplayRange_UpperLimit_ToolTip)
+        ToolTip1.SetToolTip(TextUpperLimit, Global.My.Resources.ControlGraphPage_Res.Res_DisplayRange_UpperLimit_ToolTip)
         '上限値ラベルのTooltip設定
-        ToolTip1.SetToolTip(LabelUpperLimit, My.Resources.ControlGraphPage_Res.Res_DisplayRange_UpperLimit_ToolTip)
+        ToolTip1.SetToolTip(LabelUpperLimit, Global.My.Resources.ControlGraphPage_Res.Res_DisplayRange_UpperLimit_ToolTip)
         '下限値テキストボックスのTooltip設定
-        ToolTip1.SetToolTip(TextLowerLimit, My.Resources.ControlGraphPage_Res.Res_DisplayRange_LowerLimit_ToolTip)
+        ToolTip1.SetToolTip(TextLowerLimit, Global.My.Resources.ControlGraphPage_Res.Res_DisplayRange_LowerLimit_ToolTip)
         '下限値ラベルのTooltip設定
-        ToolTip1.SetToolTip(LabelLowerLimit, My.Resources.ControlGraphPage_Res.Res_DisplayRange_LowerLimit_ToolTip)
+        ToolTip1.SetToolTip(LabelLowerLimit, Global.My.Resources.ControlGraphPage_Res.Res_DisplayRange_LowerLimit_ToolTip)
         '目盛り色ボタンのTooltip設定
-        ToolTip1.SetToolTip(ButtonGaugeBackColor, My.Resources.ControlGraphPage_Res.Res_VerticalAxis_ScaleColor_ToolTip)
+        ToolTip1.SetToolTip(ButtonGaugeBackColor, Global.My.Resources.ControlGraphPage_Res.Res_VerticalAxis_ScaleColor_ToolTip)
         'グリッド色ボタンのTooltip設定
-        ToolTip1.SetToolTip(ButtonGaugeLineColor, My.Resources.ControlGraphPage_Res.Res_VerticalAxis_GridColor_ToolTip)
+        ToolTip1.SetToolTip(ButtonGaugeLineColor, Global.My.Resources.ControlGraphPage_Res.Res_VerticalAxis_GridColor_ToolTip)
         '上下限線色ボタンのTooltip設定
-        ToolTip1.SetToolTip(ButtonLimitColor, My.Resources.ControlGraphPage_Res.Res_HiLoLimit_LineColor_ToolTip)
+        ToolTip1.SetToolTip(ButtonLimitColor, Global.My.Resources.ControlGraphPage_Res.Res_HiLoLimit_LineColor_ToolTip)
         '線色ボタンのTooltip設定
-        ToolTip1.SetToolTip(ButtonGraphLineColor, My.Resources.ControlGraphPage_Res.Res_LineSetting_LineColor_ToolTip)
+        ToolTip1.SetToolTip(ButtonGraphLineColor, Global.My.Resources.ControlGraphPage_Res.Res_LineSetting_LineColor_ToolTip)
     End Sub
 
     Private Sub ComboUnit_SelectedIndexChanged(sender As Object, e As EventArgs)
@@ -652,7 +652,7 @@ Public Class ControlGraphPage
                 ' At most 7 digits are accepted, about what a Single holds: "1234567" passes and
                 ' "12345678" shows the message. Zero values are never checked.
                 If NumText.Length > 7 Then '桁を超えるとメッセージ表示
-                    Dim msg As String = My.Resources.ControlGraphPage_Res.Res_Txt_digitError
+                    Dim msg As String = Global.My.Resources.ControlGraphPage_Res.Res_Txt_digitError
                     _text.Focus()
                     _text.SelectAll()
                     MessageBox.Show(msg, "", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
@@ -678,7 +678,7 @@ Public Class ControlGraphPage
         If tabCon.TabCount <= 2 Then
             ' With TabCount at most 2 there is no graph page other than this one to copy from,
             ' because page 0 is not counted.
-            MessageBox.Show(My.Resources.ControlGraphPage_Res.Res_Txt_CopyItemError, "", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            MessageBox.Show(Global.My.Resources.ControlGraphPage_Res.Res_Txt_CopyItemError, "", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             Exit Sub
         End If
 

@@ -693,4 +693,12 @@ Public Class ControlMonitor
         Return Unit + " "
     End Function
 
+    ''' <summary>
+    ''' Gives a label its width and height and puts it at (x, y).
+    ''' </summary>
+    Private Sub ChangeControlData(ByVal w As Integer, ByVal h As Integer, ByVal x As Integer, ByVal y As Integer, ByVal ctrl As Control)
+        ctrl.Size = New Size(w, h)
+        ctrl.Location = New Point(x, y)
+    End Sub
+
 End Class

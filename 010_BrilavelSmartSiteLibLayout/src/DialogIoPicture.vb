@@ -558,7 +558,7 @@ L:
 
     Private Sub InitResources()
 
-        Cancel_Button.Text = My.Resources.Res_Common.Res_Cancel          ' キャンセル
+        Cancel_Button.Text = Global.My.Resources.Res_Common.Res_Cancel          ' キャンセル
         Label2.Text = My.Resources.DialogIoPicture_Res.Res_ColorON       ' ON時 (アラームON時) の色
         ButtonColorON.Text = My.Resources.DialogIoPicture_Res.Res_ColorONChange '変更...
         Label1.Text = My.Resources.DialogIoPicture_Res.Res_ColorOFF     ' OFF時 (アラームOFF時) の色

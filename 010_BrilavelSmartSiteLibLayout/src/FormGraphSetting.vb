@@ -13,7 +13,7 @@ Public Class FormGraphSetting
     Private Items As GraphItems
     Private OrgItems As GraphItems
     Private ColorButtons(3) As Button
-    Private ReadOnly GraphTab As String = My.Resources.FormGraphSetting_Res.Res_GraphItem
+    Private ReadOnly GraphTab As String = Global.My.Resources.FormGraphSetting_Res.Res_GraphItem
     Private IsRunning As Boolean = False '[DN_20171121_3][DN_20180410_1]
     Private MeasMember As List(Of ClassMeasMember)
 
@@ -41,31 +41,31 @@ Public Class FormGraphSetting
         ' The order must match the stored index: UpdateInterval 0 is auto, then 1 min up to 1 day.
         ' The Load code and UpdateData use SelectedIndex directly.
         ComboInterval.Items.Clear()
-        ComboInterval.Items.AddRange(New Object() {My.Resources.FormGraphSetting_Res.Res_UpdateInterval_Combo_Auto,
-                         My.Resources.FormGraphSetting_Res.Res_UpdateInterval_Combo_1min,
-                         My.Resources.FormGraphSetting_Res.Res_UpdateInterval_Combo_5min,
-                         My.Resources.FormGraphSetting_Res.Res_UpdateInterval_Combo_10min,
-                         My.Resources.FormGraphSetting_Res.Res_UpdateInterval_Combo_15min,
-                         My.Resources.FormGraphSetting_Res.Res_UpdateInterval_Combo_30min,
-                         My.Resources.FormGraphSetting_Res.Res_UpdateInterval_Combo_1hour,
-                         My.Resources.FormGraphSetting_Res.Res_UpdateInterval_Combo_2hour,
-                         My.Resources.FormGraphSetting_Res.Res_UpdateInterval_Combo_3hour,
-                         My.Resources.FormGraphSetting_Res.Res_UpdateInterval_Combo_6hour,
-                         My.Resources.FormGraphSetting_Res.Res_UpdateInterval_Combo_12hour,
-                         My.Resources.FormGraphSetting_Res.Res_UpdateInterval_Combo_1day})
+        ComboInterval.Items.AddRange(New Object() {Global.My.Resources.FormGraphSetting_Res.Res_UpdateInterval_Combo_Auto,
+                         Global.My.Resources.FormGraphSetting_Res.Res_UpdateInterval_Combo_1min,
+                         Global.My.Resources.FormGraphSetting_Res.Res_UpdateInterval_Combo_5min,
+                         Global.My.Resources.FormGraphSetting_Res.Res_UpdateInterval_Combo_10min,
+                         Global.My.Resources.FormGraphSetting_Res.Res_UpdateInterval_Combo_15min,
+                         Global.My.Resources.FormGraphSetting_Res.Res_UpdateInterval_Combo_30min,
+                         Global.My.Resources.FormGraphSetting_Res.Res_UpdateInterval_Combo_1hour,
+                         Global.My.Resources.FormGraphSetting_Res.Res_UpdateInterval_Combo_2hour,
+                         Global.My.Resources.FormGraphSetting_Res.Res_UpdateInterval_Combo_3hour,
+                         Global.My.Resources.FormGraphSetting_Res.Res_UpdateInterval_Combo_6hour,
+                         Global.My.Resources.FormGraphSetting_Res.Res_UpdateInterval_Combo_12hour,
+                         Global.My.Resources.FormGraphSetting_Res.Res_UpdateInterval_Combo_1day})
         ' The order must match HorizontalFormat: 0 time, 1 date, 2 point, 3 scale only.
         ComboHorizontalFormat.Items.Clear()
-        ComboHorizontalFormat.Items.AddRange(New Object() {My.Resources.FormGraphSetting_Res.Res_HorizontalAxis_Format_Combo_Time,
-                         My.Resources.FormGraphSetting_Res.Res_HorizontalAxis_Format_Combo_Date,
-                         My.Resources.FormGraphSetting_Res.Res_HorizontalAxis_Format_Combo_Point,
-                         My.Resources.FormGraphSetting_Res.Res_HorizontalAxis_Format_Combo_OnlyScale})
+        ComboHorizontalFormat.Items.AddRange(New Object() {Global.My.Resources.FormGraphSetting_Res.Res_HorizontalAxis_Format_Combo_Time,
+                         Global.My.Resources.FormGraphSetting_Res.Res_HorizontalAxis_Format_Combo_Date,
+                         Global.My.Resources.FormGraphSetting_Res.Res_HorizontalAxis_Format_Combo_Point,
+                         Global.My.Resources.FormGraphSetting_Res.Res_HorizontalAxis_Format_Combo_OnlyScale})
 
         ' Only the presence of the key matters; its value is not read.
         If args.ContainsKey("Init") Then
             Init = True '[DN_20170215_1]
             '初期設定では[OK][キャンセル]のみの表示に変える。
-            ButtonUpdate.Text = My.Resources.FormGraphSetting_Res.Res_OK
-            ButtonClose.Text = My.Resources.FormGraphSetting_Res.Res_Cancel
+            ButtonUpdate.Text = Global.My.Resources.FormGraphSetting_Res.Res_OK
+            ButtonClose.Text = Global.My.Resources.FormGraphSetting_Res.Res_Cancel
             ButtonApply.Visible = False
         End If
     End Sub
@@ -187,17 +187,17 @@ Public Class FormGraphSetting
         Me.ToolTip1.ReshowDelay = 1000
         Me.ToolTip1.AutoPopDelay = 5000
         Me.ToolTip1.ShowAlways = True
-        Me.ToolTip1.SetToolTip(Me.ButtonBackColor, My.Resources.FormGraphSetting_Res.Res_GraphArea_BkColor_ToolTip)
-        Me.ToolTip1.SetToolTip(Me.ButtonBackScaleColor, My.Resources.FormGraphSetting_Res.Res_Display_AxisBkColor_ToolTip)
-        Me.ToolTip1.SetToolTip(Me.ButtonScaleColor, My.Resources.FormGraphSetting_Res.Res_HorizontalAxis_ScaleColor_ToolTip)
-        Me.ToolTip1.SetToolTip(Me.ButtonGridColor, My.Resources.FormGraphSetting_Res.Res_HorizontalAxis_GridColor_ToolTip)
+        Me.ToolTip1.SetToolTip(Me.ButtonBackColor, Global.My.Resources.FormGraphSetting_Res.Res_GraphArea_BkColor_ToolTip)
+        Me.ToolTip1.SetToolTip(Me.ButtonBackScaleColor, Global.My.Resources.FormGraphSetting_Res.Res_Display_AxisBkColor_ToolTip)
+        Me.ToolTip1.SetToolTip(Me.ButtonScaleColor, Global.My.Resources.FormGraphSetting_Res.Res_HorizontalAxis_ScaleColor_ToolTip)
+        Me.ToolTip1.SetToolTip(Me.ButtonGridColor, Global.My.Resources.FormGraphSetting_Res.Res_HorizontalAxis_GridColor_ToolTip)
     End Sub
 
     ''' <summary>
     ''' Cancelling the confirmation puts the selection back to the line graph.
     ''' </summary>
     Private Sub RadioGraphType2_Click(sender As Object, e As EventArgs) Handles RadioGraphType2.Click
-        If MessageBox.Show(My.Resources.FormGraphSetting_Res.Res_GraphChange.Replace("\n", vbCrLf), My.Resources.FormGraphSetting_Res.Res_Confirm, MessageBoxButtons.OKCancel) = System.Windows.Forms.DialogResult.Cancel Then
+        If MessageBox.Show(Global.My.Resources.FormGraphSetting_Res.Res_GraphChange.Replace("\n", vbCrLf), Global.My.Resources.FormGraphSetting_Res.Res_Confirm, MessageBoxButtons.OKCancel) = System.Windows.Forms.DialogResult.Cancel Then
             RadioGraphType1.Checked = True
         End If
     End Sub
@@ -208,49 +208,49 @@ Public Class FormGraphSetting
     End Sub
 
     Private Sub InitResources()
-        Me.Text = My.Resources.FormGraphSetting_Res.Res_GraphSettings
-        Me.tabPageAll.Text = My.Resources.FormGraphSetting_Res.Res_OverallTab
+        Me.Text = Global.My.Resources.FormGraphSetting_Res.Res_GraphSettings
+        Me.tabPageAll.Text = Global.My.Resources.FormGraphSetting_Res.Res_OverallTab
         ' グラフ領域
-        Me.Group1.Text = My.Resources.FormGraphSetting_Res.Res_GraphArea
-        Me.Label1.Text = My.Resources.FormGraphSetting_Res.Res_GraphArea_Width
-        Me.Label2.Text = My.Resources.FormGraphSetting_Res.Res_GraphArea_Height
-        Me.ButtonBackColor.Text = My.Resources.FormGraphSetting_Res.Res_GraphArea_BkColor
+        Me.Group1.Text = Global.My.Resources.FormGraphSetting_Res.Res_GraphArea
+        Me.Label1.Text = Global.My.Resources.FormGraphSetting_Res.Res_GraphArea_Width
+        Me.Label2.Text = Global.My.Resources.FormGraphSetting_Res.Res_GraphArea_Height
+        Me.ButtonBackColor.Text = Global.My.Resources.FormGraphSetting_Res.Res_GraphArea_BkColor
         ' 更新インターバル
-        Me.Group2.Text = My.Resources.FormGraphSetting_Res.Res_UpdateInterval
-        Me.Label3.Text = My.Resources.FormGraphSetting_Res.Res_UpdateInterval_Interval
+        Me.Group2.Text = Global.My.Resources.FormGraphSetting_Res.Res_UpdateInterval
+        Me.Label3.Text = Global.My.Resources.FormGraphSetting_Res.Res_UpdateInterval_Interval
         ' 表示
-        Me.Group3.Text = My.Resources.FormGraphSetting_Res.Res_Display
-        Me.Label5.Text = My.Resources.FormGraphSetting_Res.Res_Display_PlotSpacing
-        Me.ButtonBackScaleColor.Text = My.Resources.FormGraphSetting_Res.Res_Display_AxisBkColor
-        Me.CheckVerticalAxisDisplay.Text = My.Resources.FormGraphSetting_Res.Res_Display_VerticalAxis
-        Me.CheckVerticalDisplayUnit.Text = My.Resources.FormGraphSetting_Res.Res_Display_Unit
-        Me.CheckVerticalDisplayRightMargin.Text = My.Resources.FormGraphSetting_Res.Res_Display_RightFrame
-        Me.CheckHorizontalAxisDisplay.Text = My.Resources.FormGraphSetting_Res.Res_Display_HorizontalAxis
-        Me.CheckVerticalDisplayItem.Text = My.Resources.FormGraphSetting_Res.Res_Display_SelectedItemName
-        Me.CheckHighlighting.Text = My.Resources.FormGraphSetting_Res.Res_Display_HighlightSelectedItem
+        Me.Group3.Text = Global.My.Resources.FormGraphSetting_Res.Res_Display
+        Me.Label5.Text = Global.My.Resources.FormGraphSetting_Res.Res_Display_PlotSpacing
+        Me.ButtonBackScaleColor.Text = Global.My.Resources.FormGraphSetting_Res.Res_Display_AxisBkColor
+        Me.CheckVerticalAxisDisplay.Text = Global.My.Resources.FormGraphSetting_Res.Res_Display_VerticalAxis
+        Me.CheckVerticalDisplayUnit.Text = Global.My.Resources.FormGraphSetting_Res.Res_Display_Unit
+        Me.CheckVerticalDisplayRightMargin.Text = Global.My.Resources.FormGraphSetting_Res.Res_Display_RightFrame
+        Me.CheckHorizontalAxisDisplay.Text = Global.My.Resources.FormGraphSetting_Res.Res_Display_HorizontalAxis
+        Me.CheckVerticalDisplayItem.Text = Global.My.Resources.FormGraphSetting_Res.Res_Display_SelectedItemName
+        Me.CheckHighlighting.Text = Global.My.Resources.FormGraphSetting_Res.Res_Display_HighlightSelectedItem
         ' 横軸設定
-        Me.Group4.Text = My.Resources.FormGraphSetting_Res.Res_HorizontalAxis
-        Me.Label12.Text = My.Resources.FormGraphSetting_Res.Res_HorizontalAxis_Format
-        Me.Label13.Text = My.Resources.FormGraphSetting_Res.Res_HorizontalAxis_Scale
-        Me.ButtonScaleColor.Text = My.Resources.FormGraphSetting_Res.Res_HorizontalAxis_ScaleColor
-        Me.Label14.Text = My.Resources.FormGraphSetting_Res.Res_HorizontalAxis_AuxiliaryScale
-        Me.CheckGridDisplay.Text = My.Resources.FormGraphSetting_Res.Res_HorizontalAxis_DisplayGrid
-        Me.ButtonGridColor.Text = My.Resources.FormGraphSetting_Res.Res_HorizontalAxis_GridColor
-        Me.CheckExactly.Text = My.Resources.FormGraphSetting_Res.Res_HorizontalAxis_ExactlyOnTime
+        Me.Group4.Text = Global.My.Resources.FormGraphSetting_Res.Res_HorizontalAxis
+        Me.Label12.Text = Global.My.Resources.FormGraphSetting_Res.Res_HorizontalAxis_Format
+        Me.Label13.Text = Global.My.Resources.FormGraphSetting_Res.Res_HorizontalAxis_Scale
+        Me.ButtonScaleColor.Text = Global.My.Resources.FormGraphSetting_Res.Res_HorizontalAxis_ScaleColor
+        Me.Label14.Text = Global.My.Resources.FormGraphSetting_Res.Res_HorizontalAxis_AuxiliaryScale
+        Me.CheckGridDisplay.Text = Global.My.Resources.FormGraphSetting_Res.Res_HorizontalAxis_DisplayGrid
+        Me.ButtonGridColor.Text = Global.My.Resources.FormGraphSetting_Res.Res_HorizontalAxis_GridColor
+        Me.CheckExactly.Text = Global.My.Resources.FormGraphSetting_Res.Res_HorizontalAxis_ExactlyOnTime
         ' グラフ種類
-        Me.Group5.Text = My.Resources.FormGraphSetting_Res.Res_GraphType
-        Me.RadioGraphType1.Text = My.Resources.FormGraphSetting_Res.Res_GraphType_Line
-        Me.RadioGraphType2.Text = My.Resources.FormGraphSetting_Res.Res_GraphType_Bar
+        Me.Group5.Text = Global.My.Resources.FormGraphSetting_Res.Res_GraphType
+        Me.RadioGraphType1.Text = Global.My.Resources.FormGraphSetting_Res.Res_GraphType_Line
+        Me.RadioGraphType2.Text = Global.My.Resources.FormGraphSetting_Res.Res_GraphType_Bar
         ' ボタン類 
-        Me.ButtonAdd.Text = My.Resources.FormGraphSetting_Res.Res_AddGraphBtn
-        Me.ButtonApply.Text = My.Resources.FormGraphSetting_Res.Res_UpdateBtn
-        Me.ButtonUpdate.Text = My.Resources.FormGraphSetting_Res.Res_OK
-        Me.ButtonClose.Text = My.Resources.FormGraphSetting_Res.Res_Cancel
+        Me.ButtonAdd.Text = Global.My.Resources.FormGraphSetting_Res.Res_AddGraphBtn
+        Me.ButtonApply.Text = Global.My.Resources.FormGraphSetting_Res.Res_UpdateBtn
+        Me.ButtonUpdate.Text = Global.My.Resources.FormGraphSetting_Res.Res_OK
+        Me.ButtonClose.Text = Global.My.Resources.FormGraphSetting_Res.Res_Cancel
         '文字の大きさ
-        Me.GroupBox1.Text = My.Resources.FormGraphSetting_Res.Res_Charsize_GroupTitle
-        Me.radioTextSize1.Text = My.Resources.FormGraphSetting_Res.Res_Charsize_Large
-        Me.radioTextSize2.Text = My.Resources.FormGraphSetting_Res.Res_Charsize_Medium
-        Me.radioTextSize3.Text = My.Resources.FormGraphSetting_Res.Res_Charsize_Small
+        Me.GroupBox1.Text = Global.My.Resources.FormGraphSetting_Res.Res_Charsize_GroupTitle
+        Me.radioTextSize1.Text = Global.My.Resources.FormGraphSetting_Res.Res_Charsize_Large
+        Me.radioTextSize2.Text = Global.My.Resources.FormGraphSetting_Res.Res_Charsize_Medium
+        Me.radioTextSize3.Text = Global.My.Resources.FormGraphSetting_Res.Res_Charsize_Small
     End Sub
 
     Private Sub Text_KeyPressRael(sender As Object, e As KeyPressEventArgs)
@@ -321,27 +321,27 @@ Public Class FormGraphSetting
     Private Function UpdateData() As Boolean
         ' A count of 1 means only the overall tab is present, so there is no graph yet.
         If TabControl.TabPages.Count <= 1 Then
-            MessageBox.Show(My.Resources.FormGraphSetting_Res.Res_Warn_GraphEmpty)
+            MessageBox.Show(Global.My.Resources.FormGraphSetting_Res.Res_Warn_GraphEmpty)
             ButtonAdd.Focus()
             Return False
         ElseIf TextWidth.Text = String.Empty Then
-            MessageBox.Show(My.Resources.FormGraphSetting_Res.Res_Warn_Width)
+            MessageBox.Show(Global.My.Resources.FormGraphSetting_Res.Res_Warn_Width)
             TextWidth.Focus()
             Return False
         ElseIf TextHeight.Text = String.Empty Then
-            MessageBox.Show(My.Resources.FormGraphSetting_Res.Res_Warn_Height)
+            MessageBox.Show(Global.My.Resources.FormGraphSetting_Res.Res_Warn_Height)
             TextHeight.Focus()
             Return False
         ElseIf TextPointNum.Text = String.Empty Then
-            MessageBox.Show(My.Resources.FormGraphSetting_Res.Res_Warn_PointNum)
+            MessageBox.Show(Global.My.Resources.FormGraphSetting_Res.Res_Warn_PointNum)
             TextPointNum.Focus()
             Return False
         ElseIf TextScale.Text = String.Empty Then
-            MessageBox.Show(My.Resources.FormGraphSetting_Res.Res_Warn_Scale)
+            MessageBox.Show(Global.My.Resources.FormGraphSetting_Res.Res_Warn_Scale)
             TextScale.Focus()
             Return False
         ElseIf TextSubScale.Text = String.Empty Then
-            MessageBox.Show(My.Resources.FormGraphSetting_Res.Res_Warn_SubScale)
+            MessageBox.Show(Global.My.Resources.FormGraphSetting_Res.Res_Warn_SubScale)
             TextSubScale.Focus()
             Return False
         End If
@@ -356,23 +356,23 @@ Public Class FormGraphSetting
         ' Accepted ranges: width 10 to 3840, height 10 to 2160, plot spacing at least 1, scale 1
         ' to 30, sub scale 0 to 30. The first failure focuses its field and stops.
         If w < 10 Or LIMIT_WIDTH < w Then
-            MessageBox.Show(String.Format(My.Resources.FormGraphSetting_Res.Res_Warn_Width1, 10, LIMIT_WIDTH))
+            MessageBox.Show(String.Format(Global.My.Resources.FormGraphSetting_Res.Res_Warn_Width1, 10, LIMIT_WIDTH))
             TextWidth.Focus()
             Return False
         ElseIf h < 10 Or LIMIT_HEIGHT < h Then
-            MessageBox.Show(String.Format(My.Resources.FormGraphSetting_Res.Res_Warn_Height1, 10, LIMIT_HEIGHT))
+            MessageBox.Show(String.Format(Global.My.Resources.FormGraphSetting_Res.Res_Warn_Height1, 10, LIMIT_HEIGHT))
             TextHeight.Focus()
             Return False
         ElseIf p <= 0 Then
-            MessageBox.Show(My.Resources.FormGraphSetting_Res.Res_Warn_PointNum1)
+            MessageBox.Show(Global.My.Resources.FormGraphSetting_Res.Res_Warn_PointNum1)
             TextPointNum.Focus()
             Return False
         ElseIf s < 1 Or 30 < s Then
-            MessageBox.Show(My.Resources.FormGraphSetting_Res.Res_Warn_Scale1)
+            MessageBox.Show(Global.My.Resources.FormGraphSetting_Res.Res_Warn_Scale1)
             TextScale.Focus()
             Return False
         ElseIf ss < 0 Or 30 < ss Then
-            MessageBox.Show(My.Resources.FormGraphSetting_Res.Res_Warn_SubScale1)
+            MessageBox.Show(Global.My.Resources.FormGraphSetting_Res.Res_Warn_SubScale1)
             TextSubScale.Focus()
             Return False
         End If
@@ -456,7 +456,7 @@ Public Class FormGraphSetting
 
     Private Sub Button_Delete(sender As Object, e As EventArgs)
         Dim TabP As System.Windows.Forms.TabPage = DirectCast(sender, System.Windows.Forms.TabPage)
-        If MessageBox.Show(String.Format(My.Resources.FormGraphSetting_Res.Res_DeleteTab, TabP.Text), My.Resources.FormGraphSetting_Res.Res_Confirm, MessageBoxButtons.OKCancel) = System.Windows.Forms.DialogResult.OK Then
+        If MessageBox.Show(String.Format(Global.My.Resources.FormGraphSetting_Res.Res_DeleteTab, TabP.Text), Global.My.Resources.FormGraphSetting_Res.Res_Confirm, MessageBoxButtons.OKCancel) = System.Windows.Forms.DialogResult.OK Then
             Dim Index As Integer = TabControl.TabPages.IndexOf(TabP)
             ' Index is -1 when the page is not found and 0 for the overall tab, and neither maps
             ' to a graph.
@@ -508,7 +508,7 @@ Public Class FormGraphSetting
     Private Sub Button_Add(sender As Object, e As EventArgs) Handles ButtonAdd.Click
         ' At most GRAPH_MAX graphs can be added; the check uses the count before the new graph.
         If Items.aa.Count >= GRAPH_MAX Then
-            MessageBox.Show(String.Format(My.Resources.FormGraphSetting_Res.Res_WarnGraphOver, GRAPH_MAX))
+            MessageBox.Show(String.Format(Global.My.Resources.FormGraphSetting_Res.Res_WarnGraphOver, GRAPH_MAX))
         Else
             Dim GIT As GraphItem
             Try

@@ -148,7 +148,6 @@ Public Class FormGraphicBar
         setting = measMember.GetMemberSetting()
         measGraphic = graphic
         Dim ii As Integer
-        Dim CtrlData As ClassCtrlData
         Dim hiValue As Single
         Dim loValue As Single
 
