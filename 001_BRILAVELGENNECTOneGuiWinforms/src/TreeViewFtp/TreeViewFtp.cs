@@ -3,7 +3,6 @@ using FluentFTP.Rules;
 
 using BRILAVEL.GENNECT.One.Common;
 using BRILAVEL.GENNECT.One.Win32;
-using BRILAVEL.GENNECT.One.Win32.Model;
 
 using Ionic.Zip;
 using Ionic.Zlib;
@@ -160,16 +159,14 @@ namespace BRILAVEL.GENNECT.One.Gui.Winforms.TreeViewFtp
 
                     //キャンセル用のトークンを作成
                     tokenSource = new CancellationTokenSource();
-                    //トークンをFtpraClientに登録
-                    FtpClient.TokenSource = tokenSource;
                     // Update mode only adds or refreshes local files and leaves other local files
-                    // in place. Resume continues a partial local file instead of starting it
+                    // in place. Append continues a partial local file instead of starting it
                     // again, so a repeated call into the same targetDir picks up where it stopped.
                     FtpClient.DownloadDirectory(
                                 targetDir,
                                 sourceFtpDir,
                                 FtpFolderSyncMode.Update,
-                                FtpLocalExists.Resume,
+                                FtpLocalExists.Append,
                                 FtpVerify.None,
                                 null,
                                 progress);
@@ -275,8 +272,6 @@ namespace BRILAVEL.GENNECT.One.Gui.Winforms.TreeViewFtp
 
                     //キャンセル用のトークンを作成
                     tokenSource = new CancellationTokenSource();
-                    //トークンをFtpraClientに登録
-                    FtpClient.TokenSource = tokenSource;
                     // Overwrite is used because the staging folder is new. Nothing can be left
                     // over here to resume.
                     FtpClient.DownloadDirectory(
@@ -406,8 +401,6 @@ namespace BRILAVEL.GENNECT.One.Gui.Winforms.TreeViewFtp
 
                     //キャンセル用のトークンを作成
                     tokenSource = new CancellationTokenSource();
-                    //トークンをFtpraClientに登録
-                    FtpClient.TokenSource = tokenSource;
                     // Files go straight into targetDir with no staging folder. A cancelled or
                     // timed-out run leaves partial content there, which is why targetDir itself is
                     // reported for cleanup.
@@ -477,7 +470,7 @@ namespace BRILAVEL.GENNECT.One.Gui.Winforms.TreeViewFtp
         {
             Enabled = false; //FTPのため
 
-            // Local file name and remote file name are the same here. Resume below continues a
+            // Local file name and remote file name are the same here. Append below continues a
             // partially downloaded file at this path.
             string targetFilePath = Path.Combine(targetDir, fileName);
 
@@ -495,8 +488,6 @@ namespace BRILAVEL.GENNECT.One.Gui.Winforms.TreeViewFtp
 
                     //キャンセル用のトークンを作成
                     tokenSource = new CancellationTokenSource();
-                    //トークンをFtpraClientに登録
-                    FtpClient.TokenSource = tokenSource;
 
                     FtpClient.Connect();
 
@@ -522,7 +513,7 @@ namespace BRILAVEL.GENNECT.One.Gui.Winforms.TreeViewFtp
                     FtpClient.DownloadFile(
                                 targetFilePath, //ダウンロード先（保存するパスを指定）
                                 Path.Combine(sourceFtpDir, fileName),//ダウンロード対象のファイルのパス
-                                FtpLocalExists.Resume,
+                                FtpLocalExists.Append,
                                 FtpVerify.None,
                                 progress
                                 );
@@ -599,8 +590,6 @@ namespace BRILAVEL.GENNECT.One.Gui.Winforms.TreeViewFtp
 
                     //キャンセル用のトークンを作成
                     tokenSource = new CancellationTokenSource();
-                    //トークンをFtpraClientに登録
-                    FtpClient.TokenSource = tokenSource;
 
                     FtpClient.Connect();
 
@@ -734,8 +723,6 @@ namespace BRILAVEL.GENNECT.One.Gui.Winforms.TreeViewFtp
 
                     //キャンセル用のトークンを作成
                     tokenSource = new CancellationTokenSource();
-                    //トークンをFtpraClientに登録
-                    FtpClient.TokenSource = tokenSource;
 
                     FtpClient.Connect();
 
@@ -1038,7 +1025,7 @@ namespace BRILAVEL.GENNECT.One.Gui.Winforms.TreeViewFtp
                 {
                     ItemFtp tmp = new ItemFtp()
                     {
-                        FileType = tar.Type,
+                        FileType = (FileSystemType)tar.Type,
                         FullPath = this.RootDir + tar.FullName,
                         Name = tar.Name,
                         Permission = tar.Chmod,

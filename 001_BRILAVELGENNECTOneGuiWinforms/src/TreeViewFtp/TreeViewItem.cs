@@ -1,9 +1,6 @@
 namespace BRILAVEL.GENNECT.One.Gui.Winforms.TreeViewFtp
 {
     using System;
-    using BRILAVEL.GENNECT.One.Common.Commands.Gui;
-    using BRILAVEL.GENNECT.One.Common.Commands.Gui.Payload.Tree;
-    using BRILAVEL.GENNECT.One.Gui.Winforms.Tree;
 
     public abstract class ItemBase
     {
