@@ -1,7 +1,14 @@
 namespace BRILAVEL.GENNECT.One.TimeSeries.Import.Filter.PowerLogger
 {
     using BRILAVEL.GENNECT.One.TimeSeries.Import.Filter.Logger;
+    using BRILAVEL.GENNECT.One.TimeSeries.Import.Properties;
+    using BRILAVEL.GENNECT.One.TimeSeries.Model;
     using System;
+    using System.Collections.Generic;
+    using System.Globalization;
+    using System.IO;
+    using System.Linq;
+    using System.Text;
 
     /// <summary>
     /// Stored in one byte, so members keep their declaration order values: PW3360 is 0, PW3365 is 1
@@ -94,7 +101,6 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Import.Filter.PowerLogger
         Max,
         Min,
         Avg,
-        Average = Avg,
 
     }
 
@@ -185,5 +191,230 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Import.Filter.PowerLogger
         P3,
         P,
         Unknown = 0xFF,
+    }
+
+    /// <summary>
+    /// Filter of the measurement CSV of the PW3360/PW3365 power loggers (read by Csv): one float
+    /// channel per measured column, the Status column left out. The channel meta data is built as
+    /// for the logger files (LoggerFilter); the values are written as the LR5000 values are.
+    /// </summary>
+    public class PowerLoggerFilter : BaseFilter, IFilter
+    {
+        private const string StatusColumn = "Status";
+
+        /// <summary>
+        /// ファイル種判定: a .CSV whose identification line names a PW3360 or PW3365.
+        /// </summary>
+        public bool CheckFileType(string file)
+        {
+            if (!Path.GetExtension(file).Equals(".CSV", StringComparison.OrdinalIgnoreCase) || !File.Exists(file))
+            {
+                return false;
+            }
+            try
+            {
+                var header = new CsvHeader(file);
+                return header.Idn != null && header.Idn.InstrumentType != InstrumentType.Unknown;
+            }
+            catch
+            {
+                return false;
+            }
+        }
+
+        public FileGroupData.FileData CreateFileData(string file, out FileImportCommon commHeader, out bool commError, bool isDirectImport, bool isSameFileImport)
+        {
+            commHeader = null;
+            commError = false;
+
+            var fileData = new FileGroupData.FileData();
+            fileData.FileID = Guid.NewGuid().ToString();
+            fileData.FilePath = file;
+            fileData.FileSize = new FileInfo(file).Length;
+
+            Csv csv;
+            try
+            {
+                csv = new Csv(file);
+            }
+            catch (Exception)
+            {
+                // A file that cannot be parsed is returned with its ID, path and size but no
+                // channels, as LoggerFilter does on a header error.
+                commError = true;
+                return fileData;
+            }
+            if (csv.Header.Idn == null)
+            {
+                commError = true;
+                return fileData;
+            }
+
+            fileData.Extension = ".CSV";
+            fileData.Instruments.Add(new FileGroupData.FileDataInstrument()
+            {
+                Maker = csv.Header.Idn.Comapny,
+                Model = csv.Header.Idn.Model,
+                Serial = csv.Header.Idn.Serial,
+                Version = csv.Header.Idn.Version,
+            });
+            fileData.Start = csv.StartTime.ToString("yyyy-MM-dd HH:mm:ss.fff");
+            fileData.Stop = csv.StopTime.ToString("yyyy-MM-dd HH:mm:ss.fff");
+            // CSV times carry no sub-second fields.
+            fileData.Start_100ps_999999900ps = 0;
+            fileData.Stop_100ps_999999900ps = 0;
+            fileData.Interval = csv.Interval.TotalSeconds;
+            fileData.HeaderData = new Dictionary<string, string>
+            {
+                { Resources.TSI_TXT_FILE_INFO_COMMON_KEY_MANUFACTURER, csv.Header.Idn.Comapny },
+                { Resources.TSI_TXT_FILE_INFO_COMMON_KEY_MODEL, csv.Header.Idn.Model },
+                { Resources.TSI_TXT_FILE_INFO_COMMON_KEY_SERIAL, csv.Header.Idn.Serial },
+                { Resources.TSI_TXT_FILE_INFO_COMMON_KEY_VERSION, csv.Header.Idn.Version },
+                { Resources.TSI_TXT_FILE_INFO_COMMON_KEY_INTERVALSEC, fileData.Interval.ToString(CultureInfo.InvariantCulture) },
+                { Resources.TSI_TXT_FILE_INFO_COMMON_KEY_START, fileData.Start },
+                { Resources.TSI_TXT_FILE_INFO_COMMON_KEY_STOP, fileData.Stop }
+            };
+            foreach (KeyValuePair<string, string> kvp in csv.Header.HeaderDict)
+            {
+                fileData.HeaderData[kvp.Key] = kvp.Value;
+            }
+
+            var chans = new List<FileGroupData.ChannelData>();
+            foreach (KeyValuePair<string, string> kvp in csv.ChannelUnitDict)
+            {
+                if (kvp.Key.StartsWith(StatusColumn, StringComparison.Ordinal))
+                {
+                    continue;
+                }
+                var channel = new FileGroupData.ChannelData();
+                channel.DisplayName = kvp.Key;
+                channel.IdName = kvp.Key;
+                channel.Id = Guid.NewGuid().ToString();
+                channel.PlotType = "LINE";
+                // Csv keeps the closing bracket of "U1[V]" with the unit.
+                channel.Unit = kvp.Value.TrimEnd(']');
+                channel.UnitPrefix = string.Empty;
+                channel.Model = csv.Header.Idn.Model;
+                channel.Serial = csv.Header.Idn.Serial;
+                channel.Interval = fileData.Interval;
+                channel.ValueType = ImportConstant.TypeFloat;
+                channel.ValueSize = 4;
+                channel.Header = new Dictionary<string, string>(fileData.HeaderData);
+                channel.MeasurementDataCount = csv.DataCount;
+                channel.Internal = new Dictionary<string, object>();
+                channel.Internal.Add("X_VTYP", ImportConstant.TypeFloat);
+                // A cell that holds no number is stored as NaN, the no-value marker.
+                channel.Header["SPCL 1"] = "NONE,NAN";
+                chans.Add(channel);
+            }
+            fileData.FileDataChannelList = chans;
+            fileData.DataCount = csv.DataCount;
+            return fileData;
+        }
+
+        public List<ChannelMeta> CreateChannelMetaData(List<FileGroupData.ChannelData> selectedChannels, string startTime, string stopTime, long startTime_100ps_999999900ps, long stopTime_100ps_999999900ps)
+        {
+            // The meta data of a channel does not depend on the file kind.
+            return new LoggerFilter().CreateChannelMetaData(selectedChannels, startTime, stopTime, startTime_100ps_999999900ps, stopTime_100ps_999999900ps);
+        }
+
+        public bool CreateChannelMeasurementData(FileGroupData.FileData fileData, Dictionary<string, ChannelMeta> channels, Dictionary<string, BinaryWriter> writers, FileImportCommon commHeader, bool commError, bool isDirectImport, bool isSameFileImport)
+        {
+            try
+            {
+                var csv = new Csv(fileData.FilePath);
+
+                Dictionary<string, float> maxValues = channels.ToDictionary(k => k.Key, v => float.MinValue);
+                Dictionary<string, float> minValues = channels.ToDictionary(k => k.Key, v => float.MaxValue);
+                Dictionary<string, double> sumValues = channels.ToDictionary(k => k.Key, v => 0.0);
+                Dictionary<string, long> countValues = channels.ToDictionary(k => k.Key, v => 0L);
+                Dictionary<string, long> countValuesOrg = channels.ToDictionary(k => k.Key, v => 0L);
+                Dictionary<string, float> maxValuesOrg = channels.ToDictionary(k => k.Key, v => float.MinValue);
+                Dictionary<string, float> minValuesOrg = channels.ToDictionary(k => k.Key, v => float.MaxValue);
+                Dictionary<string, double> sumValuesOrg = channels.ToDictionary(k => k.Key, v => 0.0);
+                Dictionary<string, long> validSumValues = channels.ToDictionary(k => k.Key, v => 0L);
+
+                var specialValueCache = new Dictionary<string, Dictionary<ImportConstant.SpecialValueType, float>>();
+                foreach (var idName in channels.Keys)
+                {
+                    var specials = new Dictionary<ImportConstant.SpecialValueType, float>();
+                    foreach (var kvp in channels[idName]._SpecialValues)
+                    {
+                        if (LoggerConstant.ValueTypeSpecial.ContainsKey(kvp.Value))
+                        {
+                            specials[LoggerConstant.ValueTypeSpecial[kvp.Value]] = float.Parse(kvp.Key, NumberStyles.Float, CultureInfo.InvariantCulture);
+                        }
+                    }
+                    specialValueCache.Add(idName, specials);
+                }
+
+                long dataCount = 0;
+                int beforePercent = 0;
+                using (var reader = new StreamReader(fileData.FilePath, Encoding.ASCII))
+                {
+                    for (int i = 0; i < csv.IndexMeasurement; i++)
+                    {
+                        reader.ReadLine();
+                    }
+
+                    CsvData data;
+                    while ((data = csv.GetData(reader)) != null && dataCount < fileData.DataCount)
+                    {
+                        CancelToken.ThrowIfCancellationRequested();
+                        if (!data.IsValidData || data.IsNoMeasureData)
+                        {
+                            continue;
+                        }
+                        foreach (string idName in channels.Keys)
+                        {
+                            float value = float.NaN;
+                            if (data.ChannelValue.TryGetValue(channels[idName]._DefaultName, out string text)
+                                && float.TryParse(text, NumberStyles.Float, CultureInfo.InvariantCulture, out float parsed))
+                            {
+                                value = parsed;
+                            }
+                            ProcessStatistics(idName, value, dataCount
+                                            , validSumValues, maxValues, minValues, sumValues, countValues, countValuesOrg
+                                            , specialValueCache[idName], maxValuesOrg, minValuesOrg, sumValuesOrg);
+                            writers[idName].Write(BitConverter.GetBytes(value));
+                        }
+                        dataCount++;
+
+                        var prog = new BRILAVEL.GENNECT.One.TimeSeries.Import.Model.ProgressBase(dataCount, fileData.DataCount);
+                        if (prog.IsPercentIncreased(beforePercent))
+                        {
+                            RaiseProgressChangedEvent(new BRILAVEL.GENNECT.One.TimeSeries.Import.Model.ProgressWithIdentifierEventArgs(fileData, prog.Done, prog.Total));
+                            beforePercent = prog.Percent;
+                        }
+                    }
+                }
+                ApplyUpperLowerStatisticsToChannelMetaData(channels
+                                                          , maxValues, minValues, sumValues, countValues, countValuesOrg
+                                                          , maxValuesOrg, minValuesOrg);
+                fileData.AverageValidCount = validSumValues;
+                return true;
+            }
+            catch (Exception)
+            {
+                return false;
+            }
+        }
+
+        /// <summary>
+        /// フィルターを複製します
+        /// </summary>
+        public IFilter Clone(IFilter other)
+        {
+            if (!(other is PowerLoggerFilter concrete))
+                return other;
+
+            var cloned = concrete.MemberwiseClone() as PowerLoggerFilter;
+            if (cloned == null)
+                return other;
+
+            cloned.CancelToken = concrete.CancelToken;
+            cloned.Context = concrete.Context;
+            return cloned;
+        }
     }
 }
