@@ -163,12 +163,12 @@ Public Class DialogLayoutTool
     ''' <remarks></remarks>
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles ButtonAllOnOffDisplay.Click
         'レイアウトコントロールを取得
-        For Each io In LayoutManager.GetAllLayoutParts
+        For Each part In LayoutManager.GetAllLayoutParts
             ' Only ClassIoPicture parts are changed and all other parts are skipped.
-            If (TypeOf (io) Is LibLayout.ClassIoPicture) Then
+            If (TypeOf (part) Is LibLayout.ClassIoPicture) Then
                 ' The radios share one group, so at most one argument is True; both False means
                 ' the measured-value mode.
-                CType(io, LibLayout.ClassIoPicture).SetOperationMode(Me.RadioOpeRecognize.Checked, Me.RadioOpeConnect.Checked)
+                CType(part, LibLayout.ClassIoPicture).SetOperationMode(Me.RadioOpeRecognize.Checked, Me.RadioOpeConnect.Checked)
             End If
         Next
         ' Shown even when no ClassIoPicture was found.

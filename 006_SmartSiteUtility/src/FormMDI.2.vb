@@ -185,7 +185,7 @@ Partial Public Class FormMDI
     ''' Nothing. Every item must hold both keys, and their values must be strings, or the lookup
     ''' throws.
     ''' </summary>
-    Public Function GetProductItem(productList As List(Of Dictionary(Of String, Object)), model As String, serial As String) As Dictionary(Of String, Object) Implements IView.GetProductItem
+    Public Function GetProductItem(productList As List(Of Dictionary(Of String, Object)), model As String, serial As String) As Dictionary(Of String, Object)
         Dim productFound As New Dictionary(Of String, Object)
         For Each item In productList
             If DirectCast(item("model"), String) = model AndAlso DirectCast(item("serial"), String) = serial Then
@@ -196,7 +196,7 @@ Partial Public Class FormMDI
         Return productFound
     End Function
 
-    Public Sub NewComModule(productItem As Dictionary(Of String, Object), selectedChannels As List(Of ChannelInfo), moduleType As Integer) Implements IView.NewComModule
+    Public Sub NewComModule(productItem As Dictionary(Of String, Object), selectedChannels As List(Of ChannelInfo), moduleType As Integer)
         ' ComModuleID を取得する
         Dim newComID As Integer = GetNewComModuleId()
         ' New modules always use capture 1, the same capture that ClearInvalidComModules checks.
@@ -216,7 +216,7 @@ Partial Public Class FormMDI
         AddGennectSsuCombineList(productItem, selectedChannels, measFound)
     End Sub
 
-    Public Sub UpdateComModule(model As String, serial As String, productItem As Dictionary(Of String, Object), selectedChannels As List(Of ChannelInfo), moduleType As Integer, measModuleFound As ClassMeasModule) Implements IView.UpdateComModule
+    Public Sub UpdateComModule(model As String, serial As String, productItem As Dictionary(Of String, Object), selectedChannels As List(Of ChannelInfo), moduleType As Integer, measModuleFound As ClassMeasModule)
         Dim newComID As Integer
         Dim capture As Integer
 

@@ -783,11 +783,11 @@ Retry:
     End Function
 
 
-    Public Function GetLayoutOwnerControl() As ScrollableControl Implements GENNECTXHelper.IView.GetLayoutOwnerControl
+    Public Function GetLayoutOwnerControl() As ScrollableControl
         Return FormMainView.GetLayoutOwnerControl()
     End Function
 
-    Public Function GetLayoutPictureBox() As PictureBox Implements GENNECTXHelper.IView.GetLayoutPictureBox
+    Public Function GetLayoutPictureBox() As PictureBox
         Return FormMainView.GetLayoutPictureBox()
     End Function
 

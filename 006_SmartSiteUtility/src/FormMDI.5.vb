@@ -25,7 +25,7 @@ Partial Public Class FormMDI
     '====================================================================================
     ' インターフェースの実装
     '
-    Public Sub RefreshDisplay() Implements IView.RefreshDisplay
+    Public Sub RefreshDisplay()
         SetAllControlProperty()
     End Sub
 
@@ -33,7 +33,6 @@ Partial Public Class FormMDI
     '====================================================================================
     '巡回計測実行
     '
-    Delegate Sub DelegateCompletedCallBack(fRec As Boolean)
 
     ''' <summary>
     ''' The callback is kept in a single field, so a second call before completion replaces the
@@ -68,7 +67,7 @@ Partial Public Class FormMDI
 #End Region
 
 #Region "モニタモードオートトリガ"
-    Public Function GetRealTimeMainController() As RealTimeLoggingMainController Implements XViews.FormMainView.INeedInteractionFormMain.GetRealTimeMainController
+    Public Function GetRealTimeMainController() As RealTimeLoggingMainController
         Return mController
     End Function
 #End Region

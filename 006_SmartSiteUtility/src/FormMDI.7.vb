@@ -312,7 +312,7 @@ Partial Public Class FormMDI
     ''' <summary>
     ''' A change of alarm mode only refreshes the labels, by reusing the stopped-state layout.
     ''' </summary>
-    Public Sub AlarmModeChanged(ByVal sender As ClassSystemManager) Implements IView.AlarmModeChanged
+    Public Sub AlarmModeChanged(ByVal sender As ClassSystemManager)
         MonitorStopped(sender)
     End Sub
 

@@ -70,7 +70,7 @@ Partial Public Class FormMDI
     ''' <summary>
     ''' IView ベースの読込が完了した時のイベント
     ''' </summary>
-    Public Event ModuleListChanged As ModuleListChangedEventHandler Implements IView.ModuleListChanged
+    Public Event ModuleListChanged As ModuleListChangedEventHandler
 
     ''' <summary>
     ''' システムマネージャー・クラスインスタンス

@@ -304,8 +304,8 @@ Module SysMain
     End Function
 
     ''' <summary>
-    ''' Matching is by process name only. UBound &gt; 0 means at least two matches: this process
-    ''' plus any other one with the same name.
+    ''' Another process of the same name, or (under Mono, where programs run in a process named
+    ''' after the runtime) another process whose command line names this program's assembly file.
     ''' </summary>
     Public Function PrevInstance() As Boolean
         Dim objProcesses() As Process
@@ -318,6 +318,21 @@ Module SysMain
             'もう起動していると判断する場合
             Return True
         End If
+        Dim AssemblyFile As String = IO.Path.GetFileName(System.Reflection.Assembly.GetEntryAssembly().Location)
+        Dim CurrentId As Integer = System.Diagnostics.Process.GetCurrentProcess.Id
+        For Each OtherProcess As Process In System.Diagnostics.Process.GetProcesses()
+            Dim CmdLineFile As String = "/proc/" & OtherProcess.Id & "/cmdline"
+            If OtherProcess.Id = CurrentId OrElse Not IO.File.Exists(CmdLineFile) Then Continue For
+            Try
+                For Each Arg As String In IO.File.ReadAllText(CmdLineFile).Split(ChrW(0))
+                    If String.Equals(IO.Path.GetFileName(Arg), AssemblyFile, StringComparison.OrdinalIgnoreCase) Then
+                        Return True
+                    End If
+                Next
+            Catch ex As Exception
+                ' A process that ended meanwhile is not a running copy.
+            End Try
+        Next
         Return False
     End Function
 

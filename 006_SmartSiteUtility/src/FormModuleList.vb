@@ -1,0 +1,93 @@
+Imports Brilavel.SmartSite.LibLayout
+Imports Brilavel.SmartSite.MainObject
+
+''' <summary>
+''' The main window's MDI child: the module list (communication modules, their measurement modules
+''' and channels) beside the layout screen, on which the layout manager places its parts.
+''' </summary>
+Public Class FormModuleList
+
+    Private SystemManager As ClassSystemManager
+    Private LayoutManager As ClassLayoutManager
+
+    Public Sub New(ByVal SystemManager As ClassSystemManager, ByVal LayoutManager As ClassLayoutManager)
+        InitializeComponent()
+        Me.SystemManager = SystemManager
+        Me.LayoutManager = LayoutManager
+        Me.MdiParent = SystemManager.GetMainForm()
+        Dim s = ModuleAppSetting.FormModuleListSetting
+        SplitContainer1.Panel1Collapsed = Not s.ModuleListVisible
+        If s.SplitterDistance > 0 Then SplitContainer1.SplitterDistance = s.SplitterDistance
+        Me.WindowState = FormWindowState.Maximized
+        Me.Dock = DockStyle.Fill
+        CreateModuleTree()
+    End Sub
+
+    ''' <summary>
+    ''' The control that holds the layout's parts.
+    ''' </summary>
+    Public Function GetLayoutOwnerControl() As ScrollableControl
+        Return PanelLayout
+    End Function
+
+    ''' <summary>
+    ''' The layout's background picture.
+    ''' </summary>
+    Public Function GetLayoutPictureBox() As PictureBox
+        Return PictureBoxLayout
+    End Function
+
+    ''' <summary>
+    ''' Whether the module list is shown beside the layout (kept in SSUtil.xml).
+    ''' </summary>
+    Public Property ModuleListVisible As Boolean
+        Get
+            Return Not SplitContainer1.Panel1Collapsed
+        End Get
+        Set(value As Boolean)
+            SplitContainer1.Panel1Collapsed = Not value
+            Dim s = ModuleAppSetting.FormModuleListSetting
+            s.ModuleListVisible = value
+            ModuleAppSetting.FormModuleListSetting = s
+        End Set
+    End Property
+
+    ''' <summary>
+    ''' One node per communication module, under it its measurement modules and their channels.
+    ''' </summary>
+    Private Sub CreateModuleTree()
+        TreeViewModule.BeginUpdate()
+        TreeViewModule.Nodes.Clear()
+        Dim Root As TreeNode = TreeViewModule.Nodes.Add(SystemManager.GetConfigurationName)
+        Dim Coms() As ClassComModule = SystemManager.GetAllComModule()
+        If Coms IsNot Nothing Then
+            For Each Com As ClassComModule In Coms
+                Dim ComNode As TreeNode = Root.Nodes.Add(Com.FullName)
+                ComNode.Tag = Com
+                Dim Meass() As ClassMeasModule = Com.GetAllMeasModule()
+                If Meass Is Nothing Then Continue For
+                For Each Meas As ClassMeasModule In Meass
+                    Dim MeasNode As TreeNode = ComNode.Nodes.Add(Meas.FullName)
+                    MeasNode.Tag = Meas
+                    If Meas.MeasMember Is Nothing Then Continue For
+                    For Each Member As ClassMeasMember In Meas.MeasMember
+                        MeasNode.Nodes.Add(Member.FullName).Tag = Member
+                    Next
+                Next
+            Next
+        End If
+        Root.ExpandAll()
+        TreeViewModule.EndUpdate()
+    End Sub
+
+    Private Sub SplitContainer1_SplitterMoved(sender As Object, e As SplitterEventArgs) Handles SplitContainer1.SplitterMoved
+        Dim s = ModuleAppSetting.FormModuleListSetting
+        s.SplitterDistance = SplitContainer1.SplitterDistance
+        ModuleAppSetting.FormModuleListSetting = s
+    End Sub
+
+    Private Sub MenuLayoutAppQuit_Click(sender As Object, e As EventArgs) Handles MenuLayoutAppQuit.Click, MenuLayoutAppQuitU.Click
+        SysMain.GetMainForm().DisplayFullScreen_AppQuit(sender, e)
+    End Sub
+
+End Class
