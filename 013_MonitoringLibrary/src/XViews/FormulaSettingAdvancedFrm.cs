@@ -7,6 +7,7 @@ using BRILAVEL.GENNECT.One.Common.Model;
 using BRILAVEL.GENNECT.One.Common.Setting;
 using BRILAVEL.GENNECT.One.Common;
 using BRILAVEL.GENNECT.One.TimeSeries.Model;
+using CalcFormula = BRILAVEL.GENNECT.One.TimeSeries.Model.CalcFormula;
 
 namespace MonitoringLibrary.XViews
 {
