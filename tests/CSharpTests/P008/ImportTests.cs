@@ -1,0 +1,101 @@
+using System;
+using System.Collections.Generic;
+using System.Globalization;
+using System.IO;
+using System.Linq;
+using BRILAVEL.GENNECT.One.Gui.Winforms.TreeView;
+using BRILAVEL.GENNECT.One.TimeSeries.Import;
+using BRILAVEL.GENNECT.One.TimeSeries.Import.Manager;
+using BRILAVEL.GENNECT.One.TimeSeries.Import.Model;
+using BRILAVEL.GENNECT.One.TimeSeries.Model;
+using Xunit;
+
+namespace CSharpTests.P008
+{
+    public class ImportTests
+    {
+        private static readonly DateTime Start = new DateTime(2026, 1, 5, 10, 0, 0);
+
+        /// <summary>A PW3360 measurement CSV: identification, header lines, column names, data.</summary>
+        internal static void WritePowerLoggerCsv(string path, int rows)
+        {
+            var lines = new List<string>
+            {
+                "BRILAVEL PW3360-21(V2.48),SN123456789",
+                "INTERVAL,1min",
+                "WIRING,1P2W",
+                "Date,Etime,Status,U1[V],I1[A],P1[kW]",
+            };
+            for (int i = 0; i < rows; i++)
+            {
+                lines.Add(string.Format(CultureInfo.InvariantCulture, "{0:yyyy-MM-dd HH:mm:ss},{1:00000}:{2:00}:00,0000,{3:0.00},{4:0.000},{5:0.0000}",
+                    Start.AddMinutes(i), i / 60, i % 60, 100.0 + i, 1.5 + i * 0.25, 0.15 + i * 0.01));
+            }
+            File.WriteAllLines(path, lines);
+        }
+
+        private static IEnumerable<SourceItemBase> Flatten(IEnumerable<SourceItemBase> items)
+        {
+            foreach (var item in items)
+            {
+                yield return item;
+                foreach (var sub in Flatten(item.SubItems ?? new List<SourceItemBase>()))
+                {
+                    yield return sub;
+                }
+            }
+        }
+
+        [Fact]
+        public void A_power_logger_csv_is_imported_into_a_folder_that_the_model_reads_back()
+        {
+            string root = Path.Combine(Path.GetTempPath(), "p008-" + Guid.NewGuid());
+            string inDir = Path.Combine(root, "in");
+            Directory.CreateDirectory(inDir);
+            try
+            {
+                WritePowerLoggerCsv(Path.Combine(inDir, "MEAS0001.CSV"), 5);
+
+                var manager = new FilterManager(root, false, string.Empty, false);
+                // the import dialog listens to every event the manager raises
+                manager.MessageChanged += (s, e) => { };
+                manager.ProgressChanged += (s, e) => { };
+                manager.Cancelled += (s, e) => { };
+                manager.Completed += (s, e) => { };
+                manager.Started += (s, e) => { };
+                manager.StartInit(new List<string> { inDir }, false, false);
+                var group = manager.FileGroupRepository.Single();
+                Assert.Equal(new[] { "U1", "I1", "P1" }, group.FileGroupChannelList.Select(c => c.DisplayName));
+
+                var tree = ChannelSourceItemFactory.Create(ChannelSourceItemFactory.FactoryName.Loaded).GetChannelSourceItems(manager.FileGroupRepository);
+                var names = Flatten(tree).Select(i => i.DisplayName).ToList();
+                Assert.Contains("U1", names);
+                Assert.Contains(names, n => n != null && n.Contains("PW3360"));
+
+                group.SelectChannelList.AddRange(group.FileGroupChannelList.Where(c => c.DisplayName != "I1"));
+                var metas = manager.StartImport(false, false);
+                Assert.Equal(2, metas.Count);
+                manager.StartAggregate(metas);
+
+                string folder = manager.TimeSeriesDataRootDir;
+                Assert.True(File.Exists(Path.Combine(folder, ImportConstant.ChannelMetaFileName)));
+                var back = ChannelStructure.LoadChannelStructure(folder, CommandMode.Import).ChannelMetaData;
+                var u1 = back.Single(c => c._Name == "U1");
+                var p1 = back.Single(c => c._Name == "P1");
+                Assert.Equal("V", u1._Value._Unit);
+                Assert.Equal(5, u1._Data._Count);
+                Assert.Equal(60.0, u1._Time._Interval._Interval, 9);
+                Assert.Equal(Start.Ticks, u1._Time._Start);
+                for (int i = 0; i < 5; i++)
+                {
+                    Assert.Equal(100.0 + i, u1.GetValue(i), 3);
+                    Assert.Equal(0.15 + i * 0.01, p1.GetValue(i), 4);
+                }
+            }
+            finally
+            {
+                Directory.Delete(root, true);
+            }
+        }
+    }
+}
