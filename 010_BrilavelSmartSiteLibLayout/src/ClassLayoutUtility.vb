@@ -43,10 +43,9 @@ Public Class ClassLayoutUtility
     ''' first use, so callers can write to it directly.
     ''' </summary>
     Private Shared Function GetFileSystemPath(ByVal folder As Environment.SpecialFolder) As String
-        Dim Save_Dir As String = String.Format("{0}\{1}\{2}",
-                                                Environment.GetFolderPath(folder),
-                                                Application.CompanyName.ToUpperInvariant(),
-                                                Application.ProductName)
+        Dim Save_Dir As String = Path.Combine(Environment.GetFolderPath(folder),
+                                              Application.CompanyName.ToUpperInvariant(),
+                                              Application.ProductName)
 
         ' The lock covers only threads of this process. It keeps the exists check and the
         ' create together.
