@@ -100,7 +100,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Import
             else
             {
                 // Gennect Oneのファイル保存ディレクトリにあるヘッダファイルと環境オブジェクト
-                TimeSeriesDataDir = gennectDataRootDir + @"\" + gennectHeaderMmf;
+                TimeSeriesDataDir = Path.Combine(gennectDataRootDir, gennectHeaderMmf);
                 // Without import, the caller's header is used as-is and the data directory is
                 // built from the root and header name with a backslash separator.
                 ImportedCommonHeader = commonHeader;
