@@ -1,0 +1,62 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()>
+Partial Class FormLog
+    Inherits System.Windows.Forms.Form
+
+    'フォームがコンポーネントの一覧をクリーンアップするために dispose をオーバーライドします。
+    <System.Diagnostics.DebuggerNonUserCode()>
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            If disposing AndAlso components IsNot Nothing Then
+                components.Dispose()
+            End If
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+    Private components As System.ComponentModel.IContainer
+
+    <System.Diagnostics.DebuggerStepThrough()>
+    Private Sub InitializeComponent()
+        Me.components = New System.ComponentModel.Container()
+        Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(FormLog))
+        Me.TextLog = New System.Windows.Forms.TextBox()
+        Me.ButtonClose = New System.Windows.Forms.Button()
+        Me.SuspendLayout()
+        '
+        'TextLog
+        '
+        resources.ApplyResources(Me.TextLog, "TextLog")
+        Me.TextLog.Name = "TextLog"
+        Me.TextLog.Multiline = True
+        Me.TextLog.ReadOnly = True
+        Me.TextLog.ScrollBars = System.Windows.Forms.ScrollBars.Both
+        Me.TextLog.WordWrap = False
+        '
+        'ButtonClose
+        '
+        resources.ApplyResources(Me.ButtonClose, "ButtonClose")
+        Me.ButtonClose.Name = "ButtonClose"
+        Me.ButtonClose.DialogResult = System.Windows.Forms.DialogResult.Cancel
+        '
+        'FormLog
+        '
+        Me.CancelButton = Me.ButtonClose
+        resources.ApplyResources(Me, "$this")
+        Me.Controls.Add(Me.ButtonClose)
+        Me.Controls.Add(Me.TextLog)
+        Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
+        Me.MaximizeBox = False
+        Me.MinimizeBox = False
+        Me.ShowInTaskbar = False
+        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterParent
+        Me.Name = "FormLog"
+        Me.ResumeLayout(False)
+        Me.PerformLayout()
+
+    End Sub
+
+    Friend WithEvents TextLog As System.Windows.Forms.TextBox
+    Friend WithEvents ButtonClose As System.Windows.Forms.Button
+
+End Class
