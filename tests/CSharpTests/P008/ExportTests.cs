@@ -31,7 +31,10 @@ namespace CSharpTests.P008
                 CommonUtility.SaveToTmp(key, new List<CommonHeader> { new CommonHeader { Folder = "rec", Type = "PowerLogger" } });
                 string csv = Path.Combine(root, "export.csv");
 
-                new ExportCSVOutputWithImport(root, key, csv, null, new Dictionary<string, object>(), true, out bool result);
+                // the plug-in host hands its worker in, to which the export reports progress
+                var worker = new System.ComponentModel.BackgroundWorker { WorkerReportsProgress = true };
+                var args = new Dictionary<string, object> { { "backgroundWorker", worker } };
+                new ExportCSVOutputWithImport(root, key, csv, null, args, true, out bool result);
 
                 Assert.True(result);
                 var lines = File.ReadAllLines(csv);
