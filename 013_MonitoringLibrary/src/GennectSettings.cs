@@ -44,7 +44,7 @@ namespace MonitoringLibrary
         {
             // Path is the special folder followed by the company and product names, for example
             // C:\ProgramData\Company\Product.
-            string common_path = string.Format("{0}\\{1}\\{2}", Environment.GetFolderPath(folder), Application.CompanyName, Application.ProductName);
+            string common_path = Path.Combine(Environment.GetFolderPath(folder), Application.CompanyName, Application.ProductName);
 
             // The lock stops two threads from racing on the existence check; CreateDirectory also
             // succeeds if the folder is already there.
