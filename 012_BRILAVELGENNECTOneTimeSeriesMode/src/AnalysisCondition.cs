@@ -13,6 +13,13 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
         Level = 5,
         Window = 6,
         Variation = 7,
+        Minimum = Mimimum,
+        MaxPosition = Maximum,
+        MinPosition = Mimimum,
+        MaxInWidth = LocalMaximum,
+        MinInWidth = LocalMinimum,
+        MaxPositionLocal = LocalMaximum,
+        MinPositionLocal = LocalMinimum,
     }
 
     public interface IAnalysisCondition
@@ -31,6 +38,8 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
     {
         Up = 0,
         Down = 1,
+        Increase = Up,
+        Decrease = Down,
     }
 
     public enum WindowInOut

@@ -247,6 +247,11 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
         [Runtime.IgnoreDataMember]
         public double LoggingValue { get; set; }
 
+        /// <summary>
+        /// Y range that shows the whole channel (the value band of the meta data).
+        /// </summary>
+        public (double Lower, double Upper) WideZoom => (this._Value._Lower, this._Value._Upper);
+
         public ChannelMetaData()
         {
         }

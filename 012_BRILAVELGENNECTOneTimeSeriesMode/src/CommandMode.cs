@@ -3,7 +3,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
     /// <summary>
     /// None is 0, so a default-initialised value means no mode. The program is started in one of
     /// Viewer, Import or Logging; the other spellings its callers use name the same modes, and
-    /// Export, Command, printer and APPEND_FORWARD are modes of their own.
+    /// Export, Command, printer, APPEND_FORWARD and Configure are modes of their own.
     /// </summary>
     public enum CommandMode
     {
@@ -20,9 +20,11 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
         LOGGING_LOADER = 3,
         MonitoringLogging = 3,
         MonitoringDashBoardGennectX = 3,
+        Realtime = 3,
         Export = 4,
         Command = 5,
         printer = 6,
-        APPEND_FORWARD = 7
+        APPEND_FORWARD = 7,
+        Configure = 8
     }
 }

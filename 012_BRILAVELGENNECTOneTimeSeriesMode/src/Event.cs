@@ -9,7 +9,12 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
         /// Numbering starts at 1, so 0 is not a valid EventType.
         /// </summary>
         Arbitral = 1,
-        Channel = 2
+        Channel = 2,
+        _Arbitral = Arbitral,
+        ANY = Arbitral,
+        Analysis = Channel,
+        ANALYZE = Channel,
+        PulseEvent = 3
     }
 
     /// <summary>
@@ -30,6 +35,10 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
         /// <summary>
         /// 先頭からの相対
         /// </summary>
-        Relative_First_Pos = 2
+        Relative_First_Pos = 2,
+
+        _Absolute = Absolute,
+        _RelativeTrigger = Relative_Trig_Pos,
+        _Relative = Relative_First_Pos
     }
 }

@@ -377,7 +377,10 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
         {
             NONE,
             PW3360,
-            PW3365
+            PW3365,
+            PW8001,
+            PW336X_1 = PW3360,
+            HARMONICS = PW3365
         }
 
         /// <summary>

@@ -20,6 +20,16 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
             P1,
             P2,
             P3,
+            CH1_V = U1,
+            CH2_V = U2,
+            CH3_V = U3,
+            CH1_A = I1,
+            CH2_A = I2,
+            CH3_A = I3,
+            CH1_W = P1,
+            CH2_W = P2,
+            CH3_W = P3,
+            W_SUM = P,
         }
 
         public enum DataMode
@@ -27,13 +37,20 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
             Average,
             Max,
             Min,
-            All
+            All,
+            AVG = Average,
+            MAX = Max,
+            MIN = Min,
+            DATA_MODE_AVE = Average,
+            DATA_MODE_MAX = Max
         }
 
         public enum THDMODE
         {
             THD_F,
-            THD_R
+            THD_R,
+            FND100 = THD_F,
+            RMS100 = THD_R
         }
 
         /// <summary>
@@ -53,7 +70,10 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
             Percent = Content,
             PercentnOfV1 = Content,
             Phase = Angle,
-            AngleFrommV1 = Angle
+            AngleFrommV1 = Angle,
+            LEVEL = Level,
+            PERCENT = Content,
+            PHASE = Angle
         }
 
         public enum WIRING

@@ -15,7 +15,8 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
         /// </summary>
         public enum Channel
         {
-            U1, U2, U3, U12, I1, I2, I3, I12
+            U1, U2, U3, U12, I1, I2, I3, I12, U4,
+            LU1 = U1, LU2 = U2, LU3 = U3, LU12 = U12, LI1 = I1, LI2 = I2, LI3 = I3, LI12 = I12
         }
 
         public enum WIRING

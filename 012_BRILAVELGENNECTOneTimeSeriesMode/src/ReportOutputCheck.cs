@@ -15,6 +15,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
         public enum ReportMode
         {
             Day,
+            Daily = Day,
             Weekly,
             Monthly,
         }
