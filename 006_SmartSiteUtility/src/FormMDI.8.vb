@@ -39,7 +39,7 @@ Partial Public Class FormMDI
         Dim _Is2354ModuleConnected As Boolean = False
         ' Any one OP1000 module is enough, so the search stops at the first match.
         For Each _comm As ClassComModule In SystemManager.GetAllComModule()
-            If _comm.ModuleType = Module9768Type.OP1000 Then
+            If _comm.ModuleType = SysDefine.eMODULE_TYPE.COMMODULE_2354 Then
                 _Is2354ModuleConnected = True
                 Exit For
             End If
