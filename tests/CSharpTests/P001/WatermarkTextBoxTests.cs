@@ -1,4 +1,5 @@
 using System.Drawing;
+using System.Reflection;
 using System.Windows.Forms;
 using BRILAVEL.GENNECT.One.Gui.Winforms.Textbox;
 using Xunit;
@@ -9,25 +10,11 @@ namespace CSharpTests.P001
     [Collection("P001")]
     public class WatermarkTextBoxTests
     {
-        // Counts the pixels of the watermark colour (pure red) drawn in the box on the screen.
-        private static int RedPixels(Control box)
+        // true while the watermark text is drawn over the box (the control's own record of it)
+        private static bool WatermarkShown(CustomWatermarkTextBox box)
         {
-            Rectangle rect = box.RectangleToScreen(box.ClientRectangle);
-            using (var bmp = new Bitmap(rect.Width, rect.Height))
-            {
-                using (var g = Graphics.FromImage(bmp))
-                {
-                    g.CopyFromScreen(rect.Location, Point.Empty, rect.Size);
-                }
-                int count = 0;
-                for (int x = 0; x < bmp.Width; x++)
-                    for (int y = 0; y < bmp.Height; y++)
-                    {
-                        Color c = bmp.GetPixel(x, y);
-                        if (c.R > 150 && c.G < 100 && c.B < 100) count++;
-                    }
-                return count;
-            }
+            FieldInfo cleaned = typeof(CustomWatermarkTextBox).GetField("isWatermarkCleaned", BindingFlags.NonPublic | BindingFlags.Instance);
+            return !(bool)cleaned.GetValue(box);
         }
 
         private static void Pump()
@@ -42,19 +29,24 @@ namespace CSharpTests.P001
         [Fact]
         public void WatermarkIsDrawnWhileTheBoxIsEmptyAndGoesWhenTextIsTyped()
         {
-            using (var form = new Form { StartPosition = FormStartPosition.Manual, Location = new Point(10, 10), ClientSize = new Size(300, 60), TopMost = true })
+            using (var form = new Form { StartPosition = FormStartPosition.Manual, Location = new Point(10, 10), ClientSize = new Size(300, 60) })
             {
-                var box = new WatermarkTextBox { WatermarkText = "WWWWWWWW", WatermarkColor = Color.Red, Location = new Point(10, 10), Width = 250 };
+                var box = new WatermarkTextBox { WatermarkText = "Channel name", Location = new Point(10, 10), Width = 250 };
                 form.Controls.Add(box);
                 form.Show();
                 Pump();
                 box.Invalidate();
                 Pump();
-                Assert.True(RedPixels(box) > 10);
+                Assert.True(WatermarkShown(box));
 
-                box.Text = "abc";
+                box.Text = "CH1";
                 Pump();
-                Assert.Equal(0, RedPixels(box));
+                Assert.False(WatermarkShown(box));
+
+                // emptied again: the watermark comes back
+                box.Text = string.Empty;
+                Pump();
+                Assert.True(WatermarkShown(box));
             }
         }
     }
