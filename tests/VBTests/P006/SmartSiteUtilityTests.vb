@@ -1,0 +1,137 @@
+Imports System.IO
+Imports System.Windows.Forms
+Imports Brilavel.SmartSite.LibBridge
+Imports Brilavel.SmartSite.MainObject
+Imports Brilavel.SmartSite.MainObject.ModuleMeasMember
+Imports SmartSiteUtility
+Imports Xunit
+
+Namespace P006
+    ' One class, so that the tests (which share the module creators and the Settings folder) run
+    ' one after another.
+    Public Class SmartSiteUtilityTests
+        Implements IDisposable
+
+        Private ReadOnly Lists As New List(Of String)
+        Private ReadOnly TempDir As String = Path.Combine(Path.GetTempPath(), "P006_" & Guid.NewGuid().ToString("N"))
+
+        Public Sub New()
+            ' The creators SysMain registers at start-up.
+            ClassBridge.ComModuleCreator = Function(mgr, t, id, f)
+                                               Select Case t
+                                                   Case SysDefine.MODULE_HUB : Return New Class_HUB(DirectCast(mgr, ClassModuleManager), t, id)
+                                                   Case SysDefine.MODULE_VCOM : Return New ClassVirtualComModule(DirectCast(mgr, ClassModuleManager), t, 90)
+                                                   Case Else : Return New Class235x(DirectCast(mgr, ClassModuleManager), t, id)
+                                               End Select
+                                           End Function
+            ClassBridge.MeasModuleCreator = Function(mgr, t, id, c, f) ModuleHelper.CreateMeasModule(DirectCast(c, ClassComModule), DirectCast(mgr, ClassModuleManager), t, id, f)
+        End Sub
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            For Each n As String In Lists
+                Try
+                    Directory.Delete(Path.Combine(ClassSystemManager.GetSettingsRoot(), n), True)
+                Catch
+                End Try
+            Next
+            Try
+                Directory.Delete(TempDir, True)
+            Catch
+            End Try
+        End Sub
+
+        ' A list with one LAN instrument of two channels, saved, as FormMDI makes it after the map editor.
+        Private Function NewList(model As String) As ClassSystemManager
+            Dim Name As String = "P006_" & Guid.NewGuid().ToString("N")
+            Lists.Add(Name)
+            Dim sm As New ClassSystemManager(Name, True)
+            Dim root As TreeNode = sm.GetModuleManager.GetRouteTreeNode()
+            Dim cm As ClassComModule = sm.GetModuleManager.AddModuleCom(SysDefine.E_MODULEMODE.MM_GPIB, root)
+            sm.SetChCountModel(cm.ComID, 1, 2)
+            Dim ids As New List(Of String) From {"CH1", "CH2"}
+            sm.SetModuleChannel(New Dictionary(Of String, String), model, "1", ids, ids, New List(Of String) From {"V", "A"}, New List(Of Object) From {Nothing, Nothing})
+            sm.GetModuleManager.AddModuleMeas(SysDefine.MODULE_LR8450, SysDefine.SearchTreeNode(root, cm))
+            Assert.True(sm.SaveSetting())
+            Return sm
+        End Function
+
+        <Fact>
+        Public Sub ModuleListIsBackedUpAndRestoredAndTheOpenListIsLeftToTheMainWindow()
+            Dim sm As ClassSystemManager = NewList("LR8450")
+            Dim Name As String = sm.GetConfigurationName()
+            Dim ListFolder As String = Path.Combine(ClassSystemManager.GetSettingsRoot(), Name)
+
+            Assert.True(FormSettingBackUp.BackUpLists({Name}, TempDir))
+            Assert.Contains(Name, FormSettingBackUp.GetBackUpLists(TempDir))
+            Assert.Equal(Name, ModuleAppSetting.GetBackUpInfo(Path.Combine(TempDir, Name)).ListName)
+
+            ' Another list is open: the backed-up list comes back at once.
+            Directory.Delete(ListFolder, True)
+            Dim IncludesCurrent As Boolean = True
+            Assert.True(FormSettingBackUp.RestoreLists({Name}, TempDir, "other", IncludesCurrent))
+            Assert.False(IncludesCurrent)
+            Assert.True(File.Exists(Path.Combine(ListFolder, ClassModuleManager.MODULE_LIST_FILE)))
+            Dim Restored As New ClassSystemManager(Name, True)
+            Assert.Single(Restored.GetAllMeasModule())
+
+            ' The open list is not copied over while open; the main window restores it after closing it.
+            Directory.Delete(ListFolder, True)
+            Assert.True(FormSettingBackUp.RestoreLists({Name}, TempDir, Name, IncludesCurrent))
+            Assert.True(IncludesCurrent)
+            Assert.False(Directory.Exists(ListFolder))
+            ' A folder without backup info is no backup.
+            Directory.CreateDirectory(Path.Combine(TempDir, "plain"))
+            Assert.DoesNotContain("plain", FormSettingBackUp.GetBackUpLists(TempDir))
+        End Sub
+
+        <Fact>
+        Public Sub CombinedListGetsTheOtherListsModulesUnderFreeComIDs()
+            Dim a As ClassSystemManager = NewList("LR8450")
+            Dim b As ClassSystemManager = NewList("LR8450")
+            b.Close()
+            Assert.True(FormModuleListCombine.CombineList(a, b.GetConfigurationName()))
+            Dim Coms() As ClassComModule = a.GetAllComModule()
+            Assert.Equal(2, Coms.Length)
+            Assert.Equal(2, Coms.Select(Function(c) c.ComID).Distinct().Count())
+            Assert.Equal(2, a.GetAllMeasModule().Length)
+        End Sub
+
+        <Fact>
+        Public Sub ManageModePasswordRefusesAWrongOne()
+            Assert.False(DialogInputpassword.CheckPassword("wrong", "secret"))
+            Assert.True(DialogInputpassword.CheckPassword("secret", "secret"))
+            Assert.True(DialogInputpassword.CheckPassword("", Nothing))
+            Assert.False(FormLogin.CheckLogin(ClassLoginUser.DefaultAdminUser, "wrong", "secret"))
+            Assert.True(FormLogin.CheckLogin(ClassLoginUser.DefaultAdminUser, "secret", "secret"))
+            Assert.True(FormLogin.CheckLogin(ClassLoginUser.DefaultGuestUser, "", "secret"))
+        End Sub
+
+        <Fact>
+        Public Sub AlarmLimitsAreCheckedAndAnEmptyOneIsUnset()
+            Dim s As New ClassMeasMemberSetting()
+            Dim Msg As String = ""
+            Assert.False(DialogAlarmSetting.SetAlarm(s, False, True, "10", "5", Msg))
+            Assert.NotEqual("", Msg)
+            Assert.False(DialogAlarmSetting.SetAlarm(s, False, True, "abc", "5", Msg))
+            Assert.True(DialogAlarmSetting.SetAlarm(s, False, True, "", "5", Msg))
+            Assert.True(s.Alarm.Enabled)
+            Assert.Equal(Single.MinValue, s.Alarm.LoValue)
+            Assert.Equal(5.0F, s.Alarm.HiValue)
+            ' The internal alarm is kept apart.
+            Assert.True(DialogAlarmSetting.SetAlarm(s, True, True, "1", "2", Msg))
+            Assert.Equal(1.0F, s.IntAlarm.LoValue)
+            Assert.Equal(5.0F, s.Alarm.HiValue)
+        End Sub
+
+        <Fact>
+        Public Sub RecordingStartsOnModulesWithChannelsAndStops()
+            Dim sm As ClassSystemManager = NewList("LR8450")
+            Dim Msg As String = ""
+            Assert.False(sm.IsRecording)
+            Assert.True(FormStartStop.StartRecord(sm, Nothing, Msg))
+            Assert.True(sm.IsRecording)
+            FormStartStop.StopRecord(sm)
+            Assert.False(sm.IsRecording)
+        End Sub
+    End Class
+End Namespace
