@@ -43,6 +43,7 @@ Partial Class FormDemandOption
         Me.TextConfig.Multiline = True
         Me.TextConfig.ReadOnly = True
         Me.TextConfig.ScrollBars = System.Windows.Forms.ScrollBars.Both
+        Me.TextConfig.Size = New System.Drawing.Size(400, 120)
         '
         'ButtonClose
         '

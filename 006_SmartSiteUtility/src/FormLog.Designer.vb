@@ -21,17 +21,27 @@ Partial Class FormLog
         Me.components = New System.ComponentModel.Container()
         Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(FormLog))
         Me.TextLog = New System.Windows.Forms.TextBox()
+        Me.PanelButtons = New System.Windows.Forms.Panel()
         Me.ButtonClose = New System.Windows.Forms.Button()
+        Me.PanelButtons.SuspendLayout()
         Me.SuspendLayout()
         '
         'TextLog
         '
         resources.ApplyResources(Me.TextLog, "TextLog")
         Me.TextLog.Name = "TextLog"
+        Me.TextLog.Dock = System.Windows.Forms.DockStyle.Fill
         Me.TextLog.Multiline = True
         Me.TextLog.ReadOnly = True
         Me.TextLog.ScrollBars = System.Windows.Forms.ScrollBars.Both
         Me.TextLog.WordWrap = False
+        '
+        'PanelButtons
+        '
+        resources.ApplyResources(Me.PanelButtons, "PanelButtons")
+        Me.PanelButtons.Controls.Add(Me.ButtonClose)
+        Me.PanelButtons.Name = "PanelButtons"
+        Me.PanelButtons.Dock = System.Windows.Forms.DockStyle.Bottom
         '
         'ButtonClose
         '
@@ -43,20 +53,22 @@ Partial Class FormLog
         '
         Me.CancelButton = Me.ButtonClose
         resources.ApplyResources(Me, "$this")
-        Me.Controls.Add(Me.ButtonClose)
+        Me.Controls.Add(Me.PanelButtons)
         Me.Controls.Add(Me.TextLog)
-        Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
-        Me.MaximizeBox = False
+        Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.Sizable
         Me.MinimizeBox = False
         Me.ShowInTaskbar = False
         Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterParent
         Me.Name = "FormLog"
+        Me.PanelButtons.ResumeLayout(False)
+        Me.PanelButtons.PerformLayout()
         Me.ResumeLayout(False)
         Me.PerformLayout()
 
     End Sub
 
     Friend WithEvents TextLog As System.Windows.Forms.TextBox
+    Friend WithEvents PanelButtons As System.Windows.Forms.Panel
     Friend WithEvents ButtonClose As System.Windows.Forms.Button
 
 End Class
