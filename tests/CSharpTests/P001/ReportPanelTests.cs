@@ -64,6 +64,37 @@ namespace CSharpTests.P001
         }
 
         [Fact]
+        public void GeneratePanelWritesFolderFileNameAndDisplayItemsBack()
+        {
+            string folder = System.IO.Path.Combine(System.IO.Path.GetTempPath(), "p001-report");
+            var report = new BRILAVEL.GENNECT.Communication.AutoGenerateReport
+            {
+                IsEnabled = true,
+                TargetType = BRILAVEL.GENNECT.Communication.AutoGenerateReport.OutputLocationType.SetDir,
+                TargetDir = folder,
+                FileNameBody = "Daily",
+                DisplayItem = ReportDisplayItemType.InstrumentInfo | ReportDisplayItemType.ChannelInfo | ReportDisplayItemType.DataList,
+            };
+            using (var form = new Form())
+            using (var panel = new ReportSettingGeneratePanel(report, false))
+            {
+                form.Controls.Add(panel);
+                form.Show();
+                Application.DoEvents();
+                Assert.True(Find<CheckBox>(panel, "chkDataList").Checked);
+                Assert.False(Find<CheckBox>(panel, "chkGraph").Checked);
+
+                Find<CheckBox>(panel, "chkGraph").Checked = true;
+                Find<TextBox>(panel, "tbxFileNameBody").Text = "Weekly";
+
+                var saved = panel.GetGenerateSettingsFromConrols();
+                Assert.Equal(folder, saved.TargetDir);
+                Assert.Equal("Weekly", saved.FileNameBody);
+                Assert.Equal(ReportDisplayItemType.InstrumentInfo | ReportDisplayItemType.ChannelInfo | ReportDisplayItemType.DataList | ReportDisplayItemType.Graph, saved.DisplayItem);
+            }
+        }
+
+        [Fact]
         public void FormulaPanelListsTheCalcChannelsWithTheirFormulaAndUsedChannels()
         {
             var used = new List<ChannelCalcUsedInfo> { new ChannelCalcUsedInfo { Alias = "A", Model = "LR8450", Serial = "123", Name = "CH1" } };
