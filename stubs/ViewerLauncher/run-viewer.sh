@@ -17,7 +17,7 @@ mode="$1"; root="$2"; folder="$3"; title="${4:-$3}"; type="${5:-TimeSeries}"
 if [ -z "$mode" ] || [ -z "$root" ] || [ -z "$folder" ]; then
     sed -n '2,13p' "$0"; exit 2
 fi
-viewer="$main/011_BRILAVEL/src/bin/Debug/BRILAVEL.GENNECT.One.TimeSeries.exe"
+viewer="${VIEWER_EXE:-$main/011_BRILAVEL/src/bin/Debug/BRILAVEL.GENNECT.One.TimeSeries.exe}"
 peer="$main/stubs/GennectOnePipePeer/bin/Debug/GennectOnePipePeer.exe"
 for f in "$viewer" "$peer"; do
     [ -f "$f" ] || { echo "missing $f (dotnet build it first)" >&2; exit 1; }
