@@ -9,10 +9,22 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model.ProperteisTypeConverter
 {
     /// <summary>
     /// PropertyGrid converters of the channel meta data (ChannelMeta, LatestChannel): nested
-    /// objects expand, lists and dictionaries show their entries, ticks show as date and time.
+    /// objects expand, lists and dictionaries show their entries, ticks show as date and time,
+    /// colors as #RRGGBB.
     /// </summary>
-    public class ColorConverter : System.Drawing.ColorConverter
+    public class ColorConverter : ExpandableObjectConverter
     {
+        /// <summary>
+        /// A channel color (hexadecimal R, G and B) shows as "#RRGGBB".
+        /// </summary>
+        public override object ConvertTo(ITypeDescriptorContext context, CultureInfo culture, object value, Type destinationType)
+        {
+            if (destinationType == typeof(string) && value is ChannelMeta.Color color)
+            {
+                return "#" + color._R + color._G + color._B;
+            }
+            return base.ConvertTo(context, culture, value, destinationType);
+        }
     }
 
     public class InstrumentConverter : ExpandableObjectConverter

@@ -662,7 +662,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Import.View {
             this.pgWriter.UpdateProgress(Resources.TSI_MSG_IMPORT_COMPLETED, 100);
 
             // ここでインポートが成功しているので、正常に取り込んだリストの書き出しを行う
-            using (FileStream fs = new FileStream($"{AppGlobalVariable.Manager.TimeSeriesDataRootDir}\\SourceData.txt", FileMode.Create, FileAccess.ReadWrite)) {
+            using (FileStream fs = new FileStream(Path.Combine(AppGlobalVariable.Manager.TimeSeriesDataRootDir, "SourceData.txt"), FileMode.Create, FileAccess.ReadWrite)) {
                 StreamWriter sw = new StreamWriter(fs);
                 foreach (string inputList in viewModel.GennectImportTargets) {
                     sw.Write(inputList);
@@ -837,17 +837,17 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Import.View {
             if (Directory.GetFiles(dirPath, "*.BIN").Length == 1) {
                 // File.Delete does not throw when the file is absent. Directory.Delete does throw,
                 // which is why those two calls are wrapped.
-                File.Delete($@"{dirPath}\{Constant.ChannelMetaFileName}");
+                File.Delete(Path.Combine(dirPath, Constant.ChannelMetaFileName));
                 try {
-                    Directory.Delete($@"{dirPath}\{Constant.ChannelDataRootFolderName}", true);
-                    Directory.Delete($@"{dirPath}\{Constant.ArbEventsFolderName}", true);
+                    Directory.Delete(Path.Combine(dirPath, Constant.ChannelDataRootFolderName), true);
+                    Directory.Delete(Path.Combine(dirPath, Constant.ArbEventsFolderName), true);
                 } catch {
                     // なくても知らん
                 }
-                File.Delete($@"{dirPath}\{Constant.ChannelDataFileName}");
-                File.Delete($@"{dirPath}\{Constant.ChannelsSummaryFileName}");
-                File.Delete($@"{dirPath}\{Constant.LayoutMetaFileName}");
-                File.Delete($@"{dirPath}\{Constant.ProductIoManagerFileName}");
+                File.Delete(Path.Combine(dirPath, Constant.ChannelDataFileName));
+                File.Delete(Path.Combine(dirPath, Constant.ChannelsSummaryFileName));
+                File.Delete(Path.Combine(dirPath, Constant.LayoutMetaFileName));
+                File.Delete(Path.Combine(dirPath, Constant.ProductIoManagerFileName));
 
                 File.Delete($@"{dirPath}\channels_all_data.crf");
                 File.Delete($@"{dirPath}\channels_all_aggregate_1.crf");

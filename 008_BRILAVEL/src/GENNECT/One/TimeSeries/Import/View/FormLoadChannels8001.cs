@@ -856,27 +856,27 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Import.View {
 			// With exactly one BIN file the folder is kept and only the generated outputs are
 			// removed. With any other count the whole folder is deleted recursively.
 			if (Directory.GetFiles(dataDir, "*.BIN").Length == 1) {
-				File.Delete(dataDir + @"\" + Common.Constant.ChannelMetaFileName);
+				File.Delete(Path.Combine(dataDir, Common.Constant.ChannelMetaFileName));
 				// The two subfolder deletions share one catch. If the first throws, the second is
 				// not attempted.
 				try {
-					Directory.Delete(dataDir + @"\" + Common.Constant.ChannelDataRootFolderName, true);
-					Directory.Delete(dataDir + @"\" + Common.Constant.ArbEventsFolderName, true);
+					Directory.Delete(Path.Combine(dataDir, Common.Constant.ChannelDataRootFolderName), true);
+					Directory.Delete(Path.Combine(dataDir, Common.Constant.ArbEventsFolderName), true);
 				} catch {
 				}
-				File.Delete(dataDir + @"\" + Common.Constant.ChannelDataFileName);
-				File.Delete(dataDir + @"\" + Common.Constant.ChannelsSummaryFileName);
-				File.Delete(dataDir + @"\" + Common.Constant.LayoutMetaFileName);
-				File.Delete(dataDir + @"\" + Common.Constant.ProductIoManagerFileName);
-				File.Delete(dataDir + @"\channels_all_data.crf");
-				File.Delete(dataDir + @"\channels_all_aggregate_1.crf");
-				File.Delete(dataDir + @"\channels_all_aggregate_2.crf");
-				File.Delete(dataDir + @"\channels_all_aggregate_3.crf");
-				File.Delete(dataDir + @"\channels_all_aggregate_4.crf");
-				File.Delete(dataDir + @"\channels_all_aggregate_5.crf");
-				File.Delete(dataDir + @"\channels_all_aggregate_6.crf");
-				File.Delete(dataDir + @"\channels_all_aggregate_7.crf");
-				File.Delete(dataDir + @"\channnels_wire.dat");
+				File.Delete(Path.Combine(dataDir, Common.Constant.ChannelDataFileName));
+				File.Delete(Path.Combine(dataDir, Common.Constant.ChannelsSummaryFileName));
+				File.Delete(Path.Combine(dataDir, Common.Constant.LayoutMetaFileName));
+				File.Delete(Path.Combine(dataDir, Common.Constant.ProductIoManagerFileName));
+				File.Delete(Path.Combine(dataDir, "channels_all_data.crf"));
+				File.Delete(Path.Combine(dataDir, "channels_all_aggregate_1.crf"));
+				File.Delete(Path.Combine(dataDir, "channels_all_aggregate_2.crf"));
+				File.Delete(Path.Combine(dataDir, "channels_all_aggregate_3.crf"));
+				File.Delete(Path.Combine(dataDir, "channels_all_aggregate_4.crf"));
+				File.Delete(Path.Combine(dataDir, "channels_all_aggregate_5.crf"));
+				File.Delete(Path.Combine(dataDir, "channels_all_aggregate_6.crf"));
+				File.Delete(Path.Combine(dataDir, "channels_all_aggregate_7.crf"));
+				File.Delete(Path.Combine(dataDir, "channnels_wire.dat"));
 				ret = true;
 			} else {
 				// The recursive delete runs on a background task and this method returns without

@@ -797,29 +797,29 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Import.View
             // and the directory itself is kept. Otherwise the whole directory is deleted.
             if (Directory.GetFiles(dirDest,"*.BIN").Length == 1)
             {
-                File.Delete(dirDest + @"\" + Constant.ChannelMetaFileName);
+                File.Delete(Path.Combine(dirDest, Constant.ChannelMetaFileName));
                 // Directory.Delete throws when the folder is missing, hence the try. File.Delete
                 // does not throw for a missing file.
                 try
                 {
-                    Directory.Delete(dirDest + @"\" + Constant.ChannelDataRootFolderName, true);
-                    Directory.Delete(dirDest + @"\" + Constant.ArbEventsFolderName, true);
+                    Directory.Delete(Path.Combine(dirDest, Constant.ChannelDataRootFolderName), true);
+                    Directory.Delete(Path.Combine(dirDest, Constant.ArbEventsFolderName), true);
                 }
                 catch{}
-                File.Delete(dirDest + @"\" + Constant.ChannelDataFileName);
-                File.Delete(dirDest + @"\" + Constant.ChannelsSummaryFileName);
-                File.Delete(dirDest + @"\" + Constant.LayoutMetaFileName);
-                File.Delete(dirDest + @"\" + Constant.ProductIoManagerFileName);
+                File.Delete(Path.Combine(dirDest, Constant.ChannelDataFileName));
+                File.Delete(Path.Combine(dirDest, Constant.ChannelsSummaryFileName));
+                File.Delete(Path.Combine(dirDest, Constant.LayoutMetaFileName));
+                File.Delete(Path.Combine(dirDest, Constant.ProductIoManagerFileName));
 
-                File.Delete(dirDest + @"\channels_all_data.crf");
-                File.Delete(dirDest + @"\channels_all_aggregate_1.crf");
-                File.Delete(dirDest + @"\channels_all_aggregate_2.crf");
-                File.Delete(dirDest + @"\channels_all_aggregate_3.crf");
-                File.Delete(dirDest + @"\channels_all_aggregate_4.crf");
-                File.Delete(dirDest + @"\channels_all_aggregate_5.crf");
-                File.Delete(dirDest + @"\channels_all_aggregate_6.crf");
-                File.Delete(dirDest + @"\channels_all_aggregate_7.crf");
-                File.Delete(dirDest + @"\channnels_wire.dat");
+                File.Delete(Path.Combine(dirDest, "channels_all_data.crf"));
+                File.Delete(Path.Combine(dirDest, "channels_all_aggregate_1.crf"));
+                File.Delete(Path.Combine(dirDest, "channels_all_aggregate_2.crf"));
+                File.Delete(Path.Combine(dirDest, "channels_all_aggregate_3.crf"));
+                File.Delete(Path.Combine(dirDest, "channels_all_aggregate_4.crf"));
+                File.Delete(Path.Combine(dirDest, "channels_all_aggregate_5.crf"));
+                File.Delete(Path.Combine(dirDest, "channels_all_aggregate_6.crf"));
+                File.Delete(Path.Combine(dirDest, "channels_all_aggregate_7.crf"));
+                File.Delete(Path.Combine(dirDest, "channnels_wire.dat"));
 
                 ret = true;
             }
