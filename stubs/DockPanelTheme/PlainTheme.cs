@@ -247,6 +247,41 @@ namespace DockPanelTheme
             return Font.Height + 6;
         }
 
+        private bool HasAutoHidePanes
+        {
+            get
+            {
+                foreach (DockState state in new[] { DockState.DockLeftAutoHide, DockState.DockRightAutoHide, DockState.DockTopAutoHide, DockState.DockBottomAutoHide })
+                {
+                    if (GetPanes(state).Count > 0)
+                    {
+                        return true;
+                    }
+                }
+                return false;
+            }
+        }
+
+        /// <summary>
+        /// The dock panel gives this strip its whole area; with no auto-hidden pane it takes no room,
+        /// so it does not cover the docked windows (Mono does not clip child windows to a region).
+        /// </summary>
+        protected override void SetBoundsCore(int x, int y, int width, int height, BoundsSpecified specified)
+        {
+            if (!HasAutoHidePanes)
+            {
+                base.SetBoundsCore(0, 0, 0, 0, specified);
+                return;
+            }
+            base.SetBoundsCore(x, y, width, height, specified);
+        }
+
+        protected override void OnPaint(PaintEventArgs e)
+        {
+            base.OnPaint(e);
+            e.Graphics.Clear(SystemColors.ControlDark);
+        }
+
         protected override IDockContent HitTest(Point point)
         {
             foreach (DockState state in new[] { DockState.DockLeftAutoHide, DockState.DockRightAutoHide, DockState.DockTopAutoHide, DockState.DockBottomAutoHide })
