@@ -7,6 +7,7 @@ using BRILAVEL.GENNECT.Communication;
 using BRILAVEL.GENNECT.One.Common.Model;
 using BRILAVEL.GENNECT.One.Common.Utilities;
 using BRILAVEL.GENNECT.One.Common.Utilities.Serializer;
+using Serializer = BRILAVEL.GENNECT.One.Common.Utilities.Serializer;
 using BRILAVEL.GENNECT.One.TimeSeries.Import;
 using BRILAVEL.GENNECT.One.TimeSeries.Model;
 using Brilavel.SmartSite.MainObject;

@@ -440,8 +440,8 @@ namespace MonitoringLibrary
                                     }
 
                                     //警報上限値、警報下限値
-                                    double alarmUpperValue = module.MeasMember[nChIndex].AlarmHiValue.ToDoublePrecision();
-                                    double alarmLowerValue = module.MeasMember[nChIndex].AlarmLoValue.ToDoublePrecision();
+                                    double alarmUpperValue = CommonUtility.ToDoublePrecision(module.MeasMember[nChIndex].AlarmHiValue);
+                                    double alarmLowerValue = CommonUtility.ToDoublePrecision(module.MeasMember[nChIndex].AlarmLoValue);
 
                                     // 警報設定があるか
                                     AlarmSet alarmSet = new AlarmSet(module.MeasMember[nChIndex].AlarmEnabled, alarmUpperValue, alarmLowerValue);

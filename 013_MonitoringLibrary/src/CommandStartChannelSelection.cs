@@ -11,6 +11,7 @@ using MonitoringLibrary.XViews;
 using BRILAVEL.GENNECT.Communication;
 using BRILAVEL.GENNECT.One.Common.Model;
 using BRILAVEL.GENNECT.One.TimeSeries.Model;
+using CalcFormula = BRILAVEL.GENNECT.One.TimeSeries.Model.CalcFormula;
 using BRILAVEL.GENNECT.One.Common.Setting;
 using PluginContract.Helper;
 

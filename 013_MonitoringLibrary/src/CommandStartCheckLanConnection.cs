@@ -2,7 +2,6 @@ using BRILAVEL.GENNECT.Communication;
 using BRILAVEL.GENNECT.One.Common.Model;
 using MonitoringLibrary.XAccess;
 using MonitoringLibrary.XController;
-using MonitoringLibrary.XView.Helpers;
 using System;
 using System.Collections.Generic;
 using System.Linq;

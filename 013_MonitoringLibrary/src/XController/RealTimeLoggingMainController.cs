@@ -21,6 +21,7 @@ using BRILAVEL.GENNECT.One.Common.IpcCommunication.Dispatchers;
 using BRILAVEL.GENNECT.One.Common.IpcCommunication.Messages;
 
 using BRILAVEL.GENNECT.One.TimeSeries.Model;
+using CalcFormula = BRILAVEL.GENNECT.One.TimeSeries.Model.CalcFormula;
 using BRILAVEL.GENNECT.One.TimeSeries.Import;
 
 

@@ -169,7 +169,7 @@ namespace MonitoringLibrary.XViews
 
             };
 
-            DataGridViewWatermarkColumn colIpAddress = new DataGridViewWatermarkColumn()
+            BRILAVEL.GENNECT.One.Gui.Winforms.DataGridView.DataGridViewCustomWatermarkTextBoxColumn colIpAddress = new BRILAVEL.GENNECT.One.Gui.Winforms.DataGridView.DataGridViewCustomWatermarkTextBoxColumn()
             {
                 Name = "IpAddress",
                 HeaderText = Properties.Resources.Txt_Instrument_IpAddress,
@@ -225,7 +225,7 @@ namespace MonitoringLibrary.XViews
                 Visible = false
             };
 
-            DataGridViewWatermarkColumn colInstrumentIdLan = new DataGridViewWatermarkColumn()
+            BRILAVEL.GENNECT.One.Gui.Winforms.DataGridView.DataGridViewCustomWatermarkTextBoxColumn colInstrumentIdLan = new BRILAVEL.GENNECT.One.Gui.Winforms.DataGridView.DataGridViewCustomWatermarkTextBoxColumn()
             {
                 Name = "InstrumentIdLan",
                 HeaderText = "",

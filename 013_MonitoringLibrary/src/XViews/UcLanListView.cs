@@ -233,7 +233,7 @@ namespace MonitoringLibrary.XViews
             #endregion
 
             // 機器IPアドレス
-            DataGridViewWatermarkColumn dgvIpAddressColumn = new DataGridViewWatermarkColumn()
+            BRILAVEL.GENNECT.One.Gui.Winforms.DataGridView.DataGridViewCustomWatermarkTextBoxColumn dgvIpAddressColumn = new BRILAVEL.GENNECT.One.Gui.Winforms.DataGridView.DataGridViewCustomWatermarkTextBoxColumn()
             {
                 Name = "IpAddress",
                 HeaderText = Properties.Resources.Txt_Instrument_IpAddress,
@@ -290,7 +290,7 @@ namespace MonitoringLibrary.XViews
             #endregion
 
             // 機器ID
-            DataGridViewWatermarkColumn dgvInstrumentIdCol = new DataGridViewWatermarkColumn()
+            BRILAVEL.GENNECT.One.Gui.Winforms.DataGridView.DataGridViewCustomWatermarkTextBoxColumn dgvInstrumentIdCol = new BRILAVEL.GENNECT.One.Gui.Winforms.DataGridView.DataGridViewCustomWatermarkTextBoxColumn()
             {
                 Name = "InstrumentIdLan",
                 ReadOnly = true,
@@ -516,7 +516,7 @@ namespace MonitoringLibrary.XViews
             #endregion
 
             // 機器IPアドレス
-            DataGridViewWatermarkColumn dgvIpAddressColumn = new DataGridViewWatermarkColumn()
+            BRILAVEL.GENNECT.One.Gui.Winforms.DataGridView.DataGridViewCustomWatermarkTextBoxColumn dgvIpAddressColumn = new BRILAVEL.GENNECT.One.Gui.Winforms.DataGridView.DataGridViewCustomWatermarkTextBoxColumn()
             {
                 Name = "IpAddress",
                 HeaderText = Properties.Resources.Txt_Instrument_IpAddress,
@@ -573,7 +573,7 @@ namespace MonitoringLibrary.XViews
             #endregion
 
             // 機器ID
-            DataGridViewWatermarkColumn dgvInstrumentIdCol = new DataGridViewWatermarkColumn()
+            BRILAVEL.GENNECT.One.Gui.Winforms.DataGridView.DataGridViewCustomWatermarkTextBoxColumn dgvInstrumentIdCol = new BRILAVEL.GENNECT.One.Gui.Winforms.DataGridView.DataGridViewCustomWatermarkTextBoxColumn()
             {
                 Name = "InstrumentIdLan",
                 ReadOnly = true,

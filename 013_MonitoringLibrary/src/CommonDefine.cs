@@ -1,0 +1,9 @@
+namespace MonitoringLibrary
+{
+    /// <summary>
+    /// Values the dashboard's views share.
+    /// </summary>
+    public static class CommonDefine
+    {
+    }
+}
