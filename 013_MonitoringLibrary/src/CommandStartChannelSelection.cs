@@ -1066,10 +1066,10 @@ namespace MonitoringLibrary
                 if (oldList.Count != newList.Count) return true;
 
                 // The comparison depends on order: the same channels in a different order count as
-                // a change. Only IdWithInstrument is compared.
+                // a change. Only the instrument and id of each channel are compared.
                 for (int i = 0; i < oldList.Count; ++i)
                 {
-                    if (oldList[i].IdWithInstrument != newList[i].IdWithInstrument) return true;
+                    if ($"{oldList[i].Model}#{oldList[i].Serial}#{oldList[i].Id}" != $"{newList[i].Model}#{newList[i].Serial}#{newList[i].Id}") return true;
 
                 }
             }
