@@ -137,5 +137,122 @@ Namespace P010
             Dim backup As String = Path.Combine(CsvDir, "log_L1_1_" & m.MeasMember(0).MeasDate.ToString("yyyyMMdd") & ".csv")
             Assert.Equal(lines, File.ReadAllLines(backup))
         End Sub
+        ' Opens a part's own setting dialog (the first entry of its context menu) and works the modal
+        ' windows with the given steps, each run on a UI timer tick once its window is up.
+        Private Shared Sub RunPartDialog(part As ClassFormControl, steps As List(Of KeyValuePair(Of Func(Of Boolean), Action)))
+            Dim menu As ContextMenu = DirectCast(GetType(ClassFormControl).GetField("Context", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(part), ContextMenu)
+            Dim i As Integer = 0
+            Using t As New Timer With {.Interval = 100}
+                AddHandler t.Tick, Sub()
+                                       If i < steps.Count AndAlso steps(i).Key.Invoke() Then
+                                           ' The step runs on a timer of its own, so that this one
+                                           ' keeps ticking while the step waits in a modal window.
+                                           Dim act As Action = steps(i).Value
+                                           i += 1
+                                           Dim once As New Timer With {.Interval = 1}
+                                           AddHandler once.Tick, Sub()
+                                                                     once.Dispose()
+                                                                     act()
+                                                                 End Sub
+                                           once.Start()
+                                       End If
+                                   End Sub
+                t.Start()
+                menu.MenuItems(0).PerformClick()
+            End Using
+            Assert.Equal(steps.Count, i)
+        End Sub
+
+        Private Shared Function Open(name As String) As Form
+            Return Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.Visible AndAlso f.Name = name)
+        End Function
+
+        ' The message box a refused entry shows (Mono's message box is a form of its own).
+        Private Shared Function MessageBoxUp() As Form
+            Return Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.Visible AndAlso f.GetType().Name.Contains("MessageBox"))
+        End Function
+
+        Private Shared Function Find(Of T As Control)(parent As Control, name As String) As T
+            Return DirectCast(parent.Controls.Find(name, True)(0), T)
+        End Function
+
+        ' The copy button of the graph page shown in the graph setting dialog.
+        Private Shared Function CopyButton() As Button
+            Return Find(Of Button)(Find(Of TabControl)(Open("FormGraphSetting"), "TabControl").SelectedTab, "ButtonCopy")
+        End Function
+
+        Private Shared Function [Step](ready As Func(Of Boolean), act As Action) As KeyValuePair(Of Func(Of Boolean), Action)
+            Return New KeyValuePair(Of Func(Of Boolean), Action)(ready, act)
+        End Function
+
+        <Fact>
+        Public Sub GraphSettingCopyAndIoPictureDialogsChangeTheirPartsAndRefuseEmptyEntries()
+            Dim sm As ClassSystemManager = NewSystem()
+            Dim members As ClassMeasMember() = sm.GetAllMeasModule()(0).MeasMember
+            Dim lm As ClassLayoutManager = NewLayoutManager(sm)
+            Dim cs As ControlSave = LineGraphSave(members)
+            cs.LineGraph.aa(0).DivisionNumber = 7
+            lm.AddLayoutParts(cs)
+            lm.AddLayoutParts(EnumLayoutPartsType.IoPicture, New List(Of ClassMeasMember) From {members(0)}, Nothing, New Point(10, 10))
+            Dim graph As ClassFormControl = lm.GetAllLayoutParts()(0)
+            Dim io As ClassFormControl = lm.GetAllLayoutParts()(1)
+            Dim refused As Integer = 0
+            Dim closeMessage As Action = Sub()
+                                             refused += 1
+                                             MessageBoxUp().Close()
+                                         End Sub
+
+            ' Graph setting: an empty width is refused; graph 2 copies its vertical axis from graph 1,
+            ' once a copy item is chosen (none chosen is refused). A graph page fills its fields
+            ' when it is first shown, so both pages are shown before OK.
+            RunPartDialog(graph, New List(Of KeyValuePair(Of Func(Of Boolean), Action)) From {
+                [Step](Function() Open("FormGraphSetting") IsNot Nothing,
+                       Sub()
+                           Find(Of TextBox)(Open("FormGraphSetting"), "TextWidth").Text = ""
+                           Find(Of Button)(Open("FormGraphSetting"), "ButtonUpdate").PerformClick()
+                       End Sub),
+                [Step](Function() MessageBoxUp() IsNot Nothing, closeMessage),
+                [Step](Function() MessageBoxUp() Is Nothing,
+                       Sub()
+                           Dim f As Form = Open("FormGraphSetting")
+                           Find(Of TextBox)(f, "TextWidth").Text = "500"
+                           Find(Of TabControl)(f, "TabControl").SelectedIndex = 1
+                       End Sub),
+                [Step](Function() CopyButton().CanSelect, Sub() Find(Of TabControl)(Open("FormGraphSetting"), "TabControl").SelectedIndex = 2),
+                [Step](Function() CopyButton().CanSelect AndAlso Find(Of TabControl)(Open("FormGraphSetting"), "TabControl").SelectedIndex = 2,
+                       Sub() CopyButton().PerformClick()),
+                [Step](Function() Open("DialogGraphCopy") IsNot Nothing,
+                       Sub()
+                           For n As Integer = 1 To 4
+                               Find(Of CheckBox)(Open("DialogGraphCopy"), "CheckData" & n).Checked = False
+                           Next
+                           Find(Of Button)(Open("DialogGraphCopy"), "ButtonOK").PerformClick()
+                       End Sub),
+                [Step](Function() MessageBoxUp() IsNot Nothing, closeMessage),
+                [Step](Function() MessageBoxUp() Is Nothing,
+                       Sub()
+                           Find(Of CheckBox)(Open("DialogGraphCopy"), "CheckData2").Checked = True
+                           Find(Of Button)(Open("DialogGraphCopy"), "ButtonOK").PerformClick()
+                       End Sub),
+                [Step](Function() Open("DialogGraphCopy") Is Nothing,
+                       Sub() Find(Of Button)(Open("FormGraphSetting"), "ButtonUpdate").PerformClick())})
+            Dim g As GraphItems = graph.ToControlSave().LineGraph
+            Assert.Equal(500, g.Width)
+
+            ' I/O picture: image mode without any image is refused; colour mode is taken.
+            Assert.True(io.ToControlSave().IoPicture.UseImage)
+            RunPartDialog(io, New List(Of KeyValuePair(Of Func(Of Boolean), Action)) From {
+                [Step](Function() Open("DialogIoPicture") IsNot Nothing,
+                       Sub() Find(Of Button)(Open("DialogIoPicture"), "OK_Button").PerformClick()),
+                [Step](Function() MessageBoxUp() IsNot Nothing, closeMessage),
+                [Step](Function() MessageBoxUp() Is Nothing,
+                       Sub()
+                           Find(Of RadioButton)(Open("DialogIoPicture"), "RadioColor").Checked = True
+                           Find(Of Button)(Open("DialogIoPicture"), "OK_Button").PerformClick()
+                       End Sub)})
+            Assert.False(io.ToControlSave().IoPicture.UseImage)
+            Assert.Equal(3, refused)
+            Assert.Equal({7, 7}, g.aa.Select(Function(i) i.DivisionNumber).ToArray())
+        End Sub
     End Class
 End Namespace
