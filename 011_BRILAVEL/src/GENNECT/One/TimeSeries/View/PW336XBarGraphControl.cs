@@ -242,7 +242,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.View
         /// <param name="logmode">Y軸表示：対数表示 or LIN表示</param>
         public void SetAxisYRange(PW3365 unit, double[] range, bool logmode)
         {
-            if (unit == PW3365.PW3365_VUNIT_DEGREE)
+            if (unit == PW3365.Phase)
             {
                 // FFT位相
                 range[0] = -180;
