@@ -19,7 +19,6 @@ Public Class FormModuleList
         SplitContainer1.Panel1Collapsed = Not s.ModuleListVisible
         If s.SplitterDistance > 0 Then SplitContainer1.SplitterDistance = s.SplitterDistance
         Me.WindowState = FormWindowState.Maximized
-        Me.Dock = DockStyle.Fill
         CreateModuleTree()
     End Sub
 

@@ -324,11 +324,13 @@ Module SysMain
             Dim CmdLineFile As String = "/proc/" & OtherProcess.Id & "/cmdline"
             If OtherProcess.Id = CurrentId OrElse Not IO.File.Exists(CmdLineFile) Then Continue For
             Try
-                For Each Arg As String In IO.File.ReadAllText(CmdLineFile).Split(ChrW(0))
-                    If String.Equals(IO.Path.GetFileName(Arg), AssemblyFile, StringComparison.OrdinalIgnoreCase) Then
-                        Return True
-                    End If
-                Next
+                ' The runtime's command line: mono [options] program.exe [arguments].
+                Dim Args() As String = IO.File.ReadAllText(CmdLineFile).Split(ChrW(0))
+                If Not IO.Path.GetFileName(Args(0)).StartsWith("mono", StringComparison.OrdinalIgnoreCase) Then Continue For
+                Dim Program As String = Args.Skip(1).FirstOrDefault(Function(a) Not a.StartsWith("-"))
+                If Program IsNot Nothing AndAlso String.Equals(IO.Path.GetFileName(Program), AssemblyFile, StringComparison.OrdinalIgnoreCase) Then
+                    Return True
+                End If
             Catch ex As Exception
                 ' A process that ended meanwhile is not a running copy.
             End Try
