@@ -246,9 +246,6 @@ namespace MonitoringLibrary.XViews
                 FillWeight = 200,
                 MinimumWidth = 80,
                 TrackVisitedState = true,
-                LinkBehavior = LinkBehavior.HoverUnderline,
-                Text = Properties.Resources.Txt_Lan_LoggerJavaSetting,
-                UseColumnTextForLinkValue = false,
                 Visible = (type == FunctionalityType.Analyze || type == FunctionalityType.Logger) ? true : false
             };
 
@@ -322,7 +319,8 @@ namespace MonitoringLibrary.XViews
             DataGridViewTextBoxColumn colUuid = new DataGridViewTextBoxColumn
             {
                 Name = "Uuid",
-                Width = 1,
+                MinimumWidth = 2,
+                Width = 2,
                 Resizable = DataGridViewTriState.False,
                 HeaderText = "",
                 DataPropertyName = "Uuid",
@@ -332,7 +330,8 @@ namespace MonitoringLibrary.XViews
             DataGridViewTextBoxColumn colIsFtpFileSupported = new DataGridViewTextBoxColumn
             {
                 Name = "IsFtpFileSupported",
-                Width = 1,
+                MinimumWidth = 2,
+                Width = 2,
                 Resizable = DataGridViewTriState.False,
                 HeaderText = "",
                 DataPropertyName = "IsFtpFileSupported",
@@ -342,7 +341,8 @@ namespace MonitoringLibrary.XViews
             DataGridViewTextBoxColumn colIsRemoteControlSupported = new DataGridViewTextBoxColumn
             {
                 Name = "IsRemoteControlSupported",
-                Width = 1,
+                MinimumWidth = 2,
+                Width = 2,
                 Resizable = DataGridViewTriState.False,
                 HeaderText = "",
                 DataPropertyName = "IsRemoteControlSupported",
@@ -364,6 +364,10 @@ namespace MonitoringLibrary.XViews
             dgvLan.Columns.Add(colSerial);
             dgvLan.Columns.Add(colInstrumentIdLan);
             dgvLan.Columns.Add(colLinkLan);
+            // Set once the column is in the grid: Mono's setters reach the grid.
+            colLinkLan.LinkBehavior = LinkBehavior.HoverUnderline;
+            colLinkLan.Text = Properties.Resources.Txt_Lan_LoggerJavaSetting;
+            colLinkLan.UseColumnTextForLinkValue = false;
             dgvLan.Columns.Add(colDetailSettings);
             dgvLan.Columns.Add(colUuid);
             dgvLan.Columns.Add(colIsFtpFileSupported);

@@ -201,7 +201,8 @@ namespace MonitoringLibrary.XViews
                 HeaderText = string.Empty,
                 Resizable = DataGridViewTriState.False,
                 AutoSizeMode = DataGridViewAutoSizeColumnMode.None,
-                Width = 1,
+                MinimumWidth = 2,
+                Width = 2,
                 DataPropertyName = "IsChecked",
                 ReadOnly = true,
                 Visible = false
@@ -373,7 +374,8 @@ namespace MonitoringLibrary.XViews
             DataGridViewTextBoxColumn dgvUuidCol = new DataGridViewTextBoxColumn()
             {
                 Name = "Uuid",
-                Width = 1,
+                MinimumWidth = 2,
+                Width = 2,
                 Resizable = DataGridViewTriState.False,
                 HeaderText = string.Empty,
                 DataPropertyName = "Uuid",
@@ -384,7 +386,8 @@ namespace MonitoringLibrary.XViews
             DataGridViewTextBoxColumn dgvIsFtpFileSupportedCol = new DataGridViewTextBoxColumn()
             {
                 Name = "IsFtpFileSupported",
-                Width = 1,
+                MinimumWidth = 2,
+                Width = 2,
                 Resizable = DataGridViewTriState.False,
                 HeaderText = string.Empty,
                 DataPropertyName = "IsFtpFileSupported",
@@ -395,7 +398,8 @@ namespace MonitoringLibrary.XViews
             DataGridViewTextBoxColumn dgvIsRemoteControlSupportedCol = new DataGridViewTextBoxColumn()
             {
                 Name = "IsRemoteControlSupported",
-                Width = 1,
+                MinimumWidth = 2,
+                Width = 2,
                 Resizable = DataGridViewTriState.False,
                 HeaderText = string.Empty,
                 DataPropertyName = "IsRemoteControlSupported",
@@ -485,7 +489,8 @@ namespace MonitoringLibrary.XViews
                 HeaderText = string.Empty,
                 Resizable = DataGridViewTriState.False,
                 AutoSizeMode = DataGridViewAutoSizeColumnMode.None,
-                Width = 1,
+                MinimumWidth = 2,
+                Width = 2,
                 DataPropertyName = "IsChecked",
                 ReadOnly = true,
                 Visible = false
@@ -639,8 +644,8 @@ namespace MonitoringLibrary.XViews
             {
                 Name = "DetailSettings",
                 HeaderText = string.Empty,
-                MinimumWidth = 50,
-                Width = 1, //表示回避
+                MinimumWidth = 2,
+                Width = 2, //表示回避
                 DefaultCellStyle = { Alignment = DataGridViewContentAlignment.MiddleCenter },
                 CellTemplate = { Style = { Padding = new Padding(2, 2, 2, 2) } },
                 DataPropertyName = "MeasDetailSettingsBtn",
@@ -654,7 +659,8 @@ namespace MonitoringLibrary.XViews
             DataGridViewTextBoxColumn dgvUuidCol = new DataGridViewTextBoxColumn()
             {
                 Name = "Uuid",
-                Width = 1,
+                MinimumWidth = 2,
+                Width = 2,
                 Resizable = DataGridViewTriState.False,
                 HeaderText = string.Empty,
                 DataPropertyName = "Uuid",
@@ -665,7 +671,8 @@ namespace MonitoringLibrary.XViews
             DataGridViewTextBoxColumn dgvIsFtpFileSupportedCol = new DataGridViewTextBoxColumn()
             {
                 Name = "IsFtpFileSupported",
-                Width = 1,
+                MinimumWidth = 2,
+                Width = 2,
                 Resizable = DataGridViewTriState.False,
                 HeaderText = string.Empty,
                 DataPropertyName = "IsFtpFileSupported",
@@ -676,7 +683,8 @@ namespace MonitoringLibrary.XViews
             DataGridViewTextBoxColumn dgvIsRemoteControlSupportedCol = new DataGridViewTextBoxColumn()
             {
                 Name = "IsRemoteControlSupported",
-                Width = 1,
+                MinimumWidth = 2,
+                Width = 2,
                 Resizable = DataGridViewTriState.False,
                 HeaderText = string.Empty,
                 DataPropertyName = "IsRemoteControlSupported",
