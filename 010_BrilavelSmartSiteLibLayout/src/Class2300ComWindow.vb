@@ -4,29 +4,28 @@
 Public Class Class2300ComWindow
     Inherits ClassFormControl
 
-    Private TextBox1 As New TextBox
+    Private Label1 As New Label
 
     Public Sub New(ByVal CreateData As String, ByVal SaveData As ControlSave, ByVal Pos As Point, ByVal a_Parent As Control, ByVal LayoutManager As ClassLayoutManager)
         MyBase.New(LayoutManager)
 
-        With TextBox1
+        With Label1
             .Location = Pos
-            .Multiline = True
-            .ReadOnly = True
-            .ScrollBars = ScrollBars.Vertical
+            .BorderStyle = BorderStyle.Fixed3D
+            .TextAlign = ContentAlignment.TopLeft
             If SaveData Is Nothing Then
                 .Size = New Size(200, 100)
                 .Text = CreateData
             End If
         End With
 
-        a_Parent.Controls.Add(TextBox1)
+        a_Parent.Controls.Add(Label1)
 
-        Init(TextBox1, EnumLayoutPartsType.ComWindow, CreateData, SaveData, EnumAttribute.DisableAutoSize)
+        Init(Label1, EnumLayoutPartsType.ComWindow, CreateData, SaveData, EnumAttribute.DisableAutoSize)
     End Sub
 
     Protected Overrides Sub DisposeFunc()
-        TextBox1.Dispose()
-        TextBox1 = Nothing
+        Label1.Dispose()
+        Label1 = Nothing
     End Sub
 End Class

@@ -267,7 +267,7 @@ Public Class IoPictureItem
     Public fDispAlarmStatus As Boolean
     Public ConnectionStatus As Boolean
     Public Images() As String = {"", ""}
-    Public UseImage As Boolean = True
+    Public UseImage As Boolean
     Public BorderStyle As BorderStyle
     Public ImageExMode As Boolean
     Public ImageExList As New List(Of ImageEx)

@@ -239,18 +239,25 @@ Namespace P010
             Dim g As GraphItems = graph.ToControlSave().LineGraph
             Assert.Equal(500, g.Width)
 
-            ' I/O picture: image mode without any image is refused; colour mode is taken.
-            Assert.True(io.ToControlSave().IoPicture.UseImage)
+            ' I/O picture (placed in colour mode): image mode without any image is refused; a border
+            ' in colour mode is taken.
             RunPartDialog(io, New List(Of KeyValuePair(Of Func(Of Boolean), Action)) From {
                 [Step](Function() Open("DialogIoPicture") IsNot Nothing,
-                       Sub() Find(Of Button)(Open("DialogIoPicture"), "OK_Button").PerformClick()),
+                       Sub()
+                           Find(Of RadioButton)(Open("DialogIoPicture"), "RadioImage").Checked = True
+                           Find(Of Button)(Open("DialogIoPicture"), "OK_Button").PerformClick()
+                       End Sub),
                 [Step](Function() MessageBoxUp() IsNot Nothing, closeMessage),
                 [Step](Function() MessageBoxUp() Is Nothing,
                        Sub()
                            Find(Of RadioButton)(Open("DialogIoPicture"), "RadioColor").Checked = True
+                           Find(Of ComboBox)(Open("DialogIoPicture"), "ComboBorderStyle").SelectedIndex = BorderStyle.FixedSingle
                            Find(Of Button)(Open("DialogIoPicture"), "OK_Button").PerformClick()
                        End Sub)})
-            Assert.False(io.ToControlSave().IoPicture.UseImage)
+            Dim p As IoPictureItem = io.ToControlSave().IoPicture
+            Assert.False(p.UseImage)
+            Assert.Equal(BorderStyle.FixedSingle, p.BorderStyle)
+            Assert.Equal(BorderStyle.FixedSingle, DirectCast(io.LayoutControl, PictureBox).BorderStyle)
             Assert.Equal(3, refused)
             Assert.Equal({7, 7}, g.aa.Select(Function(i) i.DivisionNumber).ToArray())
         End Sub
