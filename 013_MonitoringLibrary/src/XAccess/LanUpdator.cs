@@ -184,7 +184,10 @@ namespace MonitoringLibrary.XAccess
                             }
                         }
                         lan.Ip = address;
-                        lan.InstrumentPort = port.ToString();
+                        // The port's name when the model has one (LR8450 for 8802), else its number.
+                        string named = Enum.GetNames(typeof(ELanInstrumentPort)).Select(n => n.Replace("_", string.Empty))
+                            .FirstOrDefault(n => n.Length > 0 && idn[1].StartsWith(n) && (int)Enum.Parse(typeof(ELanInstrumentPort), "_" + n) == port);
+                        lan.InstrumentPort = named ?? port.ToString();
                         SetIdn(lan, idn);
                         lan.Ready = true;
                         lan.ReadyState = ELanReadyState.Discovered;

@@ -395,10 +395,8 @@ namespace MonitoringLibrary.XController
         {
             try
             {
-                // The check lets a null View through to BeginInvoke, which throws, and the outer
-                // catch then drops the receipt. This is an && where a null test would normally use
-                // ||.
-                if (this.View == null && !this.View.Visible)
+                // Without a visible view there is no UI thread to queue the receipt on.
+                if (this.View == null || !this.View.Visible)
                     return;
                 // The event comes from the logging side. Queuing is passed to the UI thread, so
                 // receipts reach the work queue in UI order.
@@ -1645,17 +1643,17 @@ namespace MonitoringLibrary.XController
             var exePath = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetEntryAssembly().Location);
             // The backup mirrors the settings path relative to the exe folder, under backup\prev
             // or backup\same.
-            var targetpath = path.Replace(exePath, "").Trim(new Char[] { '\\' });
+            var targetpath = path.Replace(exePath, "").Trim(new Char[] { '\\', System.IO.Path.DirectorySeparatorChar });
             var backParh = "";
             var targetFile = System.IO.Path.GetFileName(_Filename);
 
             if (_fPrev)
             {
-                backParh = @"backup\prev";
+                backParh = System.IO.Path.Combine("backup", "prev");
                 return System.IO.Path.Combine(exePath, backParh, targetpath, targetFile);
             }
 
-            backParh = @"backup\same";
+            backParh = System.IO.Path.Combine("backup", "same");
             return System.IO.Path.Combine(exePath, backParh, targetpath, targetFile);
         }
 

@@ -170,6 +170,18 @@ namespace MonitoringLibrary.XHelper
         }
 
         /// <summary>
+        /// Shows an instrument's Icon in an image column: Mono's image cell takes Bitmaps only.
+        /// </summary>
+        public static void FormatIconCell(object sender, System.Windows.Forms.DataGridViewCellFormattingEventArgs e)
+        {
+            if (e.Value is System.Drawing.Icon icon)
+            {
+                e.Value = icon.ToBitmap();
+                e.FormattingApplied = true;
+            }
+        }
+
+        /// <summary>
         ///  Guiカンマ区切り/アンダー区切り 対応処理
         /// </summary>
         /// <param name="c"></param>

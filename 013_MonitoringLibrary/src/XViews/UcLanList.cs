@@ -74,6 +74,7 @@ namespace MonitoringLibrary.XViews
 
             // 各コントロールにイベントを登録
             this.Load += UcLanList_Load;
+            this.dgvLan.CellFormatting += MonitoringHelper.FormatIconCell;
 
             mMapEditorController.LanRepositoryUpdated += MMapEditorController_LanRepositoryUpdated;
 

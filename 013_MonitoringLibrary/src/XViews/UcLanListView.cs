@@ -140,6 +140,8 @@ namespace MonitoringLibrary.XViews
         private void SubscribeEvent()
         {
             dgvOldList.CellClick += new DataGridViewCellEventHandler(DgvOldList_CellClick);
+            dgvOldList.CellFormatting += MonitoringHelper.FormatIconCell;
+            dgvNewList.CellFormatting += MonitoringHelper.FormatIconCell;
             dgvNewList.CellClick += new DataGridViewCellEventHandler(DgvNewList_CellClick);
             dgvNewList.CellMouseClick += new DataGridViewCellMouseEventHandler(DgvNewList_CellMouseClick);
         }
