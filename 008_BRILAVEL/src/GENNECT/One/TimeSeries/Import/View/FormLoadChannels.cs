@@ -849,16 +849,16 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Import.View {
                 File.Delete(Path.Combine(dirPath, Constant.LayoutMetaFileName));
                 File.Delete(Path.Combine(dirPath, Constant.ProductIoManagerFileName));
 
-                File.Delete($@"{dirPath}\channels_all_data.crf");
-                File.Delete($@"{dirPath}\channels_all_aggregate_1.crf");
-                File.Delete($@"{dirPath}\channels_all_aggregate_2.crf");
-                File.Delete($@"{dirPath}\channels_all_aggregate_3.crf");
-                File.Delete($@"{dirPath}\channels_all_aggregate_4.crf");
-                File.Delete($@"{dirPath}\channels_all_aggregate_5.crf");
-                File.Delete($@"{dirPath}\channels_all_aggregate_6.crf");
-                File.Delete($@"{dirPath}\channels_all_aggregate_7.crf");
+                File.Delete(Path.Combine(dirPath, "channels_all_data.crf"));
+                File.Delete(Path.Combine(dirPath, "channels_all_aggregate_1.crf"));
+                File.Delete(Path.Combine(dirPath, "channels_all_aggregate_2.crf"));
+                File.Delete(Path.Combine(dirPath, "channels_all_aggregate_3.crf"));
+                File.Delete(Path.Combine(dirPath, "channels_all_aggregate_4.crf"));
+                File.Delete(Path.Combine(dirPath, "channels_all_aggregate_5.crf"));
+                File.Delete(Path.Combine(dirPath, "channels_all_aggregate_6.crf"));
+                File.Delete(Path.Combine(dirPath, "channels_all_aggregate_7.crf"));
 
-                File.Delete($@"{dirPath}\channnels_wire.dat");
+                File.Delete(Path.Combine(dirPath, "channnels_wire.dat"));
 
                 ret = true;
             }
