@@ -6,6 +6,10 @@ Imports Brilavel.SmartSite.LibLayout
 Imports Brilavel.SmartSite.MainObject
 Imports Xunit
 
+' The VB parts keep process-wide state (the module creators, SIMULATION, DebugValue.csv, the
+' Settings folder), so the test classes of this assembly run one after another.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 Namespace P010
     ' One class, so that the tests (which share the module creators, the Settings folder and
     ' CURRENT_LAYOUT.json) run one after another.
