@@ -68,7 +68,8 @@ namespace MonitoringLibrary.XAccess
         }
 
         /// <summary>
-        /// Writes the LAN entries of a view copy back into this repository.
+        /// Writes the LAN entries of a view copy back into this repository: each entry of the view
+        /// replaces the entry of the same Uuid (or is added); entries the view lacks stay.
         /// </summary>
         public void Synchronize(EInstInterface type, RepositoryInterface view)
         {
@@ -80,8 +81,18 @@ namespace MonitoringLibrary.XAccess
             {
                 lock (LanRepository)
                 {
-                    LanRepository.Clear();
-                    LanRepository.AddRange(view.LanRepository);
+                    foreach (var lan in view.LanRepository)
+                    {
+                        int index = LanRepository.FindIndex(l => l.Uuid == lan.Uuid);
+                        if (index >= 0)
+                        {
+                            LanRepository[index] = lan;
+                        }
+                        else
+                        {
+                            LanRepository.Add(lan);
+                        }
+                    }
                 }
             }
         }

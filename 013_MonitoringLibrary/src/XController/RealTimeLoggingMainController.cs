@@ -1640,7 +1640,9 @@ namespace MonitoringLibrary.XController
         private string BackupFileName(Brilavel.SmartSite.MainObject.ClassSystemManager _SystemManager, string _Filename, Boolean _fPrev = false)
         {
             var path = _SystemManager.GetModelChSettingsPath(false);
-            var exePath = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetEntryAssembly().Location);
+            // The program's folder, where the module lists live (ModuleSystem.AppPathYen); a host
+            // without an entry assembly (a test runner) has it too.
+            var exePath = AppDomain.CurrentDomain.BaseDirectory.TrimEnd(System.IO.Path.DirectorySeparatorChar, '\\');
             // The backup mirrors the settings path relative to the exe folder, under backup\prev
             // or backup\same.
             var targetpath = path.Replace(exePath, "").Trim(new Char[] { '\\', System.IO.Path.DirectorySeparatorChar });
