@@ -49,7 +49,7 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Looks up a localized string similar to Display Elapsed Format Date Time.
+        '''  Looks up a localized string similar to yyyy/MM/dd HH:mm:ss.
         '''</summary>
         Friend Shared ReadOnly Property Res_DisplayElapsedFormatDateTime() As String
             Get
@@ -58,7 +58,7 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Looks up a localized string similar to Display Elapsed Format Day {0} {1} {2} {3}.
+        '''  Looks up a localized string similar to {0} day {1:00}:{2:00}:{3:00}.
         '''</summary>
         Friend Shared ReadOnly Property Res_DisplayElapsedFormatDay() As String
             Get
@@ -67,7 +67,7 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Looks up a localized string similar to Display Elapsed Format Days {0} {1} {2} {3}.
+        '''  Looks up a localized string similar to {0} days {1:00}:{2:00}:{3:00}.
         '''</summary>
         Friend Shared ReadOnly Property Res_DisplayElapsedFormatDays() As String
             Get
@@ -76,7 +76,7 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Looks up a localized string similar to Display Elapsed Format Hour {0} {1} {2}.
+        '''  Looks up a localized string similar to {0}:{1:00}:{2:00}.
         '''</summary>
         Friend Shared ReadOnly Property Res_DisplayElapsedFormatHour() As String
             Get

@@ -472,7 +472,7 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Looks up a localized string similar to File New.
+        '''  Looks up a localized string similar to New....
         '''</summary>
         Friend Shared ReadOnly Property Res_FileNew() As String
             Get
@@ -481,7 +481,7 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Looks up a localized string similar to File Rename.
+        '''  Looks up a localized string similar to Rename....
         '''</summary>
         Friend Shared ReadOnly Property Res_FileRename() As String
             Get

@@ -9,6 +9,7 @@ Public Class FormModuleList
 
     Private SystemManager As ClassSystemManager
     Private LayoutManager As ClassLayoutManager
+    Private WithEvents MdiClientArea As MdiClient
 
     Public Sub New(ByVal SystemManager As ClassSystemManager, ByVal LayoutManager As ClassLayoutManager)
         InitializeComponent()
@@ -17,8 +18,16 @@ Public Class FormModuleList
         Me.MdiParent = SystemManager.GetMainForm()
         Dim s = ModuleAppSetting.FormModuleListSetting
         SplitContainer1.Panel1Collapsed = Not s.ModuleListVisible
-        If s.SplitterDistance > 0 Then SplitContainer1.SplitterDistance = s.SplitterDistance
-        Me.WindowState = FormWindowState.Maximized
+        SplitContainer1.SplitterDistance = If(s.SplitterDistance > 0, s.SplitterDistance, 200)
+        ' The window fills the main window's MDI client and follows its size. It is not maximized:
+        ' a maximized MDI child shows a copy of the main menu taken when it opens, so later menu
+        ' changes of the main window would not show.
+        Dim Client As MdiClient = SysMain.GetMainForm().GetMdiClient()
+        If Client IsNot Nothing Then
+            MdiClientArea = Client
+            Me.StartPosition = FormStartPosition.Manual
+            Me.Bounds = Client.ClientRectangle
+        End If
         CreateModuleTree()
     End Sub
 
@@ -83,6 +92,14 @@ Public Class FormModuleList
         Dim s = ModuleAppSetting.FormModuleListSetting
         s.SplitterDistance = SplitContainer1.SplitterDistance
         ModuleAppSetting.FormModuleListSetting = s
+    End Sub
+
+    Private Sub MdiClientArea_Resize(sender As Object, e As EventArgs) Handles MdiClientArea.Resize
+        If Not IsDisposed Then Me.Bounds = MdiClientArea.ClientRectangle
+    End Sub
+
+    Private Sub FormModuleList_Disposed(sender As Object, e As EventArgs) Handles Me.Disposed
+        MdiClientArea = Nothing
     End Sub
 
     Private Sub MenuLayoutAppQuit_Click(sender As Object, e As EventArgs) Handles MenuLayoutAppQuit.Click, MenuLayoutAppQuitU.Click

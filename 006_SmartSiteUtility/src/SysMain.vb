@@ -304,19 +304,22 @@ Module SysMain
     End Function
 
     ''' <summary>
-    ''' Another process of the same name, or (under Mono, where programs run in a process named
-    ''' after the runtime) another process whose command line names this program's assembly file.
+    ''' Another process of the same name, or (under Mono, where programs run in processes named
+    ''' after the runtime, so that the name tells nothing) another runtime process whose program
+    ''' argument is this program's assembly file.
     ''' </summary>
     Public Function PrevInstance() As Boolean
         Dim objProcesses() As Process
-        '起動しているプロセスを調べる
-        objProcesses = System.Diagnostics.Process.GetProcessesByName(
-            System.Diagnostics.Process.GetCurrentProcess.ProcessName)
-        '起動しているプロセスのリストにこのプロセスと同じ名前の
-        'プロセスがあればTrueを返す
-        If UBound(objProcesses) > 0 Then
-            'もう起動していると判断する場合
-            Return True
+        Dim CurrentName As String = System.Diagnostics.Process.GetCurrentProcess.ProcessName
+        If Not CurrentName.StartsWith("mono", StringComparison.OrdinalIgnoreCase) Then
+            '起動しているプロセスを調べる
+            objProcesses = System.Diagnostics.Process.GetProcessesByName(CurrentName)
+            '起動しているプロセスのリストにこのプロセスと同じ名前の
+            'プロセスがあればTrueを返す
+            If UBound(objProcesses) > 0 Then
+                'もう起動していると判断する場合
+                Return True
+            End If
         End If
         Dim AssemblyFile As String = IO.Path.GetFileName(System.Reflection.Assembly.GetEntryAssembly().Location)
         Dim CurrentId As Integer = System.Diagnostics.Process.GetCurrentProcess.Id
