@@ -87,8 +87,9 @@ namespace MonitoringLibrary.XController
         }
 
         /// <summary>
-        /// True when a communication function other than the asking one is recorded as running
-        /// (CommFeatureManager); also true when the record cannot be read.
+        /// True when another program's communication is recorded as running (CommFeatureManager:
+        /// the Standard feature, which the time-series viewer records; Lan, Monitor and Logger are
+        /// the dashboard's own); also true when the record cannot be read.
         /// </summary>
         public bool IsExternalCommunicationRunning(CommSubFeatureType type)
         {
@@ -97,8 +98,7 @@ namespace MonitoringLibrary.XController
             {
                 return true;
             }
-            var own = (type == CommSubFeatureType.Monitor) ? CommFeatureType.Monitor : CommFeatureType.Lan;
-            return manager.Features.Keys.Any(k => k != own);
+            return manager.Features.ContainsKey(CommFeatureType.Standard);
         }
 
         /// <summary>
