@@ -35,21 +35,25 @@ Partial Class FormModuleSetting
         '
         resources.ApplyResources(Me.LabelModule, "LabelModule")
         Me.LabelModule.Name = "LabelModule"
+        Me.LabelModule.TabIndex = 0
         '
         'LabelComment
         '
         resources.ApplyResources(Me.LabelComment, "LabelComment")
         Me.LabelComment.Name = "LabelComment"
+        Me.LabelComment.TabIndex = 1
         '
         'TextComment
         '
         resources.ApplyResources(Me.TextComment, "TextComment")
         Me.TextComment.Name = "TextComment"
+        Me.TextComment.TabIndex = 2
         '
         'DataGridMember
         '
         resources.ApplyResources(Me.DataGridMember, "DataGridMember")
         Me.DataGridMember.Name = "DataGridMember"
+        Me.DataGridMember.TabIndex = 3
         Me.DataGridMember.AllowUserToAddRows = False
         Me.DataGridMember.AllowUserToDeleteRows = False
         Me.DataGridMember.RowHeadersVisible = False
@@ -78,11 +82,13 @@ Partial Class FormModuleSetting
         '
         resources.ApplyResources(Me.ButtonOK, "ButtonOK")
         Me.ButtonOK.Name = "ButtonOK"
+        Me.ButtonOK.TabIndex = 7
         '
         'ButtonCancel
         '
         resources.ApplyResources(Me.ButtonCancel, "ButtonCancel")
         Me.ButtonCancel.Name = "ButtonCancel"
+        Me.ButtonCancel.TabIndex = 8
         Me.ButtonCancel.DialogResult = System.Windows.Forms.DialogResult.Cancel
         '
         'FormModuleSetting

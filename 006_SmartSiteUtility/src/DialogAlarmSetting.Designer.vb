@@ -35,6 +35,7 @@ Partial Class DialogAlarmSetting
         '
         resources.ApplyResources(Me.DataGridAlarm, "DataGridAlarm")
         Me.DataGridAlarm.Name = "DataGridAlarm"
+        Me.DataGridAlarm.TabIndex = 0
         Me.DataGridAlarm.AllowUserToAddRows = False
         Me.DataGridAlarm.AllowUserToDeleteRows = False
         Me.DataGridAlarm.RowHeadersVisible = False
@@ -84,11 +85,13 @@ Partial Class DialogAlarmSetting
         '
         resources.ApplyResources(Me.ButtonOK, "ButtonOK")
         Me.ButtonOK.Name = "ButtonOK"
+        Me.ButtonOK.TabIndex = 7
         '
         'ButtonCancel
         '
         resources.ApplyResources(Me.ButtonCancel, "ButtonCancel")
         Me.ButtonCancel.Name = "ButtonCancel"
+        Me.ButtonCancel.TabIndex = 8
         Me.ButtonCancel.DialogResult = System.Windows.Forms.DialogResult.Cancel
         '
         'DialogAlarmSetting

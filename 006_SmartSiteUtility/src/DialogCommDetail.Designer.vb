@@ -30,6 +30,7 @@ Partial Class DialogCommDetail
         '
         resources.ApplyResources(Me.TextDetail, "TextDetail")
         Me.TextDetail.Name = "TextDetail"
+        Me.TextDetail.TabIndex = 0
         Me.TextDetail.Dock = System.Windows.Forms.DockStyle.Fill
         Me.TextDetail.Multiline = True
         Me.TextDetail.ReadOnly = True
@@ -41,12 +42,14 @@ Partial Class DialogCommDetail
         resources.ApplyResources(Me.PanelButtons, "PanelButtons")
         Me.PanelButtons.Controls.Add(Me.ButtonClose)
         Me.PanelButtons.Name = "PanelButtons"
+        Me.PanelButtons.TabIndex = 1
         Me.PanelButtons.Dock = System.Windows.Forms.DockStyle.Bottom
         '
         'ButtonClose
         '
         resources.ApplyResources(Me.ButtonClose, "ButtonClose")
         Me.ButtonClose.Name = "ButtonClose"
+        Me.ButtonClose.TabIndex = 2
         Me.ButtonClose.DialogResult = System.Windows.Forms.DialogResult.Cancel
         '
         'DialogCommDetail

@@ -30,22 +30,26 @@ Partial Class DialogInputpassword
         '
         resources.ApplyResources(Me.LabelPassword, "LabelPassword")
         Me.LabelPassword.Name = "LabelPassword"
+        Me.LabelPassword.TabIndex = 0
         '
         'TextPassword
         '
         resources.ApplyResources(Me.TextPassword, "TextPassword")
         Me.TextPassword.Name = "TextPassword"
+        Me.TextPassword.TabIndex = 1
         Me.TextPassword.UseSystemPasswordChar = True
         '
         'ButtonOK
         '
         resources.ApplyResources(Me.ButtonOK, "ButtonOK")
         Me.ButtonOK.Name = "ButtonOK"
+        Me.ButtonOK.TabIndex = 2
         '
         'ButtonCancel
         '
         resources.ApplyResources(Me.ButtonCancel, "ButtonCancel")
         Me.ButtonCancel.Name = "ButtonCancel"
+        Me.ButtonCancel.TabIndex = 3
         Me.ButtonCancel.DialogResult = System.Windows.Forms.DialogResult.Cancel
         '
         'DialogInputpassword

@@ -34,43 +34,51 @@ Partial Class DialogManageMode
         '
         resources.ApplyResources(Me.CheckUseTwoMode, "CheckUseTwoMode")
         Me.CheckUseTwoMode.Name = "CheckUseTwoMode"
+        Me.CheckUseTwoMode.TabIndex = 0
         '
         'CheckUseLoginMode
         '
         resources.ApplyResources(Me.CheckUseLoginMode, "CheckUseLoginMode")
         Me.CheckUseLoginMode.Name = "CheckUseLoginMode"
+        Me.CheckUseLoginMode.TabIndex = 1
         '
         'LabelPassword
         '
         resources.ApplyResources(Me.LabelPassword, "LabelPassword")
         Me.LabelPassword.Name = "LabelPassword"
+        Me.LabelPassword.TabIndex = 2
         '
         'TextPassword
         '
         resources.ApplyResources(Me.TextPassword, "TextPassword")
         Me.TextPassword.Name = "TextPassword"
+        Me.TextPassword.TabIndex = 3
         Me.TextPassword.UseSystemPasswordChar = True
         '
         'LabelPasswordConfirm
         '
         resources.ApplyResources(Me.LabelPasswordConfirm, "LabelPasswordConfirm")
         Me.LabelPasswordConfirm.Name = "LabelPasswordConfirm"
+        Me.LabelPasswordConfirm.TabIndex = 4
         '
         'TextPasswordConfirm
         '
         resources.ApplyResources(Me.TextPasswordConfirm, "TextPasswordConfirm")
         Me.TextPasswordConfirm.Name = "TextPasswordConfirm"
+        Me.TextPasswordConfirm.TabIndex = 5
         Me.TextPasswordConfirm.UseSystemPasswordChar = True
         '
         'ButtonOK
         '
         resources.ApplyResources(Me.ButtonOK, "ButtonOK")
         Me.ButtonOK.Name = "ButtonOK"
+        Me.ButtonOK.TabIndex = 6
         '
         'ButtonCancel
         '
         resources.ApplyResources(Me.ButtonCancel, "ButtonCancel")
         Me.ButtonCancel.Name = "ButtonCancel"
+        Me.ButtonCancel.TabIndex = 7
         Me.ButtonCancel.DialogResult = System.Windows.Forms.DialogResult.Cancel
         '
         'DialogManageMode

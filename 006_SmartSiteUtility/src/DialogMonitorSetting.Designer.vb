@@ -29,16 +29,19 @@ Partial Class DialogMonitorSetting
         '
         resources.ApplyResources(Me.CheckAutoStart, "CheckAutoStart")
         Me.CheckAutoStart.Name = "CheckAutoStart"
+        Me.CheckAutoStart.TabIndex = 0
         '
         'ButtonOK
         '
         resources.ApplyResources(Me.ButtonOK, "ButtonOK")
         Me.ButtonOK.Name = "ButtonOK"
+        Me.ButtonOK.TabIndex = 1
         '
         'ButtonCancel
         '
         resources.ApplyResources(Me.ButtonCancel, "ButtonCancel")
         Me.ButtonCancel.Name = "ButtonCancel"
+        Me.ButtonCancel.TabIndex = 2
         Me.ButtonCancel.DialogResult = System.Windows.Forms.DialogResult.Cancel
         '
         'DialogMonitorSetting

@@ -28,11 +28,13 @@ Partial Class DialogVersionUp
         '
         resources.ApplyResources(Me.LabelVersion, "LabelVersion")
         Me.LabelVersion.Name = "LabelVersion"
+        Me.LabelVersion.TabIndex = 0
         '
         'ButtonClose
         '
         resources.ApplyResources(Me.ButtonClose, "ButtonClose")
         Me.ButtonClose.Name = "ButtonClose"
+        Me.ButtonClose.TabIndex = 1
         Me.ButtonClose.DialogResult = System.Windows.Forms.DialogResult.Cancel
         '
         'DialogVersionUp

@@ -31,26 +31,31 @@ Partial Class Form2354WriteConfigToCF
         '
         resources.ApplyResources(Me.LabelDrive, "LabelDrive")
         Me.LabelDrive.Name = "LabelDrive"
+        Me.LabelDrive.TabIndex = 0
         '
         'TextDrive
         '
         resources.ApplyResources(Me.TextDrive, "TextDrive")
         Me.TextDrive.Name = "TextDrive"
+        Me.TextDrive.TabIndex = 1
         '
         'ButtonBrowse
         '
         resources.ApplyResources(Me.ButtonBrowse, "ButtonBrowse")
         Me.ButtonBrowse.Name = "ButtonBrowse"
+        Me.ButtonBrowse.TabIndex = 2
         '
         'ButtonOK
         '
         resources.ApplyResources(Me.ButtonOK, "ButtonOK")
         Me.ButtonOK.Name = "ButtonOK"
+        Me.ButtonOK.TabIndex = 3
         '
         'ButtonCancel
         '
         resources.ApplyResources(Me.ButtonCancel, "ButtonCancel")
         Me.ButtonCancel.Name = "ButtonCancel"
+        Me.ButtonCancel.TabIndex = 4
         Me.ButtonCancel.DialogResult = System.Windows.Forms.DialogResult.Cancel
         '
         'Form2354WriteConfigToCF

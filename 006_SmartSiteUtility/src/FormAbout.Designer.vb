@@ -30,21 +30,25 @@ Partial Class FormAbout
         '
         resources.ApplyResources(Me.LabelProduct, "LabelProduct")
         Me.LabelProduct.Name = "LabelProduct"
+        Me.LabelProduct.TabIndex = 0
         '
         'LabelVersion
         '
         resources.ApplyResources(Me.LabelVersion, "LabelVersion")
         Me.LabelVersion.Name = "LabelVersion"
+        Me.LabelVersion.TabIndex = 1
         '
         'LabelCopyright
         '
         resources.ApplyResources(Me.LabelCopyright, "LabelCopyright")
         Me.LabelCopyright.Name = "LabelCopyright"
+        Me.LabelCopyright.TabIndex = 2
         '
         'ButtonOK
         '
         resources.ApplyResources(Me.ButtonOK, "ButtonOK")
         Me.ButtonOK.Name = "ButtonOK"
+        Me.ButtonOK.TabIndex = 3
         Me.ButtonOK.DialogResult = System.Windows.Forms.DialogResult.OK
         '
         'FormAbout

@@ -38,6 +38,7 @@ Partial Class FormAlarmList
         '
         resources.ApplyResources(Me.ListViewAlarm, "ListViewAlarm")
         Me.ListViewAlarm.Name = "ListViewAlarm"
+        Me.ListViewAlarm.TabIndex = 0
         Me.ListViewAlarm.Dock = System.Windows.Forms.DockStyle.Fill
         Me.ListViewAlarm.View = System.Windows.Forms.View.Details
         Me.ListViewAlarm.FullRowSelect = True
@@ -85,17 +86,20 @@ Partial Class FormAlarmList
         Me.PanelButtons.Controls.Add(Me.ButtonClose)
         Me.PanelButtons.Controls.Add(Me.ButtonRecognize)
         Me.PanelButtons.Name = "PanelButtons"
+        Me.PanelButtons.TabIndex = 8
         Me.PanelButtons.Dock = System.Windows.Forms.DockStyle.Bottom
         '
         'ButtonRecognize
         '
         resources.ApplyResources(Me.ButtonRecognize, "ButtonRecognize")
         Me.ButtonRecognize.Name = "ButtonRecognize"
+        Me.ButtonRecognize.TabIndex = 9
         '
         'ButtonClose
         '
         resources.ApplyResources(Me.ButtonClose, "ButtonClose")
         Me.ButtonClose.Name = "ButtonClose"
+        Me.ButtonClose.TabIndex = 10
         '
         'FormAlarmList
         '

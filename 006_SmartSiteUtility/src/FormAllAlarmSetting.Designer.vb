@@ -34,41 +34,49 @@ Partial Class FormAllAlarmSetting
         '
         resources.ApplyResources(Me.LabelTarget, "LabelTarget")
         Me.LabelTarget.Name = "LabelTarget"
+        Me.LabelTarget.TabIndex = 0
         '
         'CheckAlarmEnabled
         '
         resources.ApplyResources(Me.CheckAlarmEnabled, "CheckAlarmEnabled")
         Me.CheckAlarmEnabled.Name = "CheckAlarmEnabled"
+        Me.CheckAlarmEnabled.TabIndex = 1
         '
         'LabelLo
         '
         resources.ApplyResources(Me.LabelLo, "LabelLo")
         Me.LabelLo.Name = "LabelLo"
+        Me.LabelLo.TabIndex = 2
         '
         'TextLo
         '
         resources.ApplyResources(Me.TextLo, "TextLo")
         Me.TextLo.Name = "TextLo"
+        Me.TextLo.TabIndex = 3
         '
         'LabelHi
         '
         resources.ApplyResources(Me.LabelHi, "LabelHi")
         Me.LabelHi.Name = "LabelHi"
+        Me.LabelHi.TabIndex = 4
         '
         'TextHi
         '
         resources.ApplyResources(Me.TextHi, "TextHi")
         Me.TextHi.Name = "TextHi"
+        Me.TextHi.TabIndex = 5
         '
         'ButtonOK
         '
         resources.ApplyResources(Me.ButtonOK, "ButtonOK")
         Me.ButtonOK.Name = "ButtonOK"
+        Me.ButtonOK.TabIndex = 6
         '
         'ButtonCancel
         '
         resources.ApplyResources(Me.ButtonCancel, "ButtonCancel")
         Me.ButtonCancel.Name = "ButtonCancel"
+        Me.ButtonCancel.TabIndex = 7
         Me.ButtonCancel.DialogResult = System.Windows.Forms.DialogResult.Cancel
         '
         'FormAllAlarmSetting

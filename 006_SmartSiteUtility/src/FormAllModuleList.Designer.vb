@@ -31,6 +31,7 @@ Partial Class FormAllModuleList
         '
         resources.ApplyResources(Me.ListViewModule, "ListViewModule")
         Me.ListViewModule.Name = "ListViewModule"
+        Me.ListViewModule.TabIndex = 0
         Me.ListViewModule.View = System.Windows.Forms.View.Details
         Me.ListViewModule.FullRowSelect = True
         Me.ListViewModule.Columns.AddRange(New System.Windows.Forms.ColumnHeader() {Me.ColumnModule, Me.ColumnType, Me.ColumnChannel})
@@ -54,6 +55,7 @@ Partial Class FormAllModuleList
         '
         resources.ApplyResources(Me.ButtonClose, "ButtonClose")
         Me.ButtonClose.Name = "ButtonClose"
+        Me.ButtonClose.TabIndex = 4
         Me.ButtonClose.DialogResult = System.Windows.Forms.DialogResult.Cancel
         '
         'FormAllModuleList

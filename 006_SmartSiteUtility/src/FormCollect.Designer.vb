@@ -32,16 +32,19 @@ Partial Class FormCollect
         '
         resources.ApplyResources(Me.CheckAutoCollect, "CheckAutoCollect")
         Me.CheckAutoCollect.Name = "CheckAutoCollect"
+        Me.CheckAutoCollect.TabIndex = 0
         '
         'LabelNext
         '
         resources.ApplyResources(Me.LabelNext, "LabelNext")
         Me.LabelNext.Name = "LabelNext"
+        Me.LabelNext.TabIndex = 1
         '
         'DateTimePickerNext
         '
         resources.ApplyResources(Me.DateTimePickerNext, "DateTimePickerNext")
         Me.DateTimePickerNext.Name = "DateTimePickerNext"
+        Me.DateTimePickerNext.TabIndex = 2
         Me.DateTimePickerNext.Format = System.Windows.Forms.DateTimePickerFormat.Custom
         Me.DateTimePickerNext.CustomFormat = "yyyy/MM/dd HH:mm"
         '
@@ -49,16 +52,19 @@ Partial Class FormCollect
         '
         resources.ApplyResources(Me.ButtonCollectNow, "ButtonCollectNow")
         Me.ButtonCollectNow.Name = "ButtonCollectNow"
+        Me.ButtonCollectNow.TabIndex = 3
         '
         'ButtonOK
         '
         resources.ApplyResources(Me.ButtonOK, "ButtonOK")
         Me.ButtonOK.Name = "ButtonOK"
+        Me.ButtonOK.TabIndex = 4
         '
         'ButtonCancel
         '
         resources.ApplyResources(Me.ButtonCancel, "ButtonCancel")
         Me.ButtonCancel.Name = "ButtonCancel"
+        Me.ButtonCancel.TabIndex = 5
         Me.ButtonCancel.DialogResult = System.Windows.Forms.DialogResult.Cancel
         '
         'FormCollect

@@ -31,6 +31,7 @@ Partial Class FormComCheck
         '
         resources.ApplyResources(Me.ListViewCheck, "ListViewCheck")
         Me.ListViewCheck.Name = "ListViewCheck"
+        Me.ListViewCheck.TabIndex = 0
         Me.ListViewCheck.View = System.Windows.Forms.View.Details
         Me.ListViewCheck.FullRowSelect = True
         Me.ListViewCheck.Columns.AddRange(New System.Windows.Forms.ColumnHeader() {Me.ColumnModule, Me.ColumnState})
@@ -49,11 +50,13 @@ Partial Class FormComCheck
         '
         resources.ApplyResources(Me.ButtonCheck, "ButtonCheck")
         Me.ButtonCheck.Name = "ButtonCheck"
+        Me.ButtonCheck.TabIndex = 3
         '
         'ButtonClose
         '
         resources.ApplyResources(Me.ButtonClose, "ButtonClose")
         Me.ButtonClose.Name = "ButtonClose"
+        Me.ButtonClose.TabIndex = 4
         Me.ButtonClose.DialogResult = System.Windows.Forms.DialogResult.Cancel
         '
         'FormComCheck

@@ -27,6 +27,7 @@ Partial Class FormDebugMsg
         '
         resources.ApplyResources(Me.TextLog, "TextLog")
         Me.TextLog.Name = "TextLog"
+        Me.TextLog.TabIndex = 0
         Me.TextLog.Dock = System.Windows.Forms.DockStyle.Fill
         Me.TextLog.Multiline = True
         Me.TextLog.ReadOnly = True

@@ -30,16 +30,19 @@ Partial Class FormDemandOption
         '
         resources.ApplyResources(Me.LabelModule, "LabelModule")
         Me.LabelModule.Name = "LabelModule"
+        Me.LabelModule.TabIndex = 0
         '
         'LabelPath
         '
         resources.ApplyResources(Me.LabelPath, "LabelPath")
         Me.LabelPath.Name = "LabelPath"
+        Me.LabelPath.TabIndex = 1
         '
         'TextConfig
         '
         resources.ApplyResources(Me.TextConfig, "TextConfig")
         Me.TextConfig.Name = "TextConfig"
+        Me.TextConfig.TabIndex = 2
         Me.TextConfig.Multiline = True
         Me.TextConfig.ReadOnly = True
         Me.TextConfig.ScrollBars = System.Windows.Forms.ScrollBars.Both
@@ -49,6 +52,7 @@ Partial Class FormDemandOption
         '
         resources.ApplyResources(Me.ButtonClose, "ButtonClose")
         Me.ButtonClose.Name = "ButtonClose"
+        Me.ButtonClose.TabIndex = 3
         Me.ButtonClose.DialogResult = System.Windows.Forms.DialogResult.Cancel
         '
         'FormDemandOption

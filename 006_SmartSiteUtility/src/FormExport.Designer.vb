@@ -31,26 +31,31 @@ Partial Class FormExport
         '
         resources.ApplyResources(Me.LabelFile, "LabelFile")
         Me.LabelFile.Name = "LabelFile"
+        Me.LabelFile.TabIndex = 0
         '
         'TextFile
         '
         resources.ApplyResources(Me.TextFile, "TextFile")
         Me.TextFile.Name = "TextFile"
+        Me.TextFile.TabIndex = 1
         '
         'ButtonBrowse
         '
         resources.ApplyResources(Me.ButtonBrowse, "ButtonBrowse")
         Me.ButtonBrowse.Name = "ButtonBrowse"
+        Me.ButtonBrowse.TabIndex = 2
         '
         'ButtonOK
         '
         resources.ApplyResources(Me.ButtonOK, "ButtonOK")
         Me.ButtonOK.Name = "ButtonOK"
+        Me.ButtonOK.TabIndex = 3
         '
         'ButtonCancel
         '
         resources.ApplyResources(Me.ButtonCancel, "ButtonCancel")
         Me.ButtonCancel.Name = "ButtonCancel"
+        Me.ButtonCancel.TabIndex = 4
         Me.ButtonCancel.DialogResult = System.Windows.Forms.DialogResult.Cancel
         '
         'FormExport

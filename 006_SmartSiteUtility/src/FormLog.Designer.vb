@@ -30,6 +30,7 @@ Partial Class FormLog
         '
         resources.ApplyResources(Me.TextLog, "TextLog")
         Me.TextLog.Name = "TextLog"
+        Me.TextLog.TabIndex = 0
         Me.TextLog.Dock = System.Windows.Forms.DockStyle.Fill
         Me.TextLog.Multiline = True
         Me.TextLog.ReadOnly = True
@@ -41,12 +42,14 @@ Partial Class FormLog
         resources.ApplyResources(Me.PanelButtons, "PanelButtons")
         Me.PanelButtons.Controls.Add(Me.ButtonClose)
         Me.PanelButtons.Name = "PanelButtons"
+        Me.PanelButtons.TabIndex = 1
         Me.PanelButtons.Dock = System.Windows.Forms.DockStyle.Bottom
         '
         'ButtonClose
         '
         resources.ApplyResources(Me.ButtonClose, "ButtonClose")
         Me.ButtonClose.Name = "ButtonClose"
+        Me.ButtonClose.TabIndex = 2
         Me.ButtonClose.DialogResult = System.Windows.Forms.DialogResult.Cancel
         '
         'FormLog

@@ -32,33 +32,39 @@ Partial Class FormLogin
         '
         resources.ApplyResources(Me.LabelUser, "LabelUser")
         Me.LabelUser.Name = "LabelUser"
+        Me.LabelUser.TabIndex = 0
         '
         'ComboUser
         '
         resources.ApplyResources(Me.ComboUser, "ComboUser")
         Me.ComboUser.Name = "ComboUser"
+        Me.ComboUser.TabIndex = 1
         Me.ComboUser.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
         '
         'LabelPassword
         '
         resources.ApplyResources(Me.LabelPassword, "LabelPassword")
         Me.LabelPassword.Name = "LabelPassword"
+        Me.LabelPassword.TabIndex = 2
         '
         'TextPassword
         '
         resources.ApplyResources(Me.TextPassword, "TextPassword")
         Me.TextPassword.Name = "TextPassword"
+        Me.TextPassword.TabIndex = 3
         Me.TextPassword.UseSystemPasswordChar = True
         '
         'ButtonOK
         '
         resources.ApplyResources(Me.ButtonOK, "ButtonOK")
         Me.ButtonOK.Name = "ButtonOK"
+        Me.ButtonOK.TabIndex = 4
         '
         'ButtonCancel
         '
         resources.ApplyResources(Me.ButtonCancel, "ButtonCancel")
         Me.ButtonCancel.Name = "ButtonCancel"
+        Me.ButtonCancel.TabIndex = 5
         Me.ButtonCancel.DialogResult = System.Windows.Forms.DialogResult.Cancel
         '
         'FormLogin

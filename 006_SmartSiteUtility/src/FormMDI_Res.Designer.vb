@@ -652,7 +652,7 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Looks up a localized string similar to Mode Change1.
+        '''  Looks up a localized string similar to Change to Operation Mode.
         '''</summary>
         Friend Shared ReadOnly Property Res_ModeChange1() As String
             Get
@@ -661,7 +661,7 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Looks up a localized string similar to Mode Change2.
+        '''  Looks up a localized string similar to Change to Management Mode.
         '''</summary>
         Friend Shared ReadOnly Property Res_ModeChange2() As String
             Get

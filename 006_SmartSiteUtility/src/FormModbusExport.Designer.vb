@@ -28,11 +28,13 @@ Partial Class FormModbusExport
         '
         resources.ApplyResources(Me.LabelState, "LabelState")
         Me.LabelState.Name = "LabelState"
+        Me.LabelState.TabIndex = 0
         '
         'ButtonClose
         '
         resources.ApplyResources(Me.ButtonClose, "ButtonClose")
         Me.ButtonClose.Name = "ButtonClose"
+        Me.ButtonClose.TabIndex = 1
         Me.ButtonClose.DialogResult = System.Windows.Forms.DialogResult.Cancel
         '
         'FormModbusExport

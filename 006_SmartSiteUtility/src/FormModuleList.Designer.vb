@@ -37,6 +37,7 @@ Partial Class FormModuleList
         '
         resources.ApplyResources(Me.SplitContainer1, "SplitContainer1")
         Me.SplitContainer1.Name = "SplitContainer1"
+        Me.SplitContainer1.TabIndex = 0
         Me.SplitContainer1.Dock = System.Windows.Forms.DockStyle.Fill
         Me.SplitContainer1.FixedPanel = System.Windows.Forms.FixedPanel.Panel1
         '
@@ -44,6 +45,7 @@ Partial Class FormModuleList
         '
         resources.ApplyResources(Me.TreeViewModule, "TreeViewModule")
         Me.TreeViewModule.Name = "TreeViewModule"
+        Me.TreeViewModule.TabIndex = 1
         Me.TreeViewModule.Dock = System.Windows.Forms.DockStyle.Fill
         '
         'PanelLayout
@@ -51,6 +53,7 @@ Partial Class FormModuleList
         resources.ApplyResources(Me.PanelLayout, "PanelLayout")
         Me.PanelLayout.Controls.Add(Me.PictureBoxLayout)
         Me.PanelLayout.Name = "PanelLayout"
+        Me.PanelLayout.TabIndex = 2
         Me.PanelLayout.Dock = System.Windows.Forms.DockStyle.Fill
         Me.PanelLayout.AutoScroll = True
         Me.PanelLayout.BackColor = System.Drawing.SystemColors.Window
@@ -60,12 +63,14 @@ Partial Class FormModuleList
         '
         resources.ApplyResources(Me.PictureBoxLayout, "PictureBoxLayout")
         Me.PictureBoxLayout.Name = "PictureBoxLayout"
+        Me.PictureBoxLayout.TabIndex = 3
         Me.PictureBoxLayout.SizeMode = System.Windows.Forms.PictureBoxSizeMode.AutoSize
         '
         'LabelCurrentLayoutName
         '
         resources.ApplyResources(Me.LabelCurrentLayoutName, "LabelCurrentLayoutName")
         Me.LabelCurrentLayoutName.Name = "LabelCurrentLayoutName"
+        Me.LabelCurrentLayoutName.TabIndex = 4
         Me.LabelCurrentLayoutName.Dock = System.Windows.Forms.DockStyle.Top
         Me.LabelCurrentLayoutName.ContextMenu = Me.ContextMenuLabel
         '

@@ -30,21 +30,25 @@ Partial Class FormModuleListCombine
         '
         resources.ApplyResources(Me.LabelList, "LabelList")
         Me.LabelList.Name = "LabelList"
+        Me.LabelList.TabIndex = 0
         '
         'ListBoxList
         '
         resources.ApplyResources(Me.ListBoxList, "ListBoxList")
         Me.ListBoxList.Name = "ListBoxList"
+        Me.ListBoxList.TabIndex = 1
         '
         'ButtonOK
         '
         resources.ApplyResources(Me.ButtonOK, "ButtonOK")
         Me.ButtonOK.Name = "ButtonOK"
+        Me.ButtonOK.TabIndex = 2
         '
         'ButtonCancel
         '
         resources.ApplyResources(Me.ButtonCancel, "ButtonCancel")
         Me.ButtonCancel.Name = "ButtonCancel"
+        Me.ButtonCancel.TabIndex = 3
         Me.ButtonCancel.DialogResult = System.Windows.Forms.DialogResult.Cancel
         '
         'FormModuleListCombine

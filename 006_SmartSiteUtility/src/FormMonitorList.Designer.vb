@@ -32,6 +32,7 @@ Partial Class FormMonitorList
         '
         resources.ApplyResources(Me.ListViewMonitor, "ListViewMonitor")
         Me.ListViewMonitor.Name = "ListViewMonitor"
+        Me.ListViewMonitor.TabIndex = 0
         Me.ListViewMonitor.Dock = System.Windows.Forms.DockStyle.Fill
         Me.ListViewMonitor.View = System.Windows.Forms.View.Details
         Me.ListViewMonitor.FullRowSelect = True

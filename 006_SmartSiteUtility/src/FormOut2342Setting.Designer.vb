@@ -33,6 +33,7 @@ Partial Class FormOut2342Setting
         '
         resources.ApplyResources(Me.DataGridOut, "DataGridOut")
         Me.DataGridOut.Name = "DataGridOut"
+        Me.DataGridOut.TabIndex = 0
         Me.DataGridOut.AllowUserToAddRows = False
         Me.DataGridOut.AllowUserToDeleteRows = False
         Me.DataGridOut.RowHeadersVisible = False
@@ -69,11 +70,13 @@ Partial Class FormOut2342Setting
         '
         resources.ApplyResources(Me.ButtonOK, "ButtonOK")
         Me.ButtonOK.Name = "ButtonOK"
+        Me.ButtonOK.TabIndex = 5
         '
         'ButtonCancel
         '
         resources.ApplyResources(Me.ButtonCancel, "ButtonCancel")
         Me.ButtonCancel.Name = "ButtonCancel"
+        Me.ButtonCancel.TabIndex = 6
         Me.ButtonCancel.DialogResult = System.Windows.Forms.DialogResult.Cancel
         '
         'FormOut2342Setting

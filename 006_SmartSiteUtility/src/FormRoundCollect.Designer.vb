@@ -32,33 +32,39 @@ Partial Class FormRoundCollect
         '
         resources.ApplyResources(Me.CheckBlockCollect, "CheckBlockCollect")
         Me.CheckBlockCollect.Name = "CheckBlockCollect"
+        Me.CheckBlockCollect.TabIndex = 0
         '
         'LabelTime
         '
         resources.ApplyResources(Me.LabelTime, "LabelTime")
         Me.LabelTime.Name = "LabelTime"
+        Me.LabelTime.TabIndex = 1
         '
         'NumericHour
         '
         resources.ApplyResources(Me.NumericHour, "NumericHour")
         Me.NumericHour.Name = "NumericHour"
+        Me.NumericHour.TabIndex = 2
         Me.NumericHour.Maximum = New Decimal(New Integer() {23, 0, 0, 0})
         '
         'NumericMinute
         '
         resources.ApplyResources(Me.NumericMinute, "NumericMinute")
         Me.NumericMinute.Name = "NumericMinute"
+        Me.NumericMinute.TabIndex = 3
         Me.NumericMinute.Maximum = New Decimal(New Integer() {59, 0, 0, 0})
         '
         'ButtonOK
         '
         resources.ApplyResources(Me.ButtonOK, "ButtonOK")
         Me.ButtonOK.Name = "ButtonOK"
+        Me.ButtonOK.TabIndex = 4
         '
         'ButtonCancel
         '
         resources.ApplyResources(Me.ButtonCancel, "ButtonCancel")
         Me.ButtonCancel.Name = "ButtonCancel"
+        Me.ButtonCancel.TabIndex = 5
         Me.ButtonCancel.DialogResult = System.Windows.Forms.DialogResult.Cancel
         '
         'FormRoundCollect

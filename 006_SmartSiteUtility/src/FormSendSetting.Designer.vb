@@ -33,11 +33,13 @@ Partial Class FormSendSetting
         '
         resources.ApplyResources(Me.LabelComModule, "LabelComModule")
         Me.LabelComModule.Name = "LabelComModule"
+        Me.LabelComModule.TabIndex = 0
         '
         'ListViewModule
         '
         resources.ApplyResources(Me.ListViewModule, "ListViewModule")
         Me.ListViewModule.Name = "ListViewModule"
+        Me.ListViewModule.TabIndex = 1
         Me.ListViewModule.View = System.Windows.Forms.View.Details
         Me.ListViewModule.FullRowSelect = True
         Me.ListViewModule.Columns.AddRange(New System.Windows.Forms.ColumnHeader() {Me.ColumnModule, Me.ColumnResult})
@@ -56,16 +58,19 @@ Partial Class FormSendSetting
         '
         resources.ApplyResources(Me.ButtonSend, "ButtonSend")
         Me.ButtonSend.Name = "ButtonSend"
+        Me.ButtonSend.TabIndex = 4
         '
         'ButtonOK
         '
         resources.ApplyResources(Me.ButtonOK, "ButtonOK")
         Me.ButtonOK.Name = "ButtonOK"
+        Me.ButtonOK.TabIndex = 5
         '
         'ButtonCancel
         '
         resources.ApplyResources(Me.ButtonCancel, "ButtonCancel")
         Me.ButtonCancel.Name = "ButtonCancel"
+        Me.ButtonCancel.TabIndex = 6
         Me.ButtonCancel.DialogResult = System.Windows.Forms.DialogResult.Cancel
         '
         'FormSendSetting

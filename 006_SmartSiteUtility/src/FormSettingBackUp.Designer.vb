@@ -37,16 +37,19 @@ Partial Class FormSettingBackUp
         '
         resources.ApplyResources(Me.LabelFolder, "LabelFolder")
         Me.LabelFolder.Name = "LabelFolder"
+        Me.LabelFolder.TabIndex = 0
         '
         'TextFolder
         '
         resources.ApplyResources(Me.TextFolder, "TextFolder")
         Me.TextFolder.Name = "TextFolder"
+        Me.TextFolder.TabIndex = 1
         '
         'ButtonBrowse
         '
         resources.ApplyResources(Me.ButtonBrowse, "ButtonBrowse")
         Me.ButtonBrowse.Name = "ButtonBrowse"
+        Me.ButtonBrowse.TabIndex = 2
         '
         'GroupTarget
         '
@@ -54,37 +57,44 @@ Partial Class FormSettingBackUp
         Me.GroupTarget.Controls.Add(Me.RadioAll)
         Me.GroupTarget.Controls.Add(Me.RadioOne)
         Me.GroupTarget.Name = "GroupTarget"
+        Me.GroupTarget.TabIndex = 3
         '
         'RadioOne
         '
         resources.ApplyResources(Me.RadioOne, "RadioOne")
         Me.RadioOne.Name = "RadioOne"
+        Me.RadioOne.TabIndex = 4
         Me.RadioOne.Checked = True
         '
         'RadioAll
         '
         resources.ApplyResources(Me.RadioAll, "RadioAll")
         Me.RadioAll.Name = "RadioAll"
+        Me.RadioAll.TabIndex = 5
         '
         'ListBoxModList
         '
         resources.ApplyResources(Me.ListBoxModList, "ListBoxModList")
         Me.ListBoxModList.Name = "ListBoxModList"
+        Me.ListBoxModList.TabIndex = 6
         '
         'LabelBackUpDate
         '
         resources.ApplyResources(Me.LabelBackUpDate, "LabelBackUpDate")
         Me.LabelBackUpDate.Name = "LabelBackUpDate"
+        Me.LabelBackUpDate.TabIndex = 7
         '
         'ButtonOK
         '
         resources.ApplyResources(Me.ButtonOK, "ButtonOK")
         Me.ButtonOK.Name = "ButtonOK"
+        Me.ButtonOK.TabIndex = 8
         '
         'ButtonCancel
         '
         resources.ApplyResources(Me.ButtonCancel, "ButtonCancel")
         Me.ButtonCancel.Name = "ButtonCancel"
+        Me.ButtonCancel.TabIndex = 9
         Me.ButtonCancel.DialogResult = System.Windows.Forms.DialogResult.Cancel
         '
         'FormSettingBackUp

@@ -34,27 +34,32 @@ Partial Class FormStartStop
         '
         resources.ApplyResources(Me.LabelRecording, "LabelRecording")
         Me.LabelRecording.Name = "LabelRecording"
+        Me.LabelRecording.TabIndex = 0
         '
         'LabelStart
         '
         resources.ApplyResources(Me.LabelStart, "LabelStart")
         Me.LabelStart.Name = "LabelStart"
+        Me.LabelStart.TabIndex = 1
         '
         'TextStart
         '
         resources.ApplyResources(Me.TextStart, "TextStart")
         Me.TextStart.Name = "TextStart"
+        Me.TextStart.TabIndex = 2
         Me.TextStart.ReadOnly = True
         '
         'CheckStopDate
         '
         resources.ApplyResources(Me.CheckStopDate, "CheckStopDate")
         Me.CheckStopDate.Name = "CheckStopDate"
+        Me.CheckStopDate.TabIndex = 3
         '
         'DateTimePickerStop
         '
         resources.ApplyResources(Me.DateTimePickerStop, "DateTimePickerStop")
         Me.DateTimePickerStop.Name = "DateTimePickerStop"
+        Me.DateTimePickerStop.TabIndex = 4
         Me.DateTimePickerStop.Format = System.Windows.Forms.DateTimePickerFormat.Custom
         Me.DateTimePickerStop.CustomFormat = "yyyy/MM/dd HH:mm"
         '
@@ -62,16 +67,19 @@ Partial Class FormStartStop
         '
         resources.ApplyResources(Me.ButtonStart, "ButtonStart")
         Me.ButtonStart.Name = "ButtonStart"
+        Me.ButtonStart.TabIndex = 5
         '
         'ButtonStop
         '
         resources.ApplyResources(Me.ButtonStop, "ButtonStop")
         Me.ButtonStop.Name = "ButtonStop"
+        Me.ButtonStop.TabIndex = 6
         '
         'ButtonClose
         '
         resources.ApplyResources(Me.ButtonClose, "ButtonClose")
         Me.ButtonClose.Name = "ButtonClose"
+        Me.ButtonClose.TabIndex = 7
         Me.ButtonClose.DialogResult = System.Windows.Forms.DialogResult.Cancel
         '
         'FormStartStop

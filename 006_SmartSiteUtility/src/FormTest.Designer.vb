@@ -30,6 +30,7 @@ Partial Class FormTest
         '
         resources.ApplyResources(Me.ListViewModule, "ListViewModule")
         Me.ListViewModule.Name = "ListViewModule"
+        Me.ListViewModule.TabIndex = 0
         Me.ListViewModule.View = System.Windows.Forms.View.Details
         Me.ListViewModule.FullRowSelect = True
         Me.ListViewModule.Columns.AddRange(New System.Windows.Forms.ColumnHeader() {Me.ColumnModule, Me.ColumnType})
@@ -48,6 +49,7 @@ Partial Class FormTest
         '
         resources.ApplyResources(Me.ButtonClose, "ButtonClose")
         Me.ButtonClose.Name = "ButtonClose"
+        Me.ButtonClose.TabIndex = 3
         Me.ButtonClose.DialogResult = System.Windows.Forms.DialogResult.Cancel
         '
         'FormTest

@@ -33,17 +33,20 @@ Partial Class FormTimeAdjust
         '
         resources.ApplyResources(Me.LabelPcTime, "LabelPcTime")
         Me.LabelPcTime.Name = "LabelPcTime"
+        Me.LabelPcTime.TabIndex = 0
         '
         'TextPcTime
         '
         resources.ApplyResources(Me.TextPcTime, "TextPcTime")
         Me.TextPcTime.Name = "TextPcTime"
+        Me.TextPcTime.TabIndex = 1
         Me.TextPcTime.ReadOnly = True
         '
         'ListViewModule
         '
         resources.ApplyResources(Me.ListViewModule, "ListViewModule")
         Me.ListViewModule.Name = "ListViewModule"
+        Me.ListViewModule.TabIndex = 2
         Me.ListViewModule.View = System.Windows.Forms.View.Details
         Me.ListViewModule.FullRowSelect = True
         Me.ListViewModule.Columns.AddRange(New System.Windows.Forms.ColumnHeader() {Me.ColumnModule, Me.ColumnState})
@@ -62,6 +65,7 @@ Partial Class FormTimeAdjust
         '
         resources.ApplyResources(Me.ButtonClose, "ButtonClose")
         Me.ButtonClose.Name = "ButtonClose"
+        Me.ButtonClose.TabIndex = 5
         Me.ButtonClose.DialogResult = System.Windows.Forms.DialogResult.Cancel
         '
         'TimerClock

@@ -33,6 +33,7 @@ Partial Class FormWaveList
         '
         resources.ApplyResources(Me.ListViewWave, "ListViewWave")
         Me.ListViewWave.Name = "ListViewWave"
+        Me.ListViewWave.TabIndex = 0
         Me.ListViewWave.Dock = System.Windows.Forms.DockStyle.Fill
         Me.ListViewWave.View = System.Windows.Forms.View.Details
         Me.ListViewWave.FullRowSelect = True
@@ -59,12 +60,14 @@ Partial Class FormWaveList
         resources.ApplyResources(Me.PanelButtons, "PanelButtons")
         Me.PanelButtons.Controls.Add(Me.ButtonClose)
         Me.PanelButtons.Name = "PanelButtons"
+        Me.PanelButtons.TabIndex = 4
         Me.PanelButtons.Dock = System.Windows.Forms.DockStyle.Bottom
         '
         'ButtonClose
         '
         resources.ApplyResources(Me.ButtonClose, "ButtonClose")
         Me.ButtonClose.Name = "ButtonClose"
+        Me.ButtonClose.TabIndex = 5
         '
         'FormWaveList
         '
