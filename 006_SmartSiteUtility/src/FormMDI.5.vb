@@ -690,8 +690,8 @@ Partial Public Class FormMDI
 
         For Each BeforeItem In BeforeCombineTable
             Dim AfterItem As MeasItemCombineTable = AfterTable.FirstOrDefault(Function(DataItem) DataItem.ComID = BeforeItem.ComID AndAlso
-                    DataItem.ModID = BeforeItem.ModID AndAlso DataItem.ChID = BeforeItem.ChID
-                    )
+                    DataItem.ModID = BeforeItem.ModID AndAlso DataItem.ChID = BeforeItem.ChID AndAlso
+                    DataItem.ItemID = BeforeItem.ItemID)
 
             If AfterItem Is Nothing Then
                 RetList.Add(New ChLayoutCombineInfoClass(BeforeItem.ComID, BeforeItem.ModID, BeforeItem.MeasMemberIndex, -1))
