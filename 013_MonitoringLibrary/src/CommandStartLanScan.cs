@@ -44,9 +44,9 @@ namespace MonitoringLibrary
                 var repository = ViewController.Model.RepositoryInterface;
                 repository?.LoadManualLanInstruments();
                 if (functionType == FunctionalityType.Monitoring ||
-                    functionType == FunctionalityType.Editing)
+                    functionType == FunctionalityType.Detail)
                 {
-                    // Checked instruments are loaded only for Monitoring and Editing, not for
+                    // Checked instruments are loaded only for Monitoring and the map editor (Detail), not for
                     // Alert.
                     repository?.LoadCheckedInstruments();
                 }

@@ -33,7 +33,7 @@ namespace MonitoringLibrary
         {
             var systemManager = parameter["systemManager"] as ClassSystemManager;
 
-            var mapEditorForm = new MapEditorFunctionFrm(systemManager, ViewController, FunctionalityType.Editing, true);
+            var mapEditorForm = new MapEditorFunctionFrm(systemManager, ViewController, FunctionalityType.Detail, true);
             mapEditorForm.FormClosing += systemManager.MapEdit_Closing;
             mapEditorForm.FormClosed += systemManager.MapEdit_Closed;
             mapEditorForm.Disposed += systemManager.MapEdit_Disposed;

@@ -116,7 +116,8 @@ namespace MonitoringLibrary.XAccess
         }
 
         /// <summary>
-        /// Connects to each entry (all of them with toAll) and identifies the instrument there.
+        /// Connects to each entry (all of them with toAll) and identifies the instrument there; an
+        /// entry that answers is Ready, one that does not is Disconnected.
         /// </summary>
         public void ExecuteTcpConnection(List<string> uuids, bool toAll, Action<object> completion)
         {
@@ -130,7 +131,7 @@ namespace MonitoringLibrary.XAccess
                     {
                         SetIdn(lan, idn);
                         lan.Ready = true;
-                        lan.ReadyState = ELanReadyState.Connected;
+                        lan.ReadyState = ELanReadyState.Ready;
                     }
                     else
                     {
