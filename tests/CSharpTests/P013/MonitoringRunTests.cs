@@ -98,6 +98,7 @@ namespace CSharpTests.P013
                 finally
                 {
                     if (Directory.Exists(dir)) Directory.Delete(dir, true);
+                    CommFeatureManager.Load()?.Stop(CommFeatureType.Monitor);
                 }
             }
         }
