@@ -30,6 +30,7 @@ namespace MonitoringLibrary.XAccess
         public string Model { get; set; } = string.Empty;
         public string Serial { get; set; } = string.Empty;
         public string ChId { get; set; } = string.Empty;
+        public int ItemID { get; set; }
         public int ModelSerialChIdHashCode { get; set; }
     }
 
