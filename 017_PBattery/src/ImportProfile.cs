@@ -219,7 +219,7 @@ namespace PBattery
 							{
 								json_text = sr.ReadToEnd();
 							}
-							line_headers = Serializer.JsonSerializer.Deserialize<List<CommonHeader>>(json_text, null);
+							line_headers = JsonSerializer.Deserialize<List<CommonHeader>>(json_text, null);
 							if (null == line_headers)
 							{
 								PluginContract.Helper.MessageHelper.ShowMsgError(PBattery.Properties.Resources.Msg_Error_Import_InvalidHeaderFormat);
@@ -263,7 +263,7 @@ namespace PBattery
 												{
 													json_battery_profile_text = sr.ReadToEnd();
 												}
-												line_profile = Serializer.JsonSerializer.Deserialize<BatteryProfileTable>(json_battery_profile_text, null);
+												line_profile = JsonSerializer.Deserialize<BatteryProfileTable>(json_battery_profile_text, null);
 												// A null profile skips only this header; the file
 												// loop continues.
 												if (null == line_profile) continue;

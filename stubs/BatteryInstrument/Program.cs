@@ -107,6 +107,10 @@ namespace BatteryInstrument
 
         private void Handle(string line)
         {
+            if (Environment.GetEnvironmentVariable("BATTERY_INSTRUMENT_TRACE") != null)
+            {
+                Console.Error.WriteLine("> " + line);
+            }
             string[] parts = line.Split(new[] { ' ' }, 2);
             string cmd = parts[0].ToUpperInvariant();
             string arg = parts.Length > 1 ? parts[1].Trim() : "";
@@ -161,9 +165,14 @@ namespace BatteryInstrument
                 case ":PROFILE:DATA:BIN?": Write(RecordOrEmpty(int.Parse(arg))); break;
                 case ":PROFILE:DATA:START":
                 case ":PROFILE:DATA:END":
+                    WriteLine("OK");
+                    break;
                 case ":APP:DUMMY":
                 case "QPID":
+                    // The closing answer ends with an empty line: the program then empties its buffer
+                    // (SerialPort.ReadExisting, which on Mono waits for a byte when the buffer is empty).
                     WriteLine("OK");
+                    WriteLine("");
                     break;
                 case ":PROFILE:TABLE:TRANS":
                     {
@@ -198,7 +207,8 @@ namespace BatteryInstrument
             }
             State.Profiles[num] = Convert.ToBase64String(record);
             Save();
-            Write(new[] { Ack });
+            // The handshake byte is followed by an empty line, which the program's ReadExisting takes.
+            Write(new[] { Ack, (byte)'\r', (byte)'\n' });
             return true;
         }
 
@@ -340,12 +350,69 @@ namespace BatteryInstrument
 
     public static class Program
     {
-        /// <summary>BatteryInstrument [STATE.json]: prints the terminal's path, then serves until killed.</summary>
+        /// <summary>
+        /// Mono's SerialPort sets the modem lines when it opens a port, which a pseudo-terminal refuses
+        /// (ENOTTY). This writes a copy of Mono's config in which that one call (MonoPosixHelper's
+        /// set_signal) goes to a harmless libc function, so a program started with
+        /// "mono --config FILE" opens the terminal as its serial port.
+        /// </summary>
+        public static string WriteMonoConfig(string path)
+        {
+            const string posix = "<dllmap dll=\"MonoPosixHelper\" target=\"$mono_libdir/libMonoPosixHelper.so\" os=\"!windows\" />";
+            string lib = Path.GetFullPath(Path.Combine(Path.GetDirectoryName(typeof(object).Assembly.Location), "..", "..", "libMonoPosixHelper.so"));
+            // A dllmap with entries maps only the entries it lists, so every function of the library is listed.
+            string entries = string.Concat(ElfFunctions(lib).Select(f => f == "set_signal"
+                ? "<dllentry dll=\"libc.so.6\" name=\"set_signal\" target=\"getpid\"/>"
+                : string.Format("<dllentry dll=\"{0}\" name=\"{1}\" target=\"{1}\"/>", lib, f)));
+            string config = File.ReadAllText("/etc/mono/config").Replace(posix,
+                "<dllmap dll=\"MonoPosixHelper\" target=\"" + lib + "\" os=\"!windows\">" + entries + "</dllmap>");
+            File.WriteAllText(path, config);
+            return path;
+        }
+
+        /// <summary>Names of the functions a 64-bit ELF shared library exports (its .dynsym).</summary>
+        private static List<string> ElfFunctions(string file)
+        {
+            byte[] elf = File.ReadAllBytes(file);
+            long shoff = BitConverter.ToInt64(elf, 0x28);
+            int shentsize = BitConverter.ToUInt16(elf, 0x3A), shnum = BitConverter.ToUInt16(elf, 0x3C);
+            var names = new List<string>();
+            for (int i = 0; i < shnum; i++)
+            {
+                long sh = shoff + i * shentsize;
+                if (BitConverter.ToUInt32(elf, (int)sh + 4) != 11)
+                {
+                    continue; // not SHT_DYNSYM
+                }
+                long symOff = BitConverter.ToInt64(elf, (int)sh + 0x18), symSize = BitConverter.ToInt64(elf, (int)sh + 0x20);
+                long strSh = shoff + BitConverter.ToUInt32(elf, (int)sh + 0x28) * shentsize;
+                long strOff = BitConverter.ToInt64(elf, (int)strSh + 0x18);
+                for (long sym = symOff; sym < symOff + symSize; sym += 24)
+                {
+                    int nameOff = BitConverter.ToInt32(elf, (int)sym);
+                    bool func = (elf[sym + 4] & 0xF) == 2 && BitConverter.ToUInt16(elf, (int)sym + 6) != 0;
+                    if (!func)
+                    {
+                        continue;
+                    }
+                    int start = (int)(strOff + nameOff), end = start;
+                    while (elf[end] != 0) end++;
+                    names.Add(Encoding.ASCII.GetString(elf, start, end - start));
+                }
+            }
+            return names;
+        }
+
+        /// <summary>
+        /// BatteryInstrument [STATE.json]: prints the terminal's path and the Mono config to run the
+        /// program that opens it with, then serves until killed.
+        /// </summary>
         public static int Main(string[] args)
         {
             var pty = new Pty();
             var instrument = new Instrument(pty.GetStream(), args.Length > 0 ? args[0] : null);
             Console.WriteLine(pty.SlavePath);
+            Console.WriteLine(WriteMonoConfig(Path.Combine(Path.GetTempPath(), "battery-instrument-mono.config")));
             Console.Out.Flush();
             instrument.Run();
             return 0;

@@ -6,7 +6,7 @@ using System.Text;
 using System.Collections;
 using System.Windows.Forms;
 using GENNECTXHelper;
-using BatteryProfileTable;
+using static PBattery.BatteryProfileTable;
 using PluginContract;
 using PluginContract.Helper;
 using BRILAVEL.GENNECT.Communication;
