@@ -84,7 +84,7 @@ namespace PLR5000Series
                 }
 
                 // 解析処理
-                CommonHeader cmh = FileParser.Factory.createParser(_file_path, "000000000", "LR5000", true).Parse();
+                CommonHeader cmh = Factory.createParser(_file_path, "000000000", "LR5000", true).Parse();
                 if (cmh.Type.ToUpperInvariant() == "UNKNOWN")
                 {
                     return result;
