@@ -1,6 +1,7 @@
 using System.Collections.Generic;
 using PBatteryViewer.XComponents;
 using System.Windows.Forms;
+using BRILAVEL.GENNECT.One.Gui.Winforms.DataGridView;
 
 namespace PBatteryViewer
 {
@@ -34,9 +35,9 @@ namespace PBatteryViewer
 
         public DataGridViewCell GetCell(string dbColumnName, object value)
         {
-            // The column's cell template must be a DataGridViewWatermarkCell or the cast throws;
+            // The column's cell template must be a DataGridViewCustomWatermarkTextBoxCell or the cast throws;
             // cloning gives a new cell each call.
-            DataGridViewWatermarkCell cell = (DataGridViewWatermarkCell)mDataSourceColumns[dbColumnName].CellTemplate.Clone();
+            DataGridViewCustomWatermarkTextBoxCell cell = (DataGridViewCustomWatermarkTextBoxCell)mDataSourceColumns[dbColumnName].CellTemplate.Clone();
             // A null value throws here.
             cell.Value = value.ToString();
 
