@@ -24,6 +24,18 @@ namespace CSharpTests.P008
             return (T)parent.Controls.Find(name, true).Single();
         }
 
+        private static IEnumerable<Control> Controls(Control parent)
+        {
+            foreach (Control c in parent.Controls)
+            {
+                yield return c;
+                foreach (var sub in Controls(c))
+                {
+                    yield return sub;
+                }
+            }
+        }
+
         private static void Run(Form form, params Func<bool>[] steps)
         {
             int step = 0;
@@ -34,7 +46,9 @@ namespace CSharpTests.P008
                 var box = Application.OpenForms.Cast<Form>().FirstOrDefault(f => f.GetType().Name.Contains("MessageBox"));
                 if (box != null)
                 {
-                    box.DialogResult = DialogResult.OK;
+                    // a question is answered yes, a notice with OK
+                    bool question = Controls(box).OfType<Button>().Any(b => b.Text.Replace("&", string.Empty) == "Yes");
+                    box.DialogResult = question ? DialogResult.Yes : DialogResult.OK;
                     box.Close();
                     return;
                 }
