@@ -27,8 +27,10 @@ Partial Class DialogAlarmSetting
         Me.ColumnLo = New System.Windows.Forms.DataGridViewTextBoxColumn()
         Me.ColumnHi = New System.Windows.Forms.DataGridViewTextBoxColumn()
         Me.ColumnUnit = New System.Windows.Forms.DataGridViewTextBoxColumn()
+        Me.PanelButtons = New System.Windows.Forms.Panel()
         Me.ButtonOK = New System.Windows.Forms.Button()
         Me.ButtonCancel = New System.Windows.Forms.Button()
+        Me.PanelButtons.SuspendLayout()
         Me.SuspendLayout()
         '
         'DataGridAlarm
@@ -40,6 +42,7 @@ Partial Class DialogAlarmSetting
         Me.DataGridAlarm.AllowUserToDeleteRows = False
         Me.DataGridAlarm.RowHeadersVisible = False
         Me.DataGridAlarm.SelectionMode = System.Windows.Forms.DataGridViewSelectionMode.CellSelect
+        Me.DataGridAlarm.Dock = System.Windows.Forms.DockStyle.Fill
         Me.DataGridAlarm.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.ColumnName, Me.ColumnComment, Me.ColumnEnabled, Me.ColumnLo, Me.ColumnHi, Me.ColumnUnit})
         '
         'ColumnName
@@ -81,17 +84,26 @@ Partial Class DialogAlarmSetting
         Me.ColumnUnit.ReadOnly = True
         Me.ColumnUnit.Width = 60
         '
+        'PanelButtons
+        '
+        resources.ApplyResources(Me.PanelButtons, "PanelButtons")
+        Me.PanelButtons.Controls.Add(Me.ButtonCancel)
+        Me.PanelButtons.Controls.Add(Me.ButtonOK)
+        Me.PanelButtons.Name = "PanelButtons"
+        Me.PanelButtons.TabIndex = 7
+        Me.PanelButtons.Dock = System.Windows.Forms.DockStyle.Bottom
+        '
         'ButtonOK
         '
         resources.ApplyResources(Me.ButtonOK, "ButtonOK")
         Me.ButtonOK.Name = "ButtonOK"
-        Me.ButtonOK.TabIndex = 7
+        Me.ButtonOK.TabIndex = 8
         '
         'ButtonCancel
         '
         resources.ApplyResources(Me.ButtonCancel, "ButtonCancel")
         Me.ButtonCancel.Name = "ButtonCancel"
-        Me.ButtonCancel.TabIndex = 8
+        Me.ButtonCancel.TabIndex = 9
         Me.ButtonCancel.DialogResult = System.Windows.Forms.DialogResult.Cancel
         '
         'DialogAlarmSetting
@@ -99,14 +111,15 @@ Partial Class DialogAlarmSetting
         Me.AcceptButton = Me.ButtonOK
         Me.CancelButton = Me.ButtonCancel
         resources.ApplyResources(Me, "$this")
-        Me.Controls.Add(Me.ButtonCancel)
-        Me.Controls.Add(Me.ButtonOK)
+        Me.Controls.Add(Me.PanelButtons)
         Me.Controls.Add(Me.DataGridAlarm)
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.Sizable
         Me.MinimizeBox = False
         Me.ShowInTaskbar = False
         Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterParent
         Me.Name = "DialogAlarmSetting"
+        Me.PanelButtons.ResumeLayout(False)
+        Me.PanelButtons.PerformLayout()
         Me.ResumeLayout(False)
         Me.PerformLayout()
 
@@ -119,6 +132,7 @@ Partial Class DialogAlarmSetting
     Friend WithEvents ColumnLo As System.Windows.Forms.DataGridViewTextBoxColumn
     Friend WithEvents ColumnHi As System.Windows.Forms.DataGridViewTextBoxColumn
     Friend WithEvents ColumnUnit As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents PanelButtons As System.Windows.Forms.Panel
     Friend WithEvents ButtonOK As System.Windows.Forms.Button
     Friend WithEvents ButtonCancel As System.Windows.Forms.Button
 

@@ -25,8 +25,10 @@ Partial Class FormOut2342Setting
         Me.ColumnComment = New System.Windows.Forms.DataGridViewTextBoxColumn()
         Me.ColumnAlarmOut = New System.Windows.Forms.DataGridViewCheckBoxColumn()
         Me.ColumnAlarmFilter = New System.Windows.Forms.DataGridViewCheckBoxColumn()
+        Me.PanelButtons = New System.Windows.Forms.Panel()
         Me.ButtonOK = New System.Windows.Forms.Button()
         Me.ButtonCancel = New System.Windows.Forms.Button()
+        Me.PanelButtons.SuspendLayout()
         Me.SuspendLayout()
         '
         'DataGridOut
@@ -38,6 +40,7 @@ Partial Class FormOut2342Setting
         Me.DataGridOut.AllowUserToDeleteRows = False
         Me.DataGridOut.RowHeadersVisible = False
         Me.DataGridOut.SelectionMode = System.Windows.Forms.DataGridViewSelectionMode.CellSelect
+        Me.DataGridOut.Dock = System.Windows.Forms.DockStyle.Fill
         Me.DataGridOut.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.ColumnName, Me.ColumnComment, Me.ColumnAlarmOut, Me.ColumnAlarmFilter})
         '
         'ColumnName
@@ -66,17 +69,26 @@ Partial Class FormOut2342Setting
         Me.ColumnAlarmFilter.Name = "ColumnAlarmFilter"
         Me.ColumnAlarmFilter.Width = 90
         '
+        'PanelButtons
+        '
+        resources.ApplyResources(Me.PanelButtons, "PanelButtons")
+        Me.PanelButtons.Controls.Add(Me.ButtonCancel)
+        Me.PanelButtons.Controls.Add(Me.ButtonOK)
+        Me.PanelButtons.Name = "PanelButtons"
+        Me.PanelButtons.TabIndex = 5
+        Me.PanelButtons.Dock = System.Windows.Forms.DockStyle.Bottom
+        '
         'ButtonOK
         '
         resources.ApplyResources(Me.ButtonOK, "ButtonOK")
         Me.ButtonOK.Name = "ButtonOK"
-        Me.ButtonOK.TabIndex = 5
+        Me.ButtonOK.TabIndex = 6
         '
         'ButtonCancel
         '
         resources.ApplyResources(Me.ButtonCancel, "ButtonCancel")
         Me.ButtonCancel.Name = "ButtonCancel"
-        Me.ButtonCancel.TabIndex = 6
+        Me.ButtonCancel.TabIndex = 7
         Me.ButtonCancel.DialogResult = System.Windows.Forms.DialogResult.Cancel
         '
         'FormOut2342Setting
@@ -84,14 +96,15 @@ Partial Class FormOut2342Setting
         Me.AcceptButton = Me.ButtonOK
         Me.CancelButton = Me.ButtonCancel
         resources.ApplyResources(Me, "$this")
-        Me.Controls.Add(Me.ButtonCancel)
-        Me.Controls.Add(Me.ButtonOK)
+        Me.Controls.Add(Me.PanelButtons)
         Me.Controls.Add(Me.DataGridOut)
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.Sizable
         Me.MinimizeBox = False
         Me.ShowInTaskbar = False
         Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterParent
         Me.Name = "FormOut2342Setting"
+        Me.PanelButtons.ResumeLayout(False)
+        Me.PanelButtons.PerformLayout()
         Me.ResumeLayout(False)
         Me.PerformLayout()
 
@@ -102,6 +115,7 @@ Partial Class FormOut2342Setting
     Friend WithEvents ColumnComment As System.Windows.Forms.DataGridViewTextBoxColumn
     Friend WithEvents ColumnAlarmOut As System.Windows.Forms.DataGridViewCheckBoxColumn
     Friend WithEvents ColumnAlarmFilter As System.Windows.Forms.DataGridViewCheckBoxColumn
+    Friend WithEvents PanelButtons As System.Windows.Forms.Panel
     Friend WithEvents ButtonOK As System.Windows.Forms.Button
     Friend WithEvents ButtonCancel As System.Windows.Forms.Button
 
