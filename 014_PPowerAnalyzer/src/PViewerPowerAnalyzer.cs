@@ -119,7 +119,7 @@ namespace PPowerAnalyzer
                 {
                     foreach (var item in _txtOpenList)
                     {
-                        System.Diagnostics.Process.Start("\"" + item + "\"");
+                        System.Diagnostics.Process.Start("xdg-open", "\"" + item + "\"");
                     }
                 }
                 if (_dictObjDataCSV.Count > 0)
@@ -151,14 +151,14 @@ namespace PPowerAnalyzer
                 {
                     foreach (var item in _matOpenList)
                     {
-                        System.Diagnostics.Process.Start("\"" + item + "\"");
+                        System.Diagnostics.Process.Start("xdg-open", "\"" + item + "\"");
                     }
                 }
                 if (_dictObjDataDBC.Count > 0)
                 {
                     foreach (var item in _dbcOpenList)
                     {
-                        System.Diagnostics.Process.Start("\"" + item + "\"");
+                        System.Diagnostics.Process.Start("xdg-open", "\"" + item + "\"");
                     }
                 }
                 
@@ -172,7 +172,7 @@ namespace PPowerAnalyzer
                         if (_dictObjDataSETHeader.ContainsKey(item))
                         {
                             // Only SET files from PW8001 or PW4001 models open, as read-only
-                            // copies in Paint; other SET files are skipped.
+                            // copies in the image viewer; other SET files are skipped.
                             if (Common.Utilities.CommonHeaderUtility.IsModelStartsWith(_dictObjDataSETHeader[item], "PW8001")
                                 || Common.Utilities.CommonHeaderUtility.IsModelStartsWith(_dictObjDataSETHeader[item], "PW4001"))
                             {
@@ -186,7 +186,7 @@ namespace PPowerAnalyzer
                 {
                     foreach (var item in _jsonOpenList)
                     {
-                        System.Diagnostics.Process.Start("\"" + item + "\"");
+                        System.Diagnostics.Process.Start("xdg-open", "\"" + item + "\"");
                     }
                 }
             }

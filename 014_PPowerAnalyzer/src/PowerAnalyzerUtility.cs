@@ -86,11 +86,11 @@ namespace PPowerAnalyzer
                     // recorded file is never touched.
                     copyFileInfo.Attributes = copyFileInfo.Attributes | FileAttributes.ReadOnly;
                 }
-                // The path is quoted so names with spaces reach Paint as one argument.
+                // The path is quoted so names with spaces reach the image viewer as one argument.
                 Process.Start(new ProcessStartInfo()
                 {
                     Arguments = "\"" + copyFileInfo.FullName + "\"",
-                    FileName = @"mspaint.exe"
+                    FileName = @"xdg-open"
                 });
 
             }
