@@ -27,7 +27,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Import.Filter.Logger
             {
                 //INIファイル
                 //ファイル名がサポート対象となるファイル
-                if (file.Contains("\\SET\\Module\\")) return true;
+                if (file.Replace(Path.DirectorySeparatorChar, '\\').Contains("\\SET\\Module\\")) return true;
                 return false;
             }
             else if (file.Contains(".MEM") ||
@@ -754,7 +754,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Import.Filter.Logger
 
                     // The bin root is the path part before \set\module\, found in lower case.
                     // Substring is then applied to the original path at that same index.
-                    int foldStart = fileData.FilePath.ToLowerInvariant().Replace(".ini", string.Empty).LastIndexOf("\\set\\module\\");
+                    int foldStart = fileData.FilePath.Replace(Path.DirectorySeparatorChar, '\\').ToLowerInvariant().Replace(".ini", string.Empty).LastIndexOf("\\set\\module\\");
                     string binFolderPath = fileData.FilePath.Substring(0, foldStart);
                     long counter = 0;
                     // One bin file is read per day, named from the first-data date plus the day
@@ -764,7 +764,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Import.Filter.Logger
                         DateTime targetDateTime = ini.Header.IniFirstDataTimeString_Use.AddDays(dayIndex);
                         string folderName = "Y" + targetDateTime.ToString("yyyy", CultureInfo.InvariantCulture) + "_" + targetDateTime.ToString("MM");
                         string binFileName = "D" + targetDateTime.ToString("dd") + "_" + ini.Header.IniSerialNumberString_Use + "_" + ini.Header.IniLoggerIdString_Use.PadLeft(3, '0');
-                        string binFile = binFolderPath + "\\" + folderName + "\\" + binFileName + ".bin";
+                        string binFile = Path.Combine(binFolderPath, folderName, binFileName + ".bin");
                         if (File.Exists(binFile))
                         {
                             FileStream binFs = new FileStream(binFile, FileMode.Open, FileAccess.Read, FileShare.Read);
