@@ -4,10 +4,13 @@
 # "GennectHeaderMmf"), starts the parent pipe peer (stubs/GennectOnePipePeer) as the host whose
 # process id the viewer reports to, and starts BRILAVEL.GENNECT.One.TimeSeries.exe under Mono.
 #
-# usage: run-viewer.sh Viewer|Import ROOT_DIR FOLDER [TITLE] [TYPE]
+# usage: run-viewer.sh Viewer|Import|Logging ROOT_DIR FOLDER [TITLE] [TYPE]
 #   Viewer: FOLDER is a recorded folder under ROOT_DIR (channels.cmf, channel_data/...).
 #   Import: FOLDER holds the instrument files to import; the viewer runs 008's import dialog and
 #           opens the new record, whose header the peer prints on close (COMMONHEADER ...).
+#   Logging: FOLDER is the record the host's monitoring run started (channels.cmf); the logging
+#           setting (ProductIoManager saved with CommonUtility.SaveToTmp) is named by the
+#           environment variable LOGGING_SETTING_KEY.
 # Needs DISPLAY (an Xvfb) and MONO_IOMAP=all (set here). The peer's output goes to
 # $ROOT_DIR/pipe-peer.log.
 set -e
@@ -15,7 +18,7 @@ here="$(cd "$(dirname "$0")" && pwd)"
 main="$(cd "$here/../.." && pwd)"
 mode="$1"; root="$2"; folder="$3"; title="${4:-$3}"; type="${5:-TimeSeries}"
 if [ -z "$mode" ] || [ -z "$root" ] || [ -z "$folder" ]; then
-    sed -n '2,13p' "$0"; exit 2
+    sed -n '2,16p' "$0"; exit 2
 fi
 viewer="${VIEWER_EXE:-$main/011_BRILAVEL/src/bin/Debug/BRILAVEL.GENNECT.One.TimeSeries.exe}"
 peer="$main/stubs/GennectOnePipePeer/bin/Debug/GennectOnePipePeer.exe"
@@ -41,7 +44,9 @@ exec 3> "$headers.in"
 for i in $(seq 1 50); do grep -q READY "$root/pipe-peer.log" 2>/dev/null && break; sleep 0.2; done
 
 set +e
-mono "$viewer" "Mode::$mode" "GennectHeaderMmf::$key" "GennectRootDir::$root" "GennectGuid::$peerpid" "UiLanguage::en"
+extra=()
+[ -n "$LOGGING_SETTING_KEY" ] && extra+=("GennectLoggingSettingMmf::$LOGGING_SETTING_KEY")
+mono "$viewer" "Mode::$mode" "GennectHeaderMmf::$key" "GennectRootDir::$root" "GennectGuid::$peerpid" "UiLanguage::en" "${extra[@]}"
 rc=$?
 sleep 0.5
 echo quit >&3

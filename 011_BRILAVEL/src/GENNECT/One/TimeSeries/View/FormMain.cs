@@ -1011,7 +1011,11 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.View
 				LoggingProc.GetInstance().SendIpcTerminate();
 				// Must stay before Close: FormClosing cancels every close while this flag is true.
 				this.loggingStopRequest = false;
-				this.Close();
+				// The form is closed on its own thread, as the other logging handlers update it.
+				this.Invoke(new MethodInvoker(delegate ()
+				{
+					this.Close();
+				}));
 			});
 		}
 

@@ -1623,7 +1623,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.ViewModel
                                 {
                                     switch (mode)
                                     {
-                                        case Model.ReportOutputCheck.ReportMode.Daily:
+                                        case Model.ReportOutputCheck.ReportMode.Day:
                                             this.productIoManager.LoggingConfig.AutoGenerateReportSetting.IsEnabled = true;
                                             break;
                                         case Model.ReportOutputCheck.ReportMode.Weekly:
