@@ -38,6 +38,11 @@ namespace CSharpTests.P008
 
         private static void Run(Form form, params Func<bool>[] steps)
         {
+            Run(form, new List<string>(), steps);
+        }
+
+        private static void Run(Form form, List<string> messages, params Func<bool>[] steps)
+        {
             int step = 0;
             var timer = new System.Windows.Forms.Timer { Interval = 700 };
             var watchdog = DateTime.Now.AddSeconds(90);
@@ -47,6 +52,9 @@ namespace CSharpTests.P008
                 if (box != null)
                 {
                     // a question is answered yes, a notice with OK
+                    // the text of a message box is drawn, not held by a control: read its string fields
+                    messages.Add(string.Join(" ", box.GetType().GetFields(System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic)
+                        .Where(f => f.FieldType == typeof(string)).Select(f => (string)f.GetValue(box))));
                     bool question = Controls(box).OfType<Button>().Any(b => b.Text.Replace("&", string.Empty) == "Yes");
                     box.DialogResult = question ? DialogResult.Yes : DialogResult.OK;
                     box.Close();
@@ -154,6 +162,37 @@ namespace CSharpTests.P008
                 int trees = 0;
                 Run(form, () => true, () => true, () => { trees = form.Controls.Find("tvExMain", true).Length; form.Close(); return true; });
                 Assert.Equal(1, trees);
+            }
+            finally
+            {
+                Directory.Delete(root, true);
+            }
+        }
+    
+        [Fact]
+        public void A_damaged_file_is_refused_with_the_message_of_its_filter()
+        {
+            string root = NewRoot(out string key);
+            try
+            {
+                ImportTests.WriteDamagedWaveFile(Path.Combine(root, "rec", "BROKEN.MEM"));
+                var form = new FormLoadChannels(root, key, false, string.Empty, false);
+                var messages = new List<string>();
+                var files = new List<string>();
+                Run(form, messages,
+                    () => true,
+                    () => true,
+                    () =>
+                    {
+                        var tree = Find<TreeView>(form, "tvExMain");
+                        tree.ExpandAll();
+                        foreach (TreeNode n in tree.Nodes) foreach (TreeNode f in n.Nodes) files.Add(f.Text);
+                        form.Close();
+                        return true;
+                    });
+
+                Assert.Contains(messages, m => m.Contains("ErrorRecord"));
+                Assert.Equal(new[] { "MEAS0001.CSV" }, files);
             }
             finally
             {

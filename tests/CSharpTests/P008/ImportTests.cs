@@ -34,6 +34,22 @@ namespace CSharpTests.P008
             File.WriteAllLines(path, lines);
         }
 
+        /// <summary>
+        /// A wave container of an LR8450 whose section table is cut off. The container tag is the
+        /// suffix of the name of the reader class that handles it.
+        /// </summary>
+        internal static void WriteDamagedWaveFile(string path)
+        {
+            string tag = typeof(FilterManager).Assembly.GetTypes()
+                .Single(t => t.Name.StartsWith("ReadHeader", StringComparison.Ordinal) && t.Name.EndsWith("WV", StringComparison.Ordinal))
+                .Name.Substring("ReadHeader".Length);
+            var damaged = new byte[200];
+            System.Text.Encoding.ASCII.GetBytes(tag).CopyTo(damaged, 0);
+            System.Text.Encoding.ASCII.GetBytes("LR8450").CopyTo(damaged, 40);
+            System.Text.Encoding.ASCII.GetBytes("9").CopyTo(damaged, 88);
+            File.WriteAllBytes(path, damaged);
+        }
+
         private static IEnumerable<SourceItemBase> Flatten(IEnumerable<SourceItemBase> items)
         {
             foreach (var item in items)
