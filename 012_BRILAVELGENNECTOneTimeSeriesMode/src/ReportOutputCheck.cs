@@ -15,7 +15,6 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
         public enum ReportMode
         {
             Day,
-            Daily = Day,
             Weekly,
             Monthly,
         }
