@@ -34,7 +34,7 @@ namespace MonitoringLibrary.XViews
             MinimumSize = new Size(700, 400);
 
             mUcLanListView = new UcLanListView(parameter) { Dock = DockStyle.Fill };
-            var pnlBottom = new Panel { Name = "pnlBottom", Dock = DockStyle.Bottom, Height = 44 };
+            var pnlBottom = new Panel { Name = "pnlBottom", Dock = DockStyle.Bottom, Height = 44, Width = ClientSize.Width };
             var btnOK = new Button { Name = "btnOK", Text = "OK", Size = new Size(90, 28), Anchor = AnchorStyles.Top | AnchorStyles.Right };
             var btnCancel = new Button { Name = "btnCancel", Text = "Cancel", Size = new Size(90, 28), DialogResult = DialogResult.Cancel, Anchor = AnchorStyles.Top | AnchorStyles.Right };
             btnOK.Location = new Point(ClientSize.Width - 200, 8);

@@ -61,7 +61,7 @@ namespace MonitoringLibrary.XViews
             AddTab(tabs, "Alarm graph", mAlarmGraphPanel);
             AddTab(tabs, "Channels", ChannelSelectPanel);
 
-            var pnlBottom = new Panel { Name = "pnlBottom", Dock = DockStyle.Bottom, Height = 44 };
+            var pnlBottom = new Panel { Name = "pnlBottom", Dock = DockStyle.Bottom, Height = 44, Width = ClientSize.Width };
             var btnOK = new Button { Name = "btnOK", Text = "OK", Size = new Size(90, 28), Location = new Point(ClientSize.Width - 200, 8), Anchor = AnchorStyles.Top | AnchorStyles.Right };
             var btnCancel = new Button { Name = "btnCancel", Text = "Cancel", DialogResult = DialogResult.Cancel, Size = new Size(90, 28), Location = new Point(ClientSize.Width - 100, 8), Anchor = AnchorStyles.Top | AnchorStyles.Right };
             btnOK.Click += BtnOK_Click;
@@ -70,6 +70,7 @@ namespace MonitoringLibrary.XViews
             Controls.Add(tabs);
             Controls.Add(pnlBottom);
             CancelButton = btnCancel;
+
         }
 
         private static void AddTab(TabControl tabs, string text, Control panel)
