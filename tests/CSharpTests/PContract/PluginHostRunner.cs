@@ -26,17 +26,26 @@ namespace CSharpTests.PContract
         /// <summary>Output of "PluginHost --plugins DIR... ARGS".</summary>
         public static string Run(params string[] args)
         {
+            return Run(true, args);
+        }
+
+        /// <summary>
+        /// Runs the host; without reading its output when programs it starts live on (they would
+        /// hold the output open).
+        /// </summary>
+        public static string Run(bool readOutput, params string[] args)
+        {
             string root = Root();
             string plugins = string.Concat(PluginDirs.Select(d => " --plugins \"" + Path.Combine(root, d, "src", "bin", "Debug") + "\""));
             var info = new ProcessStartInfo("mono", "\"" + Path.Combine(root, "stubs", "PluginHost", "bin", "Debug", "PluginHost.exe") + "\"" + plugins
                 + string.Concat(args.Select(a => " \"" + a + "\"")))
             {
                 UseShellExecute = false,
-                RedirectStandardOutput = true,
+                RedirectStandardOutput = readOutput,
             };
             using (var host = Process.Start(info))
             {
-                string output = host.StandardOutput.ReadToEnd();
+                string output = readOutput ? host.StandardOutput.ReadToEnd() : "";
                 host.WaitForExit(60000);
                 return output;
             }
