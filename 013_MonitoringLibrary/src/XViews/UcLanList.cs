@@ -585,9 +585,11 @@ namespace MonitoringLibrary.XViews
         {
             DataGridView dgv = sender as DataGridView;
 
-            // Only dirty cells are checked, so leaving an unchanged address does not reach the
-            // duplicate check, which would otherwise find the row's own address.
-            if (dgv == null || e.RowIndex < 0 || e.ColumnIndex < 0 || e.RowIndex == dgv.NewRowIndex || !dgv.IsCurrentCellDirty) return;
+            // Only changed cells are checked, so leaving an unchanged address does not reach the
+            // duplicate check, which would otherwise find the row's own address. (Mono's grid
+            // clears the dirty flag before it validates, so the typed text is compared.)
+            if (dgv == null || e.RowIndex < 0 || e.ColumnIndex < 0 || e.RowIndex == dgv.NewRowIndex
+                || string.Equals(e.FormattedValue?.ToString() ?? string.Empty, dgv[e.ColumnIndex, e.RowIndex].Value?.ToString() ?? string.Empty)) return;
 
             if (dgv.Columns[e.ColumnIndex].Name == "IpAddress")
             {
