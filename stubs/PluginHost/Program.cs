@@ -179,6 +179,13 @@ DIR defaults to the host's own folder. HEADERS.json is a JSON list of CommonHead
                 dirs.Add(AppDomain.CurrentDomain.BaseDirectory);
             }
 
+            // As the host does, the plug-ins get a progress worker and the counts of the run.
+            var worker = new BackgroundWorker { WorkerReportsProgress = true, WorkerSupportsCancellation = true };
+            worker.ProgressChanged += (s, e) => Console.Error.WriteLine("progress {0}% {1}", e.ProgressPercentage, e.UserState);
+            opt.Dict["backgroundWorker"] = worker;
+            opt.Dict["completed"] = 0;
+            opt.Dict["total"] = 1;
+
             var host = new Host();
             host.Compose(dirs, Console.Error);
             string command = rest[0];

@@ -15,6 +15,7 @@ namespace CSharpTests.P017
     {
         public string Root { get; } = Path.Combine(Path.GetTempPath(), "p017_" + Guid.NewGuid().ToString("N"));
         private Process mInstrument;
+        private readonly string mOldDataHome = Environment.GetEnvironmentVariable("XDG_DATA_HOME");
 
         public BatteryFixture()
         {
@@ -106,6 +107,7 @@ namespace CSharpTests.P017
                 mInstrument.Kill();
                 mInstrument.WaitForExit(2000);
             }
+            Environment.SetEnvironmentVariable("XDG_DATA_HOME", mOldDataHome);
             try { Directory.Delete(Root, true); } catch (IOException) { }
         }
     }

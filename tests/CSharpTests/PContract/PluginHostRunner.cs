@@ -35,6 +35,12 @@ namespace CSharpTests.PContract
         /// </summary>
         public static string Run(bool readOutput, params string[] args)
         {
+            return Run(null, readOutput, args);
+        }
+
+        /// <summary>Runs the host with some environment variables of its own (data and settings folders).</summary>
+        public static string Run(System.Collections.Generic.IDictionary<string, string> env, bool readOutput, params string[] args)
+        {
             string root = Root();
             string plugins = string.Concat(PluginDirs.Select(d => " --plugins \"" + Path.Combine(root, d, "src", "bin", "Debug") + "\""));
             var info = new ProcessStartInfo("mono", "\"" + Path.Combine(root, "stubs", "PluginHost", "bin", "Debug", "PluginHost.exe") + "\"" + plugins
@@ -43,6 +49,10 @@ namespace CSharpTests.PContract
                 UseShellExecute = false,
                 RedirectStandardOutput = readOutput,
             };
+            foreach (var e in env ?? new System.Collections.Generic.Dictionary<string, string>())
+            {
+                info.EnvironmentVariables[e.Key] = e.Value;
+            }
             using (var host = Process.Start(info))
             {
                 string output = readOutput ? host.StandardOutput.ReadToEnd() : "";
