@@ -34,15 +34,108 @@ namespace CSharpTests.P008
             File.WriteAllLines(path, lines);
         }
 
+        private static byte[] Pad(string text, int size)
+        {
+            var b = new byte[size];
+            System.Text.Encoding.ASCII.GetBytes(text).CopyTo(b, 0);
+            return b;
+        }
+
+        private static string WaveContainerTag()
+        {
+            // the container tag is the suffix of the name of the reader class that handles it
+            return typeof(FilterManager).Assembly.GetTypes()
+                .Single(t => t.Name.StartsWith("ReadHeader", StringComparison.Ordinal) && t.Name.EndsWith("WV", StringComparison.Ordinal))
+                .Name.Substring("ReadHeader".Length);
+        }
+
         /// <summary>
-        /// A wave container of an LR8450 whose section table is cut off. The container tag is the
-        /// suffix of the name of the reader class that handles it.
+        /// An LR8450 wave container: a 96-byte base block, three 48-byte section entries
+        /// (COM_INFO_WAVE, COM_DATA_WAVE and one more), the info records (6-byte ID, 2-byte
+        /// big-endian size, text) and the data as stripes of little-endian floats, one per channel.
+        /// </summary>
+        internal static void WriteLR8450WaveFile(string path, float[][] channels)
+        {
+            int n = channels[0].Length;
+            var records = new List<byte>();
+            int count = 0;
+            Action<string, string> record = (id, value) =>
+            {
+                records.AddRange(Pad(id, 6));
+                int len = System.Text.Encoding.ASCII.GetByteCount(value);
+                records.Add((byte)(len >> 8));
+                records.Add((byte)len);
+                records.AddRange(System.Text.Encoding.ASCII.GetBytes(value));
+                count++;
+            };
+            record("MDEL", "LR8450");
+            record("SERI", "123456789");
+            record("SAMP", "1");
+            record("SECO", "s");
+            record("DNUM", n.ToString(CultureInfo.InvariantCulture));
+            record("TTIM", Start.ToString("yyyy-MM-dd HH:mm:ss", CultureInfo.InvariantCulture));
+            record("TENA", "FREE_RUN");
+            record("TPOS", "0");
+            record("FTOP", "0");
+            record("ORDR", "STRIPE");
+            record("ENDI", "LE");
+            record("CNM1", channels.Length.ToString(CultureInfo.InvariantCulture));
+            record("CNM2", channels.Length.ToString(CultureInfo.InvariantCulture));
+            record("SSIZ", (4 * channels.Length).ToString(CultureInfo.InvariantCulture));
+            for (int c = 0; c < channels.Length; c++)
+            {
+                string no = (c + 1).ToString(CultureInfo.InvariantCulture);
+                record("CBGN", no);
+                record("DTYP", "FLOAT");
+                record("DSIZ", "4");
+                record("SOFS", (4 * c).ToString(CultureInfo.InvariantCulture));
+                record("LAB1", "CH" + no);
+                record("CHUN", "V");
+                record("CEND", no);
+            }
+            var info = new List<byte>();
+            info.AddRange(Pad("COM_INFO_WAVE", 16));
+            info.AddRange(Pad(records.Count.ToString(CultureInfo.InvariantCulture), 16));
+            info.AddRange(Pad(count.ToString(CultureInfo.InvariantCulture), 16));
+            info.AddRange(records);
+            var data = new List<byte>();
+            for (int i = 0; i < n; i++)
+            {
+                foreach (var channel in channels)
+                {
+                    data.AddRange(BitConverter.GetBytes(channel[i]));
+                }
+            }
+            int infoAddress = 96 + 3 * 48;
+            int dataAddress = infoAddress + info.Count;
+
+            var file = new List<byte>();
+            var baseBlock = new byte[96];
+            Pad(WaveContainerTag(), 8).CopyTo(baseBlock, 0);
+            Pad("LR8450", 8).CopyTo(baseBlock, 40);
+            Pad("123456789", 16).CopyTo(baseBlock, 64);
+            Pad("3", 4).CopyTo(baseBlock, 88);
+            file.AddRange(baseBlock);
+            file.AddRange(Pad("COM_INFO_WAVE", 16));
+            file.AddRange(Pad(infoAddress.ToString("X"), 16));
+            file.AddRange(Pad(info.Count.ToString("X"), 16));
+            file.AddRange(Pad("COM_DATA_WAVE", 16));
+            file.AddRange(Pad(dataAddress.ToString("X"), 16));
+            file.AddRange(Pad(data.Count.ToString("X"), 16));
+            file.AddRange(Pad("COM_OTHER", 16));
+            file.AddRange(Pad("0", 16));
+            file.AddRange(Pad("0", 16));
+            file.AddRange(info);
+            file.AddRange(data);
+            File.WriteAllBytes(path, file.ToArray());
+        }
+
+        /// <summary>
+        /// A wave container of an LR8450 whose section table is cut off.
         /// </summary>
         internal static void WriteDamagedWaveFile(string path)
         {
-            string tag = typeof(FilterManager).Assembly.GetTypes()
-                .Single(t => t.Name.StartsWith("ReadHeader", StringComparison.Ordinal) && t.Name.EndsWith("WV", StringComparison.Ordinal))
-                .Name.Substring("ReadHeader".Length);
+            string tag = WaveContainerTag();
             var damaged = new byte[200];
             System.Text.Encoding.ASCII.GetBytes(tag).CopyTo(damaged, 0);
             System.Text.Encoding.ASCII.GetBytes("LR8450").CopyTo(damaged, 40);
@@ -107,6 +200,43 @@ namespace CSharpTests.P008
                     Assert.Equal(100.0 + i, u1.GetValue(i), 3);
                     Assert.Equal(0.15 + i * 0.01, p1.GetValue(i), 4);
                 }
+            }
+            finally
+            {
+                Directory.Delete(root, true);
+            }
+        }
+    
+        [Fact]
+        public void An_LR8450_wave_file_is_imported_into_a_folder_that_the_model_reads_back()
+        {
+            string root = Path.Combine(Path.GetTempPath(), "p008w-" + Guid.NewGuid());
+            string inDir = Path.Combine(root, "in");
+            Directory.CreateDirectory(inDir);
+            try
+            {
+                WriteLR8450WaveFile(Path.Combine(inDir, "DATA0001.MEM"), new[] { new float[] { 1, 2, 3, 4, 5 }, new float[] { 10, 20, 30, 40, 50 } });
+
+                var manager = new FilterManager(root, false, string.Empty, false);
+                manager.MessageChanged += (s, e) => { };
+                manager.ProgressChanged += (s, e) => { };
+                manager.Cancelled += (s, e) => { };
+                manager.Completed += (s, e) => { };
+                manager.Started += (s, e) => { };
+                manager.StartInit(new List<string> { inDir }, false, false);
+                var group = manager.FileGroupRepository.Single();
+                Assert.Equal(new[] { "CH1", "CH2" }, group.FileGroupChannelList.Select(c => c.DisplayName));
+                Assert.Equal(1.0, group.Interval);
+
+                group.SelectChannelList.AddRange(group.FileGroupChannelList);
+                var metas = manager.StartImport(false, false);
+                manager.StartAggregate(metas);
+
+                var back = ChannelStructure.LoadChannelStructure(manager.TimeSeriesDataRootDir, CommandMode.Import).ChannelMetaData;
+                var ch2 = back.Single(c => c._Name == "CH2");
+                Assert.Equal("V", ch2._Value._Unit);
+                Assert.Equal(Start.Ticks, ch2._Time._Start);
+                Assert.Equal(new[] { 10.0, 20, 30, 40, 50 }, Enumerable.Range(0, 5).Select(i => ch2.GetValue(i)));
             }
             finally
             {
