@@ -55,12 +55,17 @@ namespace CSharpTests.P003
                 File.WriteAllText(logging, new JArray(Header("logging_v2", "f3")).ToString());
 
                 Directory.CreateDirectory(Path.Combine(store, "f2"));
-                PluginHostRunner.Run(false, "viewer", "TimeSeries", timeSeries, store);
-                PluginHostRunner.Run(false, "viewer", "logging_v2", logging, store);
+                var env = new Dictionary<string, string> { ["XDG_DATA_HOME"] = Path.Combine(store, "data"), ["XDG_CONFIG_HOME"] = Path.Combine(store, "cfg") };
+                PluginHostRunner.Run(env, false, "viewer", "TimeSeries", timeSeries, store);
+                PluginHostRunner.Run(env, false, "viewer", "logging_v2", logging, store);
+                for (int i = 0; i < 100 && Started(store).Count < 3; i++)
+                {
+                    Thread.Sleep(100);
+                }
                 Thread.Sleep(3000);
                 started = Started(store);
 
-                // Still running after 3 s: the viewer opened on its record rather than failing at start.
+                // Still running 3 s after they started: the viewer opened on its record rather than failing at start.
                 Assert.Equal(new[] { "Import", "Viewer", "Viewer" },
                     started.Values.Select(c => c.Contains("Mode::Import") ? "Import" : c.Contains("Mode::Viewer") ? "Viewer" : c).OrderBy(m => m));
                 Assert.All(started.Values, c => Assert.Contains("BRILAVEL.GENNECT.One.TimeSeries.exe", c));
