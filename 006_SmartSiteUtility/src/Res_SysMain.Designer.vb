@@ -40,7 +40,7 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Looks up a localized string similar to Prev Instance Exist1 {0}.
+        '''  Looks up a localized string similar to {0} is already running..
         '''</summary>
         Friend Shared ReadOnly Property Res_PrevInstanceExist1() As String
             Get
@@ -49,7 +49,7 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Looks up a localized string similar to Prev Instance Exist2.
+        '''  Looks up a localized string similar to This copy ends..
         '''</summary>
         Friend Shared ReadOnly Property Res_PrevInstanceExist2() As String
             Get
