@@ -23,6 +23,8 @@ namespace MonitoringLibrary
 
             editor?.RepositoryView.LanRepository.RemoveAll(l => l.IsManualTcp && uuids.Contains(l.Uuid));
             ViewController.Model.RepositoryInterface.LanRepository.RemoveAll(l => l.IsManualTcp && uuids.Contains(l.Uuid));
+            // The editor's list is shown anew from the instruments.
+            ViewController.Model.RepositoryInterface.LanUpdator.NotifyLanRepositoryUpdated();
             completion?.Invoke(null);
         }
     }

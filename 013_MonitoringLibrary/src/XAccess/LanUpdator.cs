@@ -143,6 +143,14 @@ namespace MonitoringLibrary.XAccess
         }
 
         /// <summary>
+        /// Tells the listeners that the LAN entries changed (an entry was deleted by hand).
+        /// </summary>
+        public void NotifyLanRepositoryUpdated()
+        {
+            LanRepositoryUpdated?.Invoke(this, new LanRepositoryUpdatedEventArgs());
+        }
+
+        /// <summary>
         /// Entries whose check ended without an answer count as disconnected.
         /// </summary>
         public void UpdateLanRoutine()
