@@ -243,5 +243,73 @@ namespace CSharpTests.P008
                 Directory.Delete(root, true);
             }
         }
+    
+        [Fact]
+        public void An_LR5000_set_is_imported_from_its_module_ini_and_daily_bin_files()
+        {
+            string root = Path.Combine(Path.GetTempPath(), "p008l-" + Guid.NewGuid());
+            string set = Path.Combine(root, "in", "LR5000");
+            string module = Path.Combine(set, "SET", "Module");
+            Directory.CreateDirectory(module);
+            Directory.CreateDirectory(Path.Combine(set, "Y2026_01"));
+            try
+            {
+                // module settings: 78-byte header, then 88 bytes per channel (unit at 12, comment at 46)
+                uint first = (uint)(Start - new DateTime(2000, 1, 1)).TotalSeconds;
+                int count = 4, interval = 60;
+                uint last = first + (uint)(interval * (count - 1));
+                var ini = new byte[78 + 88 * 2];
+                System.Text.Encoding.ASCII.GetBytes("LR5011").CopyTo(ini, 2);
+                System.Text.Encoding.ASCII.GetBytes("123456789").CopyTo(ini, 14);
+                BitConverter.GetBytes(first).CopyTo(ini, 68);
+                BitConverter.GetBytes(last).CopyTo(ini, 72);
+                BitConverter.GetBytes((ushort)2).CopyTo(ini, 76);
+                for (int c = 0; c < 2; c++)
+                {
+                    int o = 78 + 88 * c;
+                    BitConverter.GetBytes((short)-1).CopyTo(ini, o + 6);
+                    BitConverter.GetBytes((short)-1).CopyTo(ini, o + 8);
+                    System.Text.Encoding.ASCII.GetBytes(c == 0 ? "degC" : "%RH").CopyTo(ini, o + 12);
+                    System.Text.Encoding.ASCII.GetBytes(c == 0 ? "Temp" : "Humid").CopyTo(ini, o + 46);
+                }
+                File.WriteAllBytes(Path.Combine(module, "room_001.ini"), ini);
+                // one day file: 24-byte header (first and last time, interval), then the floats
+                var header = new byte[24];
+                BitConverter.GetBytes(first).CopyTo(header, 4);
+                BitConverter.GetBytes(last).CopyTo(header, 8);
+                BitConverter.GetBytes(interval).CopyTo(header, 12);
+                var bin = new List<byte>(header);
+                for (int i = 0; i < count; i++)
+                {
+                    bin.AddRange(BitConverter.GetBytes(20f + i));
+                    bin.AddRange(BitConverter.GetBytes(50f + 2 * i));
+                }
+                File.WriteAllBytes(Path.Combine(set, "Y2026_01", "D05_123456789_001.bin"), bin.ToArray());
+
+                var manager = new FilterManager(root, false, string.Empty, false);
+                manager.MessageChanged += (s, e) => { };
+                manager.ProgressChanged += (s, e) => { };
+                manager.Cancelled += (s, e) => { };
+                manager.Completed += (s, e) => { };
+                manager.Started += (s, e) => { };
+                manager.StartInit(new List<string> { Path.Combine(root, "in") }, false, false);
+                var group = manager.FileGroupRepository.Single();
+                Assert.Equal(new[] { "Temp-Instant", "Humid-Instant" }, group.FileGroupChannelList.Select(c => c.DisplayName));
+                Assert.Equal(60.0, group.Interval);
+
+                group.SelectChannelList.AddRange(group.FileGroupChannelList);
+                var metas = manager.StartImport(false, false);
+                manager.StartAggregate(metas);
+
+                var back = ChannelStructure.LoadChannelStructure(manager.TimeSeriesDataRootDir, CommandMode.Import).ChannelMetaData;
+                var humid = back.Single(c => c._Name == "Humid-Instant");
+                Assert.Equal(new[] { 50.0, 52, 54, 56 }, Enumerable.Range(0, 4).Select(i => humid.GetValue(i)));
+                Assert.Equal(Start.Ticks, humid._Time._Start);
+            }
+            finally
+            {
+                Directory.Delete(root, true);
+            }
+        }
     }
 }

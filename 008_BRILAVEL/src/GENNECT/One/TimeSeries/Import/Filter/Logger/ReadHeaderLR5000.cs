@@ -219,8 +219,8 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Import.Filter.Logger
                 var fileNameMinusModuleInfo = fileNameMinusMemName.Substring(0, fileNameMinusMemName.Length - 4);
                 // The path must contain "\\set\\module\\". If it does not, the index is -1 and the
                 // Substring below throws, which the catch turns into errorFlag = true.
-                int HIOKILOGGERLR5000Index = fileNameMinusMemName.LastIndexOf("\\set\\module\\");
-                var filePathMinusModuleInfo = fileNameMinusMemName.Substring(0, HIOKILOGGERLR5000Index);
+                int HIOKILOGGERLR5000Index = fileNameMinusMemName.Replace(Path.DirectorySeparatorChar, '\\').LastIndexOf("\\set\\module\\");
+                var filePathMinusModuleInfo = fileName.Substring(0, HIOKILOGGERLR5000Index);
                 // The offset 12 is the length of "\\set\\module\\", so this keeps only the text
                 // between that folder and the id suffix. The result is not read again in this
                 // constructor.
@@ -393,7 +393,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Import.Filter.Logger
                         // culture prints the Gregorian calendar.
                         filename1 = "Y" + dateTimeAddedCountDay.ToString("yyyy", CultureInfo.InvariantCulture) + "_" + dateTimeAddedCountDay.ToString("MM");
                         filename2 = "D" + dateTimeAddedCountDay.ToString("dd") + "_" + this.IniSerialNumberString_Use + "_" + IniLoggerIdString_Use.PadLeft(3, '0');
-                        filename3 = filePathMinusModuleInfo + "\\" + filename1 + "\\" + filename2 + ".bin";
+                        filename3 = Path.Combine(filePathMinusModuleInfo, filename1, filename2 + ".bin");
 
                         if (File.Exists(filename3))
                         {
