@@ -412,7 +412,7 @@ namespace BatteryInstrument
             var pty = new Pty();
             var instrument = new Instrument(pty.GetStream(), args.Length > 0 ? args[0] : null);
             Console.WriteLine(pty.SlavePath);
-            Console.WriteLine(WriteMonoConfig(Path.Combine(Path.GetTempPath(), "battery-instrument-mono.config")));
+            Console.WriteLine(WriteMonoConfig(Path.Combine(Path.GetTempPath(), "battery-instrument-mono-" + System.Diagnostics.Process.GetCurrentProcess().Id + ".config")));
             Console.Out.Flush();
             instrument.Run();
             return 0;
