@@ -286,10 +286,9 @@ namespace MonitoringLibrary
                     var connection = (pInfo["connection"] as ConnectionLan);
                     var commonConfig = (pInfo["commonConfiguration"] as Dictionary<string, object>);
 
-                    selectedChannels[String.Format("{0}#{1}", model, serial)].ToDictionary(ci => ci.Id, ci => ci.Name);
-
                     if (channels.ContainsKey(String.Format("{0}#{1}", model, serial)))
                     {
+                        selectedChannels[String.Format("{0}#{1}", model, serial)].ToDictionary(ci => ci.Id, ci => ci.Name);
                         // The product's common configuration is changed in place, so the
                         // dictionary passed in through "productInfo" carries these values
                         // afterwards.

@@ -228,14 +228,13 @@ namespace MonitoringLibrary
                     var version = info["version"] as string;
                     var connectionLan = info["connection"] as ConnectionLan;
                     var commonConfiguration = info["commonConfiguration"] as Dictionary<string, object>;
-                    // The key format "model#serial" must match the one built in
-                    // GetChannelToIdConvertTable and used by the caller's channel map.
-                    var channelCorrespondences = specifyChannels[string.Format("{0}#{1}", model, serial)].ToDictionary(ci => ci.Id, ci => ci.Name);
                     // Only products whose model#serial key exists in the original channel map are
-                    // added to the product list and to the IO manager, but the lookup on the line
-                    // above runs for every product and throws if the dialog result lacks that key.
+                    // added to the product list and to the IO manager.
                     if (channels.ContainsKey(string.Format("{0}#{1}", model, serial)))
                     {
+                        // The key format "model#serial" must match the one built in
+                        // GetChannelToIdConvertTable and used by the caller's channel map.
+                        var channelCorrespondences = specifyChannels[string.Format("{0}#{1}", model, serial)].ToDictionary(ci => ci.Id, ci => ci.Name);
                         // The caller's commonConfiguration dictionary is changed in place, so it
                         // keeps these values after this call.
                         commonConfiguration["channels"] = specifyChannels[string.Format("{0}#{1}", model, serial)].ToDictionary(channelInfo => channelInfo.Id, channelInfo => channelInfo.Name);
