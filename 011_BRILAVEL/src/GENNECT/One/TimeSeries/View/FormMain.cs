@@ -1412,7 +1412,11 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.View
 				{
 					return;
 				}
-				this.subChannel.StopLogging(message.CommandData == "HARD_STOP");
+				// The message arrives on a pipe worker thread; the stop runs on the form's thread.
+				this.Invoke(new MethodInvoker(delegate ()
+				{
+					this.subChannel.StopLogging(message.CommandData == "HARD_STOP");
+				}));
 			}
 		}
 		#endregion
