@@ -60,16 +60,23 @@ namespace CSharpTests.P008
                     box.Close();
                     return;
                 }
-                if (step < steps.Length)
+                if (DateTime.Now > watchdog)
+                {
+                    // a dialog that never came or never went: close everything, the asserts tell
+                    foreach (Form f in Application.OpenForms.Cast<Form>().Reverse().ToList()) f.Close();
+                }
+                else if (step < steps.Length)
                 {
                     int now = step++;
                     // each step runs after the tick returns, so a modal dialog it opens does not
-                    // stop the timer
-                    form.BeginInvoke((Action)(() => steps[now]()));
-                }
-                else if (DateTime.Now > watchdog)
-                {
-                    form.Close();
+                    // stop the timer; a step whose window is not there yet runs again next tick
+                    form.BeginInvoke((Action)(() =>
+                    {
+                        bool done;
+                        try { done = steps[now](); }
+                        catch (InvalidOperationException) { done = false; }
+                        if (!done) step = now;
+                    }));
                 }
             };
             form.Shown += (s, e) => timer.Start();
