@@ -12,6 +12,8 @@ namespace LoopbackInstrument
         protected readonly string Model;
         protected readonly string Serial;
         protected readonly List<string> Channels;
+        /// <summary>The firmware version in the "*IDN?" reply (--version).</summary>
+        public string Version = "V1.00";
         protected readonly object StateLock = new object();
         protected bool Running;
         private readonly DateTime mStarted = DateTime.Now;
@@ -48,7 +50,7 @@ namespace LoopbackInstrument
                 }
                 if (header == "*IDN?")
                 {
-                    return string.Format("BRILAVEL,{0},{1},V1.00", Model, Serial);
+                    return string.Format("BRILAVEL,{0},{1},{2}", Model, Serial, Version);
                 }
                 if (header == "*ESR?" || header == "*STB?")
                 {

@@ -4,7 +4,8 @@
 // from the clock, so no reply is canned.
 //
 // Usage: LoopbackInstrument.exe --model LR8450 --serial 123456789 --port 8802
-//            --channels CH1__U1,CH1__U2,CH2__U1 [--mute] [--garble]
+//            --channels CH1__U1,CH1__U2,CH2__U1 [--version V1.20] [--mute] [--garble]
+//   --version sets the firmware version of the "*IDN?" reply (V1.00 when not given).
 //   --port 0 picks a free port. The first stdout line is "LISTENING <port>".
 //   --mute accepts connections but never answers (an instrument that hangs).
 //   --garble makes a power instrument answer its measurement queries with "ERROR".
@@ -34,6 +35,7 @@ namespace LoopbackInstrument
             bool garble = options.ContainsKey("garble");
 
             Instrument instrument = Instrument.Create(model, serial, channels, garble);
+            instrument.Version = Get(options, "version", instrument.Version);
 
             var listener = new TcpListener(IPAddress.Loopback, port);
             listener.Start();
