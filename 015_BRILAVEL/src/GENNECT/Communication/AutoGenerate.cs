@@ -517,16 +517,16 @@ namespace BRILAVEL.GENNECT.Communication
             public bool IsDisplayVerticalAxisGrid { get; set; }
 
             [DataMember]
-            public double FontSizeHorizontalAxisTitle { get; set; }
+            public double FontSizeHorizontalAxisTitle { get; set; } = -1; // Auto, as 001's size lists hold it
 
             [DataMember]
-            public double FontSizeHorizontalAxisLabel { get; set; }
+            public double FontSizeHorizontalAxisLabel { get; set; } = -1; // Auto, as 001's size lists hold it
 
             [DataMember]
-            public double FontSizeVerticalAxisTitle { get; set; }
+            public double FontSizeVerticalAxisTitle { get; set; } = -1; // Auto, as 001's size lists hold it
 
             [DataMember]
-            public double FontSizeVerticalAxisLabel { get; set; }
+            public double FontSizeVerticalAxisLabel { get; set; } = -1; // Auto, as 001's size lists hold it
         }
 
         /// <summary>
