@@ -324,7 +324,8 @@ Retry:
         mMainController.RTMainController = mController
 
         ' システムマネージャーを作成
-        Dim manager = New ClassSystemManager(ListName)
+        ' A Nothing name is the last used list, as CreateSystemManager below takes it.
+        Dim manager = New ClassSystemManager(If(ListName, ModuleAppSetting.GetLastModuleListName))
 
         ' RealTimeロギング用に機器を登録する
         AddHandler mMainController.RTMainController.RemakeModuleSettingNotify, AddressOf UpdateModuleSetting
