@@ -107,7 +107,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Import.Filter.Logger
             {
                 infoModelName = "MR8847";
             }
-            else if (infoModelName == "MR8847-51" || infoModelName == "MR8847-51" || infoModelName == "MR8847-52")
+            else if (infoModelName == "MR8847-51" || infoModelName == "MR8847-52" || infoModelName == "MR8847-53")
             {
                 infoModelName = "MR8847A";
             }
@@ -458,7 +458,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Import.Filter.Logger
                 unit_ = Encoding.GetEncoding("shift_jis").GetString(bSectionEach, ReadHeaderMR8847A.HEAD_DATA_SIZE * 22, ReadHeaderMR8847A.HEAD_DATA_SIZE).Trim('\0');
             }
             rhcCommon.ChSetArr[this.ChCounter].ChUnit_Use = rhcCommon.ConvertSpecialUnitLR841x0x(unit_);
-            rhcCommon.HeaderChDict[this.ChCounter]["CHUN"] = rhcCommon.ChSetArr[this.ChCounter].ChAdUnit_NotUse;
+            rhcCommon.HeaderChDict[this.ChCounter]["CHUN"] = rhcCommon.ChSetArr[this.ChCounter].ChUnit_Use;
 
             // CHSC
             string strScaling = Encoding.GetEncoding("shift_jis").GetString(bSectionEach, ReadHeaderMR8847A.HEAD_DATA_SIZE * 21, ReadHeaderMR8847A.HEAD_DATA_SIZE).Trim('\0');
