@@ -772,6 +772,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.View
             this.docPanel.DocumentStyle = WeifenLuo.WinFormsUI.Docking.DocumentStyle.DockingSdi;
             this.docPanel.Location = new System.Drawing.Point(12, 67);
             this.docPanel.Name = "docPanel";
+            this.docPanel.Theme = new DockPanelTheme.PlainTheme();
             this.docPanel.Size = new System.Drawing.Size(984, 650);
             this.docPanel.TabIndex = 10;
             // 

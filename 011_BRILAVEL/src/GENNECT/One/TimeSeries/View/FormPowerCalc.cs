@@ -810,6 +810,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.View
             this.docPanel.DockBackColor = System.Drawing.SystemColors.ControlDarkDark;
             this.docPanel.DocumentStyle = DocumentStyle.DockingWindow;
             this.docPanel.Name = "docPanel";
+            this.docPanel.Theme = new DockPanelTheme.PlainTheme();
             // 
             // btnUndo
             // 
