@@ -496,6 +496,9 @@ Partial Public Class FormMDI
             Me.Location = prevFormLocation
 
             SetFullScreenVisible(True)
+            ' Mono shows every item of a menu that is shown again, so the items hidden by mode
+            ' are hidden again here.
+            SetVisibleDependentUponManageMode()
 
             If isListVisible Then
                 ActionShowList()

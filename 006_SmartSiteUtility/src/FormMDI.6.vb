@@ -202,6 +202,9 @@ Partial Public Class FormMDI
 			Menu.MenuItems(i).Visible = MenuVisible(i)
 		Next
 		MenuVisible = Nothing
+		' Mono shows every item of a menu that is shown again, so the items hidden by mode are
+		' hidden again here.
+		SetVisibleDependentUponManageMode()
 
 		'ツールバーの表示
 		ToolBar1.Visible = True
