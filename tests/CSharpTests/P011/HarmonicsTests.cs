@@ -1,0 +1,89 @@
+using System;
+using System.Collections.Generic;
+using System.IO;
+using System.Text;
+using BRILAVEL.GENNECT.One.TimeSeries.Model;
+using Xunit;
+
+namespace CSharpTests.P011
+{
+    public class HarmonicsTests
+    {
+        private const int HeaderSize = 64;
+        private const int BlockSize = 0x09F0;        // PW3365, average only
+        private const int U1LevelOffset = 0x160 + 0x011C + 4;
+
+        private static byte[] BigEndian(float v)
+        {
+            var b = BitConverter.GetBytes(v);
+            Array.Reverse(b);
+            return b;
+        }
+
+        /// <summary>A PW3365 card folder (CSV and HARMONIC/*.hrm, average only, 1P2W) as 008 imports it.</summary>
+        private static void WriteCard(string data, DateTime[] times, Func<int, int, float> u1)
+        {
+            Directory.CreateDirectory(Path.Combine(data, "HARMONIC"));
+            var csv = new List<string> { "BRILAVEL PW3365-01(V1.00),SN123456789", "INTERVAL,1min", "WIRING,1P2W", "VT,1.00", "Date,Etime,U1[kV],I1[A],P1[kW]" };
+            for (int i = 0; i < times.Length; i++)
+            {
+                csv.Add(string.Format("{0:yyyy-MM-dd HH:mm:ss},00000:{1:00}:00,0.1000,1.000,0.100", times[i], i));
+            }
+            File.WriteAllLines(Path.Combine(data, "meas0001.csv"), csv);
+            var bytes = new byte[HeaderSize + BlockSize * times.Length + 4];
+            Encoding.ASCII.GetBytes("BRILAVEL PW3365-01(V1.00),123456789\r").CopyTo(bytes, 0);
+            for (int k = 0; k < 4; k++)
+            {
+                BigEndian(1.0f).CopyTo(bytes, 0x2C + 4 * k);     // VT, CT1..3
+            }
+            for (int i = 0; i < times.Length; i++)
+            {
+                int block = HeaderSize + BlockSize * i;
+                var secs = BitConverter.GetBytes((uint)(times[i] - new DateTime(1980, 1, 1)).TotalSeconds);
+                Array.Reverse(secs);
+                secs.CopyTo(bytes, block);
+                for (int order = 0; order < 13; order++)
+                {
+                    BigEndian(u1(i, order)).CopyTo(bytes, block + U1LevelOffset + 4 * order);
+                }
+            }
+            File.WriteAllBytes(Path.Combine(data, "HARMONIC", "meas0001.hrm"), bytes);
+        }
+
+        [Fact]
+        public void Peak_level_list_takes_each_orders_highest_level_and_its_time_within_the_range()
+        {
+            string root = Path.Combine(Path.GetTempPath(), "p011harm-" + Guid.NewGuid());
+            string source = Path.Combine(root, "SD");
+            var start = new DateTime(2026, 1, 5, 10, 0, 0);
+            var times = new[] { start, start.AddMinutes(1), start.AddMinutes(2), start.AddMinutes(3) };
+            // order 1 peaks at minute 3 (outside the range) and at minute 1 within it; order 5 at minute 2
+            float[] fundamental = { 100f, 104f, 102f, 110f };
+            float[] fifth = { 3f, 2f, 4f, 1f };
+            WriteCard(Path.Combine(source, "REC0014"), times, (i, order) => order == 1 ? fundamental[i] : order == 5 ? fifth[i] : 0.5f);
+            File.WriteAllText(Path.Combine(root, "SourceData.txt"), source + "\r\n", Encoding.GetEncoding("shift_jis"));
+            try
+            {
+                var manager = PW336XManager.GetInstance();
+                manager.SetFolders(root);
+                manager.SelectHarmonicsData("REC0014");
+
+                var peaks = new HarmonicsPeakLevelData(new List<HarmonicsPeakLevelData.PeakDataChannel>
+                {
+                    new HarmonicsPeakLevelData.PeakDataChannel { Channel = PW336XReader.Channel.U1 },
+                });
+                peaks.Analyze(times[0], times[2]);
+
+                var u1 = peaks.PeakDataList[0].PeakDatas;
+                Assert.Equal(104f, u1[1, 0].Value);
+                Assert.Equal(times[1], u1[1, 0].Time);
+                Assert.Equal(4f, u1[5, 0].Value);
+                Assert.Equal(times[2], u1[5, 0].Time);
+            }
+            finally
+            {
+                Directory.Delete(root, true);
+            }
+        }
+    }
+}
