@@ -2,7 +2,7 @@
 """Writes a sample PW3365 recording for the viewer's Import mode and its harmonics views: the
 measurement CSV (the layout 008's power logger filter and 012's PW336XCsv read) and its
 HARMONIC/meas0001.hrm (the PW3365 average-only harmonic file 012's PW336XReader reads: a 64-byte
-header, then one 0x9F0-byte block per time with the U1 levels of orders 0..12 as big-endian
+header, then one 0x9F0-byte block per time with the U1 levels of orders 1..13 as big-endian
 floats), the same layout tests/CSharpTests/P012/PW336XTests.cs writes. As on the instrument's card,
 FOLDER holds one recording folder REC0001 with the files; their names are lower case, since
 012's PW336XManager looks for "*.csv" and "HARMONIC/<csv name>.hrm" and Mono matches names
@@ -44,8 +44,8 @@ for i, t in enumerate(times):
     block = HEADER + BLOCK * i
     buf[block:block + 4] = struct.pack(">I", int((t - datetime(1980, 1, 1)).total_seconds()))
     for order in range(13):
-        # fundamental about 100 V, harmonics falling with the order
-        level = 100.0 + i * 0.1 if order == 1 else (0.5 if order == 0 else 10.0 / order)
+        # the views list the first level as order 1: fundamental about 100 V, then falling
+        level = 100.0 + i * 0.1 if order == 0 else 10.0 / (order + 1)
         off = block + U1LEVEL + 4 * order
         buf[off:off + 4] = struct.pack(">f", level)
 with open(os.path.join(data, "HARMONIC", "meas0001.hrm"), "wb") as f:

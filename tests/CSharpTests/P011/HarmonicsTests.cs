@@ -57,7 +57,7 @@ namespace CSharpTests.P011
             string source = Path.Combine(root, "SD");
             var start = new DateTime(2026, 1, 5, 10, 0, 0);
             var times = new[] { start, start.AddMinutes(1), start.AddMinutes(2), start.AddMinutes(3) };
-            // order 1 peaks at minute 3 (outside the range) and at minute 1 within it; order 5 at minute 2
+            // the level at index 1 peaks at minute 3 (outside the range) and at minute 1 within it; index 5 at minute 2
             float[] fundamental = { 100f, 104f, 102f, 110f };
             float[] fifth = { 3f, 2f, 4f, 1f };
             WriteCard(Path.Combine(source, "REC0014"), times, (i, order) => order == 1 ? fundamental[i] : order == 5 ? fifth[i] : 0.5f);
