@@ -1,0 +1,60 @@
+using System.Collections.Generic;
+using System.Linq;
+using System.Reflection;
+using System.Windows.Forms;
+using BRILAVEL.GENNECT.One.TimeSeries.View;
+using Xunit;
+
+namespace CSharpTests.P011
+{
+    /// <summary>
+    /// The wave axis settings (one panel per axis in FormWaveAxisSetting) refuse a fixed range
+    /// whose bounds are empty or reversed, with a warning, and take a range that is in order.
+    /// </summary>
+    [Collection("P011 viewer model")]
+    public class DisplayAxisRangeTests
+    {
+        [Fact]
+        public void A_fixed_axis_range_with_an_empty_or_reversed_bound_is_refused()
+        {
+            var warnings = new List<string>();
+            using (var panel = new WaveGraphItemSetPanel())
+            using (var timer = new Timer { Interval = 200 })
+            {
+                // the warning box is modal: answer it as the user would
+                timer.Tick += (s, e) =>
+                {
+                    Form box = Application.OpenForms.Cast<Form>().FirstOrDefault(f => f.GetType().Name.Contains("MessageBox"));
+                    if (box != null)
+                    {
+                        warnings.Add(box.Text);
+                        box.Close();
+                    }
+                };
+                timer.Start();
+                Field<CheckBox>(panel, "chkAuto").Checked = false;
+                Field<CheckBox>(panel, "chkAutoUnit").Checked = true;
+                Field<CheckBox>(panel, "chkRefLine1").Checked = false;
+                Field<CheckBox>(panel, "chkRefLine2").Checked = false;
+                TextBox min = Field<TextBox>(panel, "txtMin");
+                TextBox max = Field<TextBox>(panel, "txtMax");
+
+                min.Text = string.Empty;
+                max.Text = "5";
+                Assert.False(panel.IsValidate());
+                min.Text = "10";
+                Assert.False(panel.IsValidate());
+                Assert.Equal(2, warnings.Count);
+
+                min.Text = "-5";
+                Assert.True(panel.IsValidate());
+                Assert.Equal(2, warnings.Count);
+            }
+        }
+
+        private static T Field<T>(object owner, string name)
+        {
+            return (T)owner.GetType().GetField(name, BindingFlags.Instance | BindingFlags.NonPublic).GetValue(owner);
+        }
+    }
+}
