@@ -145,6 +145,21 @@ namespace CSharpTests.P013
             finally
             {
                 CommandArg.GetInstance().GennectRootDir = oldRoot;
+                // The division hands the record to the (absent) AutoReporter through temp files.
+                foreach (var handOver in Directory.GetFiles(Path.GetTempPath(), "*.tmp"))
+                {
+                    try
+                    {
+                        if (new FileInfo(handOver).Length < 1000000 && File.ReadAllText(handOver).Contains(Path.GetFileName(dir)))
+                            File.Delete(handOver);
+                    }
+                    catch (IOException)
+                    {
+                    }
+                    catch (UnauthorizedAccessException)
+                    {
+                    }
+                }
                 if (Directory.Exists(dir)) Directory.Delete(dir, true);
                 if (Directory.Exists(root)) Directory.Delete(root, true);
                 CommFeatureManager.Load()?.Stop(CommFeatureType.Monitor);
