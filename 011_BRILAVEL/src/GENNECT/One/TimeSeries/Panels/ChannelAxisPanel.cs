@@ -431,9 +431,9 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Panels
             tableHeight += lblTitle.Margin.Top;
             tableHeight += lblTitle.Margin.Bottom;
 
-            // Sums every row's height regardless of state. Column headers are hidden, so they add
-            // nothing.
-            tableHeight += dgvControl.Rows.GetRowsHeight(DataGridViewElementStates.None);
+            // Sums every row's height regardless of state (Mono's GetRowsHeight with no state
+            // filter counts no row). Column headers are hidden, so they add nothing.
+            tableHeight += dgvControl.Rows.Cast<DataGridViewRow>().Sum(row => row.Height);
             tableHeight += dgvControl.Margin.Top;
             tableHeight += dgvControl.Margin.Bottom;
 
