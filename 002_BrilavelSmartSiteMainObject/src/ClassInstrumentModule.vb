@@ -1,4 +1,4 @@
-''' <summary>
+﻿''' <summary>
 ''' A measurement module whose settings live in its setting file: model and serial, comment, record
 ''' setting and one ClassMeasMemberSetting per channel. The channel count is the one the system
 ''' manager holds for the module's ComID and ModuleID. The module classes that ModuleHelper names
@@ -96,8 +96,13 @@ Public MustInherit Class ClassInstrumentModule
         End Get
     End Property
 
+    ''' <summary>
+    ''' An instrument module is known by its "model#serial" text (FormMDI.MakeCombineTable finds it
+    ''' by that text's hash); a module without a model keeps the ID of its setting file.
+    ''' </summary>
     Public Overrides ReadOnly Property InternalID As Long
         Get
+            If m_Model <> "" Then Return $"{m_Model}#{m_Serial}".GetHashCode
             Return Identity.InternalID
         End Get
     End Property
