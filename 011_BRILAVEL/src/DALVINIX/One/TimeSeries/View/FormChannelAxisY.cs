@@ -281,6 +281,9 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.View
             this.rbtnAutoScale.CheckedChanged += RbtnScale_CheckedChanged;
             this.rbtnFixedScale.CheckedChanged += RbtnScale_CheckedChanged;
             this.cbxUnitPrefix.SelectedIndexChanged += CbxUnitPrefix_SelectedIndexChanged;
+            // Mono closes a modal form as soon as a button hands it its DialogResult, before the
+            // Click handler runs; so OK closes the dialog from BtnOK_Click once the entries pass.
+            this.btnOK.DialogResult = DialogResult.None;
             this.btnOK.Click += BtnOK_Click;
         }
 
@@ -366,9 +369,8 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.View
                 {
                     MsgBox.Info(MessageBoxButtons.OK, Properties.Resources.TS_MSG_INFO_ENTER_NUMERIC, new object[0]);
 
-                    // btnOK has DialogResult OK, which would close the form after the click.
-                    // Resetting it to None keeps the dialog open so the user can correct the
-                    // input.
+                    // The dialog's result stays None, which keeps it open so the user can
+                    // correct the input.
                     DialogResult = DialogResult.None;
                     return;
                 }
@@ -402,8 +404,9 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.View
                 modeI.LayoutMeta.Wave[waveNo].ChannelData.ChannelDictionary[channelId].MetaInfo == null || 
                 modeI.ChannelRepositorys == null || modeI.ChannelRepositorys.Channels == null)
             {
-                // On this silent return the button's DialogResult is still OK, so the dialog
-                // closes without updating anything and without raising ChannelEvent.
+                // On this silent return the dialog closes with OK without updating anything and
+                // without raising ChannelEvent.
+                DialogResult = DialogResult.OK;
                 return;
             }
 
@@ -468,6 +471,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.View
                             { "isLowerUpperChanged", isLowerUpperChanged }
                         }
             });
+            DialogResult = DialogResult.OK;
         }
 
         #region 部品メソッド
