@@ -317,8 +317,9 @@ namespace MonitoringLibrary.XViews
             if (!double.TryParse(txtAmplitude.Text, out amplitude))
             {
                 MessageHelper.ShowMsgWarningEx_Ok(Resources.Msg_Warn_NumberOutOfRange, this);
-                // btnStart has DialogResult.OK, so the form would close after this handler;
-                // resetting it to None keeps the dialog open after a warning.
+                // The form closes with OK only at the end of this handler (Mono closes a modal
+                // form as soon as a button's DialogResult is set, so btnStart carries none);
+                // leaving DialogResult None keeps the dialog open after a warning.
                 this.DialogResult = DialogResult.None;
                 return;
             }
@@ -371,6 +372,7 @@ namespace MonitoringLibrary.XViews
 
             AutoGenerateReportMonthlySettings.CopyAutoGenerateReport(this.AutoGenerateReportSettings);
             AutoGenerateReportMonthlySettings.IsEnabled = false;
+            this.DialogResult = DialogResult.OK;
         }
 
         private void BtnCancel_Click(object sender, EventArgs e)
@@ -510,7 +512,6 @@ namespace MonitoringLibrary.XViews
             // 
             resources.ApplyResources(this.btnStart, "btnStart");
             this.btnStart.BackColor = System.Drawing.Color.SeaGreen;
-            this.btnStart.DialogResult = System.Windows.Forms.DialogResult.OK;
             this.btnStart.ForeColor = System.Drawing.SystemColors.Window;
             this.btnStart.ImageList = this.imlStart;
             this.btnStart.Name = "btnStart";

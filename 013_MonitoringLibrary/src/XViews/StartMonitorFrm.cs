@@ -725,8 +725,9 @@ namespace MonitoringLibrary.XViews
         }
 
         /// <summary>
-        /// btnStart has DialogResult.OK set in the designer, so the form closes with OK after this
-        /// handler unless a step sets DialogResult to None. Every early return below does that to
+        /// The form closes with OK at the end of this handler, once every check has passed (Mono
+        /// closes a modal form as soon as a button's DialogResult is set, before this handler
+        /// runs, so btnStart carries none). Every early return below leaves DialogResult None to
         /// keep the dialog open. The settings are read from the controls first, so every check sees
         /// what is on screen.
         /// </summary>
@@ -894,6 +895,7 @@ namespace MonitoringLibrary.XViews
             // After a confirmed start, IntervalMonitor equals Interval whatever the advanced form
             // chose.
             mIntervalMonitor = mInterval;
+            this.DialogResult = DialogResult.OK;
         }
 
         /// <summary>
@@ -1875,8 +1877,8 @@ namespace MonitoringLibrary.XViews
         }
 
         /// <summary>
-        /// Designer code. btnStart carries DialogResult.OK and btnCancel carries
-        /// DialogResult.Cancel, which is what closes the form. The cbxInterval items here are
+        /// Designer code. btnCancel carries DialogResult.Cancel, which is what closes the form;
+        /// btnStart's handler closes it with OK. The cbxInterval items here are
         /// resource strings, replaced once the test completes. The weekly, monthly and demand
         /// handlers are attached here, so they are live from the start.
         /// </summary>
@@ -1933,7 +1935,6 @@ namespace MonitoringLibrary.XViews
             // 
             resources.ApplyResources(this.btnStart, "btnStart");
             this.btnStart.BackColor = System.Drawing.Color.SeaGreen;
-            this.btnStart.DialogResult = System.Windows.Forms.DialogResult.OK;
             this.btnStart.ForeColor = System.Drawing.SystemColors.Window;
             this.btnStart.ImageList = this.imlStart;
             this.btnStart.Name = "btnStart";
