@@ -971,9 +971,15 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.View
 						using (Bitmap bitmap = new Bitmap(info_panel_size.Width, info_panel_size.Height))
 						{
 							lblInfo.DrawToBitmap(bitmap, new Rectangle(0, 0, info_panel_size.Width, info_panel_size.Height));
-							// The table is drawn shifted down by the label height, so it sits
-							// below the label text.
-							tblLayoutPanel.DrawToBitmap(bitmap, new Rectangle(0, lblInfo.Height, info_panel_size.Width, info_panel_size.Height));
+							// The table goes below the label text. Mono's DrawToBitmap paints the
+							// table without the graphs in it, so the table is copied from the screen,
+							// once the closed file dialog has left it.
+							Application.DoEvents();
+							tblLayoutPanel.Refresh();
+							using (Graphics g = Graphics.FromImage(bitmap))
+							{
+								g.CopyFromScreen(tblLayoutPanel.PointToScreen(Point.Empty), new Point(0, lblInfo.Height), tblLayoutPanel.Size);
+							}
 							if (saveMode == FormPowerScreenShot.SaveMode.PNG_FILE)
 							{
 								bitmap.Save(file_name, ImageFormat.Png);
@@ -992,7 +998,11 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.View
 						var bitmap_size = tblLayoutPanel.Size;
 						using (Bitmap bitmap = new Bitmap(bitmap_size.Width, bitmap_size.Height))
 						{
-							tblLayoutPanel.DrawToBitmap(bitmap, new Rectangle(0, 0, bitmap_size.Width, bitmap_size.Height));
+							Application.DoEvents();
+							using (Graphics g = Graphics.FromImage(bitmap))
+							{
+								g.CopyFromScreen(tblLayoutPanel.PointToScreen(Point.Empty), Point.Empty, bitmap_size);
+							}
 							if (saveMode == FormPowerScreenShot.SaveMode.EMF_FILE)
 							{
 								bitmap.Save(file_name, ImageFormat.Emf);
