@@ -133,5 +133,15 @@ Namespace P006
             FormStartStop.StopRecord(sm)
             Assert.False(sm.IsRecording)
         End Sub
+
+        ' After a restart FormMDI.MakeCombineTable finds each instrument's module by the hash of
+        ' "model#serial"; the monitor values reach no module when it is not found.
+        <Fact>
+        Public Sub ReopenedInstrumentModuleIsFoundByItsModelAndSerial()
+            Dim Name As String = NewList("LR8450").GetConfigurationName
+            Dim sm As New ClassSystemManager(Name, True)
+            Dim m As ClassMeasModule = Assert.Single(sm.GetAllMeasModule())
+            Assert.Equal(CLng("LR8450#1".GetHashCode), m.InternalID)
+        End Sub
     End Class
 End Namespace
