@@ -175,6 +175,13 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Panels
 
         private void UpButton_Paint(object sender, PaintEventArgs e)
         {
+            if (!ScrollBarRenderer.IsSupported)
+            {
+                // Without visual styles (Mono) the classic scroll button is drawn.
+                ControlPaint.DrawScrollButton(e.Graphics, this.upButton.ClientRectangle, ScrollButton.Up,
+                    this.upButtonStatus == ScrollBarArrowButtonState.UpPressed ? ButtonState.Pushed : ButtonState.Normal);
+                return;
+            }
             ScrollBarRenderer.DrawArrowButton(
                 e.Graphics,
                 this.upButton.ClientRectangle,
@@ -183,6 +190,13 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Panels
 
         private void DownButton_Paint(object sender, PaintEventArgs e)
         {
+            if (!ScrollBarRenderer.IsSupported)
+            {
+                // Without visual styles (Mono) the classic scroll button is drawn.
+                ControlPaint.DrawScrollButton(e.Graphics, this.downButton.ClientRectangle, ScrollButton.Down,
+                    this.downButtonStatus == ScrollBarArrowButtonState.DownPressed ? ButtonState.Pushed : ButtonState.Normal);
+                return;
+            }
             ScrollBarRenderer.DrawArrowButton(
                 e.Graphics,
                 this.downButton.ClientRectangle,

@@ -608,6 +608,9 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.View
         /// <param name="e">イベント引数。</param>
         private void ContextMenuStrip_Opening(object sender, CancelEventArgs e)
         {
+            // A right-click on the plot reaches the panel's menu too (Mono keeps both open): the
+            // menu opened last, chosen in PlotView_MouseUp, is the only one left open.
+            (sender == tsmiMenu ? tsmiEventMenu : tsmiMenu).Close();
             //左軸用エリアのサイズ判定
             Point clientPos = plotView.PointToClient(MousePosition);
             ScreenPoint clientScreenPoint = new ScreenPoint(clientPos.X, clientPos.Y);
