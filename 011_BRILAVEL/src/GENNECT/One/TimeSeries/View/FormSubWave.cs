@@ -439,6 +439,8 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.View
             // 20200624 タグ設定からリソースから画像設定に修正
             bmcWindowDiv.Items.Add(Resources.LAYOUT1);
             bmcWindowDiv.Items.Add(Resources.LAYOUT2);
+            bmcWindowDiv.Items.Add(Resources.LAYOUT4);
+            bmcWindowDiv.Items.Add(Resources.LAYOUT8);
             for (int index = 0; index < bmcWindowDiv.Items.Count; index++)
             {
                 bmcWindowDiv.Items[index].ImageAlign = ContentAlignment.MiddleCenter;
