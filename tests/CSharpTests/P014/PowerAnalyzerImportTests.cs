@@ -1,5 +1,7 @@
 using System;
 using System.IO;
+using System.Linq;
+using System.Text;
 using CSharpTests.PContract;
 using Newtonsoft.Json.Linq;
 using Xunit;
@@ -9,7 +11,7 @@ namespace CSharpTests.P014
     public class PowerAnalyzerImportTests
     {
         [Fact]
-        public void PowerAnalyzerCsvIsImportedUnderEveryModelThatReadsItAndAnotherFileIsSkipped()
+        public void PowerAnalyzerCsvAndBinAreImportedAndOtherFilesAreSkipped()
         {
             string dir = Path.Combine(Path.GetTempPath(), "p014_" + Guid.NewGuid().ToString("N"));
             string store = Path.Combine(dir, "store");
@@ -29,6 +31,26 @@ namespace CSharpTests.P014
                 Assert.Equal("PW3390/3390/PW6001/PW8001/PW4001", (string)header["model"][0]);
 
                 Assert.StartsWith("result 0", PluginHostRunner.Run("import", "PowerAnalyzer", other, store));
+
+                // a PW8001 .BIN: the wave container's tag (the suffix of 008's reader class for it),
+                // the model at offset 40 and the serial at offset 64 of its first 512 bytes
+                string tag = typeof(BRILAVEL.GENNECT.One.TimeSeries.Import.Manager.FilterManager).Assembly.GetTypes()
+                    .Select(x => x.Name).First(n => n.StartsWith("ReadHeader") && n.EndsWith("WV")).Substring("ReadHeader".Length);
+                var bin = new byte[512];
+                Encoding.ASCII.GetBytes(tag).CopyTo(bin, 0);
+                Encoding.ASCII.GetBytes("PW8001").CopyTo(bin, 40);
+                Encoding.ASCII.GetBytes("123456789").CopyTo(bin, 64);
+                string binFile = Path.Combine(dir, "W0001.BIN");
+                File.WriteAllBytes(binFile, bin);
+                Assert.StartsWith("result 1", PluginHostRunner.Run("import", "PowerAnalyzer", binFile, store, Path.Combine(dir, "bin.json")));
+                JObject binHeader = (JObject)JArray.Parse(File.ReadAllText(Path.Combine(dir, "bin.json")))[0];
+                Assert.Equal("PW8001", (string)binHeader["model"][0]);
+                Assert.Equal("123456789", (string)binHeader["serial"][0]);
+
+                // another model's .BIN is skipped
+                Encoding.ASCII.GetBytes("PW3390").CopyTo(bin, 40);
+                File.WriteAllBytes(binFile, bin);
+                Assert.StartsWith("result 0", PluginHostRunner.Run("import", "PowerAnalyzer", binFile, store));
             }
             finally
             {
