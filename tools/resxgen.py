@@ -7,9 +7,9 @@ a .resx that gives it what it asks for:
   resxgen.py form    X.Designer.cs|X.Designer.vb [-o X.resx]
       For a designer that lays itself out through ComponentResourceManager.ApplyResources: each
       control gets a Location and Size (children flow left to right inside their parent, wrapping,
-      so nothing overlaps and every control can be reached; a TableLayoutPanel gets LayoutSettings
-      with one absolute column/row per cell), a Text from its name where the control shows one,
-      $this.ClientSize / $this.Size / $this.Text, every resources.GetString key (tool tips empty),
+      so nothing overlaps and every control can be reached; a TableLayoutPanel is sized from its
+      cells, and gets no LayoutSettings, which Mono refuses from a string), a Text from its name
+      where the control shows one, $this.ClientSize / $this.Size / $this.Text, every resources.GetString key (tool tips empty),
       and every resources.GetObject key whose cast names a type below (blank images and icons).
       The output goes beside the designer: X.resx (X.cs is the class file).
   resxgen.py strings Resources.Designer.cs|.vb [-o Resources.resx]
@@ -166,8 +166,6 @@ def form_mode(src, out):
     cell = {}
     for m in re.finditer(r"(?:" + me + r"\.([\w.]+)\.|\b)Controls\.Add\(\s*" + me + r"\.(\w+)\s*(?:,\s*(\d+)\s*,\s*(\d+))?\s*\)", t):
         parent = m.group(1) or "$this"
-        if parent.endswith(".Panel1") or parent.endswith(".Panel2"):
-            pass
         children.setdefault(parent, [])
         if m.group(2) not in children[parent]:
             children[parent].append(m.group(2))
@@ -186,7 +184,7 @@ def form_mode(src, out):
     def typ(c):
         return types.get(c, "")
 
-    sizes, locs, extra = {}, {}, []
+    sizes, locs = {}, {}
 
     def base_size(c):
         ty = typ(c)
@@ -226,12 +224,6 @@ def form_mode(src, out):
             nr = max(rows) + 1 if rows else 1
             cw = [cols.get(i, 20) for i in range(nc)]
             rh = [rows.get(i, 20) for i in range(nr)]
-            ctl = "".join(f'<Control Name="{k}" Row="{cell[k][1]}" RowSpan="1" Column="{cell[k][0]}" ColumnSpan="1" />' for k in kids)
-            ls = ('<?xml version="1.0" encoding="utf-16"?><TableLayoutSettings><Controls>' + ctl + '</Controls>'
-                  '<Columns Styles="' + ",".join(f"Absolute,{w}" for w in cw) + '" />'
-                  '<Rows Styles="' + ",".join(f"Absolute,{h}" for h in rh) + '" /></TableLayoutSettings>')
-            if False:  # Mono's TableLayoutPanel refuses LayoutSettings made from a string; its cells place the children
-                extra.append((p + ".LayoutSettings", data_typed(p + ".LayoutSettings", "System.Windows.Forms.TableLayoutSettings, System.Windows.Forms", ls)))
             return (sum(cw) + 4, sum(rh) + 4)
         flow = re.search(r"FlowLayoutPanel$", ptyp)
         for k in kids:
@@ -288,7 +280,6 @@ def form_mode(src, out):
             entries.append((key + ".Size", data_typed(key + ".Size", "System.Drawing.Size, System.Drawing", "%d, %d" % sizes[ctl])))
         if re.search(TEXT_TYPES, ty) or (not ty.startswith("System.") and re.search(r"(Button|Label|CheckBox)$", ty)):
             entries.append((key + ".Text", data_str(key + ".Text", words(key))))
-    entries += extra
     # GetString / GetObject
     for m in re.finditer(r"(SetToolTip\([^;\n]*)?resources\.GetString\(\s*\"([^\"]+)\"", t):
         k = m.group(2)
