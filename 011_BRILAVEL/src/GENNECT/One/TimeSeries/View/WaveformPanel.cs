@@ -106,6 +106,9 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.View
             this.cmbChannelDesignation.SelectedIndexChanged -= new EventHandler( this.CmbChannelDesignation_SelectedIndexChanged );
 
             this.CreateChannelComboBox();
+            // A channel shown or hidden in the current wave changes whether the panel is usable,
+            // as SetWaveNo decides it when the wave is chosen.
+            this.Enabled = this.cmbChannelDesignation.Items.Count != 0;
 
             this.cmbChannelDesignation.SelectedIndexChanged += new EventHandler( this.CmbChannelDesignation_SelectedIndexChanged );
         }
