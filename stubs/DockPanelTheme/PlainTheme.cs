@@ -78,7 +78,41 @@ namespace DockPanelTheme
 
     internal class PlainWindowSplitterControlFactory : DockPanelExtender.IWindowSplitterControlFactory
     {
-        public SplitterBase CreateSplitterControl(ISplitterHost host) { return new SplitterBase(); }
+        public SplitterBase CreateSplitterControl(ISplitterHost host) { return new PlainWindowSplitter(host); }
+    }
+
+    /// <summary>
+    /// A 4-pixel bar on a dock window's inner edge; dragging it resizes the window. The move is
+    /// applied on release, kept inside the host's drag limits (DockPanel's own splitter drag shows
+    /// an outline form that stays on screen under Mono).
+    /// </summary>
+    internal class PlainWindowSplitter : SplitterBase
+    {
+        private readonly ISplitterHost host;
+        private Point start;
+
+        public PlainWindowSplitter(ISplitterHost host) { this.host = host; }
+
+        protected override int SplitterSize { get { return host.IsDockWindow ? 4 : 0; } }
+
+        protected override void StartDrag()
+        {
+            start = Cursor.Position;
+            host.BeginDrag(Parent.RectangleToScreen(Bounds));
+        }
+
+        protected override void OnMouseUp(MouseEventArgs e)
+        {
+            base.OnMouseUp(e);
+            if (e.Button != MouseButtons.Left) return;
+            Rectangle limit = host.DragLimitBounds;
+            Rectangle bar = Parent.RectangleToScreen(Bounds);
+            int offset = host.IsVertical
+                ? Math.Max(limit.Left, Math.Min(limit.Right - bar.Width, bar.X + Cursor.Position.X - start.X)) - bar.X
+                : Math.Max(limit.Top, Math.Min(limit.Bottom - bar.Height, bar.Y + Cursor.Position.Y - start.Y)) - bar.Y;
+            host.MoveSplitter(offset);
+            host.EndDrag();
+        }
     }
 
     /// <summary>Drag-and-drop docking is off under Mono, so no indicator or outline is made.</summary>
