@@ -122,8 +122,8 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.View
         {
             WaveViewerModel viewer = WaveViewerModel.GetInstance();
             // The cursor position is pushed into the input of the current method. Time reacts only
-            // to the flag, Level only to the horizontal (value) cursor A, and Window to the
-            // horizontal cursors A and B. Other methods ignore it.
+            // to the flag, Level only to cursor A, and Window to cursors A and B. Other methods
+            // ignore it.
             switch (this.SearchMethod) {
                 case AnalysisConditionType.Time: {
                         if (cursorMode != CursorMode.Flag) return;
@@ -154,14 +154,14 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.View
                     }
                     break;
                 case AnalysisConditionType.Level: {
-                        if (cursorMode != CursorMode.HorizontalA) return;
+                        if (cursorMode != CursorMode.CursorA) return;
                         this.numSearchValue1.Value = pos;
                     }
                     break;
                 case AnalysisConditionType.Window: {
-                        if (cursorMode == CursorMode.HorizontalA) {
+                        if (cursorMode == CursorMode.CursorA) {
                             this.numSearchValue1.Value = pos;
-                        } else if (cursorMode == CursorMode.HorizontalB) {
+                        } else if (cursorMode == CursorMode.CursorB) {
                             this.numSearchValue2.Value = pos;
                         }
                     }
@@ -428,7 +428,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.View
 
                         this.numSearchValue1.Unit = unit;
                         this.numSearchValue1.Visible = true;
-                        this.numSearchValue1.Value = viewer.GetCursorValue( this.waveNo, CursorMode.HorizontalA, absoluteXAxis, combo_item.Id );
+                        this.numSearchValue1.Value = viewer.GetCursorValue( this.waveNo, CursorMode.CursorA, absoluteXAxis, combo_item.Id );
 
                         // Each combo box is moved into the slot of the numeric input it replaces
                         // for that method.
@@ -461,8 +461,8 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.View
 
                         // The upper limit starts at cursor A and the lower limit at cursor B,
                         // matching SelectCursorPos.
-                        this.numSearchValue1.Value = viewer.GetCursorValue( this.waveNo, CursorMode.HorizontalA, absoluteXAxis, combo_item.Id );
-                        this.numSearchValue2.Value = viewer.GetCursorValue( this.waveNo, CursorMode.HorizontalB, absoluteXAxis, combo_item.Id );
+                        this.numSearchValue1.Value = viewer.GetCursorValue( this.waveNo, CursorMode.CursorA, absoluteXAxis, combo_item.Id );
+                        this.numSearchValue2.Value = viewer.GetCursorValue( this.waveNo, CursorMode.CursorB, absoluteXAxis, combo_item.Id );
 
                         this.cmbInOut.Location = this.numSearchValue3.Location;
                         this.cmbInOut.Visible = true;
@@ -661,8 +661,8 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.View
             WaveViewerModel viewer = WaveViewerModel.GetInstance();
             // The range is bounded by vertical cursors A and B. The resulting indexes are not
             // reordered, so start can exceed end when cursor B lies left of cursor A.
-            double cursorA = viewer.GetCursorValue( this.waveNo, CursorMode.A, axisMode, channelMetaData._Id );
-            double cursorB = viewer.GetCursorValue( this.waveNo, CursorMode.B, axisMode, channelMetaData._Id );
+            double cursorA = viewer.GetCursorValue( this.waveNo, CursorMode.VerticalA, axisMode, channelMetaData._Id );
+            double cursorB = viewer.GetCursorValue( this.waveNo, CursorMode.VerticalB, axisMode, channelMetaData._Id );
 
             if (axisMode == AxisMode.DateTime) {
                 start = channelMetaData.DateTime2Index( cursorA );
