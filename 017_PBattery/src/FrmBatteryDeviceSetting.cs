@@ -248,6 +248,7 @@ namespace PBattery
             worker.RunWorkerCompleted += (s, e) =>
             {
                 result = (e.Error == null && !e.Cancelled) ? e.Result : null;
+                if (result == null || false.Equals(result)) lblStatus.Text = "Failed";
                 done = true;
             };
             worker.RunWorkerAsync();
@@ -348,10 +349,11 @@ namespace PBattery
             int x = 6;
             foreach (var b in buttons)
             {
-                var button = new Button { Text = b.Text, Location = new Point(x, 414), Size = new Size(96, 28) };
+                var button = new Button { Text = b.Text, Location = new Point(x, 414) };
+                button.Size = new Size(Math.Max(90, TextRenderer.MeasureText(b.Text, button.Font).Width + 12), 28);
                 button.Click += b.Click;
                 page.Controls.Add(button);
-                x += 102;
+                x += button.Width + 4;
             }
         }
     }
