@@ -149,7 +149,7 @@ def form_mode(src, out):
     vb = src.lower().endswith(".vb")
     me = r"(?:this|Me)"
     types = {}
-    for m in re.finditer(me + r"\.(\w+)\s*=\s*(?:new|New)\s+([\w.]+)", t):
+    for m in re.finditer(r"(?:" + me + r"\.|^[ \t]*)(\w+)\s*=\s*(?:new|New)\s+([\w.]+)", t, re.M):
         types.setdefault(m.group(1), m.group(2))
     main = re.sub(r"\.Designer\.(cs|vb)$", r".\1", src, flags=re.I)
     both = t + (open(main, encoding="utf-8-sig", errors="replace").read() if os.path.exists(main) else "")
@@ -164,13 +164,14 @@ def form_mode(src, out):
     # parent -> children, in Controls.Add order
     children = {}
     cell = {}
-    for m in re.finditer(r"(?:" + me + r"\.([\w.]+)\.|\b)Controls\.Add\(\s*" + me + r"\.(\w+)\s*(?:,\s*(\d+)\s*,\s*(\d+))?\s*\)", t):
-        parent = m.group(1) or "$this"
+    for m in re.finditer(r"(?:" + me + r"\.([\w.]+)\.|\b(?!this\b|Me\b)(\w+)\.|\b)Controls\.Add\(\s*" + me + r"\.(\w+)\s*(?:,\s*(\d+)\s*,\s*(\d+))?\s*\)", t):
+        m = [m.group(0), m.group(1) or m.group(2), m.group(3), m.group(4), m.group(5)]
+        parent = m[1] or "$this"
         children.setdefault(parent, [])
-        if m.group(2) not in children[parent]:
-            children[parent].append(m.group(2))
-        if m.group(3):
-            cell[m.group(2)] = (int(m.group(3)), int(m.group(4)))
+        if m[2] not in children[parent]:
+            children[parent].append(m[2])
+        if m[3]:
+            cell[m[2]] = (int(m[3]), int(m[4]))
     for m in re.finditer(r"(?:" + me + r"\.([\w.]+)\.|\b)Controls\.AddRange\((?:new|New)[^{]*\{([^}]*)\}", t):
         parent = m.group(1) or "$this"
         for c in re.findall(me + r"\.(\w+)", m.group(2)):
