@@ -41,7 +41,7 @@ namespace LoggingSetup
             var ids2uuid = new Dictionary<string, string>();
             foreach (string id in ids)
             {
-                channels[id] = "voltage";
+                channels[id] = id;
                 ids2uuid[id] = Guid.NewGuid().ToString();
             }
             var common = new Dictionary<string, object>
