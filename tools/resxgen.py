@@ -164,15 +164,15 @@ def form_mode(src, out):
     # parent -> children, in Controls.Add order
     children = {}
     cell = {}
-    for m in re.finditer(r"(?:" + me + r"\.([\w.]+)\.|\b(?!this\b|Me\b)(\w+)\.|\b)Controls\.Add\(\s*" + me + r"\.(\w+)\s*(?:,\s*(\d+)\s*,\s*(\d+))?\s*\)", t):
-        m = [m.group(0), m.group(1) or m.group(2), m.group(3), m.group(4), m.group(5)]
-        parent = m[1] or "$this"
+    parent_rx = r"(?:(?:" + me + r"\.)?\b(?!" + me + r"\b)([\w.]+)\.|\b)"  # this.X., bare X., or none ($this)
+    for m in re.finditer(parent_rx + r"Controls\.Add\(\s*" + me + r"\.(\w+)\s*(?:,\s*(\d+)\s*,\s*(\d+))?\s*\)", t):
+        parent = m.group(1) or "$this"
         children.setdefault(parent, [])
-        if m[2] not in children[parent]:
-            children[parent].append(m[2])
-        if m[3]:
-            cell[m[2]] = (int(m[3]), int(m[4]))
-    for m in re.finditer(r"(?:" + me + r"\.([\w.]+)\.|\b)Controls\.AddRange\((?:new|New)[^{]*\{([^}]*)\}", t):
+        if m.group(2) not in children[parent]:
+            children[parent].append(m.group(2))
+        if m.group(3):
+            cell[m.group(2)] = (int(m.group(3)), int(m.group(4)))
+    for m in re.finditer(parent_rx + r"Controls\.AddRange\((?:new|New)[^{]*\{([^}]*)\}", t):
         parent = m.group(1) or "$this"
         for c in re.findall(me + r"\.(\w+)", m.group(2)):
             children.setdefault(parent, [])
