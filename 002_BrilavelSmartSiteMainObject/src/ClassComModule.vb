@@ -127,6 +127,9 @@ Public MustInherit Class ClassComModule
             If Not Updated.Contains(mm) Then Updated.Add(mm)
         Next
         GetSystemManager.CalcVirtualModules()
+        ' Every com module gets each round's list, so this com module's calculation modules tell
+        ' their listeners (line graphs) once per round.
+        Updated.AddRange(MeasModules.Values.OfType(Of ClassVirtualCalcModule)())
         For Each mm As ClassMeasModule In Updated
             mm.RaiseUpdateMeasValue()
         Next

@@ -342,17 +342,16 @@ Public Class ClassVirtualCalcModule
     ''' <summary>
     ''' Computes each channel that has an RPN expression from the values of the other members
     ''' (named by their IDString). A channel whose expression cannot be computed gets NaN; a
-    ''' channel without an expression keeps the value handed to it from outside.
+    ''' channel without an expression keeps the value handed to it from outside. A result is stored
+    ''' as a monitored value is (number, text and standard-digit value), the form line graphs read.
     ''' </summary>
     Public Sub Calculate(ByVal Values As IDictionary(Of String, Double), ByVal IntAlarmWatchMode As Boolean)
         For i As Integer = 0 To MeasMember.GetUpperBound(0)
             If i >= SettingCALC.Expressions.Count OrElse String.IsNullOrWhiteSpace(SettingCALC.Expressions(i)) Then Continue For
             Dim result As Double
-            If CLassRPN.Calc(SettingCALC.Expressions(i), Values, result) Then
-                MeasMember(i).SetMeasValue(CSng(result), IntAlarmWatchMode)
-            Else
-                MeasMember(i).SetMeasValue(Single.NaN, IntAlarmWatchMode)
-            End If
+            If Not CLassRPN.Calc(SettingCALC.Expressions(i), Values, result) Then result = Double.NaN
+            Dim text As String = CSng(result).ToString(Globalization.CultureInfo.InvariantCulture)
+            MeasMember(i).SetMeasValueDashboard(CSng(result), text, text, "", IntAlarmWatchMode, UnitType)
         Next
     End Sub
 

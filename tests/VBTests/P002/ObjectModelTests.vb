@@ -132,6 +132,27 @@ Namespace P002
         End Sub
 
         <Fact>
+        Public Sub CalculatedChannelTakesTheValueLineGraphsReadAndItsModuleTellsThemOncePerList()
+            Dim sm As New ClassSystemManager(ListName, True)
+            Dim calc As ClassVirtualCalcModule = DirectCast(AddInstrument(sm, "CALC", "999999999", SysDefine.E_MODULEMODE.MM_CALC, {"W"}, Nothing), ClassVirtualCalcModule)
+            Dim c As ModuleCALC.ClassSettingCALC = Nothing, ms As ModuleMeasMember.ClassMeasMemberSetting() = Nothing
+            calc.GetSetting(c, ms)
+            c.Expressions.Add("PW3360#1#01 PW3360#1#02 *")
+            calc.SetSetting(c, ms, 1)
+
+            ' A line graph plots MeasValueExp and writes it to its CSV when StrMeasValue is a number.
+            calc.Calculate(New Dictionary(Of String, Double) From {{"PW3360#1#01", -1.5}, {"PW3360#1#02", 2.5}}, False)
+            Assert.Equal(-3.75!, calc.MeasMember(0).MeasValueExp)
+            Assert.Equal(-3.75!, Single.Parse(calc.MeasMember(0).StrMeasValue, Globalization.CultureInfo.InvariantCulture))
+
+            ' Line graphs listen to the module: it tells them once for each list its com module gets.
+            Dim told As Integer = 0
+            AddHandler calc.UpdateMeasValue, Sub(m) told += 1
+            sm.GetComModule(calc.ComID).MonitorSetValue(New List(Of Dictionary(Of String, Object)))
+            Assert.Equal(1, told)
+        End Sub
+
+        <Fact>
         Public Sub UnderSimMembersTakeValuesWithinTheDebugValueRanges()
             Dim sm As New ClassSystemManager(ListName, True)
             Dim m As ClassMeasModule = AddInstrument(sm, "PQ3100", "9", SysDefine.MODULE_PQ3100, {"V"}, Nothing)
