@@ -198,6 +198,11 @@ namespace BRILAVEL.GENNECT.Communication
 
         [DataMember]
         public CsvChNameType CsvChName { get; set; }
+
+        public AutoGenerateCsv()
+        {
+            this.DecimalDigits = 4;
+        }
     }
 
     /// <summary>
