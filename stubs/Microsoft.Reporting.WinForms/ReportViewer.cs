@@ -7,7 +7,6 @@ using System.Collections.ObjectModel;
 using System.Data;
 using System.Drawing;
 using System.IO;
-using System.Linq;
 using System.Windows.Forms;
 using System.Xml.Linq;
 
@@ -19,24 +18,9 @@ namespace Microsoft.Reporting.WinForms
         Actual = 1,
     }
 
-    /// <summary>A named data source of a report: a DataTable or any list of objects.</summary>
+    /// <summary>A named data source of a report: a DataTable.</summary>
     public class ReportDataSource
     {
-        public ReportDataSource()
-        {
-        }
-
-        public ReportDataSource(string name)
-        {
-            this.Name = name;
-        }
-
-        public ReportDataSource(string name, object dataSourceValue)
-        {
-            this.Name = name;
-            this.Value = dataSourceValue;
-        }
-
         public ReportDataSource(string name, DataTable dataSourceValue)
         {
             this.Name = name;
@@ -51,30 +35,15 @@ namespace Microsoft.Reporting.WinForms
     /// <summary>A report parameter: a name and its values as text.</summary>
     public class ReportParameter
     {
-        public ReportParameter()
-        {
-            this.Values = new List<string>();
-            this.Visible = true;
-        }
-
-        public ReportParameter(string name) : this()
-        {
-            this.Name = name;
-        }
-
         public ReportParameter(string name, string value) : this(name, value, true)
         {
         }
 
-        public ReportParameter(string name, string value, bool visible) : this(name)
+        public ReportParameter(string name, string value, bool visible)
         {
-            this.Values.Add(value);
+            this.Name = name;
+            this.Values = new List<string> { value };
             this.Visible = visible;
-        }
-
-        public ReportParameter(string name, string[] values) : this(name)
-        {
-            this.Values.AddRange(values);
         }
 
         public string Name { get; set; }
@@ -84,14 +53,6 @@ namespace Microsoft.Reporting.WinForms
         public bool Visible { get; set; }
     }
 
-    public class ReportDataSourceCollection : Collection<ReportDataSource>
-    {
-        public ReportDataSource this[string name]
-        {
-            get { return this.FirstOrDefault(d => d.Name == name); }
-        }
-    }
-
     /// <summary>A report processed locally: its definition, data sources and parameters.</summary>
     public class LocalReport
     {
@@ -99,25 +60,18 @@ namespace Microsoft.Reporting.WinForms
 
         public LocalReport()
         {
-            this.DataSources = new ReportDataSourceCollection();
+            this.DataSources = new Collection<ReportDataSource>();
             this.ReportEmbeddedResource = string.Empty;
         }
 
-        public ReportDataSourceCollection DataSources { get; private set; }
+        public Collection<ReportDataSource> DataSources { get; private set; }
 
         public string ReportEmbeddedResource { get; set; }
-
-        public string ReportPath { get; set; }
 
         /// <summary>The loaded report definition (null until one is loaded).</summary>
         public XDocument ReportDefinition { get; private set; }
 
         public void LoadReportDefinition(Stream report)
-        {
-            this.ReportDefinition = XDocument.Load(report);
-        }
-
-        public void LoadReportDefinition(TextReader report)
         {
             this.ReportDefinition = XDocument.Load(report);
         }
@@ -129,11 +83,6 @@ namespace Microsoft.Reporting.WinForms
                 this.parameters.RemoveAll(p => p.Name == parameter.Name);
                 this.parameters.Add(parameter);
             }
-        }
-
-        public void SetParameters(ReportParameter parameter)
-        {
-            this.SetParameters(new[] { parameter });
         }
 
         public IList<ReportParameter> GetParameters()
@@ -179,15 +128,7 @@ namespace Microsoft.Reporting.WinForms
 
         public bool ShowPrintButton { get; set; }
 
-        /// <summary>Names of the data sources shown by the last RefreshReport.</summary>
-        public IList<string> ShownDataSources
-        {
-            get { return this.tabs.TabPages.Cast<TabPage>().Select(p => p.Text).ToList(); }
-        }
-
         public event ReportErrorEventHandler ReportError;
-
-        public event EventHandler RenderingComplete;
 
         public void RefreshReport()
         {
@@ -219,7 +160,6 @@ namespace Microsoft.Reporting.WinForms
                 }
                 parameterPage.Controls.Add(list);
                 this.tabs.TabPages.Add(parameterPage);
-                this.RenderingComplete?.Invoke(this, EventArgs.Empty);
             }
             catch (Exception ex)
             {
@@ -234,12 +174,6 @@ namespace Microsoft.Reporting.WinForms
 
         public void CancelRendering(int millisecondsTimeout)
         {
-        }
-
-        public void Reset()
-        {
-            this.LocalReport = new LocalReport();
-            this.tabs.TabPages.Clear();
         }
     }
 }
