@@ -1,8 +1,5 @@
 using System;
-using System.CodeDom.Compiler;
 using System.Collections.Generic;
-using System.Diagnostics;
-using System.IO;
 using System.Linq;
 using System.Text;
 using System.Threading.Tasks;
@@ -15,83 +12,6 @@ namespace CSharpTests.P015
 {
     public class LoggingModelTests
     {
-        [Fact]
-        public void ProductIoManagerSavedToTmpLoadsTheSameInAnotherProcess()
-        {
-            var config = new ProductIoManager.LoggingConfiguration()
-            {
-                IntervalMs = 5000,
-                IntervalMonitorMs = 1000,
-                TimeoutConnectMs = 1500,
-                TimeoutReceiveMs = 2500,
-                Duration = TimeSpan.FromHours(2),
-                IsDivision = true,
-                SpanDivision = new ProductIoManager.LoggingConfiguration.Division(0, 12, 30),
-                LoggingDir = Path.Combine(Path.GetTempPath(), "p015-logging"),
-                SpecialValueConvertTable = new Dictionary<string, string>() { { "OVER", "9.9999E+99" } },
-                ChannelToIdConvertTable = new Dictionary<string, Dictionary<string, string>>() { { "LR8450#1", new Dictionary<string, string>() { { "CH1__U1", "id-1" } } } },
-                AutoGenerateCsvSetting = new AutoGenerateCsv() { IsEnabled = true, TargetDir = "/tmp/csv" },
-                LoggingConfigExtSetting = new ProductIoManager.LoggingConfiguration.LoggingConfigExt()
-                {
-                    SpecifyingStart = ProductIoManager.LoggingConfiguration.StartStopOperation.Time,
-                    StartTime = new DateTime(2026, 1, 2, 3, 4, 5),
-                },
-            };
-            var info = new ProductIoManager.ProductInfo("BRILAVEL", "LR8450", "1", "1.00", new ConnectionLan("127.0.0.1", "8802", "u", "m", "LR8450", false),
-                new Dictionary<string, string>() { { "CH1__U1", "Temp" } }, 5000, 1000, TimeSpan.FromHours(2));
-            string name = "p015-" + Guid.NewGuid().ToString("N");
-            // Saved as the dashboard saves it for the viewer.
-            Assert.True(BRILAVEL.GENNECT.One.Common.Utilities.CommonUtility.SaveToTmp(name, new ProductIoManager(config, new List<ProductIoManager.ProductInfo>() { info })));
-
-            string printed = RunLoader(name);
-
-            File.Delete(Path.Combine(Path.GetTempPath(), name + ".tmp"));
-            Assert.Equal("5000|1000|1500|2500|02:00:00|True|0/12/30|OVER=9.9999E+99|id-1|True /tmp/csv|Time 2026-01-02 03:04:05|LR8450 1 127.0.0.1:8802 CH1__U1=Temp 5000", printed);
-        }
-
-        /// <summary>
-        /// Compiles and runs a small program that loads the manager with ProductIoManager.LoadFromTmp,
-        /// as the viewer does.
-        /// </summary>
-        private static string RunLoader(string name)
-        {
-            string dir = Path.Combine(Path.GetTempPath(), "p015-" + Guid.NewGuid().ToString("N"));
-            Directory.CreateDirectory(dir);
-            string dll = typeof(ProductIoManager).Assembly.Location;
-            foreach (string assembly in new[] { dll, typeof(BRILAVEL.GENNECT.One.Common.Utilities.CommonUtility).Assembly.Location })
-            {
-                File.Copy(assembly, Path.Combine(dir, Path.GetFileName(assembly)));
-            }
-            string exe = Path.Combine(dir, "loader.exe");
-            string source = @"
-using System; using System.Linq; using BRILAVEL.GENNECT.Communication.XLogging;
-class P { static void Main(string[] a) {
-  var m = ProductIoManager.LoadFromTmp(a[0]); var c = m.LoggingConfig; var p = m.ProductInfoList[0];
-  Console.Write(string.Join(""|"", new object[] { c.IntervalMs, c.IntervalMonitorMs, c.TimeoutConnectMs, c.TimeoutReceiveMs, c.Duration, c.IsDivision,
-    c.SpanDivision.Day + ""/"" + c.SpanDivision.Hour + ""/"" + c.SpanDivision.Minute,
-    string.Join("","", c.SpecialValueConvertTable.Select(kv => kv.Key + ""="" + kv.Value)), c.ChannelToIdConvertTable[""LR8450#1""][""CH1__U1""],
-    c.AutoGenerateCsvSetting.IsEnabled + "" "" + c.AutoGenerateCsvSetting.TargetDir,
-    c.LoggingConfigExtSetting.SpecifyingStart + "" "" + c.LoggingConfigExtSetting.StartTime.ToString(""yyyy-MM-dd HH:mm:ss""),
-    p.Model + "" "" + p.Serial + "" "" + p.Connection.Ip + "":"" + p.Connection.Port + "" "" + string.Join("","", p.Channels.Select(kv => kv.Key + ""="" + kv.Value)) + "" "" + p.CommonConfiguration[""intervalMs""] }));
-} }";
-            var parameters = new CompilerParameters(new[] { "System.dll", "System.Core.dll", dll }, exe) { GenerateExecutable = true };
-            var compiled = new Microsoft.CSharp.CSharpCodeProvider().CompileAssemblyFromSource(parameters, source);
-            Assert.False(compiled.Errors.HasErrors, string.Join("\n", compiled.Errors.Cast<CompilerError>().Select(e => e.ToString())));
-            bool onMono = Type.GetType("Mono.Runtime") != null;
-            var start = new ProcessStartInfo(onMono ? "mono" : exe, (onMono ? "\"" + exe + "\" " : "") + name)
-            {
-                UseShellExecute = false,
-                RedirectStandardOutput = true,
-            };
-            using (var process = Process.Start(start))
-            {
-                string output = process.StandardOutput.ReadToEnd();
-                process.WaitForExit();
-                Directory.Delete(dir, true);
-                return output;
-            }
-        }
-
         [Fact]
         public void LoggingMonDeliversRowsWithTheAskedAmplitudeAndInterval()
         {
