@@ -194,6 +194,7 @@ namespace PBattery
         {
             if (result == null || result.Result != EImportResult.Success)
             {
+                lblStatus.Text = "Failed";
                 return false;
             }
             return mController.InsertProfileTable(result.Headers, result.Tables, out List<string> uuids);
