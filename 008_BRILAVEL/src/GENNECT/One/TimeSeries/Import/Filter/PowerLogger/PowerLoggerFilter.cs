@@ -203,7 +203,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Import.Filter.PowerLogger
         private const string StatusColumn = "Status";
 
         /// <summary>
-        /// ファイル種判定: a .CSV whose identification line names a PW3360 or PW3365.
+        /// File type check: a .CSV whose identification line names a PW3360 or PW3365.
         /// </summary>
         public bool CheckFileType(string file)
         {
