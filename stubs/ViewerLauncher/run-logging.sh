@@ -6,12 +6,12 @@
 # (or send HARD_STOP/NORMAL_STOP with the pipe peer: GennectOnePipePeer.exe --send HARD_STOP
 # --to <viewer pid>); the record stays under ROOT_DIR/FOLDER for Viewer mode.
 #
-# usage: run-logging.sh ROOT_DIR FOLDER [MODEL SERIAL CHANNELS]
-#   defaults: LR8450 313000003 CH1__U1,CH1__U2
+# usage: run-logging.sh ROOT_DIR FOLDER [MODEL SERIAL CHANNELS [VERSION]]
+#   defaults: LR8450 313000003 CH1__U1,CH1__U2 V1.20 (VERSION: the instrument's firmware, --version)
 set -e
 here="$(cd "$(dirname "$0")" && pwd)"
 main="$(cd "$here/../.." && pwd)"
-root="$1"; folder="$2"; model="${3:-LR8450}"; serial="${4:-313000003}"; channels="${5:-CH1__U1,CH1__U2}"
+root="$1"; folder="$2"; model="${3:-LR8450}"; serial="${4:-313000003}"; channels="${5:-CH1__U1,CH1__U2}"; version="${6:-V1.20}"
 if [ -z "$root" ] || [ -z "$folder" ]; then
     sed -n '2,10p' "$0"; exit 2
 fi
@@ -25,7 +25,7 @@ export DISPLAY="${DISPLAY:-:99}"
 mkdir -p "$root"
 
 log="$root/instrument.log"
-mono "$instrument" --model "$model" --serial "$serial" --port 0 --channels "$channels" > "$log" 2>&1 &
+mono "$instrument" --model "$model" --serial "$serial" --port 0 --channels "$channels" --version "$version" > "$log" 2>&1 &
 instpid=$!
 trap 'kill $instpid 2>/dev/null' EXIT
 for i in $(seq 1 50); do grep -q LISTENING "$log" 2>/dev/null && break; sleep 0.2; done

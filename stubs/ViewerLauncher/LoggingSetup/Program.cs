@@ -1,7 +1,8 @@
 // Stand-in for the host's side of a logging start (what the dashboard does before it starts the
 // viewer with Mode::Logging): a monitoring run of 013 (CommandRunMonitor) on one LAN instrument
 // creates the record folder with its channels.cmf, and the logging setting (ProductIoManager) is
-// handed over under a tmp key with CommonUtility.SaveToTmp.
+// handed over under a tmp key with CommonUtility.SaveToTmp. The firmware version is the one the
+// instrument's "*IDN?" reply gives (013's LanUpdator.QueryIdn).
 //
 // Usage: LoggingSetup.exe PORT RECORD_DIR KEY [MODEL SERIAL CHANNELS]
 //   PORT: the instrument's port on 127.0.0.1 (stubs/LoopbackInstrument prints it).
@@ -15,6 +16,7 @@ using BRILAVEL.GENNECT.Communication;
 using BRILAVEL.GENNECT.Communication.XLogging;
 using BRILAVEL.GENNECT.One.Common.Utilities;
 using MonitoringLibrary;
+using MonitoringLibrary.XAccess;
 using MonitoringLibrary.XController;
 
 namespace LoggingSetup
@@ -36,6 +38,8 @@ namespace LoggingSetup
             main.RTMainController = rt;
             SSUSetting.RTLoggingMainController = rt;
             const int interval = 1000;
+            string[] idn = LanUpdator.QueryIdn("127.0.0.1", int.Parse(port));
+            string version = idn != null && idn.Length > 3 ? idn[3] : "V1.20";
             var connection = new ConnectionLan("127.0.0.1", port, Guid.NewGuid().ToString(), string.Empty, model, false);
             var channels = new Dictionary<string, string>();
             var ids2uuid = new Dictionary<string, string>();
@@ -50,7 +54,7 @@ namespace LoggingSetup
                 { "duration", TimeSpan.Zero }, { "dataDir", dir }, { "devideCount", 86400L },
             };
             var products = new ProductList();
-            products.AddProduct("BRILAVEL", model, serial, "V1.20", connection, common);
+            products.AddProduct("BRILAVEL", model, serial, version, connection, common);
             var config = new ProductIoManager.LoggingConfiguration
             {
                 IntervalMs = interval, IntervalMonitorMs = interval, TimeoutConnectMs = 2000, TimeoutReceiveMs = 2000,
@@ -68,7 +72,7 @@ namespace LoggingSetup
             };
             var pim = new ProductIoManager(config, new List<ProductIoManager.ProductInfo>
             {
-                new ProductIoManager.ProductInfo("BRILAVEL", model, serial, "V1.20", connection, channels, interval, interval, TimeSpan.Zero),
+                new ProductIoManager.ProductInfo("BRILAVEL", model, serial, version, connection, channels, interval, interval, TimeSpan.Zero),
             });
             var parameter = new Dictionary<string, object>
             {
