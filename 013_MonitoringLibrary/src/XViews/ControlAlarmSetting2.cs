@@ -40,7 +40,9 @@ namespace MonitoringLibrary.XViews
             TextAlHi = new TextBox { Name = "TextAlHi", Location = new Point(248, 32), Size = new Size(100, 22), ReadOnly = readOnly };
             LabelUnitHi = new Label { Name = "LabelUnitHi", AutoSize = false, Location = new Point(350, 34), Size = new Size(50, 20) };
             LabelFilter = new Label { Name = "LabelFilter", AutoSize = false, Location = new Point(404, 34), Size = new Size(50, 20), Text = "Filter" };
-            NumFilter = new NumericUpDown { Name = "NumFilter", Location = new Point(456, 32), Size = new Size(80, 22), Minimum = 0, Enabled = !readOnly };
+            // Value is set once here so that the shown text changes: until it does, Mono's
+            // NumericUpDown takes the user's first edit for its own and keeps it out of Value.
+            NumFilter = new NumericUpDown { Name = "NumFilter", Location = new Point(456, 32), Size = new Size(80, 22), Minimum = 0, Value = 1, Enabled = !readOnly };
 
             TextAlLow.TextChanged += (s, e) => AlarmTextChanged?.Invoke(this);
             TextAlHi.TextChanged += (s, e) => AlarmTextChanged?.Invoke(this);

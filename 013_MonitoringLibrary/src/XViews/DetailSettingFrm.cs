@@ -180,6 +180,7 @@ namespace MonitoringLibrary.XViews
                     mi.Alarm.HiValue = Brilavel.SmartSite.MainObject.ModuleMeasMember.ClassMeasMemberSetting.ToAlarmHiValue(this.dgvAlarmSettings["AlarmHiValue", i].Value.ToString(), Brilavel.SmartSite.Lib.ModuleValue.ToExpIndex(0));
 
                     mi.Alarm.LoValue = Brilavel.SmartSite.MainObject.ModuleMeasMember.ClassMeasMemberSetting.ToAlarmLoValue(this.dgvAlarmSettings["AlarmLoValue", i].Value.ToString(), Brilavel.SmartSite.Lib.ModuleValue.ToExpIndex(0));
+                    mi.Alarm.FilterWidth = PcAlarm[i].FilterWidth;
                 }
                 
             }

@@ -57,6 +57,9 @@ namespace CSharpTests.P013
                 Assert.True(alarm.CheckSetting(false));
                 Assert.Equal(-5f, alarm.LoValue);
 
+                ((System.Windows.Forms.NumericUpDown)alarm.Controls["NumFilter"]).Text = "3";
+                Assert.Equal(3, alarm.FilterWidth);
+
                 alarm.LoText = "20";
                 Assert.False(alarm.CheckSetting(false));
                 alarm.LoText = "abc";
