@@ -49,7 +49,7 @@ namespace Brilavel.SmartSite.Lib
         {
             bool ok = text.Text.IndexOfAny(CommentInvalidChars) < 0;
             if (!ok && ShowMessage)
-                ModuleSystem.AppMsgBox(", \"", MsgBoxStyle.Exclamation);
+                ModuleSystem.AppMsgBox(global::My.Resources.Res_Common.Res_TwoTextInfo + " , \"", MsgBoxStyle.Exclamation);
             return ok;
         }
     }
