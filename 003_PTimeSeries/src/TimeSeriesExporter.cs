@@ -26,8 +26,7 @@ namespace PTimeSeries
             commonHeadersExportCSVFile.Add(commonHeader);
             string commonHeaderFolder = commonHeader.Folder;
 
-            // The result comes only from the out flag; the message returned is always a new, empty
-            // one.
+            // The result comes only from the out flag.
             new ExportCSVOutputWithImport(root, commonHeaderFolder, saveFilePath, commonHeader, commonOption.Dict, false, out result);
 
             return result;

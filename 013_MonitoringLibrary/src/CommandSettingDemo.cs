@@ -274,9 +274,8 @@ namespace MonitoringLibrary
                 // 製品リスト・製品ごとの設定作成（参考）
                 var productList = new ProductList();
                 var logIOManagerInfo = new List<ProductIoManager.ProductInfo>();
-                // Each product is looked up by "model#serial". The selected-channel dictionary is
-                // indexed directly with that key, so every selected product must have an entry in
-                // it, or a KeyNotFoundException follows.
+                // Each product is looked up by "model#serial". A product with no entry in the
+                // selected-channel dictionary is skipped.
                 foreach (var pInfo in selectedProductInfos)
                 {
                     var company = (pInfo["company"] as string);
