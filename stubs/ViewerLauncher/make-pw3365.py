@@ -26,11 +26,11 @@ start = datetime(2026, 1, 5, 10, 0, 0)
 times = [start + timedelta(minutes=i) for i in range(rows)]
 
 lines = ["BRILAVEL PW3365-01(V1.00),SN123456789", "INTERVAL,1min", "WIRING,1P2W", "VT,1.00",
-         "Date,Etime,U1[kV],I1[A],P1[kW]"]
+         "Date,Etime,Status,U1[kV],I1[A],P1[kW]"]
 for i, t in enumerate(times):
     u = 0.1 + 0.005 * math.sin(i / 10.0)
     a = 1.5 + 0.5 * math.sin(i / 7.0)
-    lines.append("%s,%05d:%02d:00,%.4f,%.3f,%.4f" % (t.strftime("%Y-%m-%d %H:%M:%S"), i // 60, i % 60, u, a, u * a))
+    lines.append("%s,%05d:%02d:00,0000,%.4f,%.3f,%.4f" % (t.strftime("%Y-%m-%d %H:%M:%S"), i // 60, i % 60, u, a, u * a))
 with open(os.path.join(data, "meas0001.csv"), "w", newline="") as f:
     f.write("\r\n".join(lines) + "\r\n")
 

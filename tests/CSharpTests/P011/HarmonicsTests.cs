@@ -24,10 +24,10 @@ namespace CSharpTests.P011
         private static void WriteCard(string data, DateTime[] times, Func<int, int, float> u1)
         {
             Directory.CreateDirectory(Path.Combine(data, "HARMONIC"));
-            var csv = new List<string> { "BRILAVEL PW3365-01(V1.00),SN123456789", "INTERVAL,1min", "WIRING,1P2W", "VT,1.00", "Date,Etime,U1[kV],I1[A],P1[kW]" };
+            var csv = new List<string> { "BRILAVEL PW3365-01(V1.00),SN123456789", "INTERVAL,1min", "WIRING,1P2W", "VT,1.00", "Date,Etime,Status,U1[kV],I1[A],P1[kW]" };
             for (int i = 0; i < times.Length; i++)
             {
-                csv.Add(string.Format("{0:yyyy-MM-dd HH:mm:ss},00000:{1:00}:00,0.1000,1.000,0.100", times[i], i));
+                csv.Add(string.Format("{0:yyyy-MM-dd HH:mm:ss},00000:{1:00}:00,0000,0.1000,1.000,0.100", times[i], i));
             }
             File.WriteAllLines(Path.Combine(data, "meas0001.csv"), csv);
             var bytes = new byte[HeaderSize + BlockSize * times.Length + 4];

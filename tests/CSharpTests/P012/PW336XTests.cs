@@ -59,9 +59,9 @@ namespace CSharpTests.P012
                     "INTERVAL,1min",
                     "WIRING,1P2W",
                     "VT,1.00",
-                    "Date,Etime,U1[kV],I1[A],P1[kW]",
-                    "2026-01-05 10:00:00,00000:00:00,0.1012,1.234,0.125",
-                    "2026-01-05 10:01:00,00000:01:00,0.1015,1.240,0.126",
+                    "Date,Etime,Status,U1[kV],I1[A],P1[kW]",
+                    "2026-01-05 10:00:00,00000:00:00,0000,0.1012,1.234,0.125",
+                    "2026-01-05 10:01:00,00000:01:00,0000,0.1015,1.240,0.126",
                 });
                 var times = new[] { new DateTime(2026, 1, 5, 10, 0, 0), new DateTime(2026, 1, 5, 10, 1, 0) };
                 WriteHrm(Path.Combine(data, "HARMONIC", "meas0001.hrm"), times, (i, order) => 100.0f * (i + 1) + order);
