@@ -80,8 +80,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.View
             // 
             // panel1
             // 
-            this.panel1.Anchor = ((System.Windows.Forms.AnchorStyles)(((System.Windows.Forms.AnchorStyles.Top | System.Windows.Forms.AnchorStyles.Bottom) 
-            | System.Windows.Forms.AnchorStyles.Right)));
+            this.panel1.Dock = System.Windows.Forms.DockStyle.Right;
             this.panel1.AutoScroll = true;
             this.panel1.Controls.Add(this.lblCH);
             this.panel1.Controls.Add(this.lblValue);
@@ -94,9 +93,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.View
             // 
             // barGraph
             // 
-            this.barGraph.Anchor = ((System.Windows.Forms.AnchorStyles)((((System.Windows.Forms.AnchorStyles.Top | System.Windows.Forms.AnchorStyles.Bottom) 
-            | System.Windows.Forms.AnchorStyles.Left) 
-            | System.Windows.Forms.AnchorStyles.Right)));
+            this.barGraph.Dock = System.Windows.Forms.DockStyle.Fill;
             this.barGraph.BarWidth = 0.6F;
             this.barGraph.CountBar = 40;
             this.barGraph.CursorX = 0;
@@ -116,8 +113,8 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.View
             // 
             this.AutoScaleDimensions = new System.Drawing.SizeF(6F, 12F);
             this.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font;
-            this.Controls.Add(this.panel1);
             this.Controls.Add(this.barGraph);
+            this.Controls.Add(this.panel1);
             this.Name = "PW336XBarGraphControl";
             this.Size = new System.Drawing.Size(512, 250);
             this.Load += new System.EventHandler(this.PW336XBarGraphControl_Load);
