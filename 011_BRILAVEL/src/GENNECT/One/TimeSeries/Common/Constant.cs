@@ -61,7 +61,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Common
             Start_0 = 1,
             Raw = 2,
             Real = 2,
-            AxisModeTraces = 5,
+            AxisModeTraces = 0,
         }
 
         /// <summary>Format of a relative time axis.</summary>
