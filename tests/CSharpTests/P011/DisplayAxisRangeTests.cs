@@ -2,6 +2,7 @@ using System.Collections.Generic;
 using System.Linq;
 using System.Reflection;
 using System.Windows.Forms;
+using BRILAVEL.GENNECT.One.TimeSeries.Model;
 using BRILAVEL.GENNECT.One.TimeSeries.View;
 using Xunit;
 
@@ -49,6 +50,9 @@ namespace CSharpTests.P011
                 min.Text = "-5";
                 Assert.True(panel.IsValidate());
                 Assert.Equal(2, warnings.Count);
+
+                // a channel with a fixed range is kept off an auto-scaled axis of the wave view (AxisDataManagerY's mode)
+                Assert.False(new AxisDataY().IsMatch(new LayoutMeta.WaveObject.ChannelDataObject.ChannelObject.MetaInfoObject { IsAxisAutoScale = false, ChannelIdName = "I1", ChannelPlotType = "LINE" }, Constants.WAVE_VIEW_MODE_NORMAL));
             }
         }
 
