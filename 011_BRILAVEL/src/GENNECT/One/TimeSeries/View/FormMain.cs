@@ -1362,7 +1362,9 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.View
 					// Yes saves both the layout and the UI settings, and cancels the close if
 					// either save returns false. No keeps the close but restores the title, so an
 					// unsaved title edit is not left in the shared header. Cancel keeps the window
-					// open.
+					// open. The answer decides even when the close arrives already cancelled (Mono
+					// cancels it when a child control such as a search value box fails validation).
+					e.Cancel = false;
 					switch (MsgBox.Info(MessageBoxButtons.YesNoCancel, Resources.TS_MSG_INFO_FILE_SAVE))
 					{
 						case DialogResult.Yes:
