@@ -463,11 +463,11 @@ Partial Public Class FormMDI
             prevFormSize = Me.Size
             prevFormLocation = Me.Location
 
+            isListVisible = FormMainView.ModuleListVisible
+
             If FormMainView.ModuleListVisible = True Then
                 ActionShowList()
             End If
-
-            isListVisible = FormMainView.ModuleListVisible
 
             ' Going to Normal first makes the following Maximized a real state change, so the
             ' borderless size is recomputed. Setting Maximized again while already maximized
