@@ -126,11 +126,10 @@ Public Class ClassSystemManager
     End Function
 
     ''' <summary>
-    ''' Lets the modules go (the files stay); Open reads them again.
+    ''' Stops the alarm watch; the modules stay (the map editor updates them), and Open reads them again.
     ''' </summary>
     Public Sub Close()
         AlarmManager.Detach()
-        ModuleManager.Close()
     End Sub
 
     Public Sub ShutDown()

@@ -98,7 +98,7 @@ namespace MonitoringLibrary.XHelper
                                 break;
                             }
                         }
-                        else if (lanInterfaces[i].Ip == lan.Ip)//同じIPが見つかったらアップデート
+                        else if (lanInterfaces[i].Ip == lan.Ip && lanInterfaces[i].Port == lan.Port)//同じIPとポートが見つかったらアップデート
                         {
                             lanInterfaces[i] = lan;
                         }
