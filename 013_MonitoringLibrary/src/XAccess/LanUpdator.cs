@@ -179,6 +179,13 @@ namespace MonitoringLibrary.XAccess
                     {
                         var lan = mRepository.LanRepository.FirstOrDefault(l => l.Ip == address && l.Port == port.ToString())
                                   ?? mRepository.LanRepository.FirstOrDefault(l => !string.IsNullOrEmpty(l.Instrument) && l.Instrument == idn[1] && l.Serial == idn[2]);
+                        if (lan != null && !string.IsNullOrEmpty(lan.Serial) && (lan.Instrument != idn[1] || lan.Serial != idn[2]))
+                        {
+                            // Another instrument answers at a listed instrument's address: it takes the
+                            // row as a new entry, and the listed one (which a replacement compares
+                            // with) is left as it was.
+                            mRepository.LanRepository[mRepository.LanRepository.IndexOf(lan)] = lan = new LanInterface { Uuid = Guid.NewGuid().ToString(), IsManualTcp = lan.IsManualTcp, Ip = address };
+                        }
                         if (lan == null)
                         {
                             lan = new LanInterface { Uuid = Guid.NewGuid().ToString(), IsManualTcp = false, Ip = address };

@@ -46,6 +46,8 @@ namespace MonitoringLibrary.XViews
             Controls.Add(mUcInterfaceList);
 
             MapEditorController.UpdateLanRepositoryView();
+            // The instruments as the editor opens, before its scan: a replacement compares with them.
+            mUcLanBottomPanel.SetOldLanRepository();
             Load += (s, e) => mUcInterfaceList.SelectFirst();
             Shown += MapEditorFunctionFrm_Shown;
             FormClosing += MapEditorFunctionFrm_FormClosing;

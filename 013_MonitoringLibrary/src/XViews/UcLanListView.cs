@@ -315,9 +315,6 @@ namespace MonitoringLibrary.XViews
                 FillWeight = 200F,
                 MinimumWidth = 80,
                 TrackVisitedState = true,
-                LinkBehavior = LinkBehavior.HoverUnderline,
-                Text = Properties.Resources.Txt_Lan_LoggerJavaSetting,
-                UseColumnTextForLinkValue = false,
                 Visible = false
             };
             #region 隠しカラム
@@ -423,6 +420,10 @@ namespace MonitoringLibrary.XViews
             dgvOldList.Columns.Add(dgvSerialCol);
             dgvOldList.Columns.Add(dgvInstrumentIdCol);
             dgvOldList.Columns.Add(dgvLinkColumn);
+            // Set once the column is in the grid: Mono's setters reach the grid.
+            dgvLinkColumn.LinkBehavior = LinkBehavior.HoverUnderline;
+            dgvLinkColumn.Text = Properties.Resources.Txt_Lan_LoggerJavaSetting;
+            dgvLinkColumn.UseColumnTextForLinkValue = false;
             dgvOldList.Columns.Add(dgvSetCol); 
             dgvOldList.Columns.Add(dgvUuidCol);
             dgvOldList.Columns.Add(dgvIsFtpFileSupportedCol);
@@ -601,9 +602,6 @@ namespace MonitoringLibrary.XViews
                 FillWeight = 200F,
                 MinimumWidth = 80,
                 TrackVisitedState = true,
-                LinkBehavior = LinkBehavior.HoverUnderline,
-                Text = Properties.Resources.Txt_Lan_LoggerJavaSetting,
-                UseColumnTextForLinkValue = false,
                 Visible = false
             };
             #region 隠しカラム
@@ -721,6 +719,10 @@ namespace MonitoringLibrary.XViews
             dgvNewList.Columns.Add(dgvSerialCol);
             dgvNewList.Columns.Add(dgvInstrumentIdCol);
             dgvNewList.Columns.Add(dgvLinkColumn);
+            // Set once the column is in the grid: Mono's setters reach the grid.
+            dgvLinkColumn.LinkBehavior = LinkBehavior.HoverUnderline;
+            dgvLinkColumn.Text = Properties.Resources.Txt_Lan_LoggerJavaSetting;
+            dgvLinkColumn.UseColumnTextForLinkValue = false;
             dgvNewList.Columns.Add(dgvSetCol);
             dgvNewList.Columns.Add(dgvUuidCol);
             dgvNewList.Columns.Add(dgvIsFtpFileSupportedCol);
