@@ -89,6 +89,12 @@ namespace MonitoringLibrary.XViews
             dgvLan.CellValidating += DgvLan_CellValidating;
             dgvLan.CellValueChanged += DgvLan_CellValueChanged;
             dgvLan.CurrentCellDirtyStateChanged += DgvLan_CurrentCellDirtyStateChanged;
+            // Mono's grid never raises CurrentCellDirtyStateChanged (its IsCurrentCellDirty stays
+            // false), so there a choice in a combo cell reaches the handler from the combo itself.
+            if (Type.GetType("Mono.Runtime") != null)
+            {
+                dgvLan.EditingControlShowing += (s, e) => { if (e.Control is ComboBox combo) { combo.SelectionChangeCommitted -= DgvLan_ComboChoiceCommitted; combo.SelectionChangeCommitted += DgvLan_ComboChoiceCommitted; } };
+            }
             dgvLan.CellMouseEnter += DgvLan_CellMouseEnter;
             dgvLan.CellFormatting += DgvLan_CellFormatting;
             dgvLan.CellDoubleClick += DgvLan_CellDoubleClick;
@@ -421,9 +427,17 @@ namespace MonitoringLibrary.XViews
             }
         }
 
+        private void DgvLan_ComboChoiceCommitted(object sender, EventArgs e)
+        {
+            // The edit ends first: Mono's editor would otherwise write its own text over the
+            // value the handler gives the cell.
+            dgvLan.EndEdit();
+            DgvLan_CurrentCellDirtyStateChanged(sender, e);
+        }
+
         private void DgvLan_CurrentCellDirtyStateChanged(object sender, EventArgs e)
         {
-            DataGridView dgv = sender as DataGridView;
+            DataGridView dgv = sender as DataGridView ?? (sender is ComboBox ? dgvLan : null);
             if (dgv == null) return;
 
             DataGridViewCell cell = dgv.CurrentCell;
@@ -434,7 +448,7 @@ namespace MonitoringLibrary.XViews
 
             if (column.Name == "InstrumentPort")
             {
-                if (dgv.IsCurrentCellDirty)
+                if (dgv.IsCurrentCellDirty || sender is ComboBox)
                 {
                     // Commit the combo choice at once instead of when the cell is left, so
                     // CellValueChanged runs straight away and a pick of "Manual" can be handled
