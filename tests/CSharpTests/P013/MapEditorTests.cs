@@ -22,6 +22,10 @@ namespace CSharpTests.P013
                 var repository = new RepositoryInterface();
                 Assert.True(repository.AddLanManualPort(instrument.Port.ToString()));
                 Assert.False(repository.AddLanManualPort("70000"));
+                // A listed instrument whose address now answers with another serial (a replacement) is left as it
+                // was; the instrument found there takes its row.
+                var listed = new LanInterface { Uuid = "listed", Instrument = "LR8450", Serial = "313000000", Ip = "127.0.0.1", InstrumentPort = instrument.Port.ToString() };
+                repository.LanRepository.Add(listed);
 
                 var done = new ManualResetEventSlim();
                 repository.LanUpdator.LanRepositoryUpdated += (s, e) => done.Set();
@@ -33,6 +37,8 @@ namespace CSharpTests.P013
                 Assert.Equal("127.0.0.1", lan.Ip);
                 Assert.Equal(instrument.Port.ToString(), lan.Port);
                 Assert.Equal(ELanReadyState.Discovered, lan.ReadyState);
+                Assert.Equal("313000000", listed.Serial);
+                Assert.DoesNotContain(listed, repository.LanRepository);
             }
         }
 

@@ -59,12 +59,11 @@ namespace CSharpTests.P013
                     var newLan = new LanInterface { Instrument = "LR8450", Serial = "200", Ip = "127.0.0.2", InstrumentPort = "LR8450", Ready = true, IsChecked = true };
                     main.Model.RepositoryInterface.LanRepository.Add(oldLan);
 
-                    var editor = new MapEditorFunctionController(main, FunctionalityType.Detail, null);
-                    editor.UpdateLanRepositoryView();
-                    using (var panel = new UcLanBottomPanel(main, editor, FunctionalityType.Detail))
+                    // The editor takes the listed (old) instrument as it opens; the new one is found and checked later.
+                    using (var form = new MapEditorFunctionFrm(sm, main, FunctionalityType.Detail, false))
                     {
-                        // The editor opened with the old instrument; the new one is found and checked later.
-                        panel.SetOldLanRepository();
+                        var editor = form.MapEditorController;
+                        var panel = (UcLanBottomPanel)typeof(MapEditorFunctionFrm).GetField("mUcLanBottomPanel", BindingFlags.Instance | BindingFlags.NonPublic).GetValue(form);
                         editor.RepositoryView.LanRepository.Add(newLan);
                         // What SetReplaceLanRepository finds before the replacement dialog opens (it also asks
                         // the instruments for their channels, which this test leaves out).
@@ -76,13 +75,13 @@ namespace CSharpTests.P013
                             { "SelectChannelRepository", new Dictionary<string, List<ChannelInfo>> { { "LR8450#200", new List<ChannelInfo> { new ChannelInfo("LR8450", "200", "CH1", "one", true) } } } },
                         };
                         typeof(UcLanBottomPanel).GetMethod("UpdateSelectChannel", BindingFlags.Instance | BindingFlags.NonPublic).Invoke(panel, new object[] { replacement });
+                        Assert.True(editor.IsReplace);
                     }
 
                     Assert.Equal(new[] { "LR8450#200" }, rt.SelectedChannels.Keys.ToArray());
                     var table = rt.GENNECTXSSU_Combine.MeasurementCombineList.Single();
                     Assert.Equal("200", table.Serial);
                     Assert.Equal("LR8450#200", sm.GetMeasModule(mm.ComID, mm.ModuleID).GetStringID());
-                    Assert.True(editor.IsReplace);
                 }
             }
             finally

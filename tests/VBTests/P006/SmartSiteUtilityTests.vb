@@ -1,8 +1,14 @@
 Imports System.IO
+Imports System.Reflection
 Imports System.Windows.Forms
 Imports Brilavel.SmartSite.LibBridge
 Imports Brilavel.SmartSite.MainObject
 Imports Brilavel.SmartSite.MainObject.ModuleMeasMember
+Imports BRILAVEL.GENNECT.One.Common.Model
+Imports GENNECTXHelper
+Imports MonitoringLibrary.XAccess
+Imports MonitoringLibrary.XController
+Imports MonitoringLibrary.XView
 Imports SmartSiteUtility
 Imports Xunit
 
@@ -142,6 +148,45 @@ Namespace P006
             Dim sm As New ClassSystemManager(Name, True)
             Dim m As ClassMeasModule = Assert.Single(sm.GetAllMeasModule())
             Assert.Equal(CLng("LR8450#1".GetHashCode), m.InternalID)
+        End Sub
+
+        ' MAP, then Start with the instrument unchanged: FormMDI closes the list for the map editor
+        ' (ActionOpenMap), and the editor's Start hands the instruments back to UpdateModuleSetting.
+        <Fact>
+        Public Sub UnchangedInstrumentKeepsItsAlarmsAfterStart()
+            Dim sm As ClassSystemManager = NewList("LR8450")
+            Dim Rec As New H2300.ClassRecord
+            Dim Low As New Module230x.ClassLowPower
+            Dim Settings() As ClassMeasMemberSetting = Nothing
+            ModuleHelper.GetSetting(sm.GetAllMeasModule()(0), Rec, Low, Settings)
+            Settings(0).Alarm.Enabled = True
+            Settings(0).Alarm.HiValue = 5
+            ModuleHelper.SetSetting(sm.GetAllMeasModule()(0), Rec, Low, Settings, 1)
+
+            ' The language SysMain sets at start, before any form.
+            GetType(FormMDI).Assembly.GetType("SmartSiteUtility.SysMain").GetMethod("InitializeLanguage", BindingFlags.Static Or BindingFlags.NonPublic).Invoke(Nothing, Nothing)
+            Using Main As New FormMDI()
+                ' The controllers FormMDI makes at start (LoadModuleList), holding the list's instrument.
+                Dim mvc As New MainViewController()
+                mvc.Initiate(Main, New DataViewerModel())
+                Dim rt As New RealTimeLoggingMainController(mvc)
+                mvc.RTMainController = rt
+                DirectCast(Main, IView).AddController(mvc)
+                DirectCast(Main, IView).AddController(rt)
+                GetType(FormMDI).GetField("SystemManager", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(Main, sm)
+                Dim m As ClassMeasModule = sm.GetAllMeasModule()(0)
+                rt.GENNECTXSSU_Combine.MeasurementCombineList.Add(New MeasurementCombineTable With {.ComID = m.ComID, .ModID = m.ModuleID, .Model = "LR8450", .Serial = "1"})
+                rt.SelectedChannels = New Dictionary(Of String, List(Of ChannelInfo)) From {{"LR8450#1", New List(Of ChannelInfo) From {New ChannelInfo("LR8450", "1", "CH1", "CH1", True), New ChannelInfo("LR8450", "1", "CH2", "CH2", True)}}}
+                mvc.Model.RepositoryInterface.LanRepository.Add(New LanInterface With {.Instrument = "LR8450", .Serial = "1", .Ip = "127.0.0.1", .InstrumentPort = "LR8450", .IsChecked = True})
+
+                sm.Close()
+                rt.UpdateProduct(mvc.Model.RepositoryInterface.GetLanProductInfo(False))
+                Main.UpdateModuleSetting()
+            End Using
+
+            ModuleHelper.GetSetting(Assert.Single(sm.GetAllMeasModule()), Rec, Low, Settings)
+            Assert.True(Settings(0).Alarm.Enabled)
+            Assert.Equal(5.0F, Settings(0).Alarm.HiValue)
         End Sub
     End Class
 End Namespace
