@@ -192,6 +192,7 @@ namespace CSharpTests.P008
                 var u1 = back.Single(c => c._Name == "U1");
                 var p1 = back.Single(c => c._Name == "P1");
                 Assert.Equal("V", u1._Value._Unit);
+                Assert.Equal(-4, u1._Value._Resolution);
                 Assert.Equal(5, u1._Data._Count);
                 Assert.Equal(60.0, u1._Time._Interval._Interval, 9);
                 Assert.Equal(Start.Ticks, u1._Time._Start);

@@ -303,6 +303,8 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Import.Filter.PowerLogger
                 channel.MeasurementDataCount = csv.DataCount;
                 channel.Internal = new Dictionary<string, object>();
                 channel.Internal.Add("X_VTYP", ImportConstant.TypeFloat);
+                // LoggerFilter reads the data type from DTYP: a FLOAT channel without CHDG shows four decimals.
+                channel.Header["DTYP"] = ImportConstant.TypeFloat;
                 // A cell that holds no number is stored as NaN, the no-value marker.
                 channel.Header["SPCL 1"] = "NONE,NAN";
                 chans.Add(channel);
