@@ -9,17 +9,6 @@ namespace CSharpTests.P011
 {
     public class HarmonicsTests
     {
-        private const int HeaderSize = 64;
-        private const int BlockSize = 0x09F0;        // PW3365, average only
-        private const int U1LevelOffset = 0x160 + 0x011C + 4;
-
-        private static byte[] BigEndian(float v)
-        {
-            var b = BitConverter.GetBytes(v);
-            Array.Reverse(b);
-            return b;
-        }
-
         /// <summary>A PW3365 card folder (CSV and HARMONIC/*.hrm, average only, 1P2W) as 008 imports it.</summary>
         private static void WriteCard(string data, DateTime[] times, Func<int, int, float> u1)
         {
@@ -30,24 +19,7 @@ namespace CSharpTests.P011
                 csv.Add(string.Format("{0:yyyy-MM-dd HH:mm:ss},00000:{1:00}:00,0000,0.1000,1.000,0.100", times[i], i));
             }
             File.WriteAllLines(Path.Combine(data, "meas0001.csv"), csv);
-            var bytes = new byte[HeaderSize + BlockSize * times.Length + 4];
-            Encoding.ASCII.GetBytes("BRILAVEL PW3365-01(V1.00),123456789\r").CopyTo(bytes, 0);
-            for (int k = 0; k < 4; k++)
-            {
-                BigEndian(1.0f).CopyTo(bytes, 0x2C + 4 * k);     // VT, CT1..3
-            }
-            for (int i = 0; i < times.Length; i++)
-            {
-                int block = HeaderSize + BlockSize * i;
-                var secs = BitConverter.GetBytes((uint)(times[i] - new DateTime(1980, 1, 1)).TotalSeconds);
-                Array.Reverse(secs);
-                secs.CopyTo(bytes, block);
-                for (int order = 0; order < 13; order++)
-                {
-                    BigEndian(u1(i, order)).CopyTo(bytes, block + U1LevelOffset + 4 * order);
-                }
-            }
-            File.WriteAllBytes(Path.Combine(data, "HARMONIC", "meas0001.hrm"), bytes);
+            P012.PW336XTests.WriteHrm(Path.Combine(data, "HARMONIC", "meas0001.hrm"), times, u1);
         }
 
         [Fact]

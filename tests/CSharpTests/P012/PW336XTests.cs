@@ -21,7 +21,7 @@ namespace CSharpTests.P012
         }
 
         /// <summary>A PW3365 harmonic file (1P2W, average only) with one record per time.</summary>
-        private static void WriteHrm(string path, DateTime[] times, Func<int, int, float> u1)
+        internal static void WriteHrm(string path, DateTime[] times, Func<int, int, float> u1)
         {
             var data = new byte[HeaderSize + BlockSize * times.Length + 4];
             Encoding.ASCII.GetBytes("BRILAVEL PW3365-01(V1.00),123456789\r").CopyTo(data, 0);
