@@ -23,14 +23,14 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.View
             this.MinimizeBox = false;
             this.ShowInTaskbar = false;
             this.StartPosition = FormStartPosition.CenterParent;
-            this.ClientSize = new Size(260, 176);
+            this.ClientSize = new Size(330, 176);
 
-            this.rbtnVector8 = new RadioButton { Name = "rbtnVector8", Location = new Point(16, 12), Size = new Size(228, 22), Text = Resources.TS_TXT_HARMVECTOR_TABNAME + " (8CH)", Checked = true };
-            this.rbtnVector3 = new RadioButton { Name = "rbtnVector3", Location = new Point(16, 40), Size = new Size(228, 22), Text = Resources.TS_TXT_HARMVECTOR_TABNAME + " (3CH)" };
+            this.rbtnVector8 = new RadioButton { Name = "rbtnVector8", Location = new Point(16, 12), Size = new Size(298, 22), Text = Resources.TS_TXT_HARMVECTOR_TABNAME + " (8CH)", Checked = true };
+            this.rbtnVector3 = new RadioButton { Name = "rbtnVector3", Location = new Point(16, 40), Size = new Size(298, 22), Text = Resources.TS_TXT_HARMVECTOR_TABNAME + " (3CH)" };
             this.rbtnBar = new RadioButton { Name = "rbtnBar", Location = new Point(16, 68), Size = new Size(228, 22), Text = Resources.TS_TXT_HARMBAR_TABNAME };
             this.rbtnList = new RadioButton { Name = "rbtnList", Location = new Point(16, 96), Size = new Size(228, 22), Text = Resources.TS_TXT_HARMLIST_TABNAME };
-            var btnOK = new Button { Location = new Point(86, 136), Size = new Size(78, 28), Text = "OK", DialogResult = DialogResult.OK };
-            var btnCancel = new Button { Location = new Point(170, 136), Size = new Size(78, 28), Text = Resources.TS_TXT_HARMGRAPH_SET_BTN_CANCEL, DialogResult = DialogResult.Cancel };
+            var btnOK = new Button { Location = new Point(156, 136), Size = new Size(78, 28), Text = "OK", DialogResult = DialogResult.OK };
+            var btnCancel = new Button { Location = new Point(240, 136), Size = new Size(78, 28), Text = Resources.TS_TXT_HARMGRAPH_SET_BTN_CANCEL, DialogResult = DialogResult.Cancel };
             this.Controls.AddRange(new Control[] { this.rbtnVector8, this.rbtnVector3, this.rbtnBar, this.rbtnList, btnOK, btnCancel });
             this.AcceptButton = btnOK;
             this.CancelButton = btnCancel;
