@@ -188,6 +188,17 @@ namespace PBattery
             return JsonSerializer.Deserialize<T>(File.ReadAllText(GetTableFile(row), Encoding.UTF8), null);
         }
 
+        /// <summary>Reads a profile table for Edit and Transfer. The memory end is not stored in the file: it follows from the starts, as on import.</summary>
+        public static BatteryProfileTable ReadProfileTable(DataRow row)
+        {
+            var table = ReadTable<BatteryProfileTable>(row);
+            foreach (var p in table.Profiles)
+            {
+                p.Memory_Num_End = p.Memory_Num_Start + p.Battery_Num_End - p.Battery_Num_Start;
+            }
+            return table;
+        }
+
         #endregion
 
         private bool StoreImported(ProfileImportResult result)
@@ -279,7 +290,7 @@ namespace PBattery
             }
             else
             {
-                var table = ReadTable<BatteryProfileTable>(row);
+                var table = ReadProfileTable(row);
                 if (EditRows(table.Profiles))
                 {
                     EditProfileTable(row, title, table);
@@ -321,12 +332,7 @@ namespace PBattery
             {
                 return;
             }
-            var table = ReadTable<BatteryProfileTable>(row);
-            // The memory end is not stored in the file: it follows from the starts, as on import.
-            foreach (var p in table.Profiles)
-            {
-                p.Memory_Num_End = p.Memory_Num_Start + p.Battery_Num_End - p.Battery_Num_Start;
-            }
+            var table = ReadProfileTable(row);
             if (!selected)
             {
                 TransferProfileTable(table, GetCommInfo());

@@ -81,8 +81,8 @@ namespace CSharpTests.P017
 
                 Assert.True(form.ImportProfileFiles(new List<string> { hok }));
 
-                var imported = FrmBatteryDeviceSetting.ReadTable<BatteryProfileTable>(Row(form.GridProfile, "From hok")).Profiles[4];
-                Assert.Equal(new object[] { true, "C", 8 }, new object[] { imported.Prof_Exist, imported.Memory_Unit, imported.Battery_Num_End });
+                var imported = FrmBatteryDeviceSetting.ReadProfileTable(Row(form.GridProfile, "From hok")).Profiles[4];
+                Assert.Equal(new object[] { true, "C", 8, 13 }, new object[] { imported.Prof_Exist, imported.Memory_Unit, imported.Battery_Num_End, imported.Memory_Num_End });
             }
         }
 
