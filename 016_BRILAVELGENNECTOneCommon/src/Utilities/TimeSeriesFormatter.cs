@@ -8,7 +8,8 @@ namespace BRILAVEL.GENNECT.One.Common.Utilities
     /// Number formatter of the time-series views and CSV output. Besides the standard numeric
     /// formats it reads "G&lt;n&gt;&lt;prefix&gt;" and "E&lt;n&gt;&lt;prefix&gt;": the value is
     /// divided by the SI prefix (k, M, m, u ...), G with n &gt; 0 keeps n significant digits,
-    /// G with n &lt;= 0 keeps -n decimals, E keeps n decimals of the mantissa.
+    /// G with n &lt;= 0 keeps -n decimals, E keeps n decimals of the mantissa (six without n)
+    /// and a signed exponent of two digits or more, e.g. "1.9557E+01".
     /// </summary>
     public class TimeSeriesFormatter : IFormatProvider, ICustomFormatter
     {
@@ -87,7 +88,8 @@ namespace BRILAVEL.GENNECT.One.Common.Utilities
             string text;
             if (kind == 'E')
             {
-                text = value.ToString("E" + (hasDigits ? Math.Max(n, 0).ToString(CultureInfo.InvariantCulture) : string.Empty), this.CultureInformation);
+                int decimals = hasDigits ? Math.Max(n, 0) : 6;
+                text = value.ToString((decimals > 0 ? "0." + new string('0', decimals) : "0") + "E+00", this.CultureInformation);
             }
             else if (hasDigits && n <= 0)
             {

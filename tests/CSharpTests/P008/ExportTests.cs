@@ -44,7 +44,7 @@ namespace CSharpTests.P008
                 var rows = lines.Skip(head + 1).Where(l => l.Length > 0).ToArray();
                 Assert.Equal(4, rows.Length);
                 Assert.StartsWith("2,2026-01-05 10:01:00,000,", rows[1]);
-                Assert.EndsWith(",1.010E+002,1.750E+000,1.600E-001", rows[1]);
+                Assert.EndsWith(",1.010E+02,1.750E+00,1.600E-01", rows[1]);
                 // the temporary import is removed again (in the background)
                 for (int i = 0; i < 50 && Directory.GetFileSystemEntries(root).Length > 3; i++)
                 {

@@ -56,6 +56,8 @@ namespace CSharpTests.P011
                     Assert.Single(sources["dsStatistic_CH1"].Rows);
                     Assert.Single(sources["dsStatistic_CH2"].Rows);
                     Assert.Empty(sources["dsStatistic_CH3"].Rows);
+                    // I1's maximum 10 keeps its exponent; the E+00 of smaller values is dropped
+                    Assert.Equal("1.0000E+01", sources["dsStatistic_CH2"].Rows[0]["MAX_Value"]);
                     // one result and one graph row per sample, the values of both channels
                     Assert.Equal(values.Count, sources["dsGraph"].Rows.Count);
                     Assert.Equal(values.Count, sources["dsResult"].Rows.Count);

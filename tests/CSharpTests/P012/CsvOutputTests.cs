@@ -60,9 +60,9 @@ namespace CSharpTests.P012
                 Assert.Equal(new[]
                 {
                     "No.;Time;ms;CH1(V);CH2(A)",
-                    "1;2026-01-05 10:00:00;000;0,000E+000;0,000E+000",
-                    "2;2026-01-05 10:00:02;000;2,500E+000;5,000E+000",
-                    "3;2026-01-05 10:00:04;000;5,000E+000;1,000E+001",
+                    "1;2026-01-05 10:00:00;000;0,000E+00;0,000E+00",
+                    "2;2026-01-05 10:00:02;000;2,500E+00;5,000E+00",
+                    "3;2026-01-05 10:00:04;000;5,000E+00;1,000E+01",
                 }, DataRows(Path.Combine(outDir, "absolute.csv")));
 
                 // relative time axis, over the range the caller gives (here the whole record)
@@ -76,7 +76,7 @@ namespace CSharpTests.P012
                 Assert.True(new ChannelCSVOutput().CSVOutput(args, out err), err);
                 var rows = DataRows(Path.Combine(outDir, "relative.csv"));
                 Assert.Equal(7, rows.Length);
-                Assert.Equal("4;3.000s;;3,750E+000;7,500E+000", rows[4]);
+                Assert.Equal("4;3.000s;;3,750E+00;7,500E+00", rows[4]);
             }
             finally
             {
