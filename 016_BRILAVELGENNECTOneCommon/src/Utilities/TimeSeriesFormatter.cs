@@ -15,7 +15,7 @@ namespace BRILAVEL.GENNECT.One.Common.Utilities
     {
         private static readonly Dictionary<string, double> Prefixes = new Dictionary<string, double>()
         {
-            { "p", 1e-12 }, { "n", 1e-9 }, { "u", 1e-6 }, { "μ", 1e-6 }, { "m", 1e-3 },
+            { "f", 1e-15 }, { "p", 1e-12 }, { "n", 1e-9 }, { "u", 1e-6 }, { "μ", 1e-6 }, { "m", 1e-3 },
             { "k", 1e3 }, { "M", 1e6 }, { "G", 1e9 }, { "T", 1e12 },
         };
 
