@@ -241,7 +241,7 @@ Partial Public Class FormMDI
 
                 If ClassMeasModuleSet IsNot Nothing Then
                     ' The current settings are read before UpdateModule runs, so that comments,
-                    ' alarms and display units can be copied onto the updated module.
+                    ' alarms, display digits and units can be copied onto the updated module.
                     Call ModuleHelper.GetSetting(ClassMeasModuleSet, setRecorder, lowPower, measSet)
 
                     Call UpdateModule(moduleType, comms(i), eachMeterPoint)
@@ -265,6 +265,10 @@ Partial Public Class FormMDI
                                         measMember(j).Alarm.Enabled = measSet(k).Alarm.Enabled
                                         measMember(j).Alarm.HiValue = measSet(k).Alarm.HiValue
                                         measMember(j).Alarm.LoValue = measSet(k).Alarm.LoValue
+                                        measMember(j).Disp.DgtCustomized = measSet(k).Disp.DgtCustomized
+                                        measMember(j).Disp.IsDgtModeCustom = measSet(k).Disp.IsDgtModeCustom
+                                        measMember(j).Disp.DgtExpIndex = measSet(k).Disp.DgtExpIndex
+                                        measMember(j).Disp.DgtNum = measSet(k).Disp.DgtNum
                                     End If
                                 Next
                             Next
