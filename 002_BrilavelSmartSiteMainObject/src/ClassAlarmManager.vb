@@ -28,7 +28,8 @@ Public Class ClassAlarmManager
     End Sub
 
     ''' <summary>
-    ''' Starts listening to the members of the list's modules.
+    ''' Starts listening to the members of the list's modules. Detach leaves Removing attached, so
+    ''' the alarms of a member removed while the map editor is open go with it.
     ''' </summary>
     Friend Sub Attach()
         Detach()
@@ -37,6 +38,7 @@ Public Class ClassAlarmManager
                 AddHandler mm.AlarmOccur, AddressOf Member_AlarmOccur
                 AddHandler mm.AlarmOccur_Monitoring, AddressOf Member_AlarmOccur_Monitoring
                 AddHandler mm.AlarmRecovery, AddressOf Member_AlarmRecovery
+                AddHandler mm.Removing, AddressOf Member_Removing
                 Members.Add(mm)
             Next
         Next
@@ -71,6 +73,12 @@ Public Class ClassAlarmManager
 
     Private Sub Member_AlarmOccur_Monitoring(ByVal sender As ClassMeasMember, ByVal Value As Single, ByVal strValue As String, ByVal LoValue As Single, ByVal HiValue As Single)
         Occur(sender, Value, strValue, LoValue, HiValue)
+    End Sub
+
+    Private Sub Member_Removing(ByVal sender As ClassMeasMember)
+        SyncLock AlarmList
+            AlarmList.RemoveAll(Function(a) a.AlarmMember Is sender)
+        End SyncLock
     End Sub
 
     Private Sub Member_AlarmRecovery(ByVal sender As ClassMeasMember)

@@ -151,7 +151,8 @@ Namespace P006
         End Sub
 
         ' MAP, then Start with the instrument unchanged: FormMDI closes the list for the map editor
-        ' (ActionOpenMap), and the editor's Start hands the instruments back to UpdateModuleSetting.
+        ' (ActionOpenMap), the editor's Start hands the instruments back to UpdateModuleSetting and
+        ' saves the list, and FormMDI opens it again (MapEditor_Disposed). An alarm before and one after.
         <Fact>
         Public Sub UnchangedInstrumentKeepsItsAlarmsAfterStart()
             Dim sm As ClassSystemManager = NewList("LR8450")
@@ -161,7 +162,11 @@ Namespace P006
             ModuleHelper.GetSetting(sm.GetAllMeasModule()(0), Rec, Low, Settings)
             Settings(0).Alarm.Enabled = True
             Settings(0).Alarm.HiValue = 5
+            Settings(0).Disp.DgtNum = 7
             ModuleHelper.SetSetting(sm.GetAllMeasModule()(0), Rec, Low, Settings, 1)
+            sm.SaveSetting()
+            sm.Open()
+            sm.GetAllMeasModule()(0).GetMeasMember(0).SetMeasValueDashboard(10, "10", "10", "", False, Nothing)
 
             ' The language SysMain sets at start, before any form.
             GetType(FormMDI).Assembly.GetType("SmartSiteUtility.SysMain").GetMethod("InitializeLanguage", BindingFlags.Static Or BindingFlags.NonPublic).Invoke(Nothing, Nothing)
@@ -182,11 +187,18 @@ Namespace P006
                 sm.Close()
                 rt.UpdateProduct(mvc.Model.RepositoryInterface.GetLanProductInfo(False))
                 Main.UpdateModuleSetting()
+                sm.SaveSetting()
+                sm.Open()
+                sm.GetAllMeasModule()(0).GetMeasMember(0).SetMeasValueDashboard(10, "10", "10", "", False, Nothing)
             End Using
 
             ModuleHelper.GetSetting(Assert.Single(sm.GetAllMeasModule()), Rec, Low, Settings)
             Assert.True(Settings(0).Alarm.Enabled)
             Assert.Equal(5.0F, Settings(0).Alarm.HiValue)
+            Assert.Equal(7, Settings(0).Disp.DgtNum)
+            ' The alarm list shows the new alarm; the first one went with its removed member.
+            Dim a As ClassAlarmData = Assert.Single(sm.GetAlarmManager().GetAlarmList())
+            Assert.StartsWith("LR8450#1 #01", FormAlarmList.GetAlarmItemTexts(a)(1))
         End Sub
     End Class
 End Namespace
