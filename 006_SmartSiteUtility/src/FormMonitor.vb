@@ -85,7 +85,7 @@ Public Class FormMonitor
     End Sub
 
     Private Sub MenuDigit_Click(sender As Object, e As EventArgs) Handles MenuDigit.Click
-        Dim Channels As List(Of String) = ModObj.MeasMember.Select(Function(m) m.FullName).ToList()
+        Dim Channels As List(Of String) = ModObj.MeasMember.Select(Function(m) m.GetMemberSetting.Name).ToList()
         RaiseEvent MeasValueDigitEvent(New List(Of ClassMeasModule) From {ModObj}, Channels)
     End Sub
 
