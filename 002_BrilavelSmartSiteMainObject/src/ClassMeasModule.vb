@@ -313,13 +313,14 @@ Public MustInherit Class ClassMeasModule
 #Region "モニター"
     ''' <summary>
     ''' Opens the module's monitor window (through the application's creator slot) on the layout
-    ''' at the place the layout stored.
+    ''' at the place and stacking the layout stored.
     ''' </summary>
     Public Function ShowMonitor(ByVal Save As HiLibBridge.MonitorSave) As UserControl
         If HiLibBridge.ClassBridge.MonitorWindowCreator Is Nothing Then Return Nothing
         Dim w As UserControl = HiLibBridge.ClassBridge.MonitorWindowCreator(Me, Save)
         If w Is Nothing Then Return Nothing
         If Save IsNot Nothing Then w.Location = Save.Point
+        If Save IsNot Nothing Then w.TabIndex = Save.Zindex
         SystemManager.AddMonitorForm(w)
         Return w
     End Function

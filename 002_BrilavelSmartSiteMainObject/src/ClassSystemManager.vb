@@ -302,9 +302,7 @@ Public Class ClassSystemManager
     Friend Sub AddMonitorForm(ByVal w As UserControl)
         MonitorForms.Add(w)
         AddHandler w.Disposed, Sub(sender, e) MonitorForms.Remove(DirectCast(sender, UserControl))
-        If LayoutPictureBox IsNot Nothing Then
-            LayoutPictureBox.Controls.Add(w)
-        ElseIf LayoutOwnerControl IsNot Nothing Then
+        If LayoutOwnerControl IsNot Nothing Then
             LayoutOwnerControl.Controls.Add(w)
         End If
     End Sub

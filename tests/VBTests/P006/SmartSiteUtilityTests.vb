@@ -148,6 +148,19 @@ Namespace P006
             Dim sm As New ClassSystemManager(Name, True)
             Dim m As ClassMeasModule = Assert.Single(sm.GetAllMeasModule())
             Assert.Equal(CLng("LR8450#1".GetHashCode), m.InternalID)
+
+            ' Its monitor window goes on the layout panel, also while the picture box is hidden (no
+            ' background picture), and its Digits menu lists its channels in the digit dialog.
+            sm.LayoutOwnerControl = New Panel
+            sm.LayoutPictureBox = New PictureBox With {.Visible = False}
+            ClassBridge.MonitorWindowCreator = Function(o, s) New FormMonitor(Nothing, o, s)
+            Dim w As FormMonitor = m.ShowMonitor(New MonitorSave)
+            ClassBridge.MonitorWindowCreator = Nothing
+            Assert.Same(sm.LayoutOwnerControl, w.Parent)
+            Dim Channels As List(Of String) = Nothing
+            AddHandler w.MeasValueDigitEvent, Sub(ms, ch) Channels = ch
+            w.ContextMenu.MenuItems(0).PerformClick()
+            Assert.Equal(2, New MonitoringLibrary.XViews.DigitDisplaySettingForm(New List(Of ClassMeasModule) From {m}, Channels).ViewMeasMembers.Count)
         End Sub
 
         ' MAP, then Start with the instrument unchanged: FormMDI closes the list for the map editor
