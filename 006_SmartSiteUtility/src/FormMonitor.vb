@@ -15,7 +15,7 @@ Public Class FormMonitor
     Protected LayoutManager As ClassLayoutManager
     Protected WithEvents ModObj As ClassMeasModule
     Protected Tiles As New List(Of ControlMonitor)
-    Protected MonitorColor() As Color = {Color.Black, Color.Red}
+    Protected MonitorColor() As Color = {Color.Lime, Color.Red}
 
     Private TitleLabel As New Label()
     Private TilePanel As New FlowLayoutPanel()
