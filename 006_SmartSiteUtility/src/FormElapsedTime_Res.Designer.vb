@@ -157,7 +157,7 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Looks up a localized string similar to Title Name.
+        '''  Looks up a localized string similar to Time Display.
         '''</summary>
         Friend Shared ReadOnly Property Res_TitleName() As String
             Get
