@@ -549,8 +549,10 @@ Public Class FormElapsedTime
 
         ' WM_SYSCOMMAND with SC_CLOSE. The low four bits of WParam are masked because Windows uses
         ' them internally. This runs after the base handler, so the close has already been
-        ' requested, and the setting records that the window should not be displayed.
-        If m.Msg = &H112 AndAlso (CType(m.WParam, Integer) And &HFFF0) = &HF060 Then
+        ' requested, and the setting records that the window should not be displayed. Mono draws a
+        ' tool window's title bar itself and its close button closes the form on WM_NCLBUTTONUP
+        ' without any WM_SYSCOMMAND, so a title bar click that leaves the form hidden counts too.
+        If (m.Msg = &H112 AndAlso (CType(m.WParam, Integer) And &HFFF0) = &HF060) OrElse (m.Msg = &HA2 AndAlso Not Visible) Then
             ' 「閉じる」を選択時の処理
             ModuleAppSetting.ElipasedTimeParamSetting.DispElipasedTimeDlg = False
         End If

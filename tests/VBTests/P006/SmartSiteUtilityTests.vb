@@ -213,5 +213,25 @@ Namespace P006
             Dim a As ClassAlarmData = Assert.Single(sm.GetAlarmManager().GetAlarmList())
             Assert.StartsWith("LR8450#1 #01", FormAlarmList.GetAlarmItemTexts(a)(1))
         End Sub
+
+        ' The elapsed-time window closed with its title bar's close button is no longer displayed
+        ' at the next start (Mono draws that title bar and sends no WM_SYSCOMMAND).
+        <Fact>
+        Public Sub ElapsedTimeWindowClosedByItsCloseButtonStaysHidden()
+            ModuleAppSetting.InitSSUSetting()
+            ModuleAppSetting.ElipasedTimeParamSetting.DispElipasedTimeDlg = True
+            ' The culture SysMain resolves from the saved "AUTO" at start.
+            GetType(FormElapsedTime).Assembly.GetType("SmartSiteUtility.Settings").GetProperty("Default").GetValue(Nothing).Language = "en-US"
+            Using f As New FormElapsedTime()
+                f.Show()
+                Application.DoEvents()
+                Dim wp As MethodInfo = GetType(Form).GetMethod("WndProc", BindingFlags.NonPublic Or BindingFlags.Instance)
+                For Each msg As Integer In {&HA1, &HA2}
+                    wp.Invoke(f, New Object() {Message.Create(f.Handle, msg, New IntPtr(2), New IntPtr(((f.Top + 10) << 16) Or (f.Right - 14)))})
+                Next
+                Assert.False(f.Visible)
+                Assert.False(ModuleAppSetting.ElipasedTimeParamSetting.DispElipasedTimeDlg)
+            End Using
+        End Sub
     End Class
 End Namespace
