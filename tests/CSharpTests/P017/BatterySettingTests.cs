@@ -79,6 +79,9 @@ namespace CSharpTests.P017
                     Write(zip, "rec1/profile.json", JsonSerializer.Serialize(table));
                 }
 
+                // Mono posts the import's completion to the thread that made its first control, which
+                // need not be this test's thread: here it completes on the thread pool.
+                System.Threading.SynchronizationContext.SetSynchronizationContext(new System.Threading.SynchronizationContext());
                 Assert.True(form.ImportProfileFiles(new List<string> { hok }));
 
                 var imported = FrmBatteryDeviceSetting.ReadProfileTable(Row(form.GridProfile, "From hok")).Profiles[4];
