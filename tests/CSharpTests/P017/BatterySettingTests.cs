@@ -79,13 +79,28 @@ namespace CSharpTests.P017
                     Write(zip, "rec1/profile.json", JsonSerializer.Serialize(table));
                 }
 
-                // Mono posts the import's completion to the thread that made its first control, which
-                // need not be this test's thread: here it completes on the thread pool.
-                System.Threading.SynchronizationContext.SetSynchronizationContext(new System.Threading.SynchronizationContext());
+                // Mono posts the import's progress and completion to the thread that made its first control,
+                // which need not be this test's thread: here they go to the form's thread, as on Windows.
+                System.Threading.SynchronizationContext.SetSynchronizationContext(new FormContext(form));
                 Assert.True(form.ImportProfileFiles(new List<string> { hok }));
 
                 var imported = FrmBatteryDeviceSetting.ReadProfileTable(Row(form.GridProfile, "From hok")).Profiles[4];
                 Assert.Equal(new object[] { true, "C", 8, 13 }, new object[] { imported.Prof_Exist, imported.Memory_Unit, imported.Battery_Num_End, imported.Memory_Num_End });
+            }
+        }
+
+        private sealed class FormContext : System.Threading.SynchronizationContext
+        {
+            private readonly System.Windows.Forms.Control mControl;
+
+            public FormContext(System.Windows.Forms.Control control)
+            {
+                mControl = control;
+            }
+
+            public override void Post(System.Threading.SendOrPostCallback d, object state)
+            {
+                mControl.BeginInvoke(d, new[] { state });
             }
         }
 
