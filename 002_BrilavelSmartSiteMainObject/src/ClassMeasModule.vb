@@ -319,8 +319,10 @@ Public MustInherit Class ClassMeasModule
         If HiLibBridge.ClassBridge.MonitorWindowCreator Is Nothing Then Return Nothing
         Dim w As UserControl = HiLibBridge.ClassBridge.MonitorWindowCreator(Me, Save)
         If w Is Nothing Then Return Nothing
-        If Save IsNot Nothing Then w.Location = Save.Point
-        If Save IsNot Nothing Then w.TabIndex = Save.Zindex
+        If Save IsNot Nothing Then
+            w.Location = Save.Point
+            w.TabIndex = Save.Zindex
+        End If
         SystemManager.AddMonitorForm(w)
         Return w
     End Function
