@@ -86,7 +86,7 @@ namespace BRILAVEL.GENNECT.One.Common.Properties {
         }
         
         /// <summary>
-        ///   Looks up a localized string similar to Auto save data.
+        ///   Looks up a localized string similar to Automatically saved data.
         /// </summary>
         public static string Txt_Title_AutoSaveData {
             get {
@@ -131,7 +131,7 @@ namespace BRILAVEL.GENNECT.One.Common.Properties {
         }
         
         /// <summary>
-        ///   Looks up a localized string similar to Manual save data.
+        ///   Looks up a localized string similar to Manually saved data.
         /// </summary>
         public static string Txt_Title_ManualSaveData {
             get {
