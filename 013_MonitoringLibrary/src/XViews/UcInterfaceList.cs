@@ -18,7 +18,9 @@ namespace MonitoringLibrary.XViews
         public UcInterfaceList(MapEditorBaseController mapEditorController)
         {
             mMapEditorController = mapEditorController;
-            listInterface = new ListBox { Name = "listInterface", Dock = DockStyle.Fill, IntegralHeight = false };
+            listInterface = new ListBox { Name = "listInterface", Dock = DockStyle.Fill, IntegralHeight = false, FormattingEnabled = true };
+            // Mono names the value by its alias EInstInterface_LAN; the list shows LAN.
+            listInterface.Format += (s, e) => e.Value = nameof(EInstInterface.LAN);
             listInterface.Items.Add(EInstInterface.LAN);
             listInterface.SelectedIndexChanged += ListInterface_SelectedIndexChanged;
             Controls.Add(listInterface);
