@@ -725,8 +725,10 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.View
             rowIndex.Cells[colName1].Value = Resources.TS_TXT_COMMON_FILE_VERSION;
             rowIndex.Cells[colName2].Value = ChannelMeta._FileVersion;
 
-            // Sizing happens after all rows exist, so the name column fits the longest item name.
+            // Sizing happens after all rows exist, so the name column fits the longest item name
+            // and the value column the longest value (Mono scrolls a grid a whole column at a time).
             dgvDetailInfo.Columns[0].AutoSizeMode = DataGridViewAutoSizeColumnMode.AllCells;
+            dgvDetailInfo.Columns[1].AutoSizeMode = DataGridViewAutoSizeColumnMode.AllCells;
 
             // 印字単位
             tbxUnit.TextChanged += this.Unit_TextChanged;
