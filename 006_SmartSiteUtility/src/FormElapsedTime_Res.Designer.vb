@@ -40,7 +40,7 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Looks up a localized string similar to Clear Display.
+        '''  Looks up a localized string similar to Clear the displayed times?.
         '''</summary>
         Friend Shared ReadOnly Property Res_ClearDisplay() As String
             Get
@@ -103,7 +103,7 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Looks up a localized string similar to Menu Auto Arrange.
+        '''  Looks up a localized string similar to Auto Size.
         '''</summary>
         Friend Shared ReadOnly Property Res_MenuAutoArrange() As String
             Get
@@ -112,7 +112,7 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Looks up a localized string similar to Menu Clear.
+        '''  Looks up a localized string similar to Clear.
         '''</summary>
         Friend Shared ReadOnly Property Res_MenuClear() As String
             Get
@@ -121,7 +121,7 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Looks up a localized string similar to Menu Setting.
+        '''  Looks up a localized string similar to Settings....
         '''</summary>
         Friend Shared ReadOnly Property Res_MenuSetting() As String
             Get
@@ -130,7 +130,7 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Looks up a localized string similar to Menu Title Bar.
+        '''  Looks up a localized string similar to Show Title Bar.
         '''</summary>
         Friend Shared ReadOnly Property Res_MenuTitleBar() As String
             Get

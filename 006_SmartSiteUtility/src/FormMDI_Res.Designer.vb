@@ -40,7 +40,7 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Looks up a localized string similar to 2354 Read CFRecord Data.
+        '''  Looks up a localized string similar to Read Recorded Data from CF Card....
         '''</summary>
         Friend Shared ReadOnly Property Res_2354ReadCFRecordData() As String
             Get
@@ -49,7 +49,7 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Looks up a localized string similar to 2354 Write Config.
+        '''  Looks up a localized string similar to Write Settings to CF Card....
         '''</summary>
         Friend Shared ReadOnly Property Res_2354WriteConfig() As String
             Get
@@ -76,7 +76,7 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Looks up a localized string similar to Alarm2342.
+        '''  Looks up a localized string similar to 2342 Alarm Output....
         '''</summary>
         Friend Shared ReadOnly Property Res_Alarm2342() As String
             Get
@@ -85,7 +85,7 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Looks up a localized string similar to Alarm Delete.
+        '''  Looks up a localized string similar to Delete Alarms.
         '''</summary>
         Friend Shared ReadOnly Property Res_AlarmDelete() As String
             Get
@@ -94,7 +94,7 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Looks up a localized string similar to Alarm Ex.
+        '''  Looks up a localized string similar to Extended Alarms.
         '''</summary>
         Friend Shared ReadOnly Property Res_AlarmEx() As String
             Get
@@ -103,7 +103,7 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Looks up a localized string similar to Alarm Int Alarm.
+        '''  Looks up a localized string similar to Internal Alarm Settings....
         '''</summary>
         Friend Shared ReadOnly Property Res_AlarmIntAlarm() As String
             Get
@@ -121,7 +121,7 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Looks up a localized string similar to Alarm Setting.
+        '''  Looks up a localized string similar to Alarm Settings....
         '''</summary>
         Friend Shared ReadOnly Property Res_AlarmSetting() As String
             Get
@@ -130,7 +130,7 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Looks up a localized string similar to Alarm Watch Start2.
+        '''  Looks up a localized string similar to Start Alarm Watch.
         '''</summary>
         Friend Shared ReadOnly Property Res_AlarmWatchStart2() As String
             Get
@@ -139,7 +139,7 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Looks up a localized string similar to Alarm Watch Stop.
+        '''  Looks up a localized string similar to Stop Alarm Watch.
         '''</summary>
         Friend Shared ReadOnly Property Res_AlarmWatchStop() As String
             Get
@@ -148,7 +148,7 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Looks up a localized string similar to Ask Auto Collect Off.
+        '''  Looks up a localized string similar to Turn off automatic collection?.
         '''</summary>
         Friend Shared ReadOnly Property Res_AskAutoCollectOff() As String
             Get
@@ -157,7 +157,7 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Looks up a localized string similar to Block Collect1.
+        '''  Looks up a localized string similar to Collect all recorded data in one block..
         '''</summary>
         Friend Shared ReadOnly Property Res_BlockCollect1() As String
             Get
@@ -166,7 +166,7 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Looks up a localized string similar to Block Collect2.
+        '''  Looks up a localized string similar to Every module sends all the data it holds,.
         '''</summary>
         Friend Shared ReadOnly Property Res_BlockCollect2() As String
             Get
@@ -175,7 +175,7 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Looks up a localized string similar to Block Collect3.
+        '''  Looks up a localized string similar to so this can take a long time..
         '''</summary>
         Friend Shared ReadOnly Property Res_BlockCollect3() As String
             Get
@@ -184,7 +184,7 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Looks up a localized string similar to Block Collect4.
+        '''  Looks up a localized string similar to Other functions wait until it ends..
         '''</summary>
         Friend Shared ReadOnly Property Res_BlockCollect4() As String
             Get
@@ -193,7 +193,7 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Looks up a localized string similar to Block Collect5.
+        '''  Looks up a localized string similar to Start the block collection?.
         '''</summary>
         Friend Shared ReadOnly Property Res_BlockCollect5() As String
             Get
@@ -220,7 +220,7 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Looks up a localized string similar to Close Monitor List Before Monitor.
+        '''  Looks up a localized string similar to Close the monitor list before starting monitoring,.
         '''</summary>
         Friend Shared ReadOnly Property Res_CloseMonitorListBeforeMonitor() As String
             Get
@@ -229,7 +229,7 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Looks up a localized string similar to Copy From Mod List Name.
+        '''  Looks up a localized string similar to Copy from: .
         '''</summary>
         Friend Shared ReadOnly Property Res_CopyFromModListName() As String
             Get
@@ -238,7 +238,7 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Looks up a localized string similar to Copy List Attention.
+        '''  Looks up a localized string similar to The copy takes all settings of the list. Continue?.
         '''</summary>
         Friend Shared ReadOnly Property Res_CopyListAttention() As String
             Get
@@ -247,7 +247,7 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Looks up a localized string similar to Cur Mod List Name.
+        '''  Looks up a localized string similar to Current name: .
         '''</summary>
         Friend Shared ReadOnly Property Res_CurModListName() As String
             Get
@@ -274,7 +274,7 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Looks up a localized string similar to Demo Start.
+        '''  Looks up a localized string similar to Start Demo.
         '''</summary>
         Friend Shared ReadOnly Property Res_DemoStart() As String
             Get
@@ -283,7 +283,7 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Looks up a localized string similar to Demo Stop.
+        '''  Looks up a localized string similar to Stop Demo.
         '''</summary>
         Friend Shared ReadOnly Property Res_DemoStop() As String
             Get
@@ -292,7 +292,7 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Looks up a localized string similar to Disp Log.
+        '''  Looks up a localized string similar to Show Log....
         '''</summary>
         Friend Shared ReadOnly Property Res_DispLog() As String
             Get
@@ -301,7 +301,7 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Looks up a localized string similar to End {0}.
+        '''  Looks up a localized string similar to Exit {0}.
         '''</summary>
         Friend Shared ReadOnly Property Res_End() As String
             Get
@@ -310,7 +310,7 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Looks up a localized string similar to End Confirm {0}.
+        '''  Looks up a localized string similar to Exit {0}?.
         '''</summary>
         Friend Shared ReadOnly Property Res_EndConfirm() As String
             Get
@@ -319,7 +319,7 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Looks up a localized string similar to End Confirm1 {0}.
+        '''  Looks up a localized string similar to It will be stopped. {0}.
         '''</summary>
         Friend Shared ReadOnly Property Res_EndConfirm1() As String
             Get
@@ -328,7 +328,7 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Looks up a localized string similar to Exec Function1.
+        '''  Looks up a localized string similar to A function is still running..
         '''</summary>
         Friend Shared ReadOnly Property Res_ExecFunction1() As String
             Get
@@ -346,7 +346,7 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Looks up a localized string similar to File All View.
+        '''  Looks up a localized string similar to All Modules....
         '''</summary>
         Friend Shared ReadOnly Property Res_FileAllView() As String
             Get
@@ -355,7 +355,7 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Looks up a localized string similar to File Already Exist {0}.
+        '''  Looks up a localized string similar to The list {0} already exists..
         '''</summary>
         Friend Shared ReadOnly Property Res_FileAlreadyExist() As String
             Get
@@ -364,7 +364,7 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Looks up a localized string similar to File Change.
+        '''  Looks up a localized string similar to Switch List.
         '''</summary>
         Friend Shared ReadOnly Property Res_FileChange() As String
             Get
@@ -373,7 +373,7 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Looks up a localized string similar to File Combine.
+        '''  Looks up a localized string similar to Combine Lists....
         '''</summary>
         Friend Shared ReadOnly Property Res_FileCombine() As String
             Get
@@ -391,7 +391,7 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Looks up a localized string similar to File Delete.
+        '''  Looks up a localized string similar to Delete List.
         '''</summary>
         Friend Shared ReadOnly Property Res_FileDelete() As String
             Get
@@ -400,7 +400,7 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Looks up a localized string similar to File Delete List {0}.
+        '''  Looks up a localized string similar to Delete the list {0}?.
         '''</summary>
         Friend Shared ReadOnly Property Res_FileDeleteList() As String
             Get
@@ -409,7 +409,7 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Looks up a localized string similar to File Detail.
+        '''  Looks up a localized string similar to Communication Details....
         '''</summary>
         Friend Shared ReadOnly Property Res_FileDetail() As String
             Get
@@ -418,7 +418,7 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Looks up a localized string similar to File Edit.
+        '''  Looks up a localized string similar to Edit List.
         '''</summary>
         Friend Shared ReadOnly Property Res_FileEdit() As String
             Get
@@ -427,7 +427,7 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Looks up a localized string similar to File Exit.
+        '''  Looks up a localized string similar to Exit.
         '''</summary>
         Friend Shared ReadOnly Property Res_FileExit() As String
             Get
@@ -436,7 +436,7 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Looks up a localized string similar to File Export.
+        '''  Looks up a localized string similar to Export to File....
         '''</summary>
         Friend Shared ReadOnly Property Res_FileExport() As String
             Get
@@ -445,7 +445,7 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Looks up a localized string similar to File Export Main.
+        '''  Looks up a localized string similar to Export.
         '''</summary>
         Friend Shared ReadOnly Property Res_FileExportMain() As String
             Get
@@ -454,7 +454,7 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Looks up a localized string similar to File List Show.
+        '''  Looks up a localized string similar to Show List.
         '''</summary>
         Friend Shared ReadOnly Property Res_FileListShow() As String
             Get
@@ -463,7 +463,7 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Looks up a localized string similar to File Map.
+        '''  Looks up a localized string similar to Map Editor.
         '''</summary>
         Friend Shared ReadOnly Property Res_FileMap() As String
             Get
@@ -490,7 +490,7 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Looks up a localized string similar to File Rename1.
+        '''  Looks up a localized string similar to Enter the new name of the list..
         '''</summary>
         Friend Shared ReadOnly Property Res_FileRename1() As String
             Get
@@ -499,7 +499,7 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Looks up a localized string similar to File Round Collect.
+        '''  Looks up a localized string similar to Round Collection....
         '''</summary>
         Friend Shared ReadOnly Property Res_FileRoundCollect() As String
             Get
@@ -508,7 +508,7 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Looks up a localized string similar to File Select.
+        '''  Looks up a localized string similar to Select the list to copy:.
         '''</summary>
         Friend Shared ReadOnly Property Res_FileSelect() As String
             Get
@@ -517,7 +517,7 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Looks up a localized string similar to Finishto Demo Mode.
+        '''  Looks up a localized string similar to Leave Demo Mode.
         '''</summary>
         Friend Shared ReadOnly Property Res_FinishtoDemoMode() As String
             Get
@@ -535,7 +535,7 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Looks up a localized string similar to Help Open.
+        '''  Looks up a localized string similar to Open Help.
         '''</summary>
         Friend Shared ReadOnly Property Res_HelpOpen() As String
             Get
@@ -544,7 +544,7 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Looks up a localized string similar to Help Open Error1 {0}.
+        '''  Looks up a localized string similar to The help file {0} was not found..
         '''</summary>
         Friend Shared ReadOnly Property Res_HelpOpenError1() As String
             Get
@@ -553,7 +553,7 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Looks up a localized string similar to Help Open Error2.
+        '''  Looks up a localized string similar to The help file cannot be opened..
         '''</summary>
         Friend Shared ReadOnly Property Res_HelpOpenError2() As String
             Get
@@ -562,7 +562,7 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Looks up a localized string similar to Input File New.
+        '''  Looks up a localized string similar to Enter the name of the new list..
         '''</summary>
         Friend Shared ReadOnly Property Res_InputFileNew() As String
             Get
@@ -589,7 +589,7 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Looks up a localized string similar to List Back Up.
+        '''  Looks up a localized string similar to Back Up Lists....
         '''</summary>
         Friend Shared ReadOnly Property Res_ListBackUp() As String
             Get
@@ -598,7 +598,7 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Looks up a localized string similar to List Restore.
+        '''  Looks up a localized string similar to Restore Lists....
         '''</summary>
         Friend Shared ReadOnly Property Res_ListRestore() As String
             Get
@@ -607,7 +607,7 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Looks up a localized string similar to Logging Schedule Running.
+        '''  Looks up a localized string similar to A logging schedule is running, so monitoring does not start..
         '''</summary>
         Friend Shared ReadOnly Property Res_LoggingSchedule_Running() As String
             Get
@@ -679,7 +679,7 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Looks up a localized string similar to Monitor Setting.
+        '''  Looks up a localized string similar to Monitor Settings....
         '''</summary>
         Friend Shared ReadOnly Property Res_MonitorSetting() As String
             Get
@@ -688,7 +688,7 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Looks up a localized string similar to Monitor Start.
+        '''  Looks up a localized string similar to Start Monitoring.
         '''</summary>
         Friend Shared ReadOnly Property Res_MonitorStart() As String
             Get
@@ -697,7 +697,7 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Looks up a localized string similar to Monitor Stop.
+        '''  Looks up a localized string similar to Stop Monitoring.
         '''</summary>
         Friend Shared ReadOnly Property Res_MonitorStop() As String
             Get
@@ -706,7 +706,7 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Looks up a localized string similar to Next Collect.
+        '''  Looks up a localized string similar to Next collection: .
         '''</summary>
         Friend Shared ReadOnly Property Res_NextCollect() As String
             Get
@@ -715,7 +715,7 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Looks up a localized string similar to QLogout.
+        '''  Looks up a localized string similar to Log out?.
         '''</summary>
         Friend Shared ReadOnly Property Res_QLogout() As String
             Get
@@ -724,7 +724,7 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Looks up a localized string similar to REC1.
+        '''  Looks up a localized string similar to REC.
         '''</summary>
         Friend Shared ReadOnly Property Res_REC1() As String
             Get
@@ -733,7 +733,7 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Looks up a localized string similar to Rec.
+        '''  Looks up a localized string similar to Record.
         '''</summary>
         Friend Shared ReadOnly Property Res_Rec() As String
             Get
@@ -742,7 +742,7 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Looks up a localized string similar to Rec Collect.
+        '''  Looks up a localized string similar to Collect Now.
         '''</summary>
         Friend Shared ReadOnly Property Res_RecCollect() As String
             Get
@@ -751,7 +751,7 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Looks up a localized string similar to Rec Collect Block.
+        '''  Looks up a localized string similar to Block Collection....
         '''</summary>
         Friend Shared ReadOnly Property Res_RecCollectBlock() As String
             Get
@@ -760,7 +760,7 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Looks up a localized string similar to Rec Collect Setting.
+        '''  Looks up a localized string similar to Collection Settings....
         '''</summary>
         Friend Shared ReadOnly Property Res_RecCollectSetting() As String
             Get
@@ -769,7 +769,7 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Looks up a localized string similar to Rec Start Stop.
+        '''  Looks up a localized string similar to Start/Stop Recording....
         '''</summary>
         Friend Shared ReadOnly Property Res_RecStartStop() As String
             Get
@@ -778,7 +778,7 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Looks up a localized string similar to Rec Time Adjust.
+        '''  Looks up a localized string similar to Adjust Clocks....
         '''</summary>
         Friend Shared ReadOnly Property Res_RecTimeAdjust() As String
             Get
@@ -787,7 +787,7 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Looks up a localized string similar to Rec Viewer.
+        '''  Looks up a localized string similar to Record Viewer.
         '''</summary>
         Friend Shared ReadOnly Property Res_RecViewer() As String
             Get
@@ -796,7 +796,7 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Looks up a localized string similar to Record.
+        '''  Looks up a localized string similar to Recording.
         '''</summary>
         Friend Shared ReadOnly Property Res_Record() As String
             Get
@@ -805,7 +805,7 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Looks up a localized string similar to Reduce Meas Items Instruction With Count {0}.
+        '''  Looks up a localized string similar to Reduce them to {0} or fewer to show the list while monitoring..
         '''</summary>
         Friend Shared ReadOnly Property Res_ReduceMeasItemsInstructionWithCount() As String
             Get
@@ -814,7 +814,7 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Looks up a localized string similar to Reduce Meas Items With Count {0}.
+        '''  Looks up a localized string similar to or reduce its measurement items to {0} or fewer..
         '''</summary>
         Friend Shared ReadOnly Property Res_ReduceMeasItemsWithCount() As String
             Get
@@ -823,7 +823,7 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Looks up a localized string similar to Restore NG.
+        '''  Looks up a localized string similar to The list files could not be copied..
         '''</summary>
         Friend Shared ReadOnly Property Res_RestoreNG() As String
             Get
@@ -832,7 +832,7 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Looks up a localized string similar to Restore OK.
+        '''  Looks up a localized string similar to The list has been restored..
         '''</summary>
         Friend Shared ReadOnly Property Res_RestoreOK() As String
             Get
@@ -841,7 +841,7 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Looks up a localized string similar to Select Item.
+        '''  Looks up a localized string similar to No module has items to record. Select the items to record first..
         '''</summary>
         Friend Shared ReadOnly Property Res_SelectItem() As String
             Get
@@ -850,7 +850,7 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Looks up a localized string similar to Simulation.
+        '''  Looks up a localized string similar to  - [Simulation].
         '''</summary>
         Friend Shared ReadOnly Property Res_Simulation() As String
             Get
@@ -859,7 +859,7 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Looks up a localized string similar to Stop Record.
+        '''  Looks up a localized string similar to Not Recording.
         '''</summary>
         Friend Shared ReadOnly Property Res_StopRecord() As String
             Get
@@ -868,7 +868,7 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Looks up a localized string similar to Stopped Logging Storage Short.
+        '''  Looks up a localized string similar to Logging stopped: the storage space ran short..
         '''</summary>
         Friend Shared ReadOnly Property Res_StoppedLoggingStorageShort() As String
             Get
@@ -877,7 +877,7 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Looks up a localized string similar to Switchto Demo Mode.
+        '''  Looks up a localized string similar to Switch to Demo Mode.
         '''</summary>
         Friend Shared ReadOnly Property Res_SwitchtoDemoMode() As String
             Get
@@ -904,7 +904,7 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Looks up a localized string similar to Too Many Meas Items With Count {0}.
+        '''  Looks up a localized string similar to The monitor list has {0} measurement items..
         '''</summary>
         Friend Shared ReadOnly Property Res_TooManyMeasItemsWithCount() As String
             Get
@@ -922,7 +922,7 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Looks up a localized string similar to Tool Client.
+        '''  Looks up a localized string similar to Client.
         '''</summary>
         Friend Shared ReadOnly Property Res_ToolClient() As String
             Get
@@ -931,7 +931,7 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Looks up a localized string similar to Tool Client Get Server Setting.
+        '''  Looks up a localized string similar to Get Settings from Server.
         '''</summary>
         Friend Shared ReadOnly Property Res_ToolClientGetServerSetting() As String
             Get
@@ -940,7 +940,7 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Looks up a localized string similar to Tool Client Server Setting.
+        '''  Looks up a localized string similar to Server Settings....
         '''</summary>
         Friend Shared ReadOnly Property Res_ToolClientServerSetting() As String
             Get
@@ -949,7 +949,7 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Looks up a localized string similar to Tool Modbus Addressmap.
+        '''  Looks up a localized string similar to Export Address Map....
         '''</summary>
         Friend Shared ReadOnly Property Res_ToolModbusAddressmap() As String
             Get
@@ -958,7 +958,7 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Looks up a localized string similar to Tool Modbus Option.
+        '''  Looks up a localized string similar to Modbus Settings....
         '''</summary>
         Friend Shared ReadOnly Property Res_ToolModbusOption() As String
             Get
@@ -967,7 +967,7 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Looks up a localized string similar to Tool Mode Change.
+        '''  Looks up a localized string similar to Change Mode.
         '''</summary>
         Friend Shared ReadOnly Property Res_ToolModeChange() As String
             Get
@@ -976,7 +976,7 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Looks up a localized string similar to Tool Mode Setting.
+        '''  Looks up a localized string similar to Mode Settings....
         '''</summary>
         Friend Shared ReadOnly Property Res_ToolModeSetting() As String
             Get
@@ -994,7 +994,7 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Looks up a localized string similar to Verup.
+        '''  Looks up a localized string similar to Version Update....
         '''</summary>
         Friend Shared ReadOnly Property Res_Verup() As String
             Get

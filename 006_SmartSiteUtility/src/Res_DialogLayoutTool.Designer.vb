@@ -40,7 +40,7 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Looks up a localized string similar to Button Close.
+        '''  Looks up a localized string similar to Close.
         '''</summary>
         Friend Shared ReadOnly Property Res_ButtonClose() As String
             Get
@@ -49,7 +49,7 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Looks up a localized string similar to Button Setting.
+        '''  Looks up a localized string similar to Set.
         '''</summary>
         Friend Shared ReadOnly Property Res_ButtonSetting() As String
             Get
@@ -58,7 +58,7 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Looks up a localized string similar to Connect Info.
+        '''  Looks up a localized string similar to (ON while communication fails, OFF while it works).
         '''</summary>
         Friend Shared ReadOnly Property Res_ConnectInfo() As String
             Get
@@ -67,7 +67,7 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Looks up a localized string similar to Connect Text.
+        '''  Looks up a localized string similar to Show ON/OFF by the instrument's communication state.
         '''</summary>
         Friend Shared ReadOnly Property Res_ConnectText() As String
             Get
@@ -76,7 +76,7 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Looks up a localized string similar to Display.
+        '''  Looks up a localized string similar to Screen.
         '''</summary>
         Friend Shared ReadOnly Property Res_Display() As String
             Get
@@ -85,7 +85,7 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Looks up a localized string similar to Display Height.
+        '''  Looks up a localized string similar to Layout screen height.
         '''</summary>
         Friend Shared ReadOnly Property Res_DisplayHeight() As String
             Get
@@ -94,7 +94,7 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Looks up a localized string similar to Display Size.
+        '''  Looks up a localized string similar to Screen Size.
         '''</summary>
         Friend Shared ReadOnly Property Res_DisplaySize() As String
             Get
@@ -103,7 +103,7 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Looks up a localized string similar to Display Width.
+        '''  Looks up a localized string similar to Layout screen width.
         '''</summary>
         Friend Shared ReadOnly Property Res_DisplayWidth() As String
             Get
@@ -112,7 +112,7 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Looks up a localized string similar to Indicator Info.
+        '''  Looks up a localized string similar to Applies one setting to all ON/OFF indicators shown..
         '''</summary>
         Friend Shared ReadOnly Property Res_IndicatorInfo() As String
             Get
@@ -121,7 +121,7 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Looks up a localized string similar to Judge Info.
+        '''  Looks up a localized string similar to (analog values: alarm judgement; I/O [logic]: ON/OFF state).
         '''</summary>
         Friend Shared ReadOnly Property Res_JudgeInfo() As String
             Get
@@ -130,7 +130,7 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Looks up a localized string similar to Judge Text.
+        '''  Looks up a localized string similar to Show ON/OFF by the measured value.
         '''</summary>
         Friend Shared ReadOnly Property Res_JudgeText() As String
             Get
@@ -139,7 +139,7 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Looks up a localized string similar to On Off.
+        '''  Looks up a localized string similar to ON/OFF Indicators.
         '''</summary>
         Friend Shared ReadOnly Property Res_OnOff() As String
             Get
@@ -148,7 +148,7 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Looks up a localized string similar to Ope Setting.
+        '''  Looks up a localized string similar to Operation (what ON/OFF means).
         '''</summary>
         Friend Shared ReadOnly Property Res_OpeSetting() As String
             Get
@@ -157,7 +157,7 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Looks up a localized string similar to Recognize Info.
+        '''  Looks up a localized string similar to (ON from an alarm until it is acknowledged, then OFF).
         '''</summary>
         Friend Shared ReadOnly Property Res_RecognizeInfo() As String
             Get
@@ -166,7 +166,7 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Looks up a localized string similar to Recognize Text.
+        '''  Looks up a localized string similar to Show ON/OFF by the operator's alarm acknowledgement.
         '''</summary>
         Friend Shared ReadOnly Property Res_RecognizeText() As String
             Get
@@ -175,7 +175,7 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Looks up a localized string similar to Setting.
+        '''  Looks up a localized string similar to The setting has been applied..
         '''</summary>
         Friend Shared ReadOnly Property Res_Setting() As String
             Get
@@ -184,7 +184,7 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Looks up a localized string similar to Top Text.
+        '''  Looks up a localized string similar to Tool Window.
         '''</summary>
         Friend Shared ReadOnly Property Res_TopText() As String
             Get
@@ -193,7 +193,7 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Looks up a localized string similar to Window Height.
+        '''  Looks up a localized string similar to Window height.
         '''</summary>
         Friend Shared ReadOnly Property Res_WindowHeight() As String
             Get
@@ -202,7 +202,7 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Looks up a localized string similar to Window Width.
+        '''  Looks up a localized string similar to Window width.
         '''</summary>
         Friend Shared ReadOnly Property Res_WindowWidth() As String
             Get
