@@ -9,7 +9,7 @@ namespace CSharpTests.PContract
         {
             string output = PluginHostRunner.Run("list");
 
-            Assert.Contains("Assembly=PTimeSeries.dll Name=グラフビューア DataType=TimeSeries グラフ(波形)データ。 PluginIcon=Icon(16x16)", output);
+            Assert.Contains("Assembly=PTimeSeries.dll Name=Graph viewer DataType=TimeSeries graph (waveform) data. PluginIcon=Icon(16x16)", output);
             Assert.Contains("Assembly=PLoggingV2.dll Name=Data Recorder DataType=Data Recorder PluginIcon=Icon(16x16)", output);
             Assert.Contains("Assembly=PLR5000Series.dll Name=LR5000Series", output);
             Assert.Contains("Assembly=PPowerAnalyzer.dll Name=Power analyzer DataType=PowerAnalyzer data PluginIcon=Icon(16x16) Devices=[PW3390,3390,PW6001,PW8001,PW4001,PW3335,PW3336,PW3337] DeviceIcons=8", output);
