@@ -16,6 +16,7 @@ Public Class FormMonitor
     Protected WithEvents ModObj As ClassMeasModule
     Protected Tiles As New List(Of ControlMonitor)
     Protected MonitorColor() As Color = {Color.Lime, Color.Red}
+    Protected MonitorSize As Integer
 
     Private TitleLabel As New Label()
     Private TilePanel As New FlowLayoutPanel()
@@ -28,6 +29,7 @@ Public Class FormMonitor
         Me.ModObj = ModObj
         If Save IsNot Nothing Then
             MoveEnabled = Save.AllowMove
+            MonitorSize = Save.NowMonitorSize
             If Save.NormalColor <> 0 Then MonitorColor(0) = Color.FromArgb(Save.NormalColor)
             If Save.AlarmColor <> 0 Then MonitorColor(1) = Color.FromArgb(Save.AlarmColor)
             If Save.BackgroundColor <> 0 Then BackColor = Color.FromArgb(Save.BackgroundColor)
@@ -43,6 +45,7 @@ Public Class FormMonitor
         For Each m As ClassMeasMember In ModObj.MeasMember
             If Not m.Enabled Then Continue For
             Dim Tile As New ControlMonitor(m)
+            Tile.MonitorSize = MonitorSize
             Tiles.Add(Tile)
             TilePanel.Controls.Add(Tile)
         Next
@@ -64,6 +67,7 @@ Public Class FormMonitor
         m.ModuleID = ModObj.ModuleID
         m.ModuleType = ModObj.ModuleType
         m.MaxMemberIndex = ModObj.MeasMember.Length - 1
+        m.NowMonitorSize = MonitorSize
         m.NormalColor = MonitorColor(0).ToArgb
         m.AlarmColor = MonitorColor(1).ToArgb
         Return m
@@ -72,6 +76,7 @@ Public Class FormMonitor
     Protected Sub RefreshValues()
         For Each t As ControlMonitor In Tiles
             t.RefreshMeasValue(MonitorColor)
+            If t.IsWidthChanged Then t.MonitorSize = MonitorSize
         Next
     End Sub
 

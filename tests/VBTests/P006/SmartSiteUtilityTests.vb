@@ -154,9 +154,12 @@ Namespace P006
             sm.LayoutOwnerControl = New Panel
             sm.LayoutPictureBox = New PictureBox With {.Visible = False}
             ClassBridge.MonitorWindowCreator = Function(o, s) New FormMonitor(Nothing, o, s)
-            Dim w As FormMonitor = m.ShowMonitor(New MonitorSave)
+            Dim w As FormMonitor = m.ShowMonitor(New MonitorSave With {.NowMonitorSize = 1})
             ClassBridge.MonitorWindowCreator = Nothing
             Assert.Same(sm.LayoutOwnerControl, w.Parent)
+            ' Its tiles take the size the layout saved, and it is saved again with it.
+            Assert.Equal(1, DirectCast(w.Controls(0).Controls(0), Brilavel.SmartSite.LibLayout.ControlMonitor).MonitorSize)
+            Assert.Equal(1, w.SaveMonitor().NowMonitorSize)
             Dim Channels As List(Of String) = Nothing
             AddHandler w.MeasValueDigitEvent, Sub(ms, ch) Channels = ch
             w.ContextMenu.MenuItems(0).PerformClick()
