@@ -239,7 +239,10 @@ namespace BRILAVEL.GENNECT.One.Gui.Winforms.Panel
             if (text.IndexOfAny(invalidChars) >= 0)
             {
                 System.Windows.Forms.MessageBox.Show(Winforms.Properties.Resources.Msg_Warning_FileNameContains);
-                tbxFileName.Focus();
+                // e.Cancel keeps the user in the box. Mono validates the box again when the window is activated
+                // after the message, so that activation is handled first (DoEvents), or the message shows twice.
+                Application.DoEvents();
+                e.Cancel = true;
                 tbxFileName.SelectAll();
                 return;
             }
@@ -253,7 +256,8 @@ namespace BRILAVEL.GENNECT.One.Gui.Winforms.Panel
                 // A name with a leading or trailing space or dot is rejected. For example, "data."
                 // and " data" both fail, while "da.ta" passes.
                 System.Windows.Forms.MessageBox.Show(Winforms.Properties.Resources.Msg_Warning_FileNameError);
-                tbxFileName.Focus();
+                Application.DoEvents();
+                e.Cancel = true;
                 tbxFileName.SelectAll();
                 return;
             }

@@ -706,7 +706,10 @@ namespace BRILAVEL.GENNECT.One.Gui.Winforms.Panel {
             if (name.IndexOfAny(chars) >= 0) {
                 // メッセージ表示
                 System.Windows.Forms.MessageBox.Show(Resources.Msg_Warning_FileNameContains);
-                this.tbxFileNameBody.Focus();
+                // e.Cancel keeps the user in the box. Mono validates the box again when the window is activated
+                // after the message, so that activation is handled first (DoEvents), or the message shows twice.
+                Application.DoEvents();
+                e.Cancel = true;
                 this.tbxFileNameBody.SelectAll();
             } else if (name.StartsWith(" ") ||
                        name.StartsWith(".") ||
@@ -715,7 +718,8 @@ namespace BRILAVEL.GENNECT.One.Gui.Winforms.Panel {
                 // 文字列末尾に「.」があると無効になるのと、二重拡張子になるのを防ぐ
                 // メッセージ表示
                 System.Windows.Forms.MessageBox.Show(Resources.Msg_Warning_FileNameError);
-                this.tbxFileNameBody.Focus();
+                Application.DoEvents();
+                e.Cancel = true;
                 this.tbxFileNameBody.SelectAll();
             }
         }
