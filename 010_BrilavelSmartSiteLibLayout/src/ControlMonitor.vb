@@ -694,10 +694,10 @@ Public Class ControlMonitor
     End Function
 
     ''' <summary>
-    ''' Gives a label its width and height and puts it at (x, y).
+    ''' Gives a label its width and height, at least one text line (Mono draws nothing in a shorter label), and puts it at (x, y).
     ''' </summary>
     Private Sub ChangeControlData(ByVal w As Integer, ByVal h As Integer, ByVal x As Integer, ByVal y As Integer, ByVal ctrl As Control)
-        ctrl.Size = New Size(w, h)
+        ctrl.Size = New Size(w, Math.Max(h, ctrl.Font.Height + 1))
         ctrl.Location = New Point(x, y)
     End Sub
 
