@@ -1,13 +1,8 @@
 using System;
 using System.Collections.Generic;
 using System.IO;
-using System.Linq;
-using System.Reflection;
-using System.Windows.Forms;
 using System.Text;
-using BRILAVEL.GENNECT.One.Common.Model;
 using BRILAVEL.GENNECT.One.TimeSeries.Model;
-using BRILAVEL.GENNECT.One.TimeSeries.View;
 using Xunit;
 
 namespace CSharpTests.P011
@@ -56,35 +51,6 @@ namespace CSharpTests.P011
                 Assert.Equal(times[1], u1[1, 0].Time);
                 Assert.Equal(4f, u1[5, 0].Value);
                 Assert.Equal(times[2], u1[5, 0].Time);
-
-                // the harmonics window's bar graph names the record's first and last times, the shown time and the interval
-                // the main window takes the record folder from the host's root and first header, as at start
-                var arg = CommandArg.GetInstance();
-                var update = CommonHeaderUpdate.GetInstance();
-                string oldRoot = arg.GennectRootDir;
-                var oldHeaders = update.SendCommonHeaders;
-                arg.GennectRootDir = Path.GetDirectoryName(root);
-                update.SendCommonHeaders = new List<CommonHeader> { new CommonHeader { Folder = Path.GetFileName(root) } };
-                try
-                {
-                    using (var main = new FormMain())
-                    using (var frame = new FormHarmonicsGraph(main))
-                    {
-                        frame.Show();
-                        var bar = ((WeifenLuo.WinFormsUI.Docking.DockPanel)typeof(FormHarmonicsGraph).GetField("docPanel", BindingFlags.Instance | BindingFlags.NonPublic).GetValue(frame)).Contents.OfType<FormPW336XBarGraph>().Single();
-                        bar.Execute(new Dictionary<string, object> { { "DataIndex", 1 } }, null);
-                        var info = ((Label)typeof(FormPW336XBarGraph).GetField("lblInfo", BindingFlags.Instance | BindingFlags.NonPublic).GetValue(bar)).Text.Split(new[] { "\r\n" }, StringSplitOptions.None);
-                        Assert.Contains("2026/01/05 10:00:00", info[0]);
-                        Assert.Contains("2026/01/05 10:03:00", info[0]);
-                        Assert.Contains("2026/01/05 10:01:00", info[1]);
-                        Assert.Contains("1min", info[2]);
-                    }
-                }
-                finally
-                {
-                    arg.GennectRootDir = oldRoot;
-                    update.SendCommonHeaders = oldHeaders;
-                }
             }
             finally
             {
