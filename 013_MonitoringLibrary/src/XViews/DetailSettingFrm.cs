@@ -576,8 +576,8 @@ namespace MonitoringLibrary.XViews
             colCheckBoxColumn.HeaderText = "";
             colCheckBoxColumn.Width = 50;
             colCheckBoxColumn.MinimumWidth = 50;
-            // for checkbox
-            colCheckBoxColumn.ReadOnly = m_Readonly;
+            // for checkbox: a click flips it once, in AlarmSetting_checkChenged, not in the cell too
+            colCheckBoxColumn.ReadOnly = true;
 
             dgvAlarmSettings.Columns.RemoveAt(0);
             dgvAlarmSettings.Columns.Insert(0, colCheckBoxColumn);
