@@ -64,19 +64,19 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Common
             AxisModeTraces = 0,
         }
 
-        /// <summary>Format of a relative time axis.</summary>
+        /// <summary>Format of a relative time axis, as the layout stores it: 0 auto, 1 seconds, 2 points.</summary>
         public enum AxisRelativeMode
         {
             Min = 0,
             _Time = 0,
             TimeRelative = 0,
-            Minute = 0,
-            Interval = 1,
-            _Index = 1,
-            Index = 1,
-            SamplingRelative = 1,
-            Second = 2,
-            SecondRelative = 2,
+            Second = 1,
+            SecondRelative = 1,
+            Interval = 2,
+            _Index = 2,
+            Index = 2,
+            SamplingRelative = 2,
+            Minute = 2,
         }
 
         /// <summary>Zero point of a relative time axis.</summary>

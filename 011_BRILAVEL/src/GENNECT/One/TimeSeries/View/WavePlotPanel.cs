@@ -724,12 +724,12 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.View
             AxisRelativeMode relativeX = wModel.GetRelativeX(waveNo);
             double minInterval = WaveViewerModel.GetInstance().MinInterval;
             // In any other mode the designer texts are reloaded from resources, undoing numbers
-            // written by an earlier opening in minute mode.
+            // written by an earlier opening in point format.
             ComponentResourceManager res = new ComponentResourceManager(typeof(WavePlotPanel));
-            // In Time mode with a minute relative axis, each item text is replaced by its division
+            // On a relative axis in point format, each item text is replaced by its division
             // length divided by MinInterval, truncated to a whole number. Example: MinInterval 0.5
             // turns the 1min item into 120 and the 1s item into 2.
-            if (absoluteX == AxisMode.Time && relativeX == AxisRelativeMode.Minute)
+            if (absoluteX == AxisMode.Relative && relativeX == AxisRelativeMode.Minute)
             {
                 tsmiWaveTimeAxis_500day.Text = ((long) (((double) 60 * 60 * 24 * 500) / minInterval)).ToString();
                 tsmiWaveTimeAxis_200day.Text = ((long) (((double) 60 * 60 * 24 * 200) / minInterval)).ToString();
