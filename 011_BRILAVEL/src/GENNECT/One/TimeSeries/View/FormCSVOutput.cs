@@ -119,16 +119,28 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.View
                 { "title", CommonHeaderUpdate.GetInstance().Title },
                 { "type", "timeseries" },
             };
+            // On the relative axis ChannelCSVOutput takes the range as relative ticks; with no
+            // range it takes the record's absolute one and then writes no rows.
+            AxisMode axisMode = model.GetAbsoluteX(this.WaveNo);
+            bool relative = axisMode != AxisMode._Absolute;
             if (isCursorRange)
             {
-                // The cursors' absolute positions (OLE dates) as ticks, earlier one first.
+                // The cursors' positions (OLE dates, or seconds on the relative axis) as ticks,
+                // earlier one first.
                 string id = channels[0]._Id;
-                double a = model.GetCursorValue(this.WaveNo, CursorMode.A, AxisMode._Absolute, id);
-                double b = model.GetCursorValue(this.WaveNo, CursorMode.B, AxisMode._Absolute, id);
-                param["rangeStart"] = DateTime.FromOADate(Math.Min(a, b)).Ticks;
-                param["rangeStop"] = DateTime.FromOADate(Math.Max(a, b)).Ticks;
+                double a = model.GetCursorValue(this.WaveNo, CursorMode.A, axisMode, id);
+                double b = model.GetCursorValue(this.WaveNo, CursorMode.B, axisMode, id);
+                param["rangeStart"] = relative ? (long)(Math.Min(a, b) * 10000000) : DateTime.FromOADate(Math.Min(a, b)).Ticks;
+                param["rangeStop"] = relative ? (long)(Math.Max(a, b) * 10000000) : DateTime.FromOADate(Math.Max(a, b)).Ticks;
                 param["rangeStart_100ps_999999900ps"] = 0L;
                 param["rangeStop_100ps_999999900ps"] = 0L;
+            }
+            else if (relative)
+            {
+                double min, max;
+                model.ChannelRepositorys.GetMinMaxTimeSec(out min, out max, model.GetTimeRelativeZeroPos(this.WaveNo) == TimeRelativeZeroPos.Start);
+                param["rangeStart"] = (long)(min * 10000000);
+                param["rangeStop"] = (long)(max * 10000000);
             }
             return new ChannelCSVOutput().CSVOutput(param, out message);
         }
