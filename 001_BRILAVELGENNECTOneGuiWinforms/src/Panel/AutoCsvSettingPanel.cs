@@ -57,8 +57,8 @@ namespace BRILAVEL.GENNECT.One.Gui.Winforms.Panel
             this.btnCancel.Click += new EventHandler(btnCancel_Click);
             this.tbxComment.KeyPress += new KeyPressEventHandler(TbxComment_KeyPress);
             this.numDicimalDigits.ValueChanged += new EventHandler(NumDicimalDigits_ValueChanged);
-            // Validating fires when focus leaves the file name box. e.Cancel is never set, so
-            // focus can still move on after a warning.
+            // Validating fires when focus leaves the file name box. A bad name sets e.Cancel, so
+            // focus stays in the box after the warning.
             this.tbxFileName.Validating += new CancelEventHandler(this.tbxFileName_Validating);
         }
 
@@ -238,10 +238,10 @@ namespace BRILAVEL.GENNECT.One.Gui.Winforms.Panel
             // among them, so the body cannot name a subfolder.
             if (text.IndexOfAny(invalidChars) >= 0)
             {
-                System.Windows.Forms.MessageBox.Show(Winforms.Properties.Resources.Msg_Warning_FileNameContains);
-                // e.Cancel keeps the user in the box. Mono validates the box again when the window is activated
-                // after the message, so that activation is handled first (DoEvents), or the message shows twice.
-                Application.DoEvents();
+                // e.Cancel keeps the user in the box. When the window is activated again after the message,
+                // Mono validates the box once more before giving it back the focus: that pass warns no more.
+                if (tbxFileName.Focused)
+                    System.Windows.Forms.MessageBox.Show(Winforms.Properties.Resources.Msg_Warning_FileNameContains);
                 e.Cancel = true;
                 tbxFileName.SelectAll();
                 return;
@@ -255,8 +255,8 @@ namespace BRILAVEL.GENNECT.One.Gui.Winforms.Panel
             {
                 // A name with a leading or trailing space or dot is rejected. For example, "data."
                 // and " data" both fail, while "da.ta" passes.
-                System.Windows.Forms.MessageBox.Show(Winforms.Properties.Resources.Msg_Warning_FileNameError);
-                Application.DoEvents();
+                if (tbxFileName.Focused)
+                    System.Windows.Forms.MessageBox.Show(Winforms.Properties.Resources.Msg_Warning_FileNameError);
                 e.Cancel = true;
                 tbxFileName.SelectAll();
                 return;
