@@ -535,7 +535,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.View
 		/// </summary>
 		private void SubWave_SubChangeAxisXEvent(object sender, ChangeAxisXEventArgs e)
 		{
-			// Unlike the handler above, the X mode and the status bar are left unchanged here.
+			// Unlike the handler above, the X mode is left unchanged here.
 			WaveViewerPlotModel plot = WaveViewerModel.GetInstance().WaveViewerPlotModels[this.ViewModel.Model.CurrentWaveNo];
 			LayoutMeta.WaveObject waveData = WaveViewerModel.GetInstance().LayoutMeta.Wave[this.ViewModel.Model.CurrentWaveNo];
 
@@ -562,6 +562,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.View
 			{
 				this.dlgPowerCalc.UpdateCursorValue(cursorMode, value);
 			}
+			this.SetStatusBar(this.ViewModel.Model.CurrentWaveNo);
 		}
 
 		/// <summary>
