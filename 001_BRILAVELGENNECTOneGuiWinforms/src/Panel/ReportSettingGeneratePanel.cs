@@ -705,10 +705,11 @@ namespace BRILAVEL.GENNECT.One.Gui.Winforms.Panel {
             // 確認
             if (name.IndexOfAny(chars) >= 0) {
                 // メッセージ表示
-                System.Windows.Forms.MessageBox.Show(Resources.Msg_Warning_FileNameContains);
-                // e.Cancel keeps the user in the box. Mono validates the box again when the window is activated
-                // after the message, so that activation is handled first (DoEvents), or the message shows twice.
-                Application.DoEvents();
+                // e.Cancel keeps the user in the box. After the message Mono validates the box again (the
+                // clicked control's mouse-down, the window's activation) before giving it back the focus:
+                // those passes warn no more.
+                if (this.tbxFileNameBody.Focused)
+                    System.Windows.Forms.MessageBox.Show(Resources.Msg_Warning_FileNameContains);
                 e.Cancel = true;
                 this.tbxFileNameBody.SelectAll();
             } else if (name.StartsWith(" ") ||
@@ -717,8 +718,8 @@ namespace BRILAVEL.GENNECT.One.Gui.Winforms.Panel {
                        name.EndsWith(".")) {
                 // 文字列末尾に「.」があると無効になるのと、二重拡張子になるのを防ぐ
                 // メッセージ表示
-                System.Windows.Forms.MessageBox.Show(Resources.Msg_Warning_FileNameError);
-                Application.DoEvents();
+                if (this.tbxFileNameBody.Focused)
+                    System.Windows.Forms.MessageBox.Show(Resources.Msg_Warning_FileNameError);
                 e.Cancel = true;
                 this.tbxFileNameBody.SelectAll();
             }
