@@ -1,6 +1,10 @@
 using System.Collections.Generic;
 using System.IO;
+using System.Linq;
+using System.Windows.Forms;
+using BRILAVEL.GENNECT.One.TimeSeries.Common;
 using BRILAVEL.GENNECT.One.TimeSeries.Model;
+using BRILAVEL.GENNECT.One.TimeSeries.View;
 using CSharpTests.P012;
 using Xunit;
 
@@ -9,7 +13,7 @@ namespace CSharpTests.P011
     /// <summary>
     /// The event search finds the sample where its condition holds, and the analysis event
     /// registered there (as the search pane's "event at cursor" does) is saved with the channel and
-    /// read back when the record is opened again.
+    /// read back when the record is opened again; the Event List writes its time in the chosen format.
     /// </summary>
     [Collection("P011 viewer model")]
     public class EventAnalysisTests
@@ -20,7 +24,7 @@ namespace CSharpTests.P011
             string root = RecordedFolder.NewRoot();
             try
             {
-                var u1 = RecordedFolder.Write(root, "U1", "V", new List<double> { 1.0, 4.0, 2.0, -3.0, 7.0, 0.5 });
+                var u1 = RecordedFolder.Write(root, "U1", "V", new List<double> { 1.0, 4.0, 2.0, -3.0, 7.0, 0.5 }, 60.0);
                 RecordedFolder.SaveMeta(root, new List<ChannelMetaData> { u1 });
                 WaveViewerModel model = WaveViewerModel.GetInstance();
                 Assert.True(model.LoadWave(root));
@@ -42,6 +46,18 @@ namespace CSharpTests.P011
                 var again = Assert.IsType<AnalysisEvent>(Assert.Single(model.AnalysisEvents[u1._Id]));
                 Assert.Equal(4, again.DataIndex);
                 Assert.Equal("peak", again.Comment);
+
+                model.SetAbsoluteX(0, Constant.AxisMode.Relative);
+                using (var panel = new EventListPanel())
+                {
+                    var grid = (DataGridView)panel.Controls.Find("dgvEvents", true).Single();
+                    model.LayoutMeta.Wave[0].DisplaySet.TimeAxis.RelativeTimeDisplayFormat = 1;
+                    panel.SetWaveNo(0);
+                    Assert.Equal("240s", grid.Rows[0].Cells["colPosition"].Value);
+                    model.LayoutMeta.Wave[0].DisplaySet.TimeAxis.RelativeTimeDisplayFormat = 2;
+                    panel.UpdateList();
+                    Assert.Equal("4", grid.Rows[0].Cells["colPosition"].Value);
+                }
             }
             finally
             {

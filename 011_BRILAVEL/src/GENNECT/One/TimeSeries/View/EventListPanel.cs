@@ -1,7 +1,6 @@
 using System;
 using System.Collections.Generic;
 using System.Drawing;
-using System.Globalization;
 using System.Linq;
 using System.Windows.Forms;
 using BRILAVEL.GENNECT.One.TimeSeries.Model;
@@ -179,15 +178,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.View
         private EventRow MakeRow(WaveViewerModel model, EventBase item, string channelId, string kind, AxisMode axisMode, TimeRelativeZeroPos zeroPos)
         {
             double pos = model.GetEventPosition(axisMode, item, zeroPos);
-            string text;
-            if ((int)axisMode == (int)AxisMode._Absolute)
-            {
-                text = DateTime.FromOADate(pos).ToString("yyyy/MM/dd HH:mm:ss.fff", CultureInfo.InvariantCulture);
-            }
-            else
-            {
-                text = pos.ToString("0.######", CultureInfo.InvariantCulture);
-            }
+            string text = model.GetTimeValue(this.waveNo, pos, model.GetEventInterval(item), true);
             string channel = string.Empty;
             if (channelId != string.Empty && model.ChannelStructure != null)
             {
