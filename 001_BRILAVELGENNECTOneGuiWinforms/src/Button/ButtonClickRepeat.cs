@@ -51,7 +51,7 @@ namespace BRILAVEL.GENNECT.One.Gui.Winforms.Button
                     var capture = false;
                     try
                     {
-                        LeftButtonClick(sender, new EventArgs());
+                        Invoke(new MethodInvoker(() => { LeftButtonClick(sender, new EventArgs()); }));
 
                         // Initial delay of 10 × 100 ms = 1 s, checked every 100 ms, so a release
                         // within that second gives a single click.
