@@ -359,6 +359,8 @@ namespace BRILAVEL.GENNECT.One.Gui.Winforms.ComboBox
 			this.btnDrop.MouseLeave += new EventHandler(this.BtnDrop_MouseLeave);
 			this.btnDrop.MouseHover += new EventHandler(this.BtnDrop_MouseHover);
 			this.btnDrop.Click += new EventHandler(this.BtnDrop_Click);
+
+			this.tsDrop.Closed += new ToolStripDropDownClosedEventHandler(this.TsDrop_Closed);
 		}
 
 		#endregion
@@ -555,9 +557,8 @@ namespace BRILAVEL.GENNECT.One.Gui.Winforms.ComboBox
 					this.tsDrop.Hide();
 				}
 
-				// mIsOpen only flips here and in LvDrop_ItemSelectionChanged. If the drop-down
-				// closes any other way, for example by clicking outside it, the flag stays true,
-				// and the next button click takes the Hide branch instead of opening the list.
+				// mIsOpen flips here and is reset in LvDrop_ItemSelectionChanged. If the drop-down
+				// closes any other way, for example by clicking outside it, TsDrop_Closed resets it.
 				mIsOpen = !mIsOpen;
 				this.UpdateDropDownButtonStatus(mIsOpen);
 
@@ -570,6 +571,25 @@ namespace BRILAVEL.GENNECT.One.Gui.Winforms.ComboBox
 				// イベントのサブスクライブは必ず生存安定させる
 				this.lvDrop.ItemSelectionChanged += new ListViewItemSelectionChangedEventHandler(this.LvDrop_ItemSelectionChanged);
 			}
+		}
+
+		/// <summary>
+		/// ドロップダウンが閉じられた時（開閉状態の同期）
+		/// </summary>
+		/// <param name="sender"></param>
+		/// <param name="e"></param>
+		private void TsDrop_Closed(object sender, ToolStripDropDownClosedEventArgs e)
+		{
+			// Hide呼び出し元およびボタン上のクリックはボタン側の処理で状態を更新する
+			if (e.CloseReason == ToolStripDropDownCloseReason.CloseCalled ||
+				(e.CloseReason == ToolStripDropDownCloseReason.AppClicked && this.btnDrop.ClientRectangle.Contains(this.btnDrop.PointToClient(Cursor.Position))))
+			{
+				return;
+			}
+
+			this.mIsOpen = false;
+			this.UpdateDropDownButtonStatus(this.mIsOpen);
+			this.btnDrop.Refresh();
 		}
 
 		/// <summary>
