@@ -335,7 +335,7 @@ namespace BRILAVEL.GENNECT.One.Gui.Winforms.Container
         //---------------------------------
         /// <summary>
         /// ロードイベント。
-        /// ボタンの色を初期化し、左側のページを選択する.
+        /// ボタンの色を初期化し、保持しているページを選択する.
         /// </summary>
         private void UcButtonTabControl_Load(object sender, EventArgs e)
         {
@@ -344,9 +344,9 @@ namespace BRILAVEL.GENNECT.One.Gui.Winforms.Container
             this.tbBtnRight.BackColor = this.ButtonDeselectedBackColor;
             this.tbBtnRight.ForeColor = this.ButtonDeselectedForeColor;
 
-            // Every Load resets the selection to Left, discarding a SelectedPage set before the
+            // Every Load reapplies the stored selection, keeping a SelectedPage set before the
             // control was shown.
-            this.SelectedPage = PageId.Left;
+            this.SelectedPage = mSelectedPage;
         }
         //===========================================
         /// <summary>
@@ -362,7 +362,7 @@ namespace BRILAVEL.GENNECT.One.Gui.Winforms.Container
                 {
                     // Only the button that became checked switches the page; the one that was
                     // unchecked raises the same event and is ignored here.
-                    SelectPage((PageId)(rdBtn.Tag)); 
+                    SelectedPage = (PageId)(rdBtn.Tag); 
                 }
             }
         }
