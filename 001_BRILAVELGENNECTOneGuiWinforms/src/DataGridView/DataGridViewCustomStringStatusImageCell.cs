@@ -49,10 +49,10 @@ namespace BRILAVEL.GENNECT.One.Gui.Winforms.DataGridView
 		}
 		protected override object GetFormattedValue(object value, int rowIndex, ref DataGridViewCellStyle cellStyle, TypeConverter? valueTypeConverter, TypeConverter? formattedValueTypeConverter, DataGridViewDataErrorContexts context)
 		{
-			// A null value is passed through unchanged, so the cell shows no image.
-			if (value is null)
+			// A null or database-null value shows no image.
+			if (value is null || value is DBNull)
 			{
-				return value;
+				return null;
 			}
 
 			Image? image = null;
