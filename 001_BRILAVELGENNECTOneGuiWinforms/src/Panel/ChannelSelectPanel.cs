@@ -135,6 +135,15 @@ namespace BRILAVEL.GENNECT.One.Gui.Winforms.Panel
                 {
                     if (chInfo.IsChecked == true)
                     {
+                        // 需要項目は画面描画の有無に関わらず AVG/MAX/MIN を固定で出力
+                        List<string> demandIds;
+                        if (dicDemandItem.TryGetValue(outerItem.Key, out demandIds) &&
+                            demandIds.Any(d => IsKeyMatch(d, chInfo.Id)))
+                        {
+                            chInfo.IsReportAvg = true;
+                            chInfo.IsReportMax = true;
+                            chInfo.IsReportMin = true;
+                        }
                         ReportChannelInfo reChInfo = new ReportChannelInfo();
                         reChInfo.Model = chInfo.Model;
                         reChInfo.Serial = chInfo.Serial;
