@@ -189,18 +189,17 @@ namespace BRILAVEL.GENNECT.One.Gui.Winforms.Panel_Cloud
         private string GetDetailErrorReason(string reason)
         {
             // Expects a reply body like ..."reason": "text"}: skipping 8 characters past the start
-            // of "reason" passes the word and its closing quote, leaving the colon and space. A
-            // reply without "reason" gives IndexOf -1, so 7 characters are dropped from the start
-            // instead.
+            // of "reason" passes the word, its closing quote and the colon. A reply without
+            // "reason" gives IndexOf -1, so 7 characters are dropped from the start instead.
             string errMessage = reason.Remove(0, (reason.IndexOf("reason") + 8));
             // Cuts at the first closing brace; with none, IndexOf is -1 and Remove throws, which
             // both callers turn into the general error message.
             errMessage = errMessage.Remove(errMessage.IndexOf("}"));
 
-            // Removes line breaks and every double quote, so the text matches the dictionary keys
-            // exactly.
+            // Removes line breaks, every double quote and surrounding white space, so the text
+            // matches the dictionary keys exactly.
             errMessage = new char[] { '\r', '\n', '"' }
-                        .Aggregate(errMessage, (s, c) => s.Replace(c.ToString(), ""));
+                        .Aggregate(errMessage, (s, c) => s.Replace(c.ToString(), "")).Trim();
 
             return errMessage;
 
