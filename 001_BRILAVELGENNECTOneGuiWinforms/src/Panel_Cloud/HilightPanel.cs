@@ -45,6 +45,7 @@ namespace BRILAVEL.GENNECT.One.Gui.Winforms.Panel_Cloud {
 			g.DrawLine(pen, 0, 0, 0, bottom);
 			g.DrawLine(pen, right, 0, right, bottom);
 			g.DrawLine(pen, 0, bottom, right, bottom);
+			g.Dispose();
 		}
 
 		protected override void OnSizeChanged(System.EventArgs e)
