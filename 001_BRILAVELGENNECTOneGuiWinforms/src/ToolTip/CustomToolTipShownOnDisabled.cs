@@ -108,9 +108,10 @@ namespace BRILAVEL.GENNECT.One.Gui.Winforms.ToolTip
         private void EnabledParent_MouseMove(object sender, MouseEventArgs e)
         {
             // Target bounds are relative to Target.Parent and e.Location to enabledParent, so the
-            // hit test lines up when they are the same control.
-            if (e.Location.X >= Target.Left && e.Location.X <= Target.Right &&
-                e.Location.Y >= Target.Top && e.Location.Y <= Target.Bottom)
+            // mouse point is converted to Target.Parent coordinates before the hit test.
+            var p = Target.Parent.PointToClient(enabledParent.PointToScreen(e.Location));
+            if (p.X >= Target.Left && p.X <= Target.Right &&
+                p.Y >= Target.Top && p.Y <= Target.Bottom)
             {
                 // isShown keeps Show from being called again on every move inside the target.
                 if (isShown == false)
