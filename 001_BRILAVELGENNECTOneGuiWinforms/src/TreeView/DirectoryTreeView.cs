@@ -44,7 +44,7 @@ namespace BRILAVEL.GENNECT.One.Gui.Winforms.TreeView
         /// </remarks>
         [Category("Miscellaneous")]
         [Description("Whether the special root node displays as the top level node")]
-        [DefaultValue(true)]
+        [DefaultValue(false)]
         public bool IsDisplayRoot { get; set; }
 
         /// <summary>
@@ -53,7 +53,7 @@ namespace BRILAVEL.GENNECT.One.Gui.Winforms.TreeView
         [Category("Miscellaneous")]
         [Description("Whether the node image displays or not")]
         [DefaultValue(true)]
-        public bool IsShowNodeImage { get; set; }
+        public bool IsShowNodeImage { get; set; } = true;
 
         /// <summary>
         /// Gets all the items.
