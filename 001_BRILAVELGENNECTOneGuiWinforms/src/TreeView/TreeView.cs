@@ -307,7 +307,9 @@ namespace BRILAVEL.GENNECT.One.Gui.Winforms.TreeView
             {
                 if (this.TreeView == null)
                 {
-                    break;
+                    nodeParent.ChangeVisibility(isVisible, false, false);
+                    nodeParent = (TreeNodeEx)nodeParent.Parent;
+                    continue;
                 }
 
                 // Each ancestor raises an event; the handler can stop the walk or take over that
@@ -335,7 +337,9 @@ namespace BRILAVEL.GENNECT.One.Gui.Winforms.TreeView
             {
                 if (this.TreeView == null)
                 {
-                    return;
+                    node.ChangeVisibility(isVisible, false, false);
+                    CascadeDownCollection(node.Nodes, isVisible);
+                    continue;
                 }
 
                 CascadeNodeEventArgs args = this.TreeView.RaiseCascadeNodeEvent(this, node);
