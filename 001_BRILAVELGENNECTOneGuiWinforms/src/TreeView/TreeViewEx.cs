@@ -214,11 +214,10 @@ namespace BRILAVEL.GENNECT.One.Gui.Winforms.TreeView
         protected void RemovePaintMultiSelectedNodes()
         {
             if (mMltiSelectedNodes.Count == 0) return;
-            TreeNodeEx node = mMltiSelectedNodes[0];
-            // The colors to restore come from the first node's TreeView, so every node in the list
-            // must belong to a tree.
-            Color backColor = node.TreeView.BackColor;
-            Color foreColor = node.TreeView.ForeColor;
+            // The colors to restore come from this TreeView, so nodes that were removed from the
+            // tree are restored as well.
+            Color backColor = BackColor;
+            Color foreColor = ForeColor;
             foreach (TreeNodeEx nodeEx in mMltiSelectedNodes)
             {
                 nodeEx.BackColor = backColor;
@@ -326,7 +325,7 @@ namespace BRILAVEL.GENNECT.One.Gui.Winforms.TreeView
                 TreeNodeEx last = (TreeNodeEx)e.Node;
 
                 //If the two nodes is same node,do nothing
-                if (IsRelationParentChildOrIdentical(first, last))
+                if (first == null || IsRelationParentChildOrIdentical(first, last))
                 {
                     willSelectNodeQueue.Clear();
                 }
