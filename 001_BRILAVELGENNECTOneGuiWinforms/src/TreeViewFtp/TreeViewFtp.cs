@@ -194,6 +194,7 @@ namespace BRILAVEL.GENNECT.One.Gui.Winforms.TreeViewFtp
                 }
                 catch (Exception Ex)
                 {
+                    Reporter.ReportMessage(new MessageEventArgs(Ex.Message));
                     return false;
                 }
                 finally
@@ -330,6 +331,7 @@ namespace BRILAVEL.GENNECT.One.Gui.Winforms.TreeViewFtp
                 }
                 catch (Exception Ex)
                 {
+                    Reporter.ReportMessage(new MessageEventArgs(Ex.Message));
                     return false;
                 }
                 finally
@@ -437,6 +439,7 @@ namespace BRILAVEL.GENNECT.One.Gui.Winforms.TreeViewFtp
                 }
                 catch (Exception Ex)
                 {
+                    Reporter.ReportMessage(new MessageEventArgs(Ex.Message));
                     return false;
                 }
                 finally
@@ -540,6 +543,7 @@ namespace BRILAVEL.GENNECT.One.Gui.Winforms.TreeViewFtp
                 }
                 catch (Exception Ex)
                 {
+                    Reporter.ReportMessage(new MessageEventArgs(Ex.Message));
                     return false;
                 }
                 finally
@@ -669,6 +673,7 @@ namespace BRILAVEL.GENNECT.One.Gui.Winforms.TreeViewFtp
                 }
                 catch (Exception Ex)
                 {
+                    Reporter.ReportMessage(new MessageEventArgs(Ex.Message));
                     return false;
                 }
                 finally
@@ -777,6 +782,7 @@ namespace BRILAVEL.GENNECT.One.Gui.Winforms.TreeViewFtp
                 }
                 catch (Exception Ex)
                 {
+                    Reporter.ReportMessage(new MessageEventArgs(Ex.Message));
                     return false;
                 }
                 finally
