@@ -241,9 +241,9 @@ namespace PTimeSeries
                 // 新形式のメモリファイルは機器の記録フォルダの直下に保存される
                 // 旧形式の場合はシリアル番号別に保存される
                 // (新形式のメモリファイルが存在しない場合、後方参照チェックを常に実施する)
-                if(commonHeader.Serial.Count > 0) {
-                    // Only the first serial is tried, and this throws if that subfolder is
-                    // missing; the exception reaches RunViewer's catch.
+                if(commonHeader.Serial.Count > 0 && Directory.Exists(Path.Combine(dirName, commonHeader.Serial[0]))) {
+                    // Only the first serial is tried; if that subfolder is missing the list
+                    // stays empty.
                     fileList = Directory.GetFiles(Path.Combine(dirName, commonHeader.Serial[0])).ToList();
                 }
             }
