@@ -80,8 +80,9 @@ namespace Brilavel.SmartSite.Lib
             }
         }
 
-        public void Close(bool fileDelete, string backupFileName)
+        public bool Close(bool fileDelete, string backupFileName)
         {
+            bool copied = true;
 
             if (writeFile != null)
             {
@@ -94,14 +95,15 @@ namespace Brilavel.SmartSite.Lib
                 writeTask.Wait(5 * 1000);
                 writeFile.Close();
 
-                // Copy failures are swallowed, so the caller cannot tell whether the target was
-                // written.
+                // A failed copy to the target keeps the temporary file and makes Close return
+                // false.
                 try
                 {
                     File.Copy(fileNameTmp, fileNameOrg, true);
                 }
                 catch (Exception)
                 {
+                    copied = false;
                 }
 
                 try
@@ -115,13 +117,17 @@ namespace Brilavel.SmartSite.Lib
                 {
                 }
 
-                File.Delete(fileNameTmp);
+                if (copied)
+                {
+                    File.Delete(fileNameTmp);
+                }
             }
 
             // Resetting the fields lets the same object be opened again with Open.
             textQue = null;
             writeTask = null;
             writeFile = null;
+            return copied;
         }
     }
 }
