@@ -374,7 +374,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Import.Filter.PowerLogger
                             // This condition never holds. Fewer than 3 fields but not 1 means
                             // exactly 2, and a 2-field row leaves the loop. So indexMeasurement
                             // stays one past the Date line.
-                            if (strword.Count() < 3 && DateTime.TryParseExact(strword[0], "yyyy-MM-dd HH:mm:ss", CultureInfo.InvariantCulture, DateTimeStyles.None, out time) && strword.Count() != 1)
+                            if (strword.Count() < 3 && strword.Count() != 0 && DateTime.TryParseExact(strword[0], "yyyy-MM-dd HH:mm:ss", CultureInfo.InvariantCulture, DateTimeStyles.None, out time) && strword.Count() != 1)
                             {
                                 indexMeasurement++;
                                 continue;
@@ -460,7 +460,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Import.Filter.PowerLogger
             }
 
             string[] loadlines = csvLine.Split(new char[] { ',' }, StringSplitOptions.RemoveEmptyEntries);
-            if (loadlines == null)
+            if (loadlines == null || loadlines.Count() == 0)
             {
                 this.IsValidData = false;
                 return;
