@@ -404,8 +404,8 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Import
         private void Manager_ProgressChanged(object sender, ProgressWithIdentifierEventArgs args)
         {
             // messageStatus is used as a format string with {0} completed and {1} total.
-            // backgroundW is never null-checked, so progress events throw if no worker was passed
-            // in args.
+            // Progress events are ignored if no worker was passed in args.
+            if (backgroundW == null) return;
             if (messageStatus != string.Empty)
             {
                 string tempWorkMessage = string.Format(messageStatus, messageCompleted, messageTotal);
