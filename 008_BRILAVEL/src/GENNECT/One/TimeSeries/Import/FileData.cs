@@ -104,9 +104,9 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Import
         {
             get
             {
-                // The size is derived from FileDataList on every read and has no setter. A null or
-                // empty list yields 0, and the null case covers instances built by
-                // DataContractSerializer without the constructor.
+                // The size is derived from FileDataList on every read, and the setter ignores any
+                // value it is given. A null or empty list yields 0, and the null case covers
+                // instances built by DataContractSerializer without the constructor.
                 if (FileDataList == null || FileDataList.Count == 0) return 0L;
                 long sizeSum = 0L;
                 // File sizes are summed in bytes. For example, files of 1000 and 2500 bytes give
@@ -115,6 +115,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Import
                     sizeSum += fileData.FileSize;
                 return sizeSum;
             }
+            private set { }
         }
 
         /// <summary>
