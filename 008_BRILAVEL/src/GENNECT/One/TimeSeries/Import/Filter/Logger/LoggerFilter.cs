@@ -479,14 +479,14 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Import.Filter.Logger
                     if (channel.Header.TryGetValue("CHRT", out rateDef))
                     {
                         m._Value._Scaling._IsScaling = true;
-                        if (double.TryParse(rateDef, out rateDefValue))
+                        if (double.TryParse(rateDef, NumberStyles.Float, CultureInfo.InvariantCulture, out rateDefValue))
                         {
                             m._Value._Scaling._Rate = rateDefValue;
                         }
                     }
                     string offsetDef = "1.0";
                     double offsetDefValue;
-                    if (channel.Header.TryGetValue("CHOF", out offsetDef) && double.TryParse(offsetDef, out offsetDefValue))
+                    if (channel.Header.TryGetValue("CHOF", out offsetDef) && double.TryParse(offsetDef, NumberStyles.Float, CultureInfo.InvariantCulture, out offsetDefValue))
                     {
                         m._Value._Scaling._Offset = offsetDefValue;
                     }
@@ -1085,7 +1085,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Import.Filter.Logger
                                     //BLOCK計測の場合は、チャンネルの測定値数を超えた位置の測定値，Statisticいずれも追記しない
                                     if (mem.Header.DataArrangementString_Use == "BLOCK"
                                         && channels[idName]._Data._Count != 0
-                                        && (position - 1) > (channels[idName]._Data._Count - 1)) continue;
+                                        && position > (channels[idName]._Data._Count - 1)) continue;
 
                                     string dataKey = dataDict[chName].StrType;
                                     if (dataKey == LoggerConstant.TypeDouble_1_2)
