@@ -523,10 +523,10 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Import.Filter.Logger
             // DateTime tick's worth of 100 ps units, 1e7.
             if (IntervalDouble_Use < 0.001)
             {
-                long firstRecNowTime_new = (firstRecNowTime_OLD - trgRecNowTime_OLD) % (10000000);
+                long firstRecNowTime_new = (((firstRecNowTime_OLD - trgRecNowTime_OLD) % (10000000)) + 10000000) % (10000000);
                 FirstDateTime_100ps_999999900ps_Use = firstRecNowTime_new;
 
-                long lastRecNowTime_new = (firstRecNowTime_OLD + lastRecNowTime_OLD - trgRecNowTime_OLD) % (10000000);
+                long lastRecNowTime_new = (((firstRecNowTime_OLD + lastRecNowTime_OLD - trgRecNowTime_OLD) % (10000000)) + 10000000) % (10000000);
                 LastDateTime_100ps_999999900ps_Use = lastRecNowTime_new;
             }
             else
