@@ -380,9 +380,8 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Import.Filter.PowerLogger
 
         private DateTime GetStartTime(System.IO.BinaryReader br)
         {
-            // Count is never negative here, so only the size check below guards a file without a
-            // full first block.
-            if (this.DataCount < 0)
+            // No complete block, or an unknown type, means no start time.
+            if (this.DataCount < 1)
                 return new DateTime();
 
             long pos = HarmHeader.Size;
