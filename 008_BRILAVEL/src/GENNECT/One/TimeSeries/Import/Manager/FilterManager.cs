@@ -248,7 +248,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Import.Manager
                     }
                 );
             }
-            catch (TaskCanceledException)
+            catch (OperationCanceledException)
             {
                 this.RaiseCancelledEvent(new MessageWithIdentifierEventArgs(null, Properties.Resources.TSI_MSG_IMPORT_CANCELED));
                 throw;
@@ -351,7 +351,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Import.Manager
                     }
                 );
             }
-            catch (TaskCanceledException)
+            catch (OperationCanceledException)
             {
                 this.RaiseCancelledEvent(new MessageWithIdentifierEventArgs(null, Properties.Resources.TSI_MSG_IMPORT_CANCELED));
                 throw;
@@ -760,11 +760,11 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Import.Manager
                 long diffMs = diffSecond * 10000000 / 10000;
                 long currentMs = diffMs + diff100psSecond;
 
-                // This converts the interval from seconds to 100 ps units, with a small offset
-                // added before the cast truncates. For example, 0.0001 s gives about 1,000,000
+                // This converts the interval from seconds to 100 ps units, rounded to the nearest
+                // whole unit. For example, 0.0001 s gives about 1,000,000
                 // units. Two files join only when the gap matches this count exactly, with no
                 // tolerance.
-                long intervalMs = (long)(interval / 1e-10 + 5e-11);
+                long intervalMs = (long)Math.Round(interval / 1e-10);
 
                 if (currentMs == intervalMs)
                 {
@@ -799,6 +799,8 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Import.Manager
 
             Dictionary<string, FileStream> streamDict = new Dictionary<string, FileStream>();
             Dictionary<string, BinaryWriter> writerDict = new Dictionary<string, BinaryWriter>();
+            try
+            {
             foreach (var channel in channels.Keys.ToList())
             {
                 // 保存先パスの生成
@@ -928,8 +930,11 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Import.Manager
                 }
             }
             
-            // Writers are closed before their streams. If an exception occurs earlier in this
-            // method, these files are never closed.
+            }
+            finally
+            {
+            // Writers are closed before their streams, also when an exception occurs earlier in
+            // this method.
             foreach (var writer in writerDict)
             {
                 writer.Value.Close();
@@ -938,6 +943,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Import.Manager
             foreach (var stream in streamDict)
             {
                 stream.Value.Close();
+            }
             }
         }
 
