@@ -91,7 +91,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Import.Model
 
         /// <summary>
         /// Writes one CSV per channel into a "csv" folder beside the metadata file, reading each
-        /// channel's ".crf" data file.
+        /// channel's data file.
         /// </summary>
         public void ConvertToCsv(string metaFile)
         {
@@ -105,7 +105,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Import.Model
             foreach (ChannelMeta meta in metaList)
             {
                 string id = meta._Data._Id;
-                string srcPath = Path.Combine(dataRootDir, id, $"{ImportConstant.ChannelDataFileName}.crf");
+                string srcPath = Path.Combine(dataRootDir, id, ImportConstant.ChannelDataFileName);
                 string destPath = Path.Combine(csvDir, $"{id}.csv");
                 ConvertToCsv(meta, srcPath, destPath);
             }
