@@ -58,11 +58,11 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Import.Model
 
         protected void RaiseMessageChangedEvent(MessageEventArgs args)
         {
-            // Handlers run asynchronously through Post. An event with no subscriber throws a
-            // NullReferenceException inside the posted callback, not at the caller.
+            // Handlers run asynchronously through Post. An event with no subscriber is skipped
+            // inside the posted callback.
             Context.Post(_ =>
             {
-                MessageChanged(this, args);
+                MessageChanged?.Invoke(this, args);
             }, null);
         }
 
@@ -70,7 +70,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Import.Model
         {
             Context.Post(_ =>
             {
-                ProgressChanged(this, args);
+                ProgressChanged?.Invoke(this, args);
             }, null);
         }
 
@@ -78,7 +78,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Import.Model
         {
             Context.Post(_ =>
             {
-                Started(this, args);
+                Started?.Invoke(this, args);
             }, null);
         }
 
@@ -86,7 +86,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Import.Model
         {
             Context.Post(_ =>
             {
-                Completed(this, args);
+                Completed?.Invoke(this, args);
             }, null);
         }
 
@@ -94,7 +94,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Import.Model
         {
             Context.Post(_ =>
             {
-                Cancelled(this, args);
+                Cancelled?.Invoke(this, args);
             }, null);
         }
 
