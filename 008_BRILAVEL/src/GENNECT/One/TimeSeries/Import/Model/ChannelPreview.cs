@@ -82,7 +82,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Import.Model
 		/// </summary>
 		public bool GetMinMaxTimeSec(out double minTimeSec, out double maxTimeSec, bool isRelativeZeroPosTrig = false)
 		{
-			minTimeSec = 0.0;
+			minTimeSec = Double.MaxValue;
 			maxTimeSec = Double.MinValue; ;
 
 			foreach (ChannelPreviewTimeSeries ch in Channels)
@@ -90,9 +90,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Import.Model
 
 				if (ch.Meta._Time._Trigger._IsStart & isRelativeZeroPosTrig)
 				{
-					// The minimum is reset per triggered channel, so only the last such channel
-					// decides minTimeSec rather than the smallest across channels.
-					minTimeSec = Double.MaxValue;
+					// The minimum is taken as the smallest across all triggered channels.
 					var t0Number = 0 - ch.Meta._Time._Trigger._Start;// トリガ位置での時間を0に設定した場合の数
 					minTimeSec = Math.Min(minTimeSec, ch.Meta._Time._Interval._Interval * t0Number);
 					if (minTimeSec == Double.MaxValue)
@@ -111,6 +109,10 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Import.Model
 					// empty channel from producing a negative span.
 					maxTimeSec = Math.Max(maxTimeSec,ch.Meta._Time._Interval._Interval * Math.Max((ch.Meta._Data._Count - 1), 0.0));
 				}
+			}
+			if (minTimeSec == Double.MaxValue)
+			{
+				minTimeSec = 0.0;
 			}
 
 			return true;
