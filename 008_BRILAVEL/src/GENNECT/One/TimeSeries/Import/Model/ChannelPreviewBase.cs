@@ -222,7 +222,9 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Import.Model
                             double rawValue = value;
                             // The float and double path compares against the string keys in
                             // invariant "G" form, the same matching used when reading the file.
-                            var aa = rawValue.ToString("G", CultureInfo.InvariantCulture);
+                            var aa = Meta._Data._ValueType == "FLOAT"
+                                ? ((float)rawValue).ToString("G", CultureInfo.InvariantCulture)
+                                : rawValue.ToString("G", CultureInfo.InvariantCulture);
                             if (Meta._SpecialValues.ContainsKey(aa))
                             {
                                 value = double.Parse(Constant.TimeSeriesSpecialValueDictReverse[Meta._SpecialValues[aa]],
@@ -249,14 +251,13 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Import.Model
                     case "LONG":
                     case "ULONG":
                         {
-                            // The lookup key is a boxed long. For every type except LONG, the keys
-                            // in SpecialMetaRawValues are boxed as short, int and so on, so
-                            // ContainsKey only matches for LONG channels and the other integer
-                            // types fall through to scaling.
+                            // The lookup key is boxed as the type that matches _ValueType, the
+                            // same key type that SpecialMetaRawValues holds.
                             var aa = (long)value;
-                            if (SpecialMetaRawValues.ContainsKey(aa))
+                            var rawKey = GetRawKey(aa);
+                            if (SpecialMetaRawValues.ContainsKey(rawKey))
                             {
-                                value = double.Parse(Constant.TimeSeriesSpecialValueDictReverse[SpecialMetaRawValues[aa]],
+                                value = double.Parse(Constant.TimeSeriesSpecialValueDictReverse[SpecialMetaRawValues[rawKey]],
                                     NumberStyles.Float, CultureInfo.InvariantCulture);
                             }
                             else
@@ -285,6 +286,19 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Import.Model
                 return value;
             }
             
+        }
+
+        private object GetRawKey(long value)
+        {
+            switch (Meta._Data._ValueType)
+            {
+                case "SHORT": return (short)value;
+                case "USHORT": return (ushort)value;
+                case "INT": return (int)value;
+                case "UINT": return (uint)value;
+                case "ULONG": return (ulong)value;
+                default: return value;
+            }
         }
 
         // LINE, TOP, STEP...
@@ -1180,10 +1194,9 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Import.Model
                 if (mMeta._Time._Trigger._IsStart & isRelativeZeroPosTrig)
                 {
                     var dDelta = 0 - mMeta._Time._Trigger._Start;
-                    // The trigger-relative stop x is the interval times the larger of the last
-                    // index and minus the trigger offset; with a trigger offset at or above zero,
-                    // that is the last index.
-                    return (mMeta._Time._Interval._Interval * Math.Max(mMeta._Data._Count - 1, dDelta));
+                    // The trigger-relative stop x is the interval times the last index moved back
+                    // by the trigger offset, as in GetDoubleX.
+                    return (mMeta._Time._Interval._Interval * (Math.Max(mMeta._Data._Count - 1, 0) + dDelta));
                 }
                 else
                 {
@@ -1372,10 +1385,10 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Import.Model
                 double dMinIndex;
                 if (mMeta._Time._Trigger._IsStart & isRelativeZeroPosTrig)
                 {
-                    // _Trigger._Start is in samples, but here it is added to an x value in seconds
-                    // before the division by the interval, unlike the point mapping in GetDoubleX.
+                    // _Trigger._Start is in samples, so it is applied after the division by the
+                    // interval, matching the point mapping in GetDoubleX.
                     long dTigOffset = 0 - mMeta._Time._Trigger._Start;
-                    dMinIndex = Math.Round((minX_Required + dTigOffset) / intervalX);
+                    dMinIndex = Math.Round(minX_Required / intervalX - dTigOffset);
                 }
                 else
                 {
@@ -1401,7 +1414,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Import.Model
                 if (mMeta._Time._Trigger._IsStart & isRelativeZeroPosTrig)
                 {
                     long dTigOffset = 0- mMeta._Time._Trigger._Start;
-                    dMaxIndex = Math.Round((maxX_Required + dTigOffset) / intervalX);
+                    dMaxIndex = Math.Round(maxX_Required / intervalX - dTigOffset);
                 }
                 else
                 {
