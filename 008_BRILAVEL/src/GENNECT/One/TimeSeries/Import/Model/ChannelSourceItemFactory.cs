@@ -81,9 +81,10 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Import.Model
 					CheckState = CheckedState.Unchecked,
 					SourceObject = fileGroup //　ファイルグループ検索にFileGroup情報を使う
 				};
-				// isHarm is overwritten per instrument, so the last instrument of the file group
-				// decides how every instrument in it is laid out.
+				// Each instrument keeps its own isHarm, so every instrument is laid out by its own
+				// channels.
 				bool isHarm = false;
+				Dictionary<FileGroupData.FileDataInstrument, bool> harmDictionary = new Dictionary<FileGroupData.FileDataInstrument, bool>();
 				//GetInstruments
 				Dictionary<FileGroupData.FileDataInstrument, List<FileGroupData.ChannelData>> instrumentsDictionary = new Dictionary<FileGroupData.FileDataInstrument, List<FileGroupData.ChannelData>>();
 				foreach (var instrument in fileGroup.Instruments) 
@@ -93,6 +94,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Import.Model
 					}
 					//Channels
 					instrumentsDictionary[instrument].AddRange(Helper.GetChannels(fileGroup, instrument,out isHarm));
+					harmDictionary[instrument] = isHarm;
 				}
 				foreach (KeyValuePair<FileGroupData.FileDataInstrument, List<FileGroupData.ChannelData>> kv in instrumentsDictionary)
 				{
@@ -112,7 +114,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Import.Model
 
 					// In the harmonic branch every channel is cast to HarmChannelData, so a plain
 					// ChannelData there throws.
-					if (!isHarm) 
+					if (!harmDictionary[instrument]) 
 					{
 						foreach (var channel in channels)
 						{
@@ -551,24 +553,30 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Import.Model
 								}
 							}
 
-							// The file group node is added to a root once per instrument, so a
-							// file group with several instruments appears more than once.
+							// The file group node is added to a root once, after all of its
+							// instruments have been placed.
 							if (i == 0)
 							{
 								fileGroupNodes.SubItems.Add(numericGroup);
 								fileGroupNodesMID.SubItems.Add(lossGroup);
-								sourceItem.SubItems.Add(fileGroupNodes);
-								sourceItemMID.SubItems.Add(fileGroupNodesMID);
 							}
 							else
 							{
 								fileGroupNodesLow.SubItems.Add(numericGroup);
 								fileGroupNodesLOSS.SubItems.Add(lossGroup);
-								sourceItemLow.SubItems.Add(fileGroupNodesLow);
-								sourceItemLOSS.SubItems.Add(fileGroupNodesLOSS);
 							}
 						}
 					}
+				}
+				if (fileGroupNodes.SubItems.Count != 0)
+				{
+					sourceItem.SubItems.Add(fileGroupNodes);
+					sourceItemMID.SubItems.Add(fileGroupNodesMID);
+				}
+				if (fileGroupNodesLow.SubItems.Count != 0)
+				{
+					sourceItemLow.SubItems.Add(fileGroupNodesLow);
+					sourceItemLOSS.SubItems.Add(fileGroupNodesLOSS);
 				}
 			}
 
