@@ -427,13 +427,13 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Import.View {
             bool hasAnyMsCh = false;
             foreach (KeyValuePair<string, List<FileGroupData.ChannelData>> pair in workerArgs) {
                 for (int i = 0, chCount = pair.Value.Count; i < chCount; i++) {
-                    if (pair.Value[i].MeasurementDataCount == 0) {
+                    if (pair.Value[i].MeasurementDataCount != 0) {
                         hasAnyMsCh = true;
                     }
                 }
             }
 
-            if (hasAnyMsCh) {
+            if (!hasAnyMsCh) {
                 MessageBoxEx.Show(this, Resources.TSI_MSG_COMMON_MEASUREMENT_ITEMS_CHANNEL_DATA_ZERO, MessageBoxType.Information, MessageBoxButtons.OK);
                 this.DialogResult = DialogResult.None;
                 return;
@@ -708,6 +708,9 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Import.View {
         /// </summary>
         void ImportWorkerDirectAllChMetaOnlyMake_RunWorkerCompleted(object sender, RunWorkerCompletedEventArgs e) {
             // Make処理のみなら、それ以下の層に反応を返すだけ
+            if (e.Cancelled || e.Error != null) {
+                return;
+            }
             this.DirectImportAllChMeta = e.Result as List<ChannelMeta>;
         }
 
