@@ -634,7 +634,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Import.View {
 
 		private void ImportWorkerDirectAllChMetaOnlyMake_RunWorkerCompleted(object sender, RunWorkerCompletedEventArgs e) {
 			// This result is null when the worker was cancelled or failed.
-			this.DirectImportAllChMeta = e.Result as List<ChannelMeta>;
+			this.DirectImportAllChMeta = (e.Cancelled || e.Error != null) ? null : e.Result as List<ChannelMeta>;
 		}
 
 		/// <summary>
