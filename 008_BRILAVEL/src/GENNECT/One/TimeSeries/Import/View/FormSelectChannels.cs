@@ -545,6 +545,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Import.View
                 }
                 catch
                 {
+                    throw;
                 }
             }).ContinueWith(_ =>
             {
@@ -552,6 +553,12 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Import.View
                 {
                     // ContinueWith without options runs this whether or not the task faulted.
                     this.UpdateControlEnability(true);
+                    if (_.Exception != null)
+                    {
+                        MessageBoxEx.Show(this, _.Exception.GetBaseException().Message, MessageBoxType.Exclamation, MessageBoxButtons.OK);
+                        return;
+                    }
+
                     this.DialogResult = DialogResult.OK;
                     this.Close();
                 }
