@@ -601,11 +601,12 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
         private void InitDisplayArea(bool isUpdateRange)
         {
             var axisDataDict = WaveObject.DisplayArea.AxisY;
-            // When the stored dictionary is null, a local one is built but never assigned back, so
-            // ranges written below are lost.
+            // When the stored dictionary is null, a new one is built and stored, so ranges written
+            // below are kept.
             if (axisDataDict == null)
             {
                 axisDataDict = new Dictionary<string, double[]>();
+                WaveObject.DisplayArea.AxisY = axisDataDict;
             }
             // A copy is taken because entries below overwrite axisDataDict while the previous
             // values are still needed.
