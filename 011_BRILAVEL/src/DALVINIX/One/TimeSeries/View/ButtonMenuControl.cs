@@ -28,7 +28,10 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.View
                 if ((mSelectIndex != value) && (value < ctmMenu.Items.Count))
                 {
                     mSelectIndex = value;
-                    btnIcon.Image = ctmMenu.Items[value].Image;
+                    if (value >= 0)
+                    {
+                        btnIcon.Image = ctmMenu.Items[value].Image;
+                    }
                 }
             }
         }
