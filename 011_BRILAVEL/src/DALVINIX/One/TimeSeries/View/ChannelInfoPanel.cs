@@ -71,6 +71,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.View
             // added.
             ebpChannelPanel.Tag = this.Tag;
             ebpChannelPanel.ControlAdd(expandButtonPanel);
+            ebpChannelPanel.ChannelEvent -= ChannelPanel_ChannelEvent;
             ebpChannelPanel.ChannelEvent += ChannelPanel_ChannelEvent;
             expandButtonPanel.ExtractButtonClickEvent += P_ExtractButtonClickEvent;
         }
@@ -84,6 +85,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.View
             // wave.
             ebpChannelPanel.Tag = this.Tag;
             ebpChannelPanel.ControlClear();
+            ebpChannelPanel.ChannelEvent -= ChannelPanel_ChannelEvent;
             ebpChannelPanel.ChannelEvent += ChannelPanel_ChannelEvent;
         }
 
