@@ -217,7 +217,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.View
             this.cbxUnitPrefix.ValueMember = nameof(ComboItem.Value);
             this.cbxUnitPrefix.DisplayMember = nameof(ComboItem.Display);
             // A stored prefix that is not in the table is shown as no prefix. The unitPrefix field
-            // keeps the stored value.
+            // is then set to no prefix as well, since the limit texts are written in it.
             if (unitPrefixComboList.Exists(it => it.Value == unitPrefix))
             {
                 this.cbxUnitPrefix.SelectedValue = unitPrefix;
@@ -225,6 +225,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.View
             else
             {
                 this.cbxUnitPrefix.SelectedValue = string.Empty;
+                unitPrefix = string.Empty;
             }
 
             this.tbxUnit.Text = unit;
