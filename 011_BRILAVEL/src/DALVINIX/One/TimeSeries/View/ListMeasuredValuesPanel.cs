@@ -592,7 +592,10 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.View
         {
             if (CommandArg.GetInstance().CommandMode == CommandMode.Realtime)
             {
-                numPage.Maximum = ((this.metaData._Data._Count - 1) / RowMax_1000_Man) + 1;
+                if (this.metaData != null)
+                {
+                    numPage.Maximum = ((this.metaData._Data._Count - 1) / RowMax_1000_Man) + 1;
+                }
                 // Auto update is stopped only when the page box has focus, which is taken as a
                 // change by the user. Page changes made by code elsewhere in this class keep live
                 // following.
