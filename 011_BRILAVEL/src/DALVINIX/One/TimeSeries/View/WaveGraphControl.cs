@@ -951,6 +951,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.View
                 Capture = true;
                 dragCursor = ViewCursor.CursorNone;
                 lButtonDownPos = e.Location;
+                zoomStart.X = int.MaxValue;
 
                 // マウスカーソルをグラフ領域外に出ないように制御
                 Rectangle screenR = RectangleToScreen(graphArea);
