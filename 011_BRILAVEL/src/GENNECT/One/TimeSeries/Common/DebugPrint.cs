@@ -65,6 +65,8 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Common
 
                 if (!Directory.Exists(Path.GetDirectoryName(filenameBase))) return;
 
+                if (!File.Exists(filenameBase + ".txt") || new FileInfo(filenameBase + ".txt").Length < maxSize) return;
+
                 for (int i = maxCnt; i > 1; i--)
                 {
                     if (File.Exists(filenameBase + ".txt." + (i - 1).ToString()))
