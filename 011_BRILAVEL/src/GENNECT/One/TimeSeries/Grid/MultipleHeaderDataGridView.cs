@@ -230,13 +230,12 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Grid
                 for (int cellIndex = 0; cellIndex <= this.MultipleHeaderCells.Count - 1; cellIndex++)
                 {
                     // Cells that start outside the current rows or columns are skipped. Their span
-                    // is not checked against ColumnCount, so a span past the last column would
-                    // index beyond Columns.
+                    // is cut off at the last column.
                     if (this.MultipleHeaderCells[cellIndex].Row <= this.ColumnHeaderRowCount - 1 && this.MultipleHeaderCells[cellIndex].Column <= this.ColumnCount - 1)
                     {
                         Rectangle r = Rectangle.Empty;
                         string sortChar = string.Empty;
-                        for (int colIndex = this.MultipleHeaderCells[cellIndex].Column; colIndex <= this.MultipleHeaderCells[cellIndex].Column + this.MultipleHeaderCells[cellIndex].ColumnSpan - 1; colIndex++)
+                        for (int colIndex = this.MultipleHeaderCells[cellIndex].Column; colIndex <= this.MultipleHeaderCells[cellIndex].Column + this.MultipleHeaderCells[cellIndex].ColumnSpan - 1 && colIndex <= this.ColumnCount - 1; colIndex++)
                         {
                             // Only displayed columns add width, so a span that is partly scrolled
                             // out shows just its visible part.
