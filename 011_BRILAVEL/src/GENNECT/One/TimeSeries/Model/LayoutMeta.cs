@@ -620,7 +620,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
                 /// 対象チャンネル指定方法
                 /// </summary>
                 /// <value>0-Web,1-Preference</value>
-                [DataMember(Order = 2, Name = "filter_text")]
+                [DataMember(Order = 2, Name = "select_channel_mode")]
                 public int SelectChannelMode { get; set; } = 0;
 
                 /// <summary>
