@@ -107,9 +107,9 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
                     if (item[1].SpecialPlotValues.ContainsKey(key))
                     {
                         this.TextAngle = item[1].SpecialPlotValues[key];
-                        // A special angle sample clears Value, not Angle, so IsValidate turns
-                        // false while Angle keeps the raw number.
-                        this.Value = double.NaN;
+                        // A special angle sample clears Angle, so IsValidate turns false while
+                        // Value keeps the level sample.
+                        this.Angle = double.NaN;
                     }
                     else
                     {
