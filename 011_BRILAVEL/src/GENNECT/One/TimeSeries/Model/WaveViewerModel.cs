@@ -725,7 +725,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
 
             bool is_time_relative_zeropos_trigerpos = (iRelativeZeroPos == TimeRelativeZeroPos._TriggerPosition);
 
-            if (channel.Meta._Time._Trigger._IsStart && is_time_relative_zeropos_trigerpos)
+            if (iabs != AxisMode._Absolute && channel.Meta._Time._Trigger._IsStart && is_time_relative_zeropos_trigerpos)
             {
                 // With a start trigger and trigger-relative zero, the sample index is shifted by
                 // the trigger sample so the trigger lands at time 0. Index 150 with a trigger at
