@@ -615,6 +615,10 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Panels
 
             if (dgv.Columns[e.ColumnIndex].Name == "IsChecked")
             {
+                if (dgv[e.ColumnIndex, e.RowIndex] is DataGridViewCustomCheckBoxCell checkCell && !checkCell.Enabled)
+                {
+                    return;
+                }
                 // Writing the value raises CellValueChanged, which sends SWITCH_CH_YAXIS with the
                 // new state.
                 dgv[e.ColumnIndex, e.RowIndex].Value = ! (bool)dgv[e.ColumnIndex, e.RowIndex].Value;
@@ -627,9 +631,10 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Panels
                 LayoutMeta.WaveObject.ChannelDataObject.ChannelObject osci = tmpChannelData.ChannelDictionary[id];
                 using(ColorDialogEx colorDialog = new ColorDialogEx())
                 {
-                    // ChannelColor is parsed as bare hex digits, and alpha is forced to 255 so the
-                    // dialog shows an opaque colour.
-                    colorDialog.Color = Color.FromArgb(255, Color.FromArgb(Convert.ToInt32(osci.MetaInfo.ChannelColor, 16)));
+                    // ChannelColor is parsed as hex digits with any '#' removed (empty gives white),
+                    // and alpha is forced to 255 so the dialog shows an opaque colour.
+                    string channelColor = (osci.MetaInfo.ChannelColor ?? string.Empty).TrimStart('#');
+                    colorDialog.Color = Color.FromArgb(255, Color.FromArgb(string.IsNullOrEmpty(channelColor) ? 0xFFFFFF : Convert.ToInt32(channelColor, 16)));
                     if (colorDialog.ShowDialog() != DialogResult.OK)
                     {
                         // On cancel neither the stored colour nor the swatch changes, and no event
