@@ -79,7 +79,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Panels
                 int hours = (int)((val % (24 * 60 * 60.0)) / (60 * 60.0));
                 int minutes = (int)((val % (60 * 60.0)) / 60);
                 int seconds = (int)(val % 60);
-                int Milliseconds = (int)((val * 1000) % 1000);
+                int Milliseconds = (int)(((decimal)val * 1000) % 1000);
                 this.txbDays.Text = day.ToString("000", System.Globalization.CultureInfo.InvariantCulture);
                 this.txbHour.Text = hours.ToString("00", System.Globalization.CultureInfo.InvariantCulture);
                 this.txbMin.Text = minutes.ToString("00", System.Globalization.CultureInfo.InvariantCulture);
@@ -271,7 +271,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Panels
             {
                 // The upper bound for days is the number of whole days in Max. For example, Max
                 // 172800 gives 2.
-                SpinUpdateText(this.txbDays, "000", 0, (int)(this.Max / (24 * 60 * 60)), up_down);
+                SpinUpdateText(this.txbDays, "000", 0, (int)Math.Min(this.Max / (24 * 60 * 60), int.MaxValue), up_down);
             }
             else if (this.txbHour.ContainsFocus)
             {
@@ -348,7 +348,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Panels
                     else
                     {
                         // This uses the same days bound as the spin handler.
-                        int max_value = (int)(this.Max / (24 * 60 * 60));
+                        int max_value = (int)Math.Min(this.Max / (24 * 60 * 60), int.MaxValue);
                         if (v > max_value)
                         {
                             this.txbDays.Text = max_value.ToString("000");
