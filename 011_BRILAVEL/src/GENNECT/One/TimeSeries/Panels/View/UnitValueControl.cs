@@ -20,7 +20,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Panels.View
             get
             {
                 double ret;
-                if (double.TryParse(this.tbxNum.Text, out ret))
+                if (double.TryParse(this.tbxNum.Text, NumberStyles.Float | NumberStyles.AllowThousands, CultureInfo.InvariantCulture, out ret))
                 {
                     return ret;
                 }
