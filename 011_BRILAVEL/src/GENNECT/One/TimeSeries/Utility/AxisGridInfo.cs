@@ -531,7 +531,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Utility
                         dMax = fMax / dReal;
                         if ((fMax % dReal) != 0)
                         {
-                            dMax -= 1;
+                            dMax = Math.Ceiling(dMax);
                         }
                     }
                     else
