@@ -566,6 +566,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.View
 
                 // キャプチャー点を保持
                 this.lButtonDownPos = e.Location;
+                this.zoomStart.X = int.MaxValue;
 
                 // マウスの可動範囲制限
                 System.Windows.Forms.Cursor.Clip = this.RectangleToScreen(graphArea);
