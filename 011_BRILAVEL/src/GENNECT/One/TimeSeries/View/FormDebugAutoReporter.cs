@@ -179,6 +179,12 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.View {
                 WaveViewerViewModel.GetInstance().RunAutoReporter.Execute(generateArgs);
                 return;
             }
+            var rootFull = Path.GetFullPath(CommandArg.GetInstance().GennectRootDir).TrimEnd(Path.DirectorySeparatorChar, Path.AltDirectorySeparatorChar) + Path.DirectorySeparatorChar;
+            var dstFull = Path.GetFullPath(dst).TrimEnd(Path.DirectorySeparatorChar, Path.AltDirectorySeparatorChar);
+            if (!dstFull.StartsWith(rootFull, StringComparison.OrdinalIgnoreCase)) {
+                MsgBox.Warning(MessageBoxButtons.OK, "出力フォルダが不正です。");
+                return;
+            }
             this.DeleteDirectory(dst);
             // Only the picked date is kept; day folders start at midnight of it.
             DateTime time = new DateTime(this.dateTimePick.Value.Year, this.dateTimePick.Value.Month, this.dateTimePick.Value.Day);
