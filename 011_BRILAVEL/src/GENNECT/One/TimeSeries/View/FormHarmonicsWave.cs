@@ -1791,7 +1791,22 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.View
                             wgcGraph.DrawToBitmap(bmp, new Rectangle(0, 0, size.Width, size.Height));
                             if (saveMode == FormPowerScreenShot.SaveMode.EMF_FILE)
                             {
-                                bmp.Save(file_name, ImageFormat.Emf);
+                                using (Graphics refGraphics = wgcGraph.CreateGraphics())
+                                {
+                                    IntPtr hdc = refGraphics.GetHdc();
+                                    try
+                                    {
+                                        using (Metafile emf = new Metafile(file_name, hdc, new Rectangle(0, 0, size.Width, size.Height), MetafileFrameUnit.Pixel, EmfType.EmfPlusDual))
+                                        using (Graphics g = Graphics.FromImage(emf))
+                                        {
+                                            g.DrawImage(bmp, 0, 0, size.Width, size.Height);
+                                        }
+                                    }
+                                    finally
+                                    {
+                                        refGraphics.ReleaseHdc(hdc);
+                                    }
+                                }
                             }
                             else
                             {
