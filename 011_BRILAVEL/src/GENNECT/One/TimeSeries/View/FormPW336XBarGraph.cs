@@ -102,10 +102,10 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.View
             {
                 DataIndex = (int)parameter["DataIndex"];
 
-                // If the new data has fewer orders than the cursor position, move all three
+                // If the cursor is on or beyond the last order of the new data, move all three
                 // cursors to the last order (DegreeCount - 1). The label is 1-based, so 40 orders
                 // show "[40]".
-                if (hgbTop.CursorX > PW336XManager.GetInstance().HarmonicsData.DegreeCount)
+                if (hgbTop.CursorX >= PW336XManager.GetInstance().HarmonicsData.DegreeCount - 1)
                 {
                     hgbTop.CursorX = hgbMiddle.CursorX = hgbBottom.CursorX = PW336XManager.GetInstance().HarmonicsData.DegreeCount - 1;
                     this.lblDegreePos.Text = string.Format("[{0}]", hgbTop.CursorX + 1);
