@@ -783,8 +783,8 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.View
             }
             break;
 
-          // The EMF modes capture to a bitmap just like the PNG modes and differ only in the
-          // format passed to Save.
+          // The EMF modes capture to a bitmap just like the PNG modes; the file gets that bitmap
+          // drawn into an enhanced metafile, and the clipboard gets the bitmap itself.
           case FormPowerScreenShot.SaveMode.EMF_FILE:
           case FormPowerScreenShot.SaveMode.EMF_CLIPBOARD:
             {
@@ -794,7 +794,22 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.View
                 tblLayoutPanel.DrawToBitmap(bmp, new Rectangle(0, 0, size.Width, size.Height));
                 if (saveMode == FormPowerScreenShot.SaveMode.EMF_FILE)
                 {
-                  bmp.Save(file_name, ImageFormat.Emf);
+                  using (Graphics refGraphics = tblLayoutPanel.CreateGraphics())
+                  {
+                    IntPtr hdc = refGraphics.GetHdc();
+                    try
+                    {
+                      using (var mf = new Metafile(file_name, hdc, new Rectangle(0, 0, size.Width, size.Height), MetafileFrameUnit.Pixel, EmfType.EmfPlusDual))
+                      using (Graphics g = Graphics.FromImage(mf))
+                      {
+                        g.DrawImage(bmp, 0, 0, size.Width, size.Height);
+                      }
+                    }
+                    finally
+                    {
+                      refGraphics.ReleaseHdc(hdc);
+                    }
+                  }
                 }
                 else
                 {
