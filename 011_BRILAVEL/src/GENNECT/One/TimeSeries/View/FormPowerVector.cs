@@ -352,7 +352,22 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.View
                                 pnlVector.DrawToBitmap(bmp, new Rectangle(0, 0, size.Width, size.Height));
                                 if (saveMode == FormPowerScreenShot.SaveMode.EMF_FILE)
                                 {
-                                    bmp.Save(file_name, System.Drawing.Imaging.ImageFormat.Emf);
+                                    using (Graphics refGraphics = this.CreateGraphics())
+                                    {
+                                        IntPtr hdc = refGraphics.GetHdc();
+                                        try
+                                        {
+                                            using (var mf = new System.Drawing.Imaging.Metafile(file_name, hdc))
+                                            using (Graphics g = Graphics.FromImage(mf))
+                                            {
+                                                g.DrawImage(bmp, 0, 0, size.Width, size.Height);
+                                            }
+                                        }
+                                        finally
+                                        {
+                                            refGraphics.ReleaseHdc(hdc);
+                                        }
+                                    }
                                 }
                                 else
                                 {
