@@ -452,9 +452,24 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.View
                                 // 保存
                                 if (saveMode == FormPowerScreenShot.SaveMode.EMF_FILE)
                                 {
-                                    // The image is rendered as a bitmap first, and Bitmap.Save is
-                                    // then given the EMF format.
-                                    bmp.Save(file_name, ImageFormat.Emf);
+                                    // The image is rendered as a bitmap first, and then drawn into
+                                    // a metafile that is written to the file.
+                                    using (var refGraphics = pnlVector.CreateGraphics())
+                                    {
+                                        IntPtr hdc = refGraphics.GetHdc();
+                                        try
+                                        {
+                                            using (var metafile = new Metafile(file_name, hdc, new Rectangle(0, 0, size.Width, size.Height), MetafileFrameUnit.Pixel))
+                                            using (var mg = Graphics.FromImage(metafile))
+                                            {
+                                                mg.DrawImage(bmp, 0, 0, size.Width, size.Height);
+                                            }
+                                        }
+                                        finally
+                                        {
+                                            refGraphics.ReleaseHdc(hdc);
+                                        }
+                                    }
                                 }
                                 else
                                 {
