@@ -1660,7 +1660,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.View
                                                                                         }
                                                                                         else
                                                                                         {
-                                                                                            ch2_value = string.Format(TimeSeriesFormatter.Default, format, dataCH2).Replace("E+00", string.Empty);
+                                                                                            ch2_value = string.Format(TimeSeriesFormatter.Default, "{0:" + string.Format("{0}{1}{2}", "E", 4, channelMetas[1]._Value._UnitPrefix) + "}", dataCH2).Replace("E+00", string.Empty);
                                                                                         }
                                                                                         ch2_unit = string.Format("{0}{1}", channelMetas[1]._Value._UnitPrefix, channelMetas[1]._Value._Unit);
                                                                                     }
@@ -1675,7 +1675,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.View
                                                                                         }
                                                                                         else
                                                                                         {
-                                                                                            ch3_value = string.Format(TimeSeriesFormatter.Default, format, dataCH3).Replace("E+00", string.Empty);
+                                                                                            ch3_value = string.Format(TimeSeriesFormatter.Default, "{0:" + string.Format("{0}{1}{2}", "E", 4, channelMetas[2]._Value._UnitPrefix) + "}", dataCH3).Replace("E+00", string.Empty);
                                                                                         }
                                                                                         ch3_unit = string.Format("{0}{1}", channelMetas[2]._Value._UnitPrefix, channelMetas[2]._Value._Unit);
                                                                                     }
@@ -1690,7 +1690,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.View
                                                                                         }
                                                                                         else
                                                                                         {
-                                                                                            ch4_value = string.Format(TimeSeriesFormatter.Default, format, dataCH4).Replace("E+00", string.Empty);
+                                                                                            ch4_value = string.Format(TimeSeriesFormatter.Default, "{0:" + string.Format("{0}{1}{2}", "E", 4, channelMetas[3]._Value._UnitPrefix) + "}", dataCH4).Replace("E+00", string.Empty);
                                                                                         }
                                                                                         ch4_unit = channelExist[3] ? string.Format("{0}{1}", channelMetas[3]._Value._UnitPrefix, channelMetas[3]._Value._Unit) : string.Empty;
                                                                                     }
@@ -1705,7 +1705,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.View
                                                                                         }
                                                                                         else
                                                                                         {
-                                                                                            ch5_value = string.Format(TimeSeriesFormatter.Default, format, dataCH5).Replace("E+00", string.Empty);
+                                                                                            ch5_value = string.Format(TimeSeriesFormatter.Default, "{0:" + string.Format("{0}{1}{2}", "E", 4, channelMetas[4]._Value._UnitPrefix) + "}", dataCH5).Replace("E+00", string.Empty);
                                                                                         }
                                                                                         ch5_unit = channelExist[4] ? string.Format("{0}{1}", channelMetas[4]._Value._UnitPrefix, channelMetas[4]._Value._Unit) : string.Empty;
                                                                                     }
@@ -1720,7 +1720,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.View
                                                                                         }
                                                                                         else
                                                                                         {
-                                                                                            ch6_value = string.Format(TimeSeriesFormatter.Default, format, dataCH6).Replace("E+00", string.Empty);
+                                                                                            ch6_value = string.Format(TimeSeriesFormatter.Default, "{0:" + string.Format("{0}{1}{2}", "E", 4, channelMetas[5]._Value._UnitPrefix) + "}", dataCH6).Replace("E+00", string.Empty);
                                                                                         }
                                                                                         ch6_unit = channelExist[5] ? string.Format("{0}{1}", channelMetas[5]._Value._UnitPrefix, channelMetas[5]._Value._Unit) : string.Empty;
                                                                                     }
@@ -1735,7 +1735,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.View
                                                                                         }
                                                                                         else
                                                                                         {
-                                                                                            ch7_value = string.Format(TimeSeriesFormatter.Default, format, dataCH7).Replace("E+00", string.Empty);
+                                                                                            ch7_value = string.Format(TimeSeriesFormatter.Default, "{0:" + string.Format("{0}{1}{2}", "E", 4, channelMetas[6]._Value._UnitPrefix) + "}", dataCH7).Replace("E+00", string.Empty);
                                                                                         }
                                                                                         ch7_unit = channelExist[6] ? string.Format("{0}{1}", channelMetas[6]._Value._UnitPrefix, channelMetas[6]._Value._Unit) : string.Empty;
                                                                                     }
@@ -1750,7 +1750,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.View
                                                                                         }
                                                                                         else
                                                                                         {
-                                                                                            ch8_value = string.Format(TimeSeriesFormatter.Default, format, dataCH8).Replace("E+00", string.Empty);
+                                                                                            ch8_value = string.Format(TimeSeriesFormatter.Default, "{0:" + string.Format("{0}{1}{2}", "E", 4, channelMetas[7]._Value._UnitPrefix) + "}", dataCH8).Replace("E+00", string.Empty);
                                                                                         }
                                                                                         ch8_unit = channelExist[7] ? string.Format("{0}{1}", channelMetas[7]._Value._UnitPrefix, channelMetas[7]._Value._Unit) : string.Empty;
                                                                                     }
