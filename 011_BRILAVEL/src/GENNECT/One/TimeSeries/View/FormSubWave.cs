@@ -176,9 +176,9 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.View
         public void SelectWave(int wave_no)
         {
             wavePlotSplitPanel.SelectPanel = wave_no;
-            btnSetDisplay.Click -= BtnSetDisplay_Click;
+            bmcWindow.Click -= BmcWindow_Click;
             bmcWindow.SelectIndex = wave_no;
-            btnSetDisplay.Click += BtnSetDisplay_Click;
+            bmcWindow.Click += BmcWindow_Click;
         }
 
         public void SelectCursorMode(int cursorMode)
@@ -894,6 +894,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.View
             if (item.OwnerItem == this.tsmChannelAxis)
             {
                 // 各チャンネルモードに変更
+                _CurrentMode = Constant.ChannelAxisMode.EachChannel;
                 if (this.ViewModel.Model.GetChannelAxisMode(bmcWindow.SelectIndex) == (int)Constant.ChannelAxisMode.AllChannel)
                 {
                     relative = true;
