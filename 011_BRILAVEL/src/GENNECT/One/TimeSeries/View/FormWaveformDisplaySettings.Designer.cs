@@ -811,8 +811,8 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.View {
         private int GetChannelSelectedCount() {
             int count = 0;
 
-            foreach (var channel in channelDataObject.ChannelDictionary) {
-                if (channel.Value.Selected) {
+            foreach (ComboboxModelItem item in cbxChannelCommonChannel.Items) {
+                if (item.Selected) {
                     ++count;
                 }
             }
