@@ -81,6 +81,11 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.View
             }
 
             // ロード以降測定データが存在しない場合はExceptionが発生する
+            if (this.Model.Series.Count == 0)
+            {
+                this.lblValue.Text = "No Data";
+                return;
+            }
             // 棒グラフにカーソル位置の値を表示
             if (this.Model.Series[0] is ColumnSeries col)
             {
