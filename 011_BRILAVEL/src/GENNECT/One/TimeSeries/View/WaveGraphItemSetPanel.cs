@@ -349,7 +349,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.View
             }
 
             float value;
-            if (!Single.TryParse(obj.Text, out value))
+            if (!Single.TryParse(obj.Text, NumberStyles.Float | NumberStyles.AllowThousands, CultureInfo.InvariantCulture, out value))
             {
                 // Range and step boxes quietly go back to their last loaded text. Other boxes beep
                 // and keep focus, but only while enabled, so a disabled box never traps focus.
@@ -526,7 +526,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.View
             if (!this.chkAuto.Checked)
             {
                 double min;
-                if (!Double.TryParse(this.txtMin.Text, out min))
+                if (!Double.TryParse(this.txtMin.Text, NumberStyles.Float | NumberStyles.AllowThousands, CultureInfo.InvariantCulture, out min))
                 {
                     MsgBox.Warning(MessageBoxButtons.OK, Resources.TS_TXT_WAVE_WARN_INVALID_VALUE);
                     this.txtMin.Focus();
@@ -534,7 +534,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.View
                 }
 
                 double max;
-                if (!Double.TryParse(this.txtMax.Text, out max))
+                if (!Double.TryParse(this.txtMax.Text, NumberStyles.Float | NumberStyles.AllowThousands, CultureInfo.InvariantCulture, out max))
                 {
                     MsgBox.Warning(MessageBoxButtons.OK, Resources.TS_TXT_WAVE_WARN_INVALID_VALUE);
                     this.txtMax.Focus();
@@ -552,7 +552,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.View
                 if (!this.chkAutoUnit.Checked)
                 {
                     double unit;
-                    if (!Double.TryParse(this.txtUnitValue.Text, out unit))
+                    if (!Double.TryParse(this.txtUnitValue.Text, NumberStyles.Float | NumberStyles.AllowThousands, CultureInfo.InvariantCulture, out unit))
                     {
                         MsgBox.Warning(MessageBoxButtons.OK, Resources.TS_TXT_WAVE_WARN_INVALID_VALUE);
                         this.txtUnitValue.Focus();
@@ -595,7 +595,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.View
             // A reference value is parsed only when its line is shown. Hidden lines may hold any
             // text at this point.
             if (this.chkRefLine1.Checked
-                && !Double.TryParse(this.txtRefValue1.Text, out ref1))
+                && !Double.TryParse(this.txtRefValue1.Text, NumberStyles.Float | NumberStyles.AllowThousands, CultureInfo.InvariantCulture, out ref1))
             {
                 MsgBox.Warning(MessageBoxButtons.OK, Resources.TS_TXT_WAVE_WARN_INVALID_VALUE);
                 this.txtRefValue1.Focus();
@@ -604,7 +604,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.View
             {
                 double ref2;
                 if (this.chkRefLine2.Checked
-                    && !Double.TryParse(this.txtRefValue2.Text, out ref2))
+                    && !Double.TryParse(this.txtRefValue2.Text, NumberStyles.Float | NumberStyles.AllowThousands, CultureInfo.InvariantCulture, out ref2))
                 {
                     MsgBox.Warning(MessageBoxButtons.OK, Resources.TS_TXT_WAVE_WARN_INVALID_VALUE);
                     this.txtRefValue2.Focus();
@@ -628,17 +628,17 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.View
             double val;
             // Text that does not parse leaves the previous Min, Max or UnitValue in place rather
             // than failing.
-            if (Double.TryParse(this.txtMin.Text, out val))
+            if (Double.TryParse(this.txtMin.Text, NumberStyles.Float | NumberStyles.AllowThousands, CultureInfo.InvariantCulture, out val))
             {
                 waveAxisSettingParams.Min = val;
             }
-            if (Double.TryParse(this.txtMax.Text, out val))
+            if (Double.TryParse(this.txtMax.Text, NumberStyles.Float | NumberStyles.AllowThousands, CultureInfo.InvariantCulture, out val))
             {
                 waveAxisSettingParams.Max = val;
             }
 
             waveAxisSettingParams.IsAutoUnit = this.chkAutoUnit.Checked;
-            if (Double.TryParse(this.txtUnitValue.Text, out val))
+            if (Double.TryParse(this.txtUnitValue.Text, NumberStyles.Float | NumberStyles.AllowThousands, CultureInfo.InvariantCulture, out val))
             {
                 waveAxisSettingParams.UnitValue = val;
             }
@@ -655,14 +655,19 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.View
 
             waveAxisSettingParams.WaveAxisSettingRefLines[0].IsVisible = this.chkRefLine1.Checked;
             waveAxisSettingParams.WaveAxisSettingRefLines[0].LineStyle = this.lstRefLineStyle1.SelectedIndex;
-            // Double.Parse expects text that parses, so IsValidate is meant to run before this
-            // method.
-            waveAxisSettingParams.WaveAxisSettingRefLines[0].Value = Double.Parse(this.txtRefValue1.Text);
+            // Text that does not parse leaves the previous reference value in place.
+            if (Double.TryParse(this.txtRefValue1.Text, NumberStyles.Float | NumberStyles.AllowThousands, CultureInfo.InvariantCulture, out val))
+            {
+                waveAxisSettingParams.WaveAxisSettingRefLines[0].Value = val;
+            }
             waveAxisSettingParams.WaveAxisSettingRefLines[0].LineColor = this.btnRefColor1.Color;
 
             waveAxisSettingParams.WaveAxisSettingRefLines[1].IsVisible = this.chkRefLine2.Checked;
             waveAxisSettingParams.WaveAxisSettingRefLines[1].LineStyle = this.lstRefLineStyle2.SelectedIndex;
-            waveAxisSettingParams.WaveAxisSettingRefLines[1].Value = Double.Parse(this.txtRefValue2.Text);
+            if (Double.TryParse(this.txtRefValue2.Text, NumberStyles.Float | NumberStyles.AllowThousands, CultureInfo.InvariantCulture, out val))
+            {
+                waveAxisSettingParams.WaveAxisSettingRefLines[1].Value = val;
+            }
             waveAxisSettingParams.WaveAxisSettingRefLines[1].LineColor = this.btnRefColor2.Color;
 
             waveAxisSettingParams.IsSameGaugeColor = this.chkSameGaugeColor.Checked;
