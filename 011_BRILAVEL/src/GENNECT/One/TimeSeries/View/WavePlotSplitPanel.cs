@@ -160,7 +160,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.View
             // Rounds down to the first panel of its page. For example, with split 4, panel 6 gives
             // 6/4 = 1, then 4, so panels 4 to 7 are shown.
             sindex *= mSplitNum;
-            for (int i = 0; i < mSplitNum; i++)
+            for (int i = 0; i < mSplitNum && sindex < Controls.Count; i++)
             {
                 if (!Controls[sindex].Visible)
                 {
