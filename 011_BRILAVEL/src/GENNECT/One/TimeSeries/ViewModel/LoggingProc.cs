@@ -342,6 +342,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.ViewModel
             catch (Exception e)
             {
                 DebugPrint.Trace("Start exception {0}", e.Message);
+                return false;
             }
             
             return true;
