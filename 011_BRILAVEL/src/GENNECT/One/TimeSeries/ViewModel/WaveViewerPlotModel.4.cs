@@ -62,7 +62,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.ViewModel
                     // and divided by the sample interval in ticks; the interval is in seconds, so
                     // 10,000,000 converts it. Example: a 1 minute span at 0.1 s interval gives
                     // 600,000,000 / 1,000,000 = 600 points.
-                    points = (DateTime.FromOADate(axisX.ActualMaximum) - DateTime.FromOADate(axisX.ActualMinimum)).Ticks / (long)(cfg_channel.Meta._Time._Interval._Interval * 10000000);
+                    points = (long)((DateTime.FromOADate(axisX.ActualMaximum) - DateTime.FromOADate(axisX.ActualMinimum)).Ticks / (cfg_channel.Meta._Time._Interval._Interval * 10000000));
                 }
                 else
                 {
@@ -132,7 +132,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.ViewModel
                     {
                         // Same conversion as in SetAutoSpan: the span is taken as ticks and
                         // divided by the interval in ticks to count points.
-                        points = (DateTime.FromOADate(axisX.ActualMaximum) - DateTime.FromOADate(axisX.ActualMinimum)).Ticks / (long)(cfg_channel.Meta._Time._Interval._Interval * 10000000);
+                        points = (long)((DateTime.FromOADate(axisX.ActualMaximum) - DateTime.FromOADate(axisX.ActualMinimum)).Ticks / (cfg_channel.Meta._Time._Interval._Interval * 10000000));
                     }
                     else
                     {
@@ -255,15 +255,18 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.ViewModel
                 string str_tmp_s = sb.ToString();
                 string str_tmp_f = sb2.ToString();
 
+                // TimeSpan custom formats do not print a sign, so the minus is added by hand.
+                string minus_v = seconds < 0 ? "-" : string.Empty;
+
                 // Whole seconds use the format without fractions; everything else shows
                 // milliseconds.
                 if(seconds - Math.Floor(seconds) == 0)
                 {
-                    return TimeSpan.FromSeconds(seconds).ToString(str_tmp_s, CultureInfo.InvariantCulture);
+                    return minus_v + TimeSpan.FromSeconds(seconds).ToString(str_tmp_s, CultureInfo.InvariantCulture);
                 }
                 else
                 {
-                    return TimeSpan.FromSeconds(seconds).ToString(str_tmp_f, CultureInfo.InvariantCulture);
+                    return minus_v + TimeSpan.FromSeconds(seconds).ToString(str_tmp_f, CultureInfo.InvariantCulture);
                 }
             }
 
