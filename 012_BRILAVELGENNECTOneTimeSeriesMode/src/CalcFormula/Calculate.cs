@@ -217,7 +217,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model.CalcFormula
                 {
                     // A sign right after 'E' belongs to an exponent such as "1E-5" and is not a
                     // split point.
-                    if (!(expression[pos] == '-' || expression[pos] == '+') || ((pos > 0) && (expression[pos - 1] != 'E')))
+                    if (!(expression[pos] == '-' || expression[pos] == '+') || ((pos > 0) && (expression[pos - 1] != 'E') && !IsOperator(expression[pos - 1])))
                     {
                         ope_val = val;
                         ope_pos = pos;
@@ -269,7 +269,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model.CalcFormula
                     return (Math.Sqrt(values[0]));
 
                 case ("CBR"):
-                    return (Math.Pow(values[0], 1.0 / 3.0));
+                    return (values[0] < 0 ? -Math.Pow(-values[0], 1.0 / 3.0) : Math.Pow(values[0], 1.0 / 3.0));
 
                 case ("SIN"):
                     return (Math.Sin(values[0] * Math.PI / 180));
@@ -322,9 +322,9 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model.CalcFormula
 
                 case ("ROUND"): // 第1引数を10の第2引数のべき乗で除して、その値を小数点以下第1位どする値に四捨五入した値を求める。
                     pow = Math.Pow(10, CalcPowValue(values[1]));
-                    // Math.Round uses banker's rounding by default. For example, ROUND(0.25,1)
-                    // gives round(2.5)/10 = 0.2.
-                    temp = Math.Round(Math.Abs(values[0]) * pow) / pow;
+                    // Midpoints are rounded away from zero. For example, ROUND(0.25,1)
+                    // gives round(2.5)/10 = 0.3.
+                    temp = Math.Round(Math.Abs(values[0]) * pow, MidpointRounding.AwayFromZero) / pow;
                     if (values[0] < 0)
                     {
                         temp = temp * -1;
