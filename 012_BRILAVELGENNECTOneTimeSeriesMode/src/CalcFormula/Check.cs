@@ -140,7 +140,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model.CalcFormula
                             int cnt = 0;
                             int args = 1;
 
-                            string funcname = value.Substring(0, sp);
+                            string funcname = value.Substring(0, sp).TrimEnd((char[])null);
                             string funcvalue = string.Empty;
 
                             // sp and ep now bound the argument text inside the outer brackets.
@@ -189,18 +189,9 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model.CalcFormula
                                     cnt--;
                                     if (cnt == 0 & flg == true)
                                     {
-                                        list.Add(funcvalue); // 関数自体
-                                        poss.Add(i + 1);
-                                        funcvalue = string.Empty;
+                                        // The nested call stays in the current argument, so any
+                                        // operator and operand after it are checked together with it.
                                         flg = false;
-
-                                        // Skips the operator that follows a nested call so it does
-                                        // not start the next argument. The rest of the expression
-                                        // after that operator is then collected as a new piece.
-                                        if (i + 2 <= ep && IsOperator(value[i + 1]))
-                                        {
-                                            i++;    // 演算子の分先に進める
-                                        }
                                     }
                                 }
                                 else if (cnt == 0 && i != ep && value[i] == ',')
@@ -209,6 +200,10 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model.CalcFormula
                                     {
                                         list.Add(funcvalue.Substring(0, funcvalue.Length - 1)); // セパレータに引っかかるまで
                                         poss.Add(i + 1);
+                                    }
+                                    else
+                                    {
+                                        throw new FormulaException(pos + i, Const.ExpCode.INVALIDATE_EXPRESSION);
                                     }
                                     args++;     // 引数の数制御用
                                     funcvalue = string.Empty;
@@ -501,7 +496,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model.CalcFormula
                             }
                             else if (exp[pos] == '-' || exp[pos] == '+')
                             {
-                                if (!eflg)
+                                if (!eflg || char.ToUpperInvariant(exp[pos - 1]) != 'E')
                                 {
                                     // Steps back so pos points at the number's last character, as
                                     // the caller expects.
