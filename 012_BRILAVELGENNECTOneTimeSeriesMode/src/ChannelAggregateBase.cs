@@ -339,7 +339,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
                 // count can be more than 1, because real_value may itself be a pre-summed total of
                 // count samples.
                 Total_value += real_value;
-                Total_value2 = Math.Abs(real_value);
+                Total_value2 += Math.Abs(real_value);
                 Total_count += count;
             }
             // Last_value is updated on every call, including the first.
