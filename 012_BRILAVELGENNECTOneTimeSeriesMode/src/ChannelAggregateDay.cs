@@ -97,6 +97,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
             // cannot be read; only the slot layout is copied, not the aggregated values.
             if (data.Day_div_count != 0)
             {
+                Init();
                 this.Div_minutes = data.Div_minutes;
                 this.Day_div_count = data.Day_div_count;
                 // The kind is recovered from the Type of the first slot, so the copy gets empty
@@ -599,9 +600,9 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
             // 特殊値
             last_data = File_aggregate[index].Last_value;
 
-            // Unlike the other getters, this returns false when the slot has data and true when it
-            // is empty.
-            if (File_aggregate[index].Total_count != 0)
+            // Like the other getters, this returns false when the slot is empty and true when it
+            // has data.
+            if (File_aggregate[index].Total_count == 0)
             {
                 return false;
             }
