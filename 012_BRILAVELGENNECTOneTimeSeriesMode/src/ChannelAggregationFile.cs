@@ -122,8 +122,8 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
 		{
 			this.SummaryData = new Dictionary<DateTime, DaySummaryFile>();
 			this.ChannelProductIoManager = data.ChannelProductIoManager;
-			// This assigns data.SummaryData to itself, so the new copy keeps an empty dictionary.
-			data.SummaryData = data.SummaryData;
+			// The copy shares the source's summary dictionary.
+			this.SummaryData = data.SummaryData;
 		}
 
 		/// <summary>
