@@ -547,6 +547,9 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
                                 }
                             }
                             elementSpecialPre_l2 = elementSpecial_l2;
+                            value_l1_Pre = plotValue_l1;
+                            value_l2_Pre = plotValue_l2;
+                            is_firstData = false;
                             continue;
                         }
 
