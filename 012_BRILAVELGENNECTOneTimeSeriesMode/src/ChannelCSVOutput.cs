@@ -654,7 +654,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
 
 				// Several parts in one channel group are renamed to "<FileNameBody>_<n:0000>.csv"
 				// in write order. A four-digit suffix is added on a name clash.
-				if (list2.Count > 1 && this.fileChSaparateMax == 1)
+				if (flag2 == false && list2.Count > 1 && this.fileChSaparateMax == 1)
 				{
 					try
 					{
@@ -1795,7 +1795,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
 			{
 				if (!string.IsNullOrEmpty(this.comment ?? string.Empty))
 				{
-                    strComment = string.Format(this.commonHeader.Comment + this.spr + this.comment);
+                    strComment = string.Format("{0}{1}{2}", this.commonHeader.Comment, this.spr, this.comment);
                     return strComment;
                 }
 			}
@@ -1879,8 +1879,8 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
 			DateTime dateTime = DateTime.FromBinary(num2);
 			DateTime dateTime2 = DateTime.FromBinary(num3);
 			// One row per clock hour, counted from the hour of the earliest start to the hour of
-			// the latest stop. Only the hour fields are used, not the dates.
-			int num4 = dateTime2.Hour - dateTime.Hour + 1;
+			// the latest stop. The dates are included, so a range past midnight keeps counting.
+			int num4 = (int)(dateTime2.Date.AddHours(dateTime2.Hour) - dateTime.Date.AddHours(dateTime.Hour)).TotalHours + 1;
 			int[,] array = new int[num4, num];
 			int num5 = 0;
 			for (int j = 0; j < channelMetas.Count; j++)
@@ -1895,11 +1895,12 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
 						{
 							DateTime dateTime3 = DateTime.Parse(((list[k] as AlarmEvent).Condition as AlarmCondition).AlarmTime);
 							TimeSpan timeSpan = dateTime3 - dateTime;
+							int num6 = (int)(dateTime3.Date.AddHours(dateTime3.Hour) - dateTime.Date.AddHours(dateTime.Hour)).TotalHours;
 							// Events before the first start or more than 24 hours after it are not
 							// counted.
-							if (!(timeSpan.TotalHours < 0.0) && !(timeSpan.TotalHours > 24.0) && dateTime3.Hour - dateTime.Hour <= num4)
+							if (!(timeSpan.TotalHours < 0.0) && !(timeSpan.TotalHours > 24.0) && num6 < num4)
 							{
-								ref int ptr = ref array[dateTime3.Hour - dateTime.Hour, num5];
+								ref int ptr = ref array[num6, num5];
 								ptr++;
 							}
 						}
@@ -1911,7 +1912,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
 			for (int l = 0; l < num4; l++)
 			{
 				streamWriter.Write("{0}", l + 1);
-				streamWriter.Write(this.spr + "{0:00}:00", dateTime.Hour + l);
+				streamWriter.Write(this.spr + "{0:00}:00", (dateTime.Hour + l) % 24);
 				for (int m = 0; m < num; m++)
 				{
 					streamWriter.Write(this.spr + "{0}", array[l, m]);
