@@ -369,7 +369,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
              TypeConverter(typeof(TriggerConverter))]               public Trigger _Trigger    { get; set; }
 
             /// <summary>
-            /// Stored and loaded alongside the start value, but never set from the other instance
+            /// Stored and loaded alongside the start value, and taken from the other instance
             /// when copying.
             /// </summary>
             [DisplayName("Start_100ps_999999900ps"),
@@ -394,10 +394,9 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
                 this._Interval  = new Interval(other._Interval);
                 this._Trigger   = new Trigger(other._Trigger);
 
-                // A copy always starts with both of these values at zero, whatever the source
-                // holds.
-                this._Start_100ps_999999900ps = 0;
-                this._Stop_100ps_999999900ps = 0;
+                // A copy keeps both of these values from the source.
+                this._Start_100ps_999999900ps = other._Start_100ps_999999900ps;
+                this._Stop_100ps_999999900ps = other._Stop_100ps_999999900ps;
             }
 
             [OnDeserializing]
