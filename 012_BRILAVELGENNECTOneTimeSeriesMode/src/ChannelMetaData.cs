@@ -305,9 +305,10 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
                             // Integer types are compared after truncation toward zero, so 3.9 is
                             // looked up as 3.
                             long key = (long)value;
-                            if (this.SpecialMetaRawValues.ContainsKey(key))
+                            object rawKey = ToRawKey(key);
+                            if (this.SpecialMetaRawValues.ContainsKey(rawKey))
                             {
-                                value = double.Parse(TimeSeriesModelConstant.TimeSeriesSpecialValueDictReverse[SpecialMetaRawValues[key]], System.Globalization.NumberStyles.Float, System.Globalization.CultureInfo.InvariantCulture); ;
+                                value = double.Parse(TimeSeriesModelConstant.TimeSeriesSpecialValueDictReverse[SpecialMetaRawValues[rawKey]], System.Globalization.NumberStyles.Float, System.Globalization.CultureInfo.InvariantCulture); ;
                             }
                             else
                             {
@@ -339,6 +340,19 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
                 }
             }
             return value;
+        }
+
+        private object ToRawKey(long key)
+        {
+            switch (_Data._ValueType)
+            {
+                case "SHORT": return (short)key;
+                case "USHORT": return (ushort)key;
+                case "INT": return (int)key;
+                case "UINT": return (uint)key;
+                case "ULONG": return (ulong)key;
+                default: return key;
+            }
         }
 
         public double  GetValue(long index)
@@ -497,8 +511,8 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
 
             // 長時間対策としてレベル1を最大にする
             this._Data._Aggr._List[0]._ElementCount = 0;
-            // Level 0 is one value per element, taken as 8 bytes here.
-            this._Data._Aggr._List[0]._ElementLength = 8;
+            // Level 0 is one value per element, sized by the value type.
+            this._Data._Aggr._List[0]._ElementLength = this._Data._ValueLength;
             this._Data._Aggr._List[0]._Unit = 1;
 
             // 長時間対策としてレベル8以降になればデータ削除
@@ -510,7 +524,11 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
             for (int i = 1; i < 8; i++)
             {
                 if (this._Data._Direct._DataChannelType == TimeSeriesConstant.ChannelTypeEachFile)
+                {
                     aggregateSummarys.Add(new AggregateSummary(i, this.ChannelDataFile, this.writeAction));
+                    // Per-file summaries are written with the value type, three values per element.
+                    aggregateSummarys[aggregateSummarys.Count - 1].AggrData._ElementLength = this._Data._ValueLength * 3;
+                }
                 else
                     aggregateSummarys.Add(new AggregateSummary(i, this.ChannelDataRoot));
             }
@@ -929,14 +947,15 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
                 return this._Data._Count - 1;
             }
             TimeSpan checkTime = (date - start);
-            // The interval is converted to whole milliseconds. For example, 0.5 s gives 500.
-            int span = (int)(this._Time._Interval._Interval * 1000);
+            // The interval is converted to whole units of 100 ps, as ticks are too coarse for
+            // steps under 100 ns. For example, 0.5 s gives 5000000000.
+            long span = (long)Math.Round(this._Time._Interval._Interval * 10000000 * 1000);
             // validate is set only when the date falls exactly on a sample. For example, 1500 ms
             // after the start with a 500 ms step gives index 3 and is valid.
-            if (checkTime.TotalMilliseconds % span == 0)
+            if (checkTime.Ticks * 1000 % span == 0)
                 validate = true;
       
-            return (long)(checkTime.TotalMilliseconds / span);
+            return checkTime.Ticks * 1000 / span;
         }
 
         public long GetValidateTimeIndex(double time, out bool validate, out bool outside, bool isRelativeZeroPosTrig)
@@ -2071,7 +2090,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
                                     else
                                     {
                                         if ((beforMax < min && targetMax >= min) ||
-                                            (beforMin > min && targetMin <= max))
+                                            (beforMin > max && targetMin <= max))
                                         {
                                             result = p;
                                             break;
@@ -2113,7 +2132,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
                                     else
                                     {
                                         if ((beforMax < min && targetMax >= min) ||
-                                            (beforMin > min && targetMin <= max))
+                                            (beforMin > max && targetMin <= max))
                                         {
                                             result = p;
                                             break;
@@ -3348,7 +3367,8 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
                 // Each level groups 8 to the power of its level. Level 1 is 8 and level 7 is
                 // 2,097,152.
                 AggrData._Unit = (long)Math.Pow(8, level); // 8の倍数
-                // An element is three values (first, min, max), sized as three 8-byte values.
+                // An element is three values (first, min, max). This default of three 8-byte
+                // values is replaced by the owner for per-file channels.
                 AggrData._ElementLength = 8 * 3;
                 AggrData._ElementCount = 0;
 
@@ -3404,10 +3424,10 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
                 if (values[2] > this.values[2])
                     this.values[2] = values[2];
 
-                // A group closes when the call counter is a nonzero multiple of Unit - 1. For
-                // level 1 (Unit 8) this happens at calls 7, 14, 21 and so on. The sample at the
+                // A group closes when the call counter is a nonzero multiple of Unit. For
+                // level 1 (Unit 8) this happens at calls 8, 16, 24 and so on. The sample at the
                 // boundary both closes one group and seeds the next.
-                if ((this.summaryCounter != 0) && (this.summaryCounter % (((AggrData._Unit) - 1)) == 0))
+                if ((this.summaryCounter != 0) && (this.summaryCounter % (AggrData._Unit) == 0))
                 {
                     if (writeAction != null)
                     {
@@ -3452,7 +3472,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
             {
                 // Writes the open, partly filled group only if the last call did not already close
                 // a group. This avoids writing the same element twice.
-                if ((summaryCounter != 0) && (summaryCounter % ((AggrData._Unit) - 1) != 0))
+                if ((summaryCounter != 0) && ((summaryCounter - 1) % (AggrData._Unit) != 0))
                 {
                     try
                     {
