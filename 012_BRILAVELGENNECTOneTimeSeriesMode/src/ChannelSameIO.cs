@@ -205,8 +205,12 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
             try
             {
                 // ReadBytes replaces the buffer. At end of file it returns a shorter or empty
-                // array, after which ReadCHValue may index beyond the buffer.
+                // array, and the read is then reported as failed.
                 instance.SampleBuf = instance.AllCHReader.ReadBytes(instance.SampleSize);
+                if (instance.SampleBuf.Length < instance.SampleSize)
+                {
+                    return false;
+                }
             }
             catch
             {
@@ -1120,11 +1124,11 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
                 }
 
                 // The path array is checked as null only through the writer array, so the loop
-                // below assumes both arrays exist once any open has run.
+                // below assumes the reader array exists once any open has run.
                 bool exsit_path = (instance.AllCHAggrWriter != null);
                 for (int count = 0; count < AGGR_LEVEL_MAX; count++)
                 {
-                    if (instance.AllCHAggrWriter[count] != null)
+                    if ((exsit_path == true) && (instance.AllCHAggrWriter[count] != null))
                     {
                         instance.AllCHAggrWriter[count].Close();
                         instance.AllCHAggrWriter[count] = null;
