@@ -146,6 +146,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
                     {
                         csvFiles[ci] = csvFileDatetimes[ci].FileName;
                     }
+                    Array.Resize(ref csvFiles, csvFileDatetimes.Count);
                     // The first entry after sorting is the earliest measurement. Its header
                     // decides the model type and is passed on to the harmonics and wave classes.
                     PW336XTree pw336XTree = SetTreeData(csvFiles, csvFileDatetimes[0]);
@@ -505,6 +506,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
                 {
                     if (false == pw336XReader.Open(files[i]))
                     {
+                        fileIndexs[i] = (i != 0) ? fileIndexs[i - 1] : 0;
                         continue;
                     }
                     fileIndexs[i] = pw336XReader.Count;
@@ -534,6 +536,11 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
                     mWiring = pw336XReader.mWiring;
                 }
 
+                if (WiringChannels == null)
+                {
+                    SVDateTime = datetime;
+                    WiringChannels = new PW336XReader.Channel[0];
+                }
                 convertDigit[PW336XReader.Channel.U1] = SVDateTime.ChannelUnits["U"].SubUnitScale;
                 convertDigit[PW336XReader.Channel.U2] = convertDigit[PW336XReader.Channel.U1];
                 convertDigit[PW336XReader.Channel.U3] = convertDigit[PW336XReader.Channel.U1];
@@ -796,6 +803,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
                 {
                     if (false == pw336Xwave.Open(files[i]))
                     {
+                        fileIndexs[i] = (i != 0) ? fileIndexs[i - 1] : 0;
                         continue;
                     }
                     fileIndexs[i] = pw336Xwave.Count;
