@@ -67,6 +67,9 @@ namespace MonitoringLibrary
                 return;
             }
 
+            // An instrument whose list is null has no channel selected, as in the count above.
+            channels = channels.Where(kv => kv.Value != null).ToDictionary(kv => kv.Key, kv => kv.Value);
+
             var calcChannels = new List<ChannelCalcInfo>();
             // "calcChannels" is optional, so a missing key or a value of the wrong type leaves an
             // empty list and never null.
