@@ -523,8 +523,7 @@ namespace MonitoringLibrary
                     }
                     else if (k == 6)
                     {
-                        // The limits are written without checking use. If field 0 named no
-                        // channel, chNo is 0, and the index -1 throws ArgumentOutOfRangeException.
+                        // The limits are written only when field 0 named a channel.
                         if (!double.TryParse(strValue[k], System.Globalization.NumberStyles.Float, System.Globalization.CultureInfo.InvariantCulture, out dtmp))
                         {
                             // A missing or unparsable upper limit becomes +3.4e+38, the same
@@ -539,7 +538,10 @@ namespace MonitoringLibrary
                                 dtmp = 3.4e+38;
                             }
                         }
-                        listUpper[chNo - 1] = dtmp;
+                        if (use)
+                        {
+                            listUpper[chNo - 1] = dtmp;
+                        }
                     }
                     else if (k == 7)
                     {
@@ -556,7 +558,10 @@ namespace MonitoringLibrary
                                 dtmp = -3.4e+38;
                             }
                         }
-                        listLower[chNo - 1] = dtmp;
+                        if (use)
+                        {
+                            listLower[chNo - 1] = dtmp;
+                        }
                     }
                 }
             }
