@@ -655,9 +655,10 @@ namespace MonitoringLibrary.XController
                             if (!this.IsAvailableStorageGood())
                             {
                                 abortType = LoggingAbortEventArgs.ABORT_TYPE.NotEnoughStorage;
-                                // On low disk, writing stops at this point. The list is not
-                                // trimmed, so unwritten receipts stay in it and are written again
-                                // on the next call or at stop.
+                                // On low disk, writing stops at this point. Receipts already
+                                // written are removed from the list, so only unwritten receipts
+                                // stay in it and are written on the next call or at stop.
+                                recvList.RemoveRange(0, i);
                                 break;
                             }
 
