@@ -407,7 +407,7 @@ namespace MonitoringLibrary.XViews
             TabControl tab = (TabControl)sender;
             if (tab.SelectedTab == TabCH)
             {
-                if (dgvChNameSettings != null && dgvChNameSettings.SelectedRows != null)
+                if (dgvChNameSettings != null && dgvChNameSettings.SelectedRows.Count > 0)
                     selectedRowIndex = dgvChNameSettings.SelectedRows[0].Index;
 
                 DataGridViewCellEventArgs ea = new DataGridViewCellEventArgs(1, selectedRowIndex);
@@ -415,11 +415,12 @@ namespace MonitoringLibrary.XViews
             }
             if (tab.SelectedTab == TabPcAlarm)
             {
-                if (dgvAlarmSettings != null && dgvAlarmSettings.SelectedRows!= null)
+                if (dgvAlarmSettings != null && dgvAlarmSettings.SelectedRows.Count > 0)
                     selectedRowIndex = dgvAlarmSettings.SelectedRows[0].Index;
                 
                 DataGridViewCellEventArgs ea = new DataGridViewCellEventArgs(1, selectedRowIndex);
-                dgvAlarmSettings_CellClick(sender, ea);
+                if (selectedRowIndex < dgvAlarmSettings.RowCount)
+                    dgvAlarmSettings_CellClick(sender, ea);
             }
             this.ResumeLayout(false);
         }
