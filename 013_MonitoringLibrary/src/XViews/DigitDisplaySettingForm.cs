@@ -143,16 +143,21 @@ private static void EnableDoubleBuffering(Control control)
             if (_measModules == null) { return; }
             MeasModules = _measModules;
 
+            bool hasMember = false;
             for (int measIdx = 0; measIdx < MeasModules.Count; measIdx++)
             {
-                // If any module has a null or empty member list the rest of the set-up is skipped,
+                // If no module has any members the rest of the set-up is skipped,
                 // leaving empty lists and null binding sources; later code must allow for those
                 // nulls.
-                if (MeasModules[measIdx].MeasMember == null ||
-                    MeasModules[measIdx].MeasMember.Count() == 0)
+                if (MeasModules[measIdx].MeasMember != null &&
+                    MeasModules[measIdx].MeasMember.Count() != 0)
                 {
-                    return;
+                    hasMember = true;
                 }
+            }
+            if (!hasMember)
+            {
+                return;
             }
 
             // The combo lists None first and Femto before Pico, so its order differs from the enum
@@ -198,6 +203,7 @@ private static void EnableDoubleBuffering(Control control)
                 for (int measIdx = 0; measIdx < MeasModules.Count; measIdx++)
                 {
                     ClassMeasModule mod = MeasModules[measIdx];
+                    if (mod.MeasMember == null) { continue; }
                     // Two lists of wrappers are built from the same members. OrgMeasMembers is
                     // later compared against the modules to detect a change, which only works if
                     // GetMemberSetting returns a setting the edits do not reach.
@@ -214,6 +220,7 @@ private static void EnableDoubleBuffering(Control control)
                 for (int meas = 0; meas < MeasModules.Count; meas++)
                 {
                     ClassMeasModule mod = MeasModules[meas];
+                    if (mod.MeasMember == null) { continue; }
                     OrgMeasMembers.AddRange(
                        mod.MeasMember.Where(mm => channelIds.Contains(mm.GetMemberSetting().Name))
                             .Select(mm => new MeasMemberEssential(mm.Enabled, mm.Comment, mm.UnitWithoutExp, mm.GetMemberSetting()))
@@ -355,6 +362,7 @@ private static void EnableDoubleBuffering(Control control)
                 // Only the first module holding a member with this name is updated; the method
                 // returns after it, so a name present in several modules updates only one.
                 if (
+                    measModule.MeasMember != null &&
                     measModule.MeasMember.Where(m => m.GetMemberSetting().Name == idName).ToList().Count != 0
                     )
                 {
@@ -613,6 +621,10 @@ private static void EnableDoubleBuffering(Control control)
 
             foreach (ClassMeasModule mod in MeasModules)
             {
+                if (mod.MeasMember == null)
+                {
+                    continue;
+                }
                 foreach (ClassMeasMember mm in mod.MeasMember)
                 {
                     // Any exception while comparing one member is swallowed so the rest are still
