@@ -830,7 +830,7 @@ namespace MonitoringLibrary.XViews
             {
                 // The Tag is set in UpdateGridView, so it is the same object as the bound list
                 // item.
-                LanInterface newLan =  dgv.Rows[e.RowIndex].Tag as LanInterface;
+                LanInterface newLan =  dgv.Rows[e.RowIndex].Tag as LanInterface ?? dgv.Rows[e.RowIndex].DataBoundItem as LanInterface;
                 // The pairing always applies to the selected old row; with none selected the click
                 // does nothing.
                 int oldItemsIndex = (dgvOldList.SelectedRows.Count != 0) ? dgvOldList.SelectedRows[0].Index : -1;
