@@ -74,40 +74,39 @@ namespace PPowerAnalyzer
                     _setOpenList.AddRange(Common.Utilities.CommonUtility.GetFiles(_obj_file_store, new List<string>() { ".SET" }));
                     _jsonOpenList.AddRange(Common.Utilities.CommonUtility.GetFiles(_obj_file_store, new List<string>() { ".JSON" }));
 
-                    // ToDictionary throws on duplicate paths, so the same folder listed twice ends
-                    // in the catch; with distinct folders each key is rewritten to the latest
-                    // header's folder.
-                    foreach (var elem in _txtOpenList.ToDictionary(f => f, f => Path.Combine(_data_store, item.Folder)))
+                    // Only files not yet mapped are added, so each file keeps the folder and
+                    // header it was first found under.
+                    foreach (var elem in _txtOpenList.Where(f => !_dictObjDataTXT.ContainsKey(f)).ToDictionary(f => f, f => Path.Combine(_data_store, item.Folder)))
                     {
                         _dictObjDataTXT[elem.Key] = elem.Value;
                         _dictObjDataTXTHeader[elem.Key] = item;
                     }
 
-                    foreach (var elem in _csvOpenList.ToDictionary(f => f, f => Path.Combine(_data_store, item.Folder)))
+                    foreach (var elem in _csvOpenList.Where(f => !_dictObjDataCSV.ContainsKey(f)).ToDictionary(f => f, f => Path.Combine(_data_store, item.Folder)))
                     {
                         _dictObjDataCSV[elem.Key] = elem.Value;
                         _dictObjDataCSVHeader[elem.Key] = item;
                     }
 
-                    foreach (var elem in _matOpenList.ToDictionary(f => f, f => Path.Combine(_data_store, item.Folder)))
+                    foreach (var elem in _matOpenList.Where(f => !_dictObjDataMAT.ContainsKey(f)).ToDictionary(f => f, f => Path.Combine(_data_store, item.Folder)))
                     {
                         _dictObjDataMAT[elem.Key] = elem.Value;
                         _dictObjDataMATHeader[elem.Key] = item;
                     }
 
-                    foreach (var elem in _dbcOpenList.ToDictionary(f => f, f => Path.Combine(_data_store, item.Folder)))
+                    foreach (var elem in _dbcOpenList.Where(f => !_dictObjDataDBC.ContainsKey(f)).ToDictionary(f => f, f => Path.Combine(_data_store, item.Folder)))
                     {
                         _dictObjDataDBC[elem.Key] = elem.Value;
                         _dictObjDataDBCHeader[elem.Key] = item;
                     }
 
-                    foreach (var elem in _setOpenList.ToDictionary(f => f, f => Path.Combine(_data_store, item.Folder)))
+                    foreach (var elem in _setOpenList.Where(f => !_dictObjDataSET.ContainsKey(f)).ToDictionary(f => f, f => Path.Combine(_data_store, item.Folder)))
                     {
                         _dictObjDataSET[elem.Key] = elem.Value;
                         _dictObjDataSETHeader[elem.Key] = item;
                     }
 
-                    foreach (var elem in _jsonOpenList.ToDictionary(f => f, f => Path.Combine(_data_store, item.Folder)))
+                    foreach (var elem in _jsonOpenList.Where(f => !_dictObjDataJSON.ContainsKey(f)).ToDictionary(f => f, f => Path.Combine(_data_store, item.Folder)))
                     {
                         _dictObjDataJSON[elem.Key] = elem.Value;
                         _dictObjDataJSONHeader[elem.Key] = item;
