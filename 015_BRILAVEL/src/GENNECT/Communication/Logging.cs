@@ -204,9 +204,12 @@ namespace BRILAVEL.GENNECT.Communication
                 }
                 else
                 {
-                    // The asynchronous invoke only works with a single subscriber, since delegate
+                    // Each subscriber is invoked asynchronously on its own, since delegate
                     // BeginInvoke needs a single-target delegate.
-                    this.QmeasCompleted.BeginInvoke(this, e, null, null);
+                    foreach (QmeasCompletedEventHandler handler in this.QmeasCompleted.GetInvocationList())
+                    {
+                        handler.BeginInvoke(this, e, null, null);
+                    }
                 }
             }
         }
