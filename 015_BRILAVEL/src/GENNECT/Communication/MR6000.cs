@@ -745,9 +745,9 @@ namespace BRILAVEL.GENNECT.Communication
             {
                 return RESPONSE_FAILURE;
             }
-            // The match needs "ON,FTP" with no inner spaces, though case is ignored. Unlike the SD
-            // check, spaces are not stripped here.
-            if (responseData.IndexOf("ON,FTP", StringComparison.OrdinalIgnoreCase) < 0)
+            // The match needs "ON,FTP" once spaces and tabs are stripped, and case is ignored, as
+            // in the SD check.
+            if ((responseData.Replace(" ", "").Replace("\t", "")).IndexOf("ON,FTP", StringComparison.OrdinalIgnoreCase) < 0)
             {
                 // 意味不明な値
                 return RESPONSE_CANCELLED;
