@@ -424,7 +424,7 @@ namespace BRILAVEL.GENNECT.Communication
                     {
                         SetReceiveMeasItem_Bit(ref measItemHarmonicSetting[0],6);
                     }
-                    if (((match.Groups[2].ToString()).ToUpper()).Trim() == "3")
+                    if (((match.Groups[2].ToString()).ToUpper()).Trim() == "12")
                     {
                         SetReceiveMeasItem_Bit(ref measItemHarmonicSetting[0],7);
                     }
@@ -659,12 +659,12 @@ namespace BRILAVEL.GENNECT.Communication
             if (Regex.IsMatch(str, "^[a-zA-Z:]+ [0-9]+S$"))
             {
 
-                result = int.Parse(str.Replace(@"^[a-zA-Z:]+", "").Replace("S", "")) * 1000;
+                result = int.Parse(Regex.Replace(str, @"^[a-zA-Z:]+", "").Replace("S", "")) * 1000;
             }
 
-            if (Regex.IsMatch(str, "^:INTERVAL [0-9]+M$"))
+            else if (Regex.IsMatch(str, "^:INTERVAL [0-9]+M$"))
             {
-                result = int.Parse(str.Replace(@"^[a-zA-Z:]+", "").Replace("M", "")) * 1000 * 60;
+                result = int.Parse(Regex.Replace(str, @"^[a-zA-Z:]+", "").Replace("M", "")) * 1000 * 60;
             }
             else
             {
