@@ -519,14 +519,14 @@ namespace BRILAVEL.GENNECT.Communication
             int intervalMs = 1 * 1000;
             if (Regex.IsMatch(str, @"^[a-zA-Z:]+ [0-9]+S$"))
             {
-                intervalMs = (int.Parse(str.Replace(@"^[a-zA-Z:]+", "").Replace("S", "")) * 1000);
+                intervalMs = (int.Parse(Regex.Replace(str, @"^[a-zA-Z:]+", "").Replace("S", "")) * 1000);
             }
 
-            // Only the minutes form ":INTERVAL <n>M" multiplies by 60000, e.g. 5M would be 300000.
-            // Every string not in that form leaves this method with one second.
-            if(Regex.IsMatch(str,@"^:INTERVAL [0-9]+M$"))
+            // The minutes form ":INTERVAL <n>M" multiplies by 60000, e.g. 5M would be 300000.
+            // Every string in neither form leaves this method with one second.
+            else if(Regex.IsMatch(str,@"^:INTERVAL [0-9]+M$"))
             {
-                intervalMs = (int.Parse(str.Replace(@"^[a-zA-Z:]+", "").Replace("M", "")) * 1000 * 60);
+                intervalMs = (int.Parse(Regex.Replace(str, @"^[a-zA-Z:]+", "").Replace("M", "")) * 1000 * 60);
             }
             else
             {
