@@ -808,8 +808,11 @@ namespace BRILAVEL.GENNECT.Communication
                 // Each reply field is a name and a value separated by m_separators. The field is
                 // expected to give at least two tokens.
                 retData = data.Split(m_separators, StringSplitOptions.RemoveEmptyEntries);
-                Match m = LDP.Match(retData[0]);
-                retData[0] = m.Groups[1].ToString() + "_" + m.Groups[2].ToString();
+                if (retData[0].StartsWith("H") && !(retData[0] == "HFREQ"))
+                {
+                    Match m = LDP.Match(retData[0]);
+                    retData[0] = m.Groups[1].ToString() + "_" + m.Groups[2].ToString();
+                }
                 m_measures.Add(retData[0], retData[1]);
             }
 
@@ -1126,14 +1129,14 @@ namespace BRILAVEL.GENNECT.Communication
             if (System.Text.RegularExpressions.Regex.IsMatch(str, @"^[a-zA-Z:]+ [0-9]+S$"))
             {
                 //数字部\[0-9\]+の前後の文字列を除去しms数値に変換する
-                retValue = int.Parse(str.Replace(@"^[a-zA-Z:]+", "").Replace("S", "")) * 1000;
+                retValue = int.Parse(System.Text.RegularExpressions.Regex.Replace(str, @"^[a-zA-Z:]+", "").Replace("S", "")) * 1000;
             }
 
             //"str [0-9]+M"
-            if(System.Text.RegularExpressions.Regex.IsMatch(str, @"^:INTERVAL [0-9]+M$"))
+            else if(System.Text.RegularExpressions.Regex.IsMatch(str, @"^:INTERVAL [0-9]+M$"))
             {
                 //数字部\[0-9\]+の前後の文字列を除去しms数値に変換する
-                retValue = int.Parse(str.Replace(@"^[a-zA-Z:]+", "").Replace("M", "")) * 1000 * 60;
+                retValue = int.Parse(System.Text.RegularExpressions.Regex.Replace(str, @"^[a-zA-Z:]+", "").Replace("M", "")) * 1000 * 60;
 
             }
             else
