@@ -173,12 +173,12 @@ namespace BRILAVEL.GENNECT.One.Common.Model.FileParser
                     {
                         // Expects a comment in the form written by LR5000SeriesIni, "yyyy/MM/dd
                         // HH:mm:ss - yyyy/MM/dd HH:mm:ss"; splitting on space and '-' gives date,
-                        // time, date, time, so fields 0 and 2 are the two dates and the times are
-                        // dropped.
+                        // time, date, time, so fields 0 and 1 form the first end and fields 2 and 3
+                        // form the last end.
                         var aComments = iniFile.Comment.Split(new char[] { ' ', '-', '～' }, StringSplitOptions.RemoveEmptyEntries);
                         if (aComments != null && aComments.Count() >= 3
-                           && DateTime.TryParse(aComments[0], CultureInfo.InvariantCulture, DateTimeStyles.None, out firstEndDateTime)
-                           && DateTime.TryParse(aComments[2], CultureInfo.InvariantCulture, DateTimeStyles.None, out lastEndDateTime))
+                           && DateTime.TryParse(aComments.Count() >= 4 ? aComments[0] + " " + aComments[1] : aComments[0], CultureInfo.InvariantCulture, DateTimeStyles.None, out firstEndDateTime)
+                           && DateTime.TryParse(aComments.Count() >= 4 ? aComments[2] + " " + aComments[3] : aComments[2], CultureInfo.InvariantCulture, DateTimeStyles.None, out lastEndDateTime))
                         {
                             if (firstEndDateTime < combinedFirstEndDateTime)
                             {
