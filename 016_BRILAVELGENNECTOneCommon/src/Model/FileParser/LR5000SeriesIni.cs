@@ -76,7 +76,7 @@ namespace BRILAVEL.GENNECT.One.Common.Model.FileParser
                 }
 
                 // 機器製造番号
-                Int32 number_2 = Convert.ToInt32(Encoding.ASCII.GetString(bufByte, 14, 12));
+                Int64 number_2 = Convert.ToInt64(Encoding.ASCII.GetString(bufByte, 14, 12));
                 string str_2 = Encoding.GetEncoding("shift_jis").GetString(bufByte, 14, 12).Trim('\0');
 
                 // The serial must be 9 to 12 digits once the trailing NULs are removed.
@@ -254,9 +254,9 @@ namespace BRILAVEL.GENNECT.One.Common.Model.FileParser
                 return false;
             }
 
-            // Whole days from start to end, counting both ends, e.g. start 1 May 10:00 and end 3
-            // May 09:00 is 1 full day plus 1, so 2 days, which leaves 3 May unscanned.
-            int calendarDays = (lastDate - firstDate).Days + 1;
+            // Calendar dates from start to end, counting both ends, e.g. start 1 May 10:00 and end 3
+            // May 09:00 gives 3 days, 1 May to 3 May.
+            int calendarDays = (lastDate.Date - firstDate.Date).Days + 1;
             if (calendarDays < 1)
             {
                 return false;
