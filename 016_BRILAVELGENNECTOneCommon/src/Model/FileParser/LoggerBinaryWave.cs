@@ -267,9 +267,9 @@ namespace BRILAVEL.GENNECT.One.Common.Model.FileParser
 
             // Times are offsets from the trigger: index times interval, e.g. start 100 at "10ms"
             // gives trigger plus 1 second.
-            startDatetime = triggerDatetime.AddSeconds(dur_start * double.Parse(freq));
+            startDatetime = triggerDatetime.AddSeconds(dur_start * double.Parse(freq, System.Globalization.CultureInfo.InvariantCulture));
             // The end is start plus data length minus one sample.
-            endDatetime = triggerDatetime.AddSeconds(dur_end * double.Parse(freq));
+            endDatetime = triggerDatetime.AddSeconds(dur_end * double.Parse(freq, System.Globalization.CultureInfo.InvariantCulture));
         }
 
         /// <summary>
