@@ -66,9 +66,9 @@ namespace BRILAVEL.GENNECT.One.Common.Model.FileParser
                 string line3 = sr.ReadLine();
                 string[] values3 = line3.Split(delimiter);
 
-                // LR8450 files put one more field ahead of the date in space-delimited output, so
-                // they need their own column offsets.
-                if (Model.StartsWith("LR8450"))
+                // LR8410, LR8430 and LR8450 files put one more field ahead of the date in
+                // space-delimited output, so they need their own column offsets.
+                if (Model.StartsWith("LR8450") || Model.StartsWith("LR8410") || Model.StartsWith("LR8430"))
                 {
                     GetDateTimeLR8450(values3);
                 }
