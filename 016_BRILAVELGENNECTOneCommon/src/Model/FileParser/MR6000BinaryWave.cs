@@ -41,7 +41,18 @@ namespace BRILAVEL.GENNECT.One.Common.Model.FileParser
                 fs.Read(buf, 0, 512);
                 string asciiBuf = Encoding.ASCII.GetString(buf);
 
-                this.parseHwHeader(asciiBuf);
+                try
+                {
+                    this.parseHwHeader(asciiBuf);
+                }
+                catch (FormatException)
+                {
+                    DeleteFlag = "Parse_Error";
+                }
+                catch (OverflowException)
+                {
+                    DeleteFlag = "Parse_Error";
+                }
             }
             string dateStr = triggerDatetime.ToString("yyyy/MM/dd HH:mm:ss");
 
@@ -94,8 +105,8 @@ namespace BRILAVEL.GENNECT.One.Common.Model.FileParser
             string strTime = this.pickContent(buf, 8, 1);
 
             string strTriggerTime = string.Concat(strDate, " ", strTime);
-            // DateTime.Parse uses the current culture and throws on a bad value; nothing here
-            // catches that.
+            // DateTime.Parse uses the current culture and throws on a bad value; Parse reports
+            // that as Parse_Error.
             this.triggerDatetime = DateTime.Parse(strDate + " " + strTime);
 
             return portCnt;
