@@ -32,10 +32,11 @@ namespace BRILAVEL.GENNECT.One.Common.Model.FileParser
             // Start and end are joined with "～"; LR5000SeriesHrp2 also splits comments on this
             // character.
             string additionalStr = startTime + "～" + endTime;
-            header.Date = startTime.Split(' ')[0];
-            // Throws IndexOutOfRange when no START line was found, since startTime then has no
+            string[] startParts = startTime.Split(' ');
+            header.Date = startParts[0];
+            // Time is left empty when no START line was found, since startTime then has no
             // space.
-            header.Time = startTime.Split(' ')[1];
+            header.Time = startParts.Length > 1 ? startParts[1] : string.Empty;
             header.Datetime = header.Date + " " + header.Time;
             header.Title = Resources.Txt_Title_PowerLoggerFolder;
             header.Additional.Add(additionalStr);
