@@ -101,6 +101,11 @@ namespace BRILAVEL.GENNECT.One.Common.Model.FileParser
                             return;
                         }
 
+                        if (!GetStartTimeFlag)
+                        {
+                            continue;
+                        }
+
                         // Any CSV whose start is not earlier than the current start marks the
                         // whole folder as an error.
                         if (startTime > newStartTime)
@@ -153,11 +158,16 @@ namespace BRILAVEL.GENNECT.One.Common.Model.FileParser
                     return;
                 }
 
-                // Reading past the end gives a null line, and the resulting exception is caught
-                // and marks the file as an error.
+                // Reaching the end without a START line leaves the start unset, so the next CSV
+                // is tried.
                 while (true)
                 {
                     line = sr.ReadLine();
+
+                    if (line == null)
+                    {
+                        return;
+                    }
 
                     if (line.Contains("START"))
                     {
