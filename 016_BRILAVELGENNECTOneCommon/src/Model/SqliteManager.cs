@@ -102,12 +102,12 @@ namespace BRILAVEL.GENNECT.One.Common.Model
             // The singleton connector is used even though this method runs on an instance.
             using (var connector = SqliteManager.GetInstance().GetConnector())
             {
-                connector.Connect();
-                // Every query, including a read, is wrapped in a transaction that is committed
-                // after the rows are loaded.
-                connector.BeginTransaction();
                 try
                 {
+                    connector.Connect();
+                    // Every query, including a read, is wrapped in a transaction that is committed
+                    // after the rows are loaded.
+                    connector.BeginTransaction();
                     // A null parameter dictionary is replaced by an empty one, so a query with no
                     // parameters is accepted.
                     dr = connector.ExecuteQuery(query, parameters ?? new Dictionary<string, object>());
@@ -124,9 +124,9 @@ namespace BRILAVEL.GENNECT.One.Common.Model
                 }
                 catch (Exception ex)
                 {
-                    // Errors are only written to the console; the caller sees either null or a
-                    // partly built table.
+                    // Errors are only written to the console; the caller sees null.
                     Console.WriteLine(ex.Message);
+                    tbl = null;
                     // The rollback has its own try so that a failure there does not escape the
                     // method.
                     try
@@ -203,10 +203,9 @@ namespace BRILAVEL.GENNECT.One.Common.Model
             //データベースから切断します。
             Disconnect();
 
-            // Dispose assumes both Connect and BeginTransaction ran; otherwise a null reference is
-            // thrown here.
-            this.sqliteConnection.Dispose();
-            this.sqliteTransaction.Dispose();
+            // Either object may still be null if Connect or BeginTransaction did not run.
+            this.sqliteConnection?.Dispose();
+            this.sqliteTransaction?.Dispose();
         }
 
 
@@ -296,7 +295,7 @@ namespace BRILAVEL.GENNECT.One.Common.Model
         private void Disconnect()
         {
             // Closes the connection; the objects themselves are released in Dispose.
-            this.sqliteConnection.Close();
+            this.sqliteConnection?.Close();
         }
 
         #endregion
