@@ -147,8 +147,8 @@ namespace PBattery
       }
    
       /// <summary>
-      /// Returns false and shows a message when the folder is missing or any step throws; the uuid
-      /// out value is set only on success.
+      /// Returns false and shows a message when the folder is missing or any step throws, and returns
+      /// false when a record is not stored; the uuid out value is set only on success.
       /// </summary>
       public bool InsertNewThreshTable (string strTitle, out string uuid) 
       { 
@@ -221,8 +221,11 @@ namespace PBattery
 		      // the stored row.
 		      header.Uuid = signalData[BRILAVEL.GENNECT.One.Common.Utilities.DBFieldManager.GetFieldName(DBFieldGrid.UUID)].ToString();
 		      // レコードをシステムへ登録
-		      InsertDb(DBTable.SIGNAL, signalData, BatteryDataKind.Threshold);
-		      InsertDb(DBTable.SIGNAL_CH, signalChData, BatteryDataKind.Threshold);
+		      if (!InsertDb(DBTable.SIGNAL, signalData, BatteryDataKind.Threshold) ||
+		          !InsertDb(DBTable.SIGNAL_CH, signalChData, BatteryDataKind.Threshold))
+		      {
+			      return retVal;
+		      }
 
           // The grid is refreshed only after both inserts, so it shows the new row once it is in
           // the database.
@@ -920,9 +923,8 @@ namespace PBattery
           MessageHelper.ShowMsgError(e.Message);
           return retVal;
         }
-        // A false result from the model's InsertDb is not passed on here; only an exception makes
+        // A false result from the model's InsertDb is passed on here; an exception also makes
         // this method report failure.
-        retVal = true;
 
         return retVal;
       }
@@ -1069,8 +1071,8 @@ namespace PBattery
           MessageHelper.ShowMsgError(e.Message);
           return retVal;
         }
-        // As in the single-condition overload, only an exception turns the result false.
-        retVal = true;
+        // A false result from the model's DeleteDb is passed on here; an exception also turns the
+        // result false.
 
         return retVal;
       }
