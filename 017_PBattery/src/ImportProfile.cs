@@ -109,11 +109,11 @@ namespace PBattery
 			bool bRet = false;
 
 			//結果を空にする	
-			e.Result = new ThreshImportResult(
+			e.Result = new ProfileImportResult(
 				  EBatteryImportType.FILES_DB
 				, EImportResult.Failure
 				, new List<CommonHeader>()
-				, new List<BatteryThreshTable>()
+				, new List<BatteryProfileTable>()
 			);
 
 			if (_filepaths == null)
@@ -269,14 +269,12 @@ namespace PBattery
 												if (null == line_profile) continue;
 
 												//Jsonデータに格納されていないメモリナンバーエンドのデータ作成
-												for (int lpProf = 0; lpProf < 100; lpProf++)
+												for (int lpProf = 0; lpProf < line_profile.Profiles.Count; lpProf++)
 												{
 													// Memory_Num_End is not in the JSON, so it is
 													// rebuilt here the same way the device path derives
 													// it. Example: mem start 10, battery 5..8 gives 13.
-													// This loop indexes exactly 100 entries; fewer
-													// entries throw and the catch below skips this
-													// profile.
+													// This loop covers every entry in the table.
 													line_profile.Profiles[lpProf].Memory_Num_End = line_profile.Profiles[lpProf].Memory_Num_Start + line_profile.Profiles[lpProf].Battery_Num_End - line_profile.Profiles[lpProf].Battery_Num_Start;
 												}
 
