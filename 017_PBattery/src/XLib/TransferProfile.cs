@@ -151,6 +151,7 @@ namespace PBattery.XLib
                                 catch (Exception ex)
                                 {
                                     MessageHelper.ShowMsgError(ex.Message);
+                                    return ret;
                                 }
                                 break;
                             case DialogResult.No:
