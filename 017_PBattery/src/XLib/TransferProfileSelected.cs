@@ -297,9 +297,8 @@ namespace PBattery.XLib
                     switch (res)
                     {
                         case DialogResult.Yes:
-                            // On Yes, an import exception is shown and execution leaves the
-                            // switch, so deletion and transfer still go ahead. A reported import
-                            // failure stops the run.
+                            // On Yes, an import exception is shown and stops the run, so nothing
+                            // is deleted or transferred. A reported import failure stops the run.
                             try
                             {
                                 Worker.ReportProgress(10, Properties.Resources.Menu_Selection_ImportData);
@@ -317,6 +316,7 @@ namespace PBattery.XLib
                             catch (Exception ex)
                             {
                                 MessageHelper.ShowMsgError(ex.Message);
+                                return result;
                             }
                             break;
                         case DialogResult.No:
