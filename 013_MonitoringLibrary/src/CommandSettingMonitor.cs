@@ -66,6 +66,8 @@ namespace MonitoringLibrary
                 MessageHelper.ShowMsgInformationEx_Ok(new StringBuilder().AppendLine(Resources.Msg_Info_CanNotStartMonitor_NoChannel).AppendLine(Resources.Msg_Info_SetInstrumentChannel_MapEditor).ToString(), ViewController.View);
                 return;
             }
+            // An instrument whose list is null has no channel selected, as in the count above.
+            channels = channels.Where(kv => kv.Value != null).ToDictionary(kv => kv.Key, kv => kv.Value);
             var calcChannels = new List<ChannelCalcInfo>();
             if (parameter.ContainsKey("calcChannels"))
             {
