@@ -307,8 +307,11 @@ namespace PBattery
           header.CreateDbInsertRecord(ref signalData, ref signalChData, ref channelDataList, ref channelSettingList, ref recordDataList, ref ledSettingList, recChList);
           header.Uuid = signalData[BRILAVEL.GENNECT.One.Common.Utilities.DBFieldManager.GetFieldName(DBFieldGrid.UUID)].ToString();
           // レコードをシステムへ登録
-          InsertDb(DBTable.SIGNAL, signalData, BatteryDataKind.Profile);
-          InsertDb(DBTable.SIGNAL_CH, signalChData, BatteryDataKind.Profile);
+          if (!InsertDb(DBTable.SIGNAL, signalData, BatteryDataKind.Profile) ||
+              !InsertDb(DBTable.SIGNAL_CH, signalChData, BatteryDataKind.Profile))
+          {
+            return false;
+          }
 
           UpdateProfileDgv();
 
@@ -320,7 +323,8 @@ namespace PBattery
           MessageHelper.ShowMsgError(ex.Message);
           return false;
         }
-        // True is returned only when no exception was thrown and the folder existed.
+        // True is returned only when no exception was thrown, the folder existed and both records
+        // were stored.
         return true;
       }
 
@@ -380,8 +384,11 @@ namespace PBattery
           header.CreateDbInsertRecord(ref signalData, ref signalChData, ref channelDataList, ref channelSettingList, ref recordDataList, ref ledSettingList, recChList);
           header.Uuid = signalData[BRILAVEL.GENNECT.One.Common.Utilities.DBFieldManager.GetFieldName(DBFieldGrid.UUID)].ToString();
           // レコードをシステムへ登録
-          InsertDb(DBTable.SIGNAL, signalData, BatteryDataKind.Threshold);
-          InsertDb(DBTable.SIGNAL_CH, signalChData, BatteryDataKind.Threshold);
+          if (!InsertDb(DBTable.SIGNAL, signalData, BatteryDataKind.Threshold) ||
+              !InsertDb(DBTable.SIGNAL_CH, signalChData, BatteryDataKind.Threshold))
+          {
+            return retVal;
+          }
 
           UpdateDgv();
 
@@ -449,8 +456,11 @@ namespace PBattery
           header.CreateDbInsertRecord(ref signalData, ref signalChData, ref channelDataList, ref channelSettingList, ref recordDataList, ref ledSettingList, recChList);
           header.Uuid = signalData[BRILAVEL.GENNECT.One.Common.Utilities.DBFieldManager.GetFieldName(DBFieldGrid.UUID)].ToString();
           // レコードをシステムへ登録
-          InsertDb(DBTable.SIGNAL, signalData, BatteryDataKind.Profile);
-          InsertDb(DBTable.SIGNAL_CH, signalChData, BatteryDataKind.Profile);
+          if (!InsertDb(DBTable.SIGNAL, signalData, BatteryDataKind.Profile) ||
+              !InsertDb(DBTable.SIGNAL_CH, signalChData, BatteryDataKind.Profile))
+          {
+            return retVal;
+          }
 
           UpdateProfileDgv();
 
@@ -524,8 +534,11 @@ namespace PBattery
             header.CreateDbInsertRecord(ref signalData, ref signalChData, ref channelDataList, ref channelSettingList, ref recordDataList, ref ledSettingList, recChList);
             header.Uuid = signalData[BRILAVEL.GENNECT.One.Common.Utilities.DBFieldManager.GetFieldName(DBFieldGrid.UUID)].ToString();
             // レコードをシステムへ登録
-            InsertDb(DBTable.SIGNAL, signalData, BatteryDataKind.Threshold);
-            InsertDb(DBTable.SIGNAL_CH, signalChData, BatteryDataKind.Threshold);
+            if (!InsertDb(DBTable.SIGNAL, signalData, BatteryDataKind.Threshold) ||
+                !InsertDb(DBTable.SIGNAL_CH, signalChData, BatteryDataKind.Threshold))
+            {
+              return retVal;
+            }
 
             // The grid is reloaded once for every header, so a long list reloads it many times.
             UpdateDgv();
@@ -600,8 +613,11 @@ namespace PBattery
             header.CreateDbInsertRecord(ref signalData, ref signalChData, ref channelDataList, ref channelSettingList, ref recordDataList, ref ledSettingList, recChList);
             header.Uuid = signalData[BRILAVEL.GENNECT.One.Common.Utilities.DBFieldManager.GetFieldName(DBFieldGrid.UUID)].ToString();
             // レコードをシステムへ登録
-            InsertDb(DBTable.SIGNAL, signalData, BatteryDataKind.Profile);
-            InsertDb(DBTable.SIGNAL_CH, signalChData, BatteryDataKind.Profile);
+            if (!InsertDb(DBTable.SIGNAL, signalData, BatteryDataKind.Profile) ||
+                !InsertDb(DBTable.SIGNAL_CH, signalChData, BatteryDataKind.Profile))
+            {
+              return retVal;
+            }
 
             // The profile grid is reloaded after every inserted header.
             UpdateProfileDgv();
