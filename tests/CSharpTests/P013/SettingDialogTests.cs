@@ -110,6 +110,17 @@ namespace CSharpTests.P013
         }
 
         [Fact]
+        public void DigitDialogListsTheChannelsBesideAModuleWithoutChannels()
+        {
+            ClassBridge.ComModuleCreator = (m, t, id, f) => new Class_HUB((ClassModuleManager)m, t, id);
+            ClassBridge.MeasModuleCreator = (m, t, id, c, f) => ModuleHelper.CreateMeasModule((ClassComModule)c, (ClassModuleManager)m, t, id, f);
+            var modules = new[] { new ClassSystemManager("Sample", true), new ClassSystemManager("Sample", true) }
+                .Select(sm => sm.GetAllMeasModule().First(m => m.GetStringID().Contains("#"))).ToList();
+            Call(modules[0], "SetMeasMember", new object[] { new ClassMeasMemberSetting[0] });
+            Assert.Equal(4, new DigitDisplaySettingForm(modules).ViewMeasMembers.Count);
+        }
+
+        [Fact]
         public void AlarmSettingRefusesALowAboveTheHigh()
         {
             using (var alarm = new ControlAlarmSetting2(false))
