@@ -376,9 +376,9 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Panels
             rc = this.mPartsBox[(int)RECT_TYPE.COLOR];
             rc.Inflate(-4, -4);
             // ChannelColor is an RGB hex string, and alpha is forced to 255. Example: "FF8000"
-            // parses to 0xFF8000, an opaque orange. A string that is not hex throws
-            // FormatException from Convert.ToInt32.
-            Color color = Color.FromArgb(255, Color.FromArgb(Convert.ToInt32(obj.MetaInfo.ChannelColor, 16)));
+            // parses to 0xFF8000, an opaque orange. A leading '#' is dropped and an empty string
+            // gives white; other text that is not hex throws FormatException from Convert.ToInt32.
+            Color color = Color.FromArgb(255, Color.FromArgb(string.IsNullOrEmpty(obj.MetaInfo.ChannelColor) ? 0xFFFFFF : Convert.ToInt32(obj.MetaInfo.ChannelColor.TrimStart('#'), 16)));
             g.FillRectangle(new SolidBrush(color), rc);
 
             //---- 文字色
@@ -603,7 +603,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Panels
                             using (ColorDialogEx cd = new ColorDialogEx())
                             {
                                 // Same hex-to-opaque conversion as in DrawPanels.
-                                cd.Color = System.Drawing.Color.FromArgb(255, Color.FromArgb(Convert.ToInt32(obj.MetaInfo.ChannelColor, 16)));
+                                cd.Color = System.Drawing.Color.FromArgb(255, Color.FromArgb(string.IsNullOrEmpty(obj.MetaInfo.ChannelColor) ? 0xFFFFFF : Convert.ToInt32(obj.MetaInfo.ChannelColor.TrimStart('#'), 16)));
                                 DialogResult res = cd.ShowDialog();
                                 if (res == DialogResult.OK)
                                 {
