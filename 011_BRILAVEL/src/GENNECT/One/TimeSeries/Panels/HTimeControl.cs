@@ -90,11 +90,11 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Panels
                 // whatever text they already had.
                 if (this.Interval < 0.001)
                 {
-                    int microSeconds = (int)((val * 1000 * 1000) % 1000);
+                    int microSeconds = (int)(((decimal)val * 1000 * 1000) % 1000);
                     this.txbMicroSec.Text = microSeconds.ToString("000", System.Globalization.CultureInfo.InvariantCulture);
                     if (this.Interval < 0.000001)
                     {
-                        int nanoSeconds = (int)((val * 1000 * 1000 * 1000) % 1000);
+                        int nanoSeconds = (int)(((decimal)val * 1000 * 1000 * 1000) % 1000);
                         this.txbNanoSec.Text = nanoSeconds.ToString("000", System.Globalization.CultureInfo.InvariantCulture);
                     }
                 }
