@@ -67,7 +67,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Panels.View
         private void TbxNum_Validating(object sender, CancelEventArgs e)
         {
             double ret;
-            if (!double.TryParse(this.tbxNum.Text, out ret))
+            if (!double.TryParse(this.tbxNum.Text, NumberStyles.Float | NumberStyles.AllowThousands, CultureInfo.InvariantCulture, out ret))
             {
                 // Cancelling keeps focus in the box until the text parses as a double.
                 e.Cancel = true;
