@@ -1,9 +1,13 @@
 using System.Collections.Generic;
+using System.Globalization;
+using System.IO;
 using System.Linq;
 using System.Reflection;
 using System.Windows.Forms;
 using BRILAVEL.GENNECT.One.TimeSeries.Model;
 using BRILAVEL.GENNECT.One.TimeSeries.View;
+using BRILAVEL.GENNECT.One.TimeSeries.ViewModel;
+using CSharpTests.P012;
 using Xunit;
 
 namespace CSharpTests.P011
@@ -53,6 +57,36 @@ namespace CSharpTests.P011
 
                 // a channel with a fixed range is kept off an auto-scaled axis of the wave view (AxisDataManagerY's mode)
                 Assert.False(new AxisDataY().IsMatch(new LayoutMeta.WaveObject.ChannelDataObject.ChannelObject.MetaInfoObject { IsAxisAutoScale = false, ChannelIdName = "I1", ChannelPlotType = "LINE" }, Constants.WAVE_VIEW_MODE_NORMAL));
+            }
+        }
+
+        [Fact]
+        public void A_channel_axis_with_a_prefix_the_list_lacks_converts_its_limits_to_the_chosen_prefix()
+        {
+            string root = RecordedFolder.NewRoot();
+            try
+            {
+                var u1 = RecordedFolder.Write(root, "U1", "A", new List<double> { 0.0, 1000.0, 2000.0 });
+                u1._Value._UnitPrefix = "\u00b5";
+                RecordedFolder.SaveMeta(root, new List<ChannelMetaData> { u1 });
+                WaveViewerModel model = WaveViewerModel.GetInstance();
+                Assert.True(model.LoadWave(root));
+                var plot = new WaveViewerPlotModel(0);
+                model.WaveViewerPlotModels[0] = plot;
+                plot.InitAxis(false);
+
+                using (var form = new FormChannelAxisY(0, u1._Id))
+                {
+                    Assert.True(form.IsInit);
+                    TextBox upper = Field<TextBox>(form, "tbxUpper");
+                    double shown = double.Parse(upper.Text, CultureInfo.InvariantCulture);
+                    Field<ComboBox>(form, "cbxUnitPrefix").SelectedValue = "k";
+                    Assert.Equal(shown / 1000, double.Parse(upper.Text, CultureInfo.InvariantCulture), 9);
+                }
+            }
+            finally
+            {
+                Directory.Delete(root, true);
             }
         }
 
