@@ -52,15 +52,18 @@ namespace CSharpTests.P008
         /// <summary>
         /// An LR8450 wave container: a 96-byte base block, three 48-byte section entries
         /// (COM_INFO_WAVE, COM_DATA_WAVE and one more), the info records (6-byte ID, 2-byte
-        /// big-endian size, text) and the data as stripes of little-endian floats, one per channel.
+        /// big-endian size, text) and the data as stripes of little-endian floats, one per channel,
+        /// or with ORDR BLOCK in <paramref name="header"/> one block per channel, each as long as its channel.
         /// </summary>
-        internal static void WriteLR8450WaveFile(string path, float[][] channels)
+        internal static void WriteLR8450WaveFile(string path, float[][] channels, Dictionary<string, string> header = null)
         {
-            int n = channels[0].Length;
+            int n = channels.Max(c => c.Length);
+            bool block = header != null && header.ContainsKey("ORDR") && header["ORDR"] == "BLOCK";
             var records = new List<byte>();
             int count = 0;
             Action<string, string> record = (id, value) =>
             {
+                if (header != null && header.ContainsKey(id)) value = header[id];
                 records.AddRange(Pad(id, 6));
                 int len = System.Text.Encoding.ASCII.GetByteCount(value);
                 records.Add((byte)(len >> 8));
@@ -89,6 +92,11 @@ namespace CSharpTests.P008
                 record("DTYP", "FLOAT");
                 record("DSIZ", "4");
                 record("SOFS", (4 * c).ToString(CultureInfo.InvariantCulture));
+                if (block)
+                {
+                    record("BOFS", (4 * channels.Take(c).Sum(b => b.Length)).ToString(CultureInfo.InvariantCulture));
+                    record("BCNM", channels[c].Length.ToString(CultureInfo.InvariantCulture));
+                }
                 record("LAB1", "CH" + no);
                 record("CHUN", "V");
                 record("CEND", no);
@@ -98,8 +106,8 @@ namespace CSharpTests.P008
             info.AddRange(Pad(records.Count.ToString(CultureInfo.InvariantCulture), 16));
             info.AddRange(Pad(count.ToString(CultureInfo.InvariantCulture), 16));
             info.AddRange(records);
-            var data = new List<byte>();
-            for (int i = 0; i < n; i++)
+            var data = block ? channels.SelectMany(c => c.SelectMany(BitConverter.GetBytes)).ToList() : new List<byte>();
+            for (int i = 0; i < n && !block; i++)
             {
                 foreach (var channel in channels)
                 {
@@ -245,6 +253,54 @@ namespace CSharpTests.P008
             }
         }
     
+        /// <summary>Imports every channel of the wave file written by <paramref name="write"/> and reads the channels back.</summary>
+        private static List<ChannelMetaData> ImportWaveFile(Action<string> write)
+        {
+            string root = Path.Combine(Path.GetTempPath(), "p008w-" + Guid.NewGuid());
+            string inDir = Path.Combine(root, "in");
+            Directory.CreateDirectory(inDir);
+            try
+            {
+                write(Path.Combine(inDir, "DATA0001.MEM"));
+                var manager = new FilterManager(root, false, string.Empty, false);
+                manager.MessageChanged += (s, e) => { };
+                manager.ProgressChanged += (s, e) => { };
+                manager.Cancelled += (s, e) => { };
+                manager.Completed += (s, e) => { };
+                manager.Started += (s, e) => { };
+                manager.StartInit(new List<string> { inDir }, false, false);
+                var group = manager.FileGroupRepository.Single();
+                group.SelectChannelList.AddRange(group.FileGroupChannelList);
+                manager.StartAggregate(manager.StartImport(false, false));
+                return ChannelStructure.LoadChannelStructure(manager.TimeSeriesDataRootDir, CommandMode.Import).ChannelMetaData;
+            }
+            finally
+            {
+                Directory.Delete(root, true);
+            }
+        }
+
+        [Fact]
+        public void A_block_wave_file_takes_no_sample_past_the_count_of_a_channel()
+        {
+            var back = ImportWaveFile(path => WriteLR8450WaveFile(path, new[] { new float[] { 1, 2, 3 }, new float[] { 10, 20, 30, 40, 50 } },
+                new Dictionary<string, string> { { "ORDR", "BLOCK" } }));
+            var ch1 = back.Single(c => c._Name == "CH1");
+            Assert.Equal(3, ch1._Data._Count);
+            Assert.Equal(1.0, ch1._Value._Statistic._Min);
+            Assert.Equal(2.0, ch1._Value._Statistic._Avg, 9);
+        }
+
+        [Fact]
+        public void A_wave_file_with_samples_before_its_trigger_starts_before_the_trigger_time()
+        {
+            // 10 us samples, the trigger at the fourth: the first sample is 30 us before it
+            var back = ImportWaveFile(path => WriteLR8450WaveFile(path, new[] { new float[] { 1, 2, 3, 4, 5 } },
+                new Dictionary<string, string> { { "SAMP", "10" }, { "SECO", "us" }, { "TENA", "ON" }, { "TPOS", "3" } }));
+            var time = back.Single()._Time;
+            Assert.Equal(Start.AddTicks(-300), new DateTime(time._Start).AddTicks(time._Start_100ps_999999900ps / 1000));
+        }
+
         [Fact]
         public void An_LR5000_set_is_imported_from_its_module_ini_and_daily_bin_files()
         {
