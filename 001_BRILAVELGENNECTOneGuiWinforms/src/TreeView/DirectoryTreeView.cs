@@ -420,7 +420,11 @@ namespace BRILAVEL.GENNECT.One.Gui.Winforms.TreeView
                 Rectangle iconRect = CalculateIconImageRect(node, image, checkRect);
 
                 // A new Graphics is created here for text measurement on every mouse down.
-                Rectangle textRectH = CalculateTextHighlightRect(node, this.CreateGraphics(), checkRect, iconRect);
+                Rectangle textRectH;
+                using (Graphics g = this.CreateGraphics())
+                {
+                    textRectH = CalculateTextHighlightRect(node, g, checkRect, iconRect);
+                }
 
                 // do extending work
                 if (rectExpand.Contains(e.Location) && location != TreeViewHitTestLocations.PlusMinus)
