@@ -176,7 +176,10 @@ namespace BRILAVEL.GENNECT.One.Gui.Winforms.ToolTip
         {
 
             //再描画する（これやると縁ができる） 親に表示するのに 親の色が狩られるため　
-            ControlPaint.DrawBorder(this.CreateGraphics(), this.ClientRectangle, Color.Black, ButtonBorderStyle.Solid);
+            using (Graphics g = this.CreateGraphics())
+            {
+                ControlPaint.DrawBorder(g, this.ClientRectangle, Color.Black, ButtonBorderStyle.Solid);
+            }
 
             //影を再作成
             shadow.RefreshShadow(true);
