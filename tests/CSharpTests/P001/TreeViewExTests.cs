@@ -45,5 +45,22 @@ namespace CSharpTests.P001
                 Assert.Equal(CheckedState.Mixed, root.CheckState);
             }
         }
+
+        [Fact]
+        public void ShowingAHiddenNodeWithItsChildrenShowsTheChildrenToo()
+        {
+            var child = new TreeNodeEx("CH1");
+            var root = new TreeNodeEx("Instrument", new[] { child });
+            using (var tree = new TreeViewEx())
+            {
+                tree.Nodes.Add(root);
+                root.ChangeVisibility(false, false, true);
+                Assert.True(child.Hidden);
+
+                root.ChangeVisibility(true, false, true);
+                Assert.False(child.Hidden);
+                Assert.Equal(1, root.Nodes.VisibleCount);
+            }
+        }
     }
 }
