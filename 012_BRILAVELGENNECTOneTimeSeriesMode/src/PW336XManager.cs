@@ -828,6 +828,12 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
                     SVDateTime = datetime;
                     WiringChannels = pw336Xwave.WiringChannels;
                 }
+
+                if (WiringChannels == null)
+                {
+                    SVDateTime = datetime;
+                    WiringChannels = new PW336XWave.Channel[0];
+                }
                 // Voltage and current channels, including U12 and I12, share the scale of their
                 // quantity from the header units.
                 convertDigit[PW336XWave.Channel.U1] = SVDateTime.ChannelUnits["U"].SubUnitScale;
