@@ -4,8 +4,10 @@ using System.IO;
 using System.Linq;
 using BRILAVEL.GENNECT.Communication;
 using BRILAVEL.GENNECT.One.Common.Setting;
+using BRILAVEL.GENNECT.One.Common.Utilities.Serializer;
 using BRILAVEL.GENNECT.One.TimeSeries.Model;
 using Xunit;
+using Constant = BRILAVEL.GENNECT.One.TimeSeries.Common.Constant;
 
 namespace CSharpTests.P012
 {
@@ -77,6 +79,20 @@ namespace CSharpTests.P012
                 var rows = DataRows(Path.Combine(outDir, "relative.csv"));
                 Assert.Equal(7, rows.Length);
                 Assert.Equal("4;3.000s;;3,750E+00;7,500E+00", rows[4]);
+
+                // an analysis export counts a channel's alarms per hour, also over midnight
+                var night = RecordedFolder.Write(root, "CH3", "V", new[] { 1.0, 2.0, 3.0 });
+                night._Time._Start = new DateTime(2026, 1, 5, 23, 59, 59).Ticks;
+                night._Time._Stop = new DateTime(2026, 1, 6, 0, 0, 1).Ticks;
+                night._Value._IsAlarm = true;
+                var alarm = new AlarmEvent("ICON_A", night._Id, 1, new AlarmCondition("2026-01-06 00:00:00.000", "0001-01-01 00:00:00.000", "0001-01-01 00:00:00.000", 2.0, string.Empty, 1.5, 0.0, "high", 2, "V", string.Empty));
+                File.WriteAllText(Path.Combine(Path.GetDirectoryName(night.ChannelDataFile), Constant.ChannelEventFileName), JsonNetSerializer.Serialize(new List<EventBase> { alarm }));
+                csv.FileNameBody = "alarms";
+                csv.SystemType = AutoGenerateCsv.CallSystemType.Analysis;
+                args = new Dictionary<string, object> { { "autoGenerateCsv", csv }, { "channelList", new List<ChannelMetaData> { night } } };
+                Assert.True(new ChannelCSVOutput().CSVOutput(args, out err), err);
+                var lines = File.ReadAllLines(Path.Combine(outDir, "alarms.csv"));
+                Assert.Equal(new[] { "No.;Time;CH1", "1;23:00;0", "2;00:00;1" }, lines.SkipWhile(l => l != "#Alarm Count Statistics").Skip(2).Take(3));
             }
             finally
             {

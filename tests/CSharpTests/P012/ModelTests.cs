@@ -88,6 +88,8 @@ namespace CSharpTests.P012
             Assert.Equal(4, operators.Pos);
 
             Check.Formura("C01*2+ABS(C02)");
+            Check.Formura("C01*1E3+2");
+            Check.Formura("ABS (C01)");
             Calculate.ChannelValues = new Dictionary<string, double> { { "C01", 3.0 }, { "C02", -4.0 } };
             Assert.Equal(10.0, Calculate.Value("C01*2+ABS(C02)"), 9);
             Assert.Equal(-1.0 / 3.0, Calculate.Value("(C01+C02)/C01"), 9);
