@@ -174,11 +174,11 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Import.Model
                             // record is written as first, low, high.
                             max = UpdateMin(tmpVal, max, type);
                             min = UpdateMax(tmpVal, min, type);
-                            // A block is closed at every multiple of (factor - 1) and at the last
-                            // element. With factor 4 and 10 inputs it closes at indexes 3, 6, 9,
-                            // giving 3 records. A factor of 1 divides by zero, which is caught and
+                            // A block is closed at every multiple of factor and at the last
+                            // element. With factor 4 and 10 inputs it closes at indexes 4, 8, 9,
+                            // giving 3 records. A factor of 0 divides by zero, which is caught and
                             // turns into a false return.
-                            if (i != 0 && i % (factor - 1) == 0 || i == count - 1)
+                            if (i != 0 && i % factor == 0 || i == count - 1)
                             {
                                 writer.Write(GetBytes(tmp, type));
                                 writer.Write(GetBytes(max, type));
@@ -213,7 +213,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Import.Model
 
                             max = UpdateMin(_max, max, type);
                             min = UpdateMax(_min, min, type);
-                            if (i != 0 && i % (factor - 1) == 0 || i == count - 1)
+                            if (i != 0 && i % factor == 0 || i == count - 1)
                             {
                                 writer.Write(GetBytes(tmp, type));
                                 writer.Write(GetBytes(max, type));
@@ -310,7 +310,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Import.Model
 
                             max = UpdateMin(maxVal, max, type);
                             min = UpdateMax(minVal, min, type);
-                            if (i != 0 && i % (factor - 1) == 0 || i == count - 1)
+                            if (i != 0 && i % factor == 0 || i == count - 1)
                             {
                                 writer.Write(GetBytes(tmp, type));
                                 writer.Write(GetBytes(max, type));
@@ -341,7 +341,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Import.Model
 
                             max = UpdateMin(_max, max, type);
                             min = UpdateMax(_min, min, type);
-                            if (i != 0 && i % (factor - 1) == 0 || i == count - 1)
+                            if (i != 0 && i % factor == 0 || i == count - 1)
                             {
                                 writer.Write(GetBytes(tmp, type));
                                 writer.Write(GetBytes(max, type));
