@@ -2049,14 +2049,14 @@ namespace BRILAVEL.GENNECT.Communication
 
             if (Regex.IsMatch(str, "^[a-zA-Z:]+ [0-9]+S$"))
             {
-                intervalMs = Int32.Parse(str.Replace("^[a-zA-Z:]+", "").Replace("S", "")) * 1000;
+                intervalMs = Int32.Parse(Regex.Replace(str, "^[a-zA-Z:]+", "").Replace("S", "")) * 1000;
             }
 
-            // Only strings of the form ":INTERVAL nM" produce a value other than 1000 here, as n
-            // minutes in ms. For example, ":INTERVAL 5M" gives 300000.
-            if (Regex.IsMatch(str, "^:INTERVAL [0-9]+M$"))
+            // Strings of the form ":INTERVAL nM" give n minutes in ms. For example, ":INTERVAL
+            // 5M" gives 300000.
+            else if (Regex.IsMatch(str, "^:INTERVAL [0-9]+M$"))
             {
-                intervalMs = Int32.Parse(str.Replace("^[a-zA-Z:]+", "").Replace("M", "")) * 1000 * 60;
+                intervalMs = Int32.Parse(Regex.Replace(str, "^[a-zA-Z:]+", "").Replace("M", "")) * 1000 * 60;
             }
             else
             {
