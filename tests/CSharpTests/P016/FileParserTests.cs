@@ -34,14 +34,23 @@ namespace CSharpTests.P016
             return Write(name, Encoding.UTF8.GetBytes(text));
         }
 
-        /// <summary>LR5000 module .ini: model, 12-digit serial and the calendar start in seconds from 2000-01-01.</summary>
-        private static byte[] Lr5000Ini(string model, string serial, DateTime start)
+        /// <summary>LR5000 module .ini: model, 12-digit serial and the calendar start and end (a day later unless given) in seconds from 2000-01-01.</summary>
+        private static byte[] Lr5000Ini(string model, string serial, DateTime start, DateTime? end = null)
         {
             var bytes = new byte[80];
             Encoding.ASCII.GetBytes(model).CopyTo(bytes, 2);
             Encoding.ASCII.GetBytes(serial).CopyTo(bytes, 14);
             BitConverter.GetBytes((uint)(start - new DateTime(2000, 1, 1)).TotalSeconds).CopyTo(bytes, 68);
-            BitConverter.GetBytes((uint)(start.AddDays(1) - new DateTime(2000, 1, 1)).TotalSeconds).CopyTo(bytes, 72);
+            BitConverter.GetBytes((uint)((end ?? start.AddDays(1)) - new DateTime(2000, 1, 1)).TotalSeconds).CopyTo(bytes, 72);
+            return bytes;
+        }
+
+        /// <summary>LR5000 daily data file: its first and last sample times in seconds from 2000-01-01 at bytes 4 and 8.</summary>
+        private static byte[] Lr5000Bin(DateTime first, DateTime last)
+        {
+            var bytes = new byte[24];
+            BitConverter.GetBytes((uint)(first - new DateTime(2000, 1, 1)).TotalSeconds).CopyTo(bytes, 4);
+            BitConverter.GetBytes((uint)(last - new DateTime(2000, 1, 1)).TotalSeconds).CopyTo(bytes, 8);
             return bytes;
         }
 
@@ -100,6 +109,19 @@ namespace CSharpTests.P016
             Assert.Equal(new[] { "000123456789", "000987654321" }, hrp2.Serial.OrderBy(m => m));
             Assert.Equal("2024-05-16 07:00:00", hrp2.Datetime);
 
+            // LR5000 .hrp2 whose module (a serial past 2^31) recorded from 16 May 10:00 to 17 May 08:30,
+            // one data file a day under <name>/Yyyyy_MM: the span runs from the first to the last sample
+            string recDir = Path.Combine(dir, "REC0002");
+            Directory.CreateDirectory(Path.Combine(recDir, "SET", "Module"));
+            Directory.CreateDirectory(Path.Combine(recDir, "Y2024_05"));
+            File.WriteAllBytes(Path.Combine(recDir, "SET", "Module", "220000000001_001.ini"), Lr5000Ini("LR5041", "220000000001", new DateTime(2024, 5, 16, 10, 0, 0), new DateTime(2024, 5, 17, 9, 0, 0)));
+            File.WriteAllBytes(Path.Combine(recDir, "Y2024_05", "D16_220000000001_001.bin"), Lr5000Bin(new DateTime(2024, 5, 16, 10, 0, 0), new DateTime(2024, 5, 16, 23, 59, 59)));
+            File.WriteAllBytes(Path.Combine(recDir, "Y2024_05", "D17_220000000001_001.bin"), Lr5000Bin(new DateTime(2024, 5, 17, 0, 0, 0), new DateTime(2024, 5, 17, 8, 30, 0)));
+            var span = Factory.createParser(Write("REC0002.hrp2", new byte[16]), "000000000", "LR5000").Parse();
+            Assert.Equal(new[] { "220000000001" }, span.Serial);
+            Assert.Equal("2024-05-16 10:00:00", span.Datetime);
+            Assert.Equal("2024/05/16 10:00:00 - 2024/05/17 08:30:00", span.Comment);
+
             // LR8450 .mem (start from the trigger time, end after 600 samples of 1 s) and .csv
             var mem = Factory.createParser(Write("DATA0001.mem", Lr84Mem()), "555555555", "LR8450").Parse();
             Assert.Equal("Logger", mem.Type);
@@ -156,6 +178,8 @@ namespace CSharpTests.P016
             Assert.Contains("Parse_Error", Factory.createParser(Write("cut.csv", "Date,Time,Status\r\n2024/05/17"), "", "PW3390", false).Parse().Additional);
             // A wave text without its REC line.
             Assert.Contains("Parse_Error", Factory.createParser(Write("bad.txt", "\"sample\"\r\n\"xyz\"\r\n"), "", "MR6000").Parse().Additional);
+            // An MR6000 binary wave whose header fields are no numbers.
+            Assert.Contains("Parse_Error", Factory.createParser(Write("bad.rec", "MR6000      xyz"), "", "MR6000").Parse().Additional);
             // A module file of another model keeps the type Unknown and no model.
             var ini = Factory.createParser(Write("999999999999_001.ini", Lr5000Ini("XX1234", "000123456789", new DateTime(2024, 5, 17))), "", "LR5000").Parse();
             Assert.Equal("Unknown", ini.Type);
