@@ -29,6 +29,8 @@ namespace CSharpTests.P011
                 var values = new List<double> { 1.0, 4.0, 2.0, -3.0, 5.0, 0.5 };
                 var u1 = RecordedFolder.Write(root, "U1", "V", values);
                 var i1 = RecordedFolder.Write(root, "I1", "A", values.Select(v => v * 2).ToList());
+                // CH1 shows millivolts; the other channels keep their own prefix
+                u1._Value._UnitPrefix = "m";
                 RecordedFolder.SaveMeta(root, new List<ChannelMetaData> { u1, i1 });
                 WaveViewerModel model = WaveViewerModel.GetInstance();
                 Assert.True(model.LoadWave(root));
@@ -62,6 +64,7 @@ namespace CSharpTests.P011
                     Assert.Equal(values.Count, sources["dsGraph"].Rows.Count);
                     Assert.Equal(values.Count, sources["dsResult"].Rows.Count);
                     Assert.Equal(values.Select(v => v * 2), sources["dsGraph"].Rows.Cast<DataRow>().Select(r => (double)r["Value_CH2"]));
+                    Assert.Equal("8.0000", sources["dsResult"].Rows[1]["CH2_Value"]);
                     Assert.Contains(viewer.LocalReport.GetParameters(), p => p.Name == "pChCount" && p.Values[0] == "2");
                 }
             }
