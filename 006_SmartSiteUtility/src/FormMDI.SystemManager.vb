@@ -3,8 +3,8 @@ Imports Brilavel.SmartSite.MainObject
 Partial Public Class FormMDI
 
 #Region "システムマネージャー ラッパー"
-    ' The main window's short forms of the system manager's module calls (FormMDI.2 calls them
-    ' unqualified).
+    ' The main window's short forms of the system manager's module calls (FormMDI.ComModules.vb
+    ' calls them unqualified).
 
     Public Function GetModuleManager() As ClassModuleManager
         Return SystemManager.GetModuleManager
