@@ -240,7 +240,7 @@ Partial Public Class FormMDI
             Dim _moduleType = SysDefine.GetModelModuleType(loadData("model"))
 
             ' A module type of -1 means the model is not supported, and the product is skipped.
-            If channels Is Nothing OrElse Not (_moduleType <> -1) Then
+            If channels Is Nothing OrElse Not (_moduleType <> MODULE_NONE) Then
                 Continue For
             End If
 
@@ -304,7 +304,7 @@ Partial Public Class FormMDI
 
             ' Instruments with no selected channels, an unsupported model or no ProductInfos entry
             ' are skipped.
-            If _channels Is Nothing OrElse Not (_moduleType <> -1) OrElse _item Is Nothing OrElse _item.Count = 0 Then
+            If _channels Is Nothing OrElse Not (_moduleType <> MODULE_NONE) OrElse _item Is Nothing OrElse _item.Count = 0 Then
                 Continue For
             End If
 

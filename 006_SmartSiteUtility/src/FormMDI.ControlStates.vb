@@ -423,7 +423,7 @@ Partial Public Class FormMDI
 
         For Each mod9775 As ClassMeasModule In SystemManager.GetAllMeasModule
             ' One matching module is enough to show the button.
-            If mod9775.ModuleType = 14 Then
+            If mod9775.ModuleType = MODULE_2321 Then
                 isWave = True
                 Exit For
             End If

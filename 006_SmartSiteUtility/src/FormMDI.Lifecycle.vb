@@ -136,8 +136,8 @@ Partial Public Class FormMDI
         If SystemManager.GetAllComModule Is Nothing OrElse SystemManager.GetAllComModule.Length = 0 Then
         Else
             For i = 0 To SystemManager.GetAllComModule.Length - 1
-                ' Only modules of type 16 are collected; each is later used as a Class2354.
-                If SystemManager.GetAllComModule(i).ModuleType = 16 Then
+                ' Only 2354 modules are collected; each is later used as a Class2354.
+                If SystemManager.GetAllComModule(i).ModuleType = MODULE_2354 Then
                     Module2354s.Add(SystemManager.GetAllComModule(i))
                 End If
             Next
@@ -172,7 +172,7 @@ Retry:
                             ' InputBox also returns on Cancel, fails the pattern, and OrElse keeps
                             ' CInt from running on non-digits. "12" passes; "90" or "a1" asks
                             ' again.
-                            If Not System.Text.RegularExpressions.Regex.IsMatch(COMID, "^[0-9]+$") OrElse CInt(COMID) > 89 Then
+                            If Not System.Text.RegularExpressions.Regex.IsMatch(COMID, "^[0-9]+$") OrElse CInt(COMID) > MAX_COM_MODULE_COUNT Then
                                 If MsgBox("入力内容が正しくありません。" & vbCrLf & "もう一度入力しますか？", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
                                     GoTo Retry
                                 Else
@@ -435,8 +435,8 @@ Retry:
 
         For Each m In mm
 
-            ' Only modules of type 102 that have members are processed.
-            If m Is Nothing OrElse m.ModuleType <> 102 OrElse
+            ' Only calculation modules that have members are processed.
+            If m Is Nothing OrElse m.ModuleType <> MODULE_CALC OrElse
                 m.MeasMember Is Nothing Then
                 Continue For
             End If
