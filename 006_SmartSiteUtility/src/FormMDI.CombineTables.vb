@@ -226,7 +226,7 @@ Partial Public Class FormMDI
         If mMainController.RTMainController.CalcChannels.Count <> 0 Then 'CALC
             ' These values must stay equal to the model and serial used in NewComModule, so
             ' "CALC#999999999" finds the calculation module.
-            products.Add(New Dictionary(Of String, Object) From {{"model", "CALC"}, {"serial", "999999999"}}) 'CALC
+            products.Add(New Dictionary(Of String, Object) From {{"model", CALC_MODEL}, {"serial", CALC_SERIAL}}) 'CALC
         End If
 
         For Each loadData As Dictionary(Of String, Object) In products
@@ -352,8 +352,8 @@ Partial Public Class FormMDI
         Dim _product As Dictionary(Of String, Object) = New Dictionary(Of String, Object)
 
         ' 新規 ComModule のモデルとシリアル番号を計算チャンネル用の固定値で作成する
-        Dim newModelName As String = "CALC"
-        Dim newSerialName As String = "999999999"
+        Dim newModelName As String = CALC_MODEL
+        Dim newSerialName As String = CALC_SERIAL
 
         SystemManager.SetChCountModel(newComID, newMeasModuleID, selectedChannels.Count)
 
