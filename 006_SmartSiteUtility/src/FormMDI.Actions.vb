@@ -407,7 +407,7 @@ Partial Public Class FormMDI
         mr.AutoCollect = Not mr.AutoCollect
 
         SetAllControlProperty()
-        ClassLog.OutLog("Auto collect " + CStr(IIf(mr.AutoCollect, "ON", "OFF")), 0)
+        ClassLog.OutLog("Auto collect " + CStr(IIf(mr.AutoCollect, "ON", "OFF")), ClassLog.LogLevel.Low)
     End Sub
 
     Private Sub ActionShowList()

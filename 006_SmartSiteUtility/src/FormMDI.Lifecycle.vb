@@ -31,7 +31,7 @@ Partial Public Class FormMDI
         Dim data As StructFormMDISetting = ModuleAppSetting.FormMDISetting
 
         If IsOptionDalleria() Then
-            ClassLog.OutLog("サンプル様向けオプション開始", 900)
+            ClassLog.OutLog("サンプル様向けオプション開始", ClassLog.LogLevel.VeryHigh)
             Me.WindowState = FormWindowState.Minimized
             Visible = False
         End If

@@ -189,7 +189,7 @@ Partial Public Class FormMDI
                 _message = "Change to Operating Mode"
             End If
 
-            ClassLog.OutLog("ChangeManagemode:" & _message, 900)
+            ClassLog.OutLog("ChangeManagemode:" & _message, ClassLog.LogLevel.VeryHigh)
 
             ' Menu visibility is refreshed last, after both the mode flag and the login user have
             ' changed.
@@ -401,10 +401,10 @@ Partial Public Class FormMDI
         End If
         Me.NotifySSUIcon.Visible = False
         Me.Activate()
-        ClassLog.OutLog("アプリのアイコン化解除", 900)
+        ClassLog.OutLog("アプリのアイコン化解除", ClassLog.LogLevel.VeryHigh)
     End Sub
     Private Sub ToolStripMenuFinish_Click(sender As Object, e As EventArgs) Handles ToolStripMenuFinish.Click
-        ClassLog.OutLog("アイコンからアプリを終了", 900)
+        ClassLog.OutLog("アイコンからアプリを終了", ClassLog.LogLevel.VeryHigh)
         ' The tray icon is hidden before Close so it does not stay in the notification area after
         ' exit.
         Me.NotifySSUIcon.Visible = False
@@ -420,7 +420,7 @@ Partial Public Class FormMDI
             If Me.WindowState = FormWindowState.Minimized Then
                 Me.NotifySSUIcon.Visible = True
                 Me.Visible = False
-                ClassLog.OutLog("アプリのアイコン化", 900)
+                ClassLog.OutLog("アプリのアイコン化", ClassLog.LogLevel.VeryHigh)
             End If
         End If
     End Sub
