@@ -23,7 +23,7 @@ Partial Public Class FormMDI
 
 #Region "デリゲート"
 
-    Public Sub ActionMonitor(Optional ByVal executedByUser As Boolean = True, Optional ByVal loggingAbortType As LoggingAbortEventArgs.ABORT_TYPE = 0)
+    Public Sub ActionMonitor(Optional ByVal executedByUser As Boolean = True, Optional ByVal loggingAbortType As LoggingAbortEventArgs.ABORT_TYPE = LoggingAbortEventArgs.ABORT_TYPE.NONE)
         If SystemManager.IsMonitoring = False Then
             If AllControlDisable Then Return
             ' フォワードを表示している場合、MON開始時に33台目以降も表示させるべきではない
@@ -89,7 +89,7 @@ Partial Public Class FormMDI
                 RemoveMonitorEventHandler()
                 MonitorStopped(SystemManager)
                 SystemManager._IsMonitoring = False
-                ' Only a logging abort passes Timeout. User stops use the default 0 and show no
+                ' Only a logging abort passes Timeout. User stops use the default NONE and show no
                 ' message.
                 If loggingAbortType = LoggingAbortEventArgs.ABORT_TYPE.Timeout Then
                     AppMsgBox(My.Resources.FormMDI_Res.Res_StoppedLoggingStorageShort, MsgBoxStyle.OkOnly)
@@ -102,7 +102,7 @@ Partial Public Class FormMDI
     ''' Same toggle as ActionMonitor, but it has no schedule check, uses the demo setting command
     ''' and passes no inout to StartMonitor.
     ''' </summary>
-    Public Sub ActionDemo(Optional ByVal executedByUser As Boolean = True, Optional ByVal loggingAbortType As LoggingAbortEventArgs.ABORT_TYPE = 0)
+    Public Sub ActionDemo(Optional ByVal executedByUser As Boolean = True, Optional ByVal loggingAbortType As LoggingAbortEventArgs.ABORT_TYPE = LoggingAbortEventArgs.ABORT_TYPE.NONE)
         If Not SystemManager.IsMonitoring Then
             If AllControlDisable Then Return
             ' フォワードを表示している場合、DEMO開始時に33台目以降も表示させるべきではない

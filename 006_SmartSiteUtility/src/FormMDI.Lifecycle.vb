@@ -116,7 +116,7 @@ Partial Public Class FormMDI
         ' A nonzero Integer converts to True, so the AutoStart check always runs.
         If StartMonIndex Then
             If SystemManager.MonitorSetting.AutoStart Then
-                ActionMonitor(True, 0)
+                ActionMonitor(True, EventArg.LoggingAbortEventArgs.ABORT_TYPE.NONE)
             End If
         End If
         SetToolBar(SystemManager.IsRecording)
