@@ -67,7 +67,7 @@ Partial Public Class FormMDI
                 AddMonitorEventHandler()
                 ' Integer.Parse throws if LoggingConfig has no numeric "intervalMs", and the
                 ' exception escapes the toggle.
-                Dim intervalMs As Integer = Integer.Parse(DirectCast(mMainController.RTMainController.LoggingConfig, Dictionary(Of String, Object))("intervalMs"))
+                Dim intervalMs As Integer = Integer.Parse(mMainController.RTMainController.LoggingConfig("intervalMs"))
                 ' 取込をスタートさせる
                 SystemManager.StartMonitor(intervalMs, inout)
 
@@ -128,7 +128,7 @@ Partial Public Class FormMDI
             If CBool(inout("result")) Then
                 ' 取込をスタートさせる
                 AddMonitorEventHandler()
-                Dim intervalMs As Integer = Integer.Parse(DirectCast(mMainController.RTMainController.LoggingConfig, Dictionary(Of String, Object))("intervalMs"))
+                Dim intervalMs As Integer = Integer.Parse(mMainController.RTMainController.LoggingConfig("intervalMs"))
                 ' 取込をスタートさせる
                 SystemManager.StartMonitor(intervalMs, Nothing)
 
