@@ -412,9 +412,7 @@ Partial Public Class FormMDI
 
     Private Sub ActionShowList()
 
-        Dim mIsVisible As Boolean = FormMainView.ModuleListVisible
-        mIsVisible = Not mIsVisible
-        FormMainView.ModuleListVisible = mIsVisible
+        FormMainView.ModuleListVisible = Not FormMainView.ModuleListVisible
 
         SetAllControlProperty()
 

@@ -316,13 +316,12 @@ Partial Public Class FormMDI
             End If
 
             If _channels IsNot Nothing AndAlso Not String.IsNullOrWhiteSpace(Model) AndAlso Not String.IsNullOrWhiteSpace(Serial) Then
-                Dim key2 = $"{Model}#{Serial}"
                 ' Duplicate LAN entries for one model and serial append their channels again, so
                 ' the merged list can hold repeats.
-                If Not _combine.ContainsKey(key2) Then
-                    _combine(key2) = New List(Of ChannelInfo)
+                If Not _combine.ContainsKey(k) Then
+                    _combine(k) = New List(Of ChannelInfo)
                 End If
-                _combine(key2).AddRange(_channels)
+                _combine(k).AddRange(_channels)
             End If
 
         Next
