@@ -188,7 +188,7 @@ namespace BRILAVEL.GENNECT.Communication.HTTP
 
                 var data = new System.IO.MemoryStream();
                 var deadline = DateTime.Now.AddMilliseconds(timeout);
-                var one = new byte[4096];
+                var buffer = new byte[4096];
                 try
                 {
                     while (true)
@@ -204,18 +204,18 @@ namespace BRILAVEL.GENNECT.Communication.HTTP
                         {
                             continue;
                         }
-                        int n = mStream.Read(one, 0, one.Length);
+                        int n = mStream.Read(buffer, 0, buffer.Length);
                         if (n <= 0)
                         {
                             received = encoding.GetString(data.ToArray());
                             endStatus = EndStatus.BadConnectionEnd;
                             return false;
                         }
-                        data.Write(one, 0, n);
-                        string text2 = encoding.GetString(data.ToArray());
-                        if (CountOf(text2, terminator) >= terminatorCount)
+                        data.Write(buffer, 0, n);
+                        string receivedText = encoding.GetString(data.ToArray());
+                        if (CountOf(receivedText, terminator) >= terminatorCount)
                         {
-                            received = text2;
+                            received = receivedText;
                             endStatus = EndStatus.SuccessEnd;
                             return true;
                         }
@@ -297,8 +297,8 @@ namespace BRILAVEL.GENNECT.Communication.HTTP
 
         private static bool IsTimeout(Exception ex)
         {
-            var sex = (ex as SocketException) ?? (ex.InnerException as SocketException);
-            return sex != null && sex.SocketErrorCode == SocketError.TimedOut;
+            var socketException = (ex as SocketException) ?? (ex.InnerException as SocketException);
+            return socketException != null && socketException.SocketErrorCode == SocketError.TimedOut;
         }
     }
 }
