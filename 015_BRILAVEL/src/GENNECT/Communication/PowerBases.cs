@@ -92,16 +92,13 @@ namespace BRILAVEL.GENNECT.Communication
             return true;
         }
     }
-}
 
-namespace BRILAVEL.GENNECT.Communication
-{
     /// <summary>
     /// パワーアナライザ(PW3390, PW6001)の基底。測定値の応答は','区切り。
     /// </summary>
     public abstract class PowerAnalyzerBase : PowerProductBase
     {
-        protected PowerAnalyzerBase(string company, string model, string serial, string version, ConnectionBase connection, System.Collections.Generic.Dictionary<string, object> commonConfiguration)
+        protected PowerAnalyzerBase(string company, string model, string serial, string version, ConnectionBase connection, Dictionary<string, object> commonConfiguration)
             : base(company, model, serial, version, connection, commonConfiguration)
         {
         }
