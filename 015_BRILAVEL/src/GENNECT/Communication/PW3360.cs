@@ -661,7 +661,6 @@ namespace BRILAVEL.GENNECT.Communication
 
                 result = int.Parse(Regex.Replace(str, @"^[a-zA-Z:]+", "").Replace("S", "")) * 1000;
             }
-
             else if (Regex.IsMatch(str, "^:INTERVAL [0-9]+M$"))
             {
                 result = int.Parse(Regex.Replace(str, @"^[a-zA-Z:]+", "").Replace("M", "")) * 1000 * 60;

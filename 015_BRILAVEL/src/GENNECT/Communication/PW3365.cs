@@ -521,7 +521,6 @@ namespace BRILAVEL.GENNECT.Communication
             {
                 intervalMs = (int.Parse(Regex.Replace(str, @"^[a-zA-Z:]+", "").Replace("S", "")) * 1000);
             }
-
             // The minutes form ":INTERVAL <n>M" multiplies by 60000, e.g. 5M would be 300000.
             // Every string in neither form leaves this method with one second.
             else if(Regex.IsMatch(str,@"^:INTERVAL [0-9]+M$"))

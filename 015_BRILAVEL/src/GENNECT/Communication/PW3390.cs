@@ -2051,7 +2051,6 @@ namespace BRILAVEL.GENNECT.Communication
             {
                 intervalMs = Int32.Parse(Regex.Replace(str, "^[a-zA-Z:]+", "").Replace("S", "")) * 1000;
             }
-
             // Strings of the form ":INTERVAL nM" give n minutes in ms. For example, ":INTERVAL
             // 5M" gives 300000.
             else if (Regex.IsMatch(str, "^:INTERVAL [0-9]+M$"))

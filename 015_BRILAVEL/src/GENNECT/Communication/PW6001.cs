@@ -1131,7 +1131,6 @@ namespace BRILAVEL.GENNECT.Communication
                 //数字部\[0-9\]+の前後の文字列を除去しms数値に変換する
                 retValue = int.Parse(System.Text.RegularExpressions.Regex.Replace(str, @"^[a-zA-Z:]+", "").Replace("S", "")) * 1000;
             }
-
             //"str [0-9]+M"
             else if(System.Text.RegularExpressions.Regex.IsMatch(str, @"^:INTERVAL [0-9]+M$"))
             {
