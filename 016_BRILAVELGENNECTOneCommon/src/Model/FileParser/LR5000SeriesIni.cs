@@ -66,27 +66,27 @@ namespace BRILAVEL.GENNECT.One.Common.Model.FileParser
                 string note_1 = number.ToString();
 
                 // 機種名
-                string str_1 = Encoding.GetEncoding("shift_jis").GetString(bufByte, 2, 12).Trim('\0');
+                string modelName = Encoding.GetEncoding("shift_jis").GetString(bufByte, 2, 12).Trim('\0');
 
                 // Files whose model field does not begin with "LR50" are rejected, leaving Type
                 // "Unknown".
-                if (str_1.StartsWith("LR50") == false)
+                if (modelName.StartsWith("LR50") == false)
                 {
                     return commonHeader;
                 }
 
                 // 機器製造番号
-                Int64 number_2 = Convert.ToInt64(Encoding.ASCII.GetString(bufByte, 14, 12));
-                string str_2 = Encoding.GetEncoding("shift_jis").GetString(bufByte, 14, 12).Trim('\0');
+                Int64 serialNumber = Convert.ToInt64(Encoding.ASCII.GetString(bufByte, 14, 12));
+                string serialText = Encoding.GetEncoding("shift_jis").GetString(bufByte, 14, 12).Trim('\0');
 
                 // The serial must be 9 to 12 digits once the trailing NULs are removed.
-                if (Regex.IsMatch(str_2, @"^[0-9]{9,12}$") == false)
+                if (Regex.IsMatch(serialText, @"^[0-9]{9,12}$") == false)
                 {
                     return commonHeader;
                 }
 
                 // Ch版タイトル（２５文字）
-                string str_3 = Encoding.GetEncoding("shift_jis").GetString(bufByte, 26, 42).Trim('\0');
+                string title = Encoding.GetEncoding("shift_jis").GetString(bufByte, 26, 42).Trim('\0');
 
                 // Calendar start time（S）
                 UInt32 number_3 = BitConverter.ToUInt32(bufByte, 68);
@@ -100,8 +100,8 @@ namespace BRILAVEL.GENNECT.One.Common.Model.FileParser
                 UInt16 number_5 = BitConverter.ToUInt16(bufByte, 76);
 
                 commonHeader.Type = "LR5000Series";
-                commonHeader.Model = new List<string> { str_1 };
-                commonHeader.Serial = new List<string> { str_2 };
+                commonHeader.Model = new List<string> { modelName };
+                commonHeader.Serial = new List<string> { serialText };
                 // The calendar start is the fallback; it is replaced below when data files give
                 // the real first sample time.
                 commonHeader.Datetime = calendar_start_datetime.ToString("yyyy-MM-dd HH:mm:ss");
