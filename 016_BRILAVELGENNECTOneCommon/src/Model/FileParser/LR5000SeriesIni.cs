@@ -89,11 +89,9 @@ namespace BRILAVEL.GENNECT.One.Common.Model.FileParser
                 string title = Encoding.GetEncoding("shift_jis").GetString(bufByte, 26, 42).Trim('\0');
 
                 // Calendar start time（S）
-                UInt32 number_3 = BitConverter.ToUInt32(bufByte, 68);
                 DateTime calendar_start_datetime = ToDate(BitConverter.ToUInt32(bufByte, 68));
 
                 // Calendar end time（S）
-                UInt32 number_4 = BitConverter.ToUInt32(bufByte, 72);
                 DateTime calendar_end_datetime = ToDate(BitConverter.ToUInt32(bufByte, 72));
 
                 // Calendar FORM
