@@ -100,7 +100,7 @@ namespace BRILAVEL.GENNECT.Communication
 
             // The state query's status is checked before its reply is parsed, and any failure is
             // returned as false.
-            if ((int)EndStatus != 0)
+            if (EndStatus != HTcpClient.EndStatus.SuccessEnd)
             {
                 return false;
             }
@@ -120,7 +120,7 @@ namespace BRILAVEL.GENNECT.Communication
 			{
 				Command(this.COMMAND_MAP["integ_start"]);
 
-				if ((int)EndStatus != 0)
+				if (EndStatus != HTcpClient.EndStatus.SuccessEnd)
 				{
 					return false;
 				}
@@ -142,14 +142,14 @@ namespace BRILAVEL.GENNECT.Communication
                 //ヘッダー出力OFF
                 this.Header_off();
 
-                if ((int)EndStatus != 0)
+                if (EndStatus != HTcpClient.EndStatus.SuccessEnd)
                 {
                     return false;
                 }
 
                 this.Command(this.COMMAND_MAP["integ_stop"]);
 
-                if ((int)EndStatus != 0)
+                if (EndStatus != HTcpClient.EndStatus.SuccessEnd)
                 {
                     return false;
                 }
@@ -219,14 +219,14 @@ namespace BRILAVEL.GENNECT.Communication
 			// RUN, WAIT or STOP that the checks below compare against.
 			this.Command(strHeaderOff);
 
-			if ((int)this.EndStatus != 0)
+			if (this.EndStatus != HTcpClient.EndStatus.SuccessEnd)
 			{
 				return -2;
 			}
 
 			strStatus = this.Query(strStatusTest);
 
-			if ((int)this.EndStatus != 0)
+			if (this.EndStatus != HTcpClient.EndStatus.SuccessEnd)
 			{
 				return -2; //万が一のreturn
 			}
@@ -241,7 +241,7 @@ namespace BRILAVEL.GENNECT.Communication
                 // OPC wait.
                 this.QueryOpc(1 * 1000);
 
-                if ((int)this.EndStatus != 0)
+                if (this.EndStatus != HTcpClient.EndStatus.SuccessEnd)
                 {
                     return -2; //万が一のreturn
                 }
@@ -251,7 +251,7 @@ namespace BRILAVEL.GENNECT.Communication
                 // the state is re-read.
                 this.QueryOpc(60 * 1000);
 
-                if ((int)this.EndStatus != 0)
+                if (this.EndStatus != HTcpClient.EndStatus.SuccessEnd)
 				{
 					return -2;
 				}
@@ -260,7 +260,7 @@ namespace BRILAVEL.GENNECT.Communication
 
 				strStatus = this.Query(strStatusTest);
 
-				if ((int)this.EndStatus != 0)
+				if (this.EndStatus != HTcpClient.EndStatus.SuccessEnd)
 				{
 					return -2; //万が一のreturn
 				}
@@ -270,7 +270,7 @@ namespace BRILAVEL.GENNECT.Communication
 				{
 					this.Command(strReset);
 
-					if ((int)this.EndStatus != 0)
+					if (this.EndStatus != HTcpClient.EndStatus.SuccessEnd)
 					{
 						return -2;
 					}
@@ -284,7 +284,7 @@ namespace BRILAVEL.GENNECT.Communication
 					{
 						strStatus = this.Query(strStatusTest);
 
-						if ((int)this.EndStatus != 0)
+						if (this.EndStatus != HTcpClient.EndStatus.SuccessEnd)
                         {
 							nRetVal = -2;//日時設定中に異常発生。要エラー終了
 							continue;
@@ -294,7 +294,7 @@ namespace BRILAVEL.GENNECT.Communication
 						{
 							this.Cls();
 
-							if ((int)this.EndStatus != 0)
+							if (this.EndStatus != HTcpClient.EndStatus.SuccessEnd)
 							{
 								nRetVal = -2;
 								continue;
@@ -315,7 +315,7 @@ namespace BRILAVEL.GENNECT.Communication
 
 							this.Command(strSetTime);
 
-							if ((int)this.EndStatus != 0)
+							if (this.EndStatus != HTcpClient.EndStatus.SuccessEnd)
 							{
 								nRetVal = -2;
 								continue;
@@ -324,7 +324,7 @@ namespace BRILAVEL.GENNECT.Communication
 							ProductBase.EsrBits bitEsr;
 							this.Esr(out bitEsr);
 
-							if ((int)this.EndStatus != 0)
+							if (this.EndStatus != HTcpClient.EndStatus.SuccessEnd)
 							{
 								nRetVal = -2;
 								continue;
@@ -367,7 +367,7 @@ namespace BRILAVEL.GENNECT.Communication
                     // リトライを行うと設定後、測定開始となるので、測定をスタートする。
                     Command(strStart);
                     {
-                        if ((int)this.EndStatus != 0)
+                        if (this.EndStatus != HTcpClient.EndStatus.SuccessEnd)
                         {
                             return -2; //万が一のreturn
                         }
@@ -381,7 +381,7 @@ namespace BRILAVEL.GENNECT.Communication
 				if (strStatus == "STOP")
 				{
 					this.Command(strReset);
-					if ((int)this.EndStatus != 0)
+					if (this.EndStatus != HTcpClient.EndStatus.SuccessEnd)
 					{
 						return -2;
 					}
@@ -398,7 +398,7 @@ namespace BRILAVEL.GENNECT.Communication
 					"0");
 				this.Command(strSetTime);
 
-				if ((int)this.EndStatus != 0)
+				if (this.EndStatus != HTcpClient.EndStatus.SuccessEnd)
 				{
 					return -2;
 				}
@@ -406,7 +406,7 @@ namespace BRILAVEL.GENNECT.Communication
 				ProductBase.EsrBits bitEsr;
 				this.Esr(out bitEsr);
 
-				if ((int)this.EndStatus != 0)
+				if (this.EndStatus != HTcpClient.EndStatus.SuccessEnd)
 				{
 					return -2;
 				}
@@ -533,15 +533,15 @@ namespace BRILAVEL.GENNECT.Communication
                     strResponse = this.Query(":MEM:EXISt?");
                 }
 
-                if ((int)this.EndStatus == 0 && strResponse == "Y")
+                if (this.EndStatus == HTcpClient.EndStatus.SuccessEnd && strResponse == "Y")
                 {
                     return 1; // メディアが存在する
                 }
-                else if ((int)this.EndStatus == 0 && strResponse == "N")
+                else if (this.EndStatus == HTcpClient.EndStatus.SuccessEnd && strResponse == "N")
                 {
                     return 0;
                 }
-                else if ((int)this.EndStatus != 0)
+                else if (this.EndStatus != HTcpClient.EndStatus.SuccessEnd)
                 { 
                     return -1; 
                 }
@@ -658,12 +658,12 @@ namespace BRILAVEL.GENNECT.Communication
 
 				// Success needs a clean status and exactly fileSize bytes collected. Any shortfall
 				// returns -1.
-				if ((int)this.EndStatus == 0
+				if (this.EndStatus == HTcpClient.EndStatus.SuccessEnd
 					&& bytes.Length == fileSize)
                 { 
                     return 1; 
                 }
-                else if ((int)this.EndStatus != 0)
+                else if (this.EndStatus != HTcpClient.EndStatus.SuccessEnd)
                 {
                     return -1;
                 }
@@ -703,7 +703,7 @@ namespace BRILAVEL.GENNECT.Communication
             else { return -1; }
 
             //同じくコマンドで、試したが、上手くいかないものはアプリケーション側で制御する（コマンド側不具合のため）
-            if ((int)this.EndStatus == 0)
+            if (this.EndStatus == HTcpClient.EndStatus.SuccessEnd)
             {
                 // The return value follows the auto save setting. The integration state only goes
                 // out through measureStatus.
@@ -720,7 +720,7 @@ namespace BRILAVEL.GENNECT.Communication
                     return -2; //それ以外の判定パターン要実装
                 }
             }
-            else if ((int)this.EndStatus != 0)
+            else if (this.EndStatus != HTcpClient.EndStatus.SuccessEnd)
             {
                 return -1;
             }
@@ -765,7 +765,7 @@ namespace BRILAVEL.GENNECT.Communication
 				//0行目
 				string[] newLine = { "\r\n" };
 
-				if ((int)this.EndStatus == 0)
+				if (this.EndStatus == HTcpClient.EndStatus.SuccessEnd)
 				{
 					try
 					{
@@ -793,7 +793,7 @@ namespace BRILAVEL.GENNECT.Communication
 
 					return 0;
 				}
-				else if ((int)this.EndStatus != 0)
+				else if (this.EndStatus != HTcpClient.EndStatus.SuccessEnd)
 				{
 					return -1;
 				}
@@ -823,15 +823,15 @@ namespace BRILAVEL.GENNECT.Communication
                 {
                     strResponse = this.Query(":CARD:AUTO:SAVE?");
 
-                    if ((int)this.EndStatus == 0 && strResponse == "ON")
+                    if (this.EndStatus == HTcpClient.EndStatus.SuccessEnd && strResponse == "ON")
                     {
                         return 1; // AUTO SAVEが有効
                     }
-                    else if ((int)this.EndStatus == 0 && strResponse == "OFF")
+                    else if (this.EndStatus == HTcpClient.EndStatus.SuccessEnd && strResponse == "OFF")
                     {
                         return 0;
                     }
-                    else if ((int)this.EndStatus != 0)
+                    else if (this.EndStatus != HTcpClient.EndStatus.SuccessEnd)
                     {
                         return -1;
                     }
@@ -901,12 +901,12 @@ namespace BRILAVEL.GENNECT.Communication
                     response = this.Query(":MEM:FILE? " + folderPath);
                 }
 
-                if ((int)this.EndStatus == 0 && !string.IsNullOrEmpty(response))
+                if (this.EndStatus == HTcpClient.EndStatus.SuccessEnd && !string.IsNullOrEmpty(response))
                 {
                     fileNameAndSize = response;
                     return 1;
                 }
-                else if ((int)this.EndStatus != 0)
+                else if (this.EndStatus != HTcpClient.EndStatus.SuccessEnd)
                 {
                     fileNameAndSize = string.Empty;
                     return -1;
@@ -943,12 +943,12 @@ namespace BRILAVEL.GENNECT.Communication
 					response = this.Query(":MEM:FOLD?");
 				}
 
-				if ((int)this.EndStatus == 0 && !string.IsNullOrEmpty(response))
+				if (this.EndStatus == HTcpClient.EndStatus.SuccessEnd && !string.IsNullOrEmpty(response))
 				{
 					folders = response;
 					return 1;
 				}
-				else if ((int)this.EndStatus != 0)
+				else if (this.EndStatus != HTcpClient.EndStatus.SuccessEnd)
 				{
 					folders = string.Empty;
 					return -1;
@@ -984,12 +984,12 @@ namespace BRILAVEL.GENNECT.Communication
 					response = this.Query(":MEM:SIZE? " + fileName + "," + folderPath);
 				}
 
-				if ((int)this.EndStatus == 0 && !string.IsNullOrEmpty(response))
+				if (this.EndStatus == HTcpClient.EndStatus.SuccessEnd && !string.IsNullOrEmpty(response))
 				{
 					fileSize = response;
                     return 1;
                 }
-                else if ((int)this.EndStatus != 0)
+                else if (this.EndStatus != HTcpClient.EndStatus.SuccessEnd)
                 {
                     fileSize = string.Empty;
                     return -1;
@@ -1410,14 +1410,14 @@ namespace BRILAVEL.GENNECT.Communication
         {
             Command(this.COMMAND_MAP["meas_item_power_all"]);
 
-            if ((int)this.EndStatus != 0)
+            if (this.EndStatus != HTcpClient.EndStatus.SuccessEnd)
             {
                 return false;
             }
 
             Command(this.COMMAND_MAP["meas_item_harmonic_all"]);
 
-            if ((int)this.EndStatus != 0)
+            if (this.EndStatus != HTcpClient.EndStatus.SuccessEnd)
             {
                 return false;
             }
@@ -1425,42 +1425,42 @@ namespace BRILAVEL.GENNECT.Communication
 
             Command(this.COMMAND_MAP["meas_item_harmonic_dim"]);
 
-            if ((int)this.EndStatus != 0)
+            if (this.EndStatus != HTcpClient.EndStatus.SuccessEnd)
             {
                 return false;
             }
 
             Command(this.COMMAND_MAP["meas_item_power_U_all"]);
 
-            if ((int)this.EndStatus != 0)
+            if (this.EndStatus != HTcpClient.EndStatus.SuccessEnd)
             {
                 return false;
             }
 
             Command(this.COMMAND_MAP["meas_item_power_I_all"]);
 
-            if ((int)this.EndStatus != 0)
+            if (this.EndStatus != HTcpClient.EndStatus.SuccessEnd)
             {
                 return false;
             }
 
             Command(this.COMMAND_MAP["meas_item_power_EFF_all"]);
 
-            if ((int)this.EndStatus != 0)
+            if (this.EndStatus != HTcpClient.EndStatus.SuccessEnd)
             {
                 return false;
             }
 
             Command(this.COMMAND_MAP["meas_item_power_SUM_all"]);
 
-            if ((int)this.EndStatus != 0)
+            if (this.EndStatus != HTcpClient.EndStatus.SuccessEnd)
             {
                 return false;
             }
 
             Command(this.COMMAND_MAP["meas_item_power_INT_all"]);
 
-            if ((int)this.EndStatus != 0)
+            if (this.EndStatus != HTcpClient.EndStatus.SuccessEnd)
             {
                 return false;
             }
@@ -1471,7 +1471,7 @@ namespace BRILAVEL.GENNECT.Communication
             {
                 Command(this.COMMAND_MAP["meas_item_power_MT_all"]);
 
-                if ((int)this.EndStatus != 0)
+                if (this.EndStatus != HTcpClient.EndStatus.SuccessEnd)
                 {
                     return false;
                 }
@@ -1498,49 +1498,49 @@ namespace BRILAVEL.GENNECT.Communication
 
                 Command(Get_MEAS_ITEM_POWER_COMMANDSTRING());
 
-                if ((int)this.EndStatus != 0)
+                if (this.EndStatus != HTcpClient.EndStatus.SuccessEnd)
                 {
                     return false;
                 }
 
                 Command(Get_MEAS_ITEM_POWER_COMMANDSTRING_EFF());
 
-                if ((int)this.EndStatus != 0)
+                if (this.EndStatus != HTcpClient.EndStatus.SuccessEnd)
                 {
                     return false;
                 }
 
                 Command(Get_MEAS_ITEM_POWER_COMMANDSTRING_SUM());
 
-                if ((int)this.EndStatus != 0)
+                if (this.EndStatus != HTcpClient.EndStatus.SuccessEnd)
                 {
                     return false;
                 }
 
                 Command(Get_MEAS_ITEM_POWER_COMMANDSTRING_INTEGRATE());
 
-                if ((int)this.EndStatus != 0)
+                if (this.EndStatus != HTcpClient.EndStatus.SuccessEnd)
                 {
                     return false;
                 }
 
                 Command(Get_MEAS_ITEM_POWER_COMMANDSTRING_U());
 
-                if ((int)this.EndStatus != 0)
+                if (this.EndStatus != HTcpClient.EndStatus.SuccessEnd)
                 {
                     return false;
                 }
 
                 Command(Get_MEAS_ITEM_POWER_COMMANDSTRING_I());
 
-                if ((int)this.EndStatus != 0)
+                if (this.EndStatus != HTcpClient.EndStatus.SuccessEnd)
                 {
                     return false;
                 }
 
                 Command(Get_MEAS_ITEM_HARMONIC_COMMANDSTRING());
 
-                if ((int)this.EndStatus != 0)
+                if (this.EndStatus != HTcpClient.EndStatus.SuccessEnd)
                 {
                     return false;
                 }
@@ -1549,7 +1549,7 @@ namespace BRILAVEL.GENNECT.Communication
                 // The harmonic order range built in SetMeasItem is sent after the harmonic list.
                 Command(this.COMMAND_MAP["meas_item_harmonic_dim"]);
 
-                if ((int)this.EndStatus != 0)
+                if (this.EndStatus != HTcpClient.EndStatus.SuccessEnd)
                 {
                     return false;
                 }
@@ -1559,7 +1559,7 @@ namespace BRILAVEL.GENNECT.Communication
                     Command(Get_MEAS_ITEM_POWER_COMMANDSTRING_MORTER());
                 }
 
-                if ((int)this.EndStatus != 0)
+                if (this.EndStatus != HTcpClient.EndStatus.SuccessEnd)
                 {
                     return false;
                 }
@@ -1744,7 +1744,7 @@ namespace BRILAVEL.GENNECT.Communication
         protected override bool Harm_values()
         {
             string query_values = this.Query(this.COMMAND_MAP["query_meas_harmonic"]);
-            if ((int)this.mEndStatus != 0)
+            if (this.mEndStatus != HTcpClient.EndStatus.SuccessEnd)
             {
                 return false;
             }
@@ -1779,7 +1779,7 @@ namespace BRILAVEL.GENNECT.Communication
         protected override bool Noise_values()
         {
             string query_values = this.Query(this.COMMAND_MAP["query_meas_noise"]);
-            if ((int)this.mEndStatus != 0)
+            if (this.mEndStatus != HTcpClient.EndStatus.SuccessEnd)
             {
                 return false;
             }
@@ -1820,7 +1820,7 @@ namespace BRILAVEL.GENNECT.Communication
             {
                 string st_query = string.Format("{0} {1}", ":MEASURE?", channels);
                 string query_deg_values = this.Query(st_query);
-                if ((int)this.mEndStatus != 0)
+                if (this.mEndStatus != HTcpClient.EndStatus.SuccessEnd)
                 {
                     return false;
                 }
@@ -1909,20 +1909,20 @@ namespace BRILAVEL.GENNECT.Communication
             //ヘッダー出力OFF
             this.Header_off();
 
-            if ((int)this.EndStatus != 0)
+            if (this.EndStatus != HTcpClient.EndStatus.SuccessEnd)
             {
                 return false;
             }
 
             string[] wExtA_B = new string[2];
             this.Display_meas_page();// ページ設定メソッドを変更
-            if ((int)this.EndStatus != 0)
+            if (this.EndStatus != HTcpClient.EndStatus.SuccessEnd)
             {
                 return false;
             }
 
             this.Display_meas_page();
-            if ((int)this.EndStatus != 0)
+            if (this.EndStatus != HTcpClient.EndStatus.SuccessEnd)
             {
                 return false;
             }
@@ -1933,7 +1933,7 @@ namespace BRILAVEL.GENNECT.Communication
             //ヘッダー出力ON
             this.Header_on();
 
-            if ((int)this.EndStatus != 0)
+            if (this.EndStatus != HTcpClient.EndStatus.SuccessEnd)
             {
                 return false;
             }
