@@ -39,7 +39,7 @@ namespace MonitoringLibrary
                     case (int)SysDefine.eMODULE_TYPE.COMMODULE_HUB:
                         return new Class_HUB(moduleManager, moduleType, id);
                     case (int)SysDefine.eMODULE_TYPE.VIRTUAL_COMMODULE:
-                        return new ClassVirtualComModule(moduleManager, moduleType, 90);
+                        return new ClassVirtualComModule(moduleManager, moduleType, SysDefine.MODULE_VCOM_COMID);
                     default:
                         return new Class235x(moduleManager, moduleType, id);
                 }
