@@ -299,10 +299,10 @@ namespace MonitoringLibrary
 
                 foreach (var chCalcUseInfo in chCalc.CalcUsedChannels)
                 {
-                    if (converTable.ContainsKey(($"{chCalcUseInfo.Model}#{chCalcUseInfo.Serial}")) && converTable[($"{chCalcUseInfo.Model}#{chCalcUseInfo.Serial}")].ContainsKey(chCalcUseInfo.Id))
+                    if (converTable.ContainsKey($"{chCalcUseInfo.Model}#{chCalcUseInfo.Serial}") && converTable[$"{chCalcUseInfo.Model}#{chCalcUseInfo.Serial}"].ContainsKey(chCalcUseInfo.Id))
                     {
                         ChannelMeta.Value.Calc.InterChannel interChannel = new ChannelMeta.Value.Calc.InterChannel();
-                        interChannel._Id = converTable[($"{chCalcUseInfo.Model}#{chCalcUseInfo.Serial}")][chCalcUseInfo.Id];
+                        interChannel._Id = converTable[$"{chCalcUseInfo.Model}#{chCalcUseInfo.Serial}"][chCalcUseInfo.Id];
                         interChannel._Alias = chCalcUseInfo.Alias;
                         channelMeta._Value._Calc._Channels.Add(interChannel);
                     }

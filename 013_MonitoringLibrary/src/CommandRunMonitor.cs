@@ -278,11 +278,11 @@ namespace MonitoringLibrary
                 {
                     // Source channels without an entry in the conversion table are left out of the
                     // formula's channel list without any warning.
-                    if (aliasList.ContainsKey(($"{inter.Model}#{inter.Serial}")) && aliasList[($"{inter.Model}#{inter.Serial}")].ContainsKey(inter.Id))
+                    if (aliasList.ContainsKey($"{inter.Model}#{inter.Serial}") && aliasList[$"{inter.Model}#{inter.Serial}"].ContainsKey(inter.Id))
                     {
                         var interChannel = new BRILAVEL.GENNECT.One.TimeSeries.Model.ChannelMeta.Value.Calc.InterChannel
                         {
-                            _Id = aliasList[($"{inter.Model}#{inter.Serial}")][inter.Id],
+                            _Id = aliasList[$"{inter.Model}#{inter.Serial}"][inter.Id],
                             _Alias = inter.Alias
                         };
                         channelMeta._Value._Calc._Channels.Add(interChannel);
