@@ -44,7 +44,7 @@ namespace MonitoringLibrary.XViews {
 		//起動時の計測器の現在のチャンネル設定情報
 		private Dictionary<string, object> m_MeasMemberSettings = new Dictionary<string, object>();
 
-		private Semaphore mChannelMutex = null;
+		private Semaphore mChannelSemaphore = null;
 
 		/// <summary>
 		/// コンストラクタ
@@ -166,11 +166,11 @@ namespace MonitoringLibrary.XViews {
 				});
 			}
 			// Startup covers all ready LAN units, not only the checked ones.
-			this.mChannelMutex = new Semaphore(0, 1);
+			this.mChannelSemaphore = new Semaphore(0, 1);
 			this.mRepositoryModel.Startup(lanes, 1500, 1500);
 			// The wait ends after at most 10000 ms and its result is ignored, so ret becomes true
 			// whether or not startup has completed.
-			this.mChannelMutex.WaitOne(10000);
+			this.mChannelSemaphore.WaitOne(10000);
 			ret = true;
 			return ret;
 		}
@@ -280,7 +280,7 @@ namespace MonitoringLibrary.XViews {
 		}
 
 		private void MRepositoryModel_StartupCompleted(object sender) {
-			this.mChannelMutex.Release();
+			this.mChannelSemaphore.Release();
 		}
 
 		private void UpdateSelectChannel(Dictionary<string, object> parameter) {
