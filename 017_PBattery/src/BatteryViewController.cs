@@ -941,7 +941,6 @@ namespace PBattery
         }
         // A false result from the model's InsertDb is passed on here; an exception also makes
         // this method report failure.
-
         return retVal;
       }
 
@@ -1089,7 +1088,6 @@ namespace PBattery
         }
         // A false result from the model's DeleteDb is passed on here; an exception also turns the
         // result false.
-
         return retVal;
       }
     }
