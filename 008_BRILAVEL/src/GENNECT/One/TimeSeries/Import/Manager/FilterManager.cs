@@ -801,149 +801,148 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Import.Manager
             Dictionary<string, BinaryWriter> writerDict = new Dictionary<string, BinaryWriter>();
             try
             {
-            foreach (var channel in channels.Keys.ToList())
-            {
-                // 保存先パスの生成
-                string path = Path.Combine(TimeSeriesDataRootDir, ImportConstant.ChannelDataRootFolderName, channels[channel]._Id);
-                Directory.CreateDirectory(path);
-
-                // When the same file is imported again, no writers are opened, and the filter
-                // receives an empty writer dictionary.
-                if (!isSameFileImport)
+                foreach (var channel in channels.Keys.ToList())
                 {
-                    // ストリームの生成
-                    streamDict[channel] = new FileStream(Path.Combine(path, ImportConstant.ChannelDataFileName), FileMode.Append, FileAccess.Write);
-                    // 書き込みクラスの生成
-                    writerDict[channel] = new BinaryWriter(streamDict[channel]);
-                }
-            }
+                    // 保存先パスの生成
+                    string path = Path.Combine(TimeSeriesDataRootDir, ImportConstant.ChannelDataRootFolderName, channels[channel]._Id);
+                    Directory.CreateDirectory(path);
 
-            // 集計データの生成
-            Dictionary<string, double> max = new Dictionary<string, double>();
-            Dictionary<string, long> maxIndex = new Dictionary<string, long>();
-            Dictionary<string, double> min = new Dictionary<string, double>();
-            Dictionary<string, long> minIndex = new Dictionary<string, long>();
-            Dictionary<string, double> avg = new Dictionary<string, double>();
-            Dictionary<string, long> dataCount = new Dictionary<string, long>();
-            // ← message ただのインデックスではない
-            Dictionary<string, long> accumulateIndex = new Dictionary<string, long>();
-            Dictionary<string, long> accumulateCount = new Dictionary<string, long>();
-            Dictionary<string, long> validCount = new Dictionary<string, long>();
-            Dictionary<string, int> loopCount = new Dictionary<string, int>();
-
-            foreach (var channel in channels.Keys.ToList())
-            {
-                // MinValue and MaxValue are used as starting points, so the first file's
-                // statistics always replace them.
-                max[channel] = Double.MinValue;
-                maxIndex[channel] = 0;
-                min[channel] = Double.MaxValue;
-                minIndex[channel] = 0;
-                avg[channel] = 0;
-                dataCount[channel] = 0;
-                accumulateIndex[channel] = 0;
-                accumulateCount[channel] = 0;
-                validCount[channel] = 0;
-                loopCount[channel] = 0;
-            }
-
-            foreach (var f in fg.FileDataList)
-            {
-                this.RaiseMessageChangedEvent(new MessageEventArgs(String.Format("[Filter]: {0}, [File]: {1}, {2}", filter.GetType().ToString(), Path.GetFileName(f.FilePath), "Creating a measurement data file..")));
-                FileImportCommon headerData = null;
-                // A file missing from the header or error dictionaries is passed with a null
-                // header and no error.
-                if (CommHeaderDict.ContainsKey(f.FilePath))
-                {
-                    headerData = CommHeaderDict[f.FilePath];
-                }
-
-                bool error = false;
-                if (CommErrorDict.ContainsKey(f.FilePath))
-                {
-                    error = CommErrorDict[f.FilePath];
-                }
-
-                // Statistics from a file are merged only when the filter reports success for that
-                // file. Files that fail add nothing to the index offsets or the averages.
-                if (filter.CreateChannelMeasurementData(f, channels, writerDict, headerData, error, isDirectImport, isSameFileImport))
-                {
-                    foreach (var channel in channels.Keys.ToList())
+                    // When the same file is imported again, no writers are opened, and the filter
+                    // receives an empty writer dictionary.
+                    if (!isSameFileImport)
                     {
-                        double maxValue = channels[channel]._Value._Statistic._Max;
-                        long maxValueIndex = channels[channel]._Value._Statistic._MaxIndex;
-                        double minValue = channels[channel]._Value._Statistic._Min;
-                        long minValueIndex = channels[channel]._Value._Statistic._MinIndex;
-                        double avgValue = channels[channel]._Value._Statistic._Avg;
-                        dataCount[channel] = f.DataCount;
-                        validCount[channel] = f.AverageValidCount[channel];
+                        // ストリームの生成
+                        streamDict[channel] = new FileStream(Path.Combine(path, ImportConstant.ChannelDataFileName), FileMode.Append, FileAccess.Write);
+                        // 書き込みクラスの生成
+                        writerDict[channel] = new BinaryWriter(streamDict[channel]);
+                    }
+                }
 
-                        if (max[channel] < maxValue)
+                // 集計データの生成
+                Dictionary<string, double> max = new Dictionary<string, double>();
+                Dictionary<string, long> maxIndex = new Dictionary<string, long>();
+                Dictionary<string, double> min = new Dictionary<string, double>();
+                Dictionary<string, long> minIndex = new Dictionary<string, long>();
+                Dictionary<string, double> avg = new Dictionary<string, double>();
+                Dictionary<string, long> dataCount = new Dictionary<string, long>();
+                // ← message ただのインデックスではない
+                Dictionary<string, long> accumulateIndex = new Dictionary<string, long>();
+                Dictionary<string, long> accumulateCount = new Dictionary<string, long>();
+                Dictionary<string, long> validCount = new Dictionary<string, long>();
+                Dictionary<string, int> loopCount = new Dictionary<string, int>();
+
+                foreach (var channel in channels.Keys.ToList())
+                {
+                    // MinValue and MaxValue are used as starting points, so the first file's
+                    // statistics always replace them.
+                    max[channel] = Double.MinValue;
+                    maxIndex[channel] = 0;
+                    min[channel] = Double.MaxValue;
+                    minIndex[channel] = 0;
+                    avg[channel] = 0;
+                    dataCount[channel] = 0;
+                    accumulateIndex[channel] = 0;
+                    accumulateCount[channel] = 0;
+                    validCount[channel] = 0;
+                    loopCount[channel] = 0;
+                }
+
+                foreach (var f in fg.FileDataList)
+                {
+                    this.RaiseMessageChangedEvent(new MessageEventArgs(String.Format("[Filter]: {0}, [File]: {1}, {2}", filter.GetType().ToString(), Path.GetFileName(f.FilePath), "Creating a measurement data file..")));
+                    FileImportCommon headerData = null;
+                    // A file missing from the header or error dictionaries is passed with a null
+                    // header and no error.
+                    if (CommHeaderDict.ContainsKey(f.FilePath))
+                    {
+                        headerData = CommHeaderDict[f.FilePath];
+                    }
+
+                    bool error = false;
+                    if (CommErrorDict.ContainsKey(f.FilePath))
+                    {
+                        error = CommErrorDict[f.FilePath];
+                    }
+
+                    // Statistics from a file are merged only when the filter reports success for that
+                    // file. Files that fail add nothing to the index offsets or the averages.
+                    if (filter.CreateChannelMeasurementData(f, channels, writerDict, headerData, error, isDirectImport, isSameFileImport))
+                    {
+                        foreach (var channel in channels.Keys.ToList())
                         {
-                            max[channel] = maxValue;
-                            // The file's max index is local to that file. Adding the data count of
-                            // the earlier files makes it an index into the joined series. For
-                            // example, if the first file has 1000 points and the second file's max
-                            // is at 20, the stored index is 1020.
-                            maxIndex[channel] = accumulateIndex[channel] + maxValueIndex;
-                        }
+                            double maxValue = channels[channel]._Value._Statistic._Max;
+                            long maxValueIndex = channels[channel]._Value._Statistic._MaxIndex;
+                            double minValue = channels[channel]._Value._Statistic._Min;
+                            long minValueIndex = channels[channel]._Value._Statistic._MinIndex;
+                            double avgValue = channels[channel]._Value._Statistic._Avg;
+                            dataCount[channel] = f.DataCount;
+                            validCount[channel] = f.AverageValidCount[channel];
 
-                        if (min[channel] > minValue)
-                        {
-                            min[channel] = minValue;
-                            minIndex[channel] = accumulateIndex[channel] + minValueIndex;
-                        }
+                            if (max[channel] < maxValue)
+                            {
+                                max[channel] = maxValue;
+                                // The file's max index is local to that file. Adding the data count of
+                                // the earlier files makes it an index into the joined series. For
+                                // example, if the first file has 1000 points and the second file's max
+                                // is at 20, the stored index is 1020.
+                                maxIndex[channel] = accumulateIndex[channel] + maxValueIndex;
+                            }
 
-                        double series = 0; // 0割で例外が発生するために、GenData_Csvの挙動に合わせて0を指定
-                        if (accumulateCount[channel] + validCount[channel] != 0)
-                        {
-                            // This is a running average weighted by valid counts. For example, a
-                            // current average of 10 over 100 valid values, merged with a file
-                            // average of 20 over 300 valid values, gives (1000 + 6000) / 400 =
-                            // 17.5. When both counts are zero, the average becomes 0.
-                            series = ((avg[channel] * accumulateCount[channel]) + (avgValue * validCount[channel])) / (accumulateCount[channel] + validCount[channel]);
-                        }
+                            if (min[channel] > minValue)
+                            {
+                                min[channel] = minValue;
+                                minIndex[channel] = accumulateIndex[channel] + minValueIndex;
+                            }
 
-                        avg[channel] = series;
-                        accumulateIndex[channel] += f.DataCount;
-                        accumulateCount[channel] += f.AverageValidCount[channel];
-                        loopCount[channel] += 1;
+                            double series = 0; // 0割で例外が発生するために、GenData_Csvの挙動に合わせて0を指定
+                            if (accumulateCount[channel] + validCount[channel] != 0)
+                            {
+                                // This is a running average weighted by valid counts. For example, a
+                                // current average of 10 over 100 valid values, merged with a file
+                                // average of 20 over 300 valid values, gives (1000 + 6000) / 400 =
+                                // 17.5. When both counts are zero, the average becomes 0.
+                                series = ((avg[channel] * accumulateCount[channel]) + (avgValue * validCount[channel])) / (accumulateCount[channel] + validCount[channel]);
+                            }
+
+                            avg[channel] = series;
+                            accumulateIndex[channel] += f.DataCount;
+                            accumulateCount[channel] += f.AverageValidCount[channel];
+                            loopCount[channel] += 1;
+                        }
+                    }
+                }
+
+                /*
+                 * 0除算の例外を検出したため作り直し
+                 */
+                foreach (var channel in channels.Keys.ToList())
+                {
+                    // The merged statistics are written back only when at least two files were
+                    // processed. With a single file, the statistics the filter set on the channel are
+                    // kept as they are.
+                    if (loopCount[channel] >= 2)
+                    {
+                        channels[channel]._Value._Statistic._Max = max[channel];
+                        channels[channel]._Value._Statistic._MaxIndex = maxIndex[channel];
+                        channels[channel]._Value._Statistic._Min = min[channel];
+                        channels[channel]._Value._Statistic._MinIndex = minIndex[channel];
+                        channels[channel]._Value._Statistic._Avg = avg[channel];
                     }
                 }
             }
-
-            /*
-             * 0除算の例外を検出したため作り直し
-             */
-            foreach (var channel in channels.Keys.ToList())
-            {
-                // The merged statistics are written back only when at least two files were
-                // processed. With a single file, the statistics the filter set on the channel are
-                // kept as they are.
-                if (loopCount[channel] >= 2)
-                {
-                    channels[channel]._Value._Statistic._Max = max[channel];
-                    channels[channel]._Value._Statistic._MaxIndex = maxIndex[channel];
-                    channels[channel]._Value._Statistic._Min = min[channel];
-                    channels[channel]._Value._Statistic._MinIndex = minIndex[channel];
-                    channels[channel]._Value._Statistic._Avg = avg[channel];
-                }
-            }
-            
-            }
             finally
             {
-            // Writers are closed before their streams, also when an exception occurs earlier in
-            // this method.
-            foreach (var writer in writerDict)
-            {
-                writer.Value.Close();
-            }
+                // Writers are closed before their streams, also when an exception occurs earlier in
+                // this method.
+                foreach (var writer in writerDict)
+                {
+                    writer.Value.Close();
+                }
 
-            foreach (var stream in streamDict)
-            {
-                stream.Value.Close();
-            }
+                foreach (var stream in streamDict)
+                {
+                    stream.Value.Close();
+                }
             }
         }
 
