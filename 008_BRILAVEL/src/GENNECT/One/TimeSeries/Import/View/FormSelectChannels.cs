@@ -492,61 +492,54 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Import.View
             // so the continuation runs on the UI thread and may touch controls.
             Task.Factory.StartNew(() =>
             {
-                try
+                // フォルダ削除
+                string filePath = Path.Combine(AppGlobalVariable.Manager.TimeSeriesDataRootDir, ImportConstant.ChannelMetaFileName);
+                // If the metadata file is missing or deserializes to null, nothing is deleted
+                // or rewritten, and the continuation still closes the dialog with OK.
+                if (!File.Exists(filePath))
                 {
-                    // フォルダ削除
-                    string filePath = Path.Combine(AppGlobalVariable.Manager.TimeSeriesDataRootDir, ImportConstant.ChannelMetaFileName);
-                    // If the metadata file is missing or deserializes to null, nothing is deleted
-                    // or rewritten, and the continuation still closes the dialog with OK.
-                    if (!File.Exists(filePath))
+                    return;
+                }
+
+                // 選択した波形だけ残す
+                var metas = JsonSerializer.DeserializeFromFile<List<ChannelMeta>>(filePath, Encoding.UTF8);
+                if (metas == null)
+                {
+                    return;
+                }
+
+                string channelDataRootFolder = Path.Combine(AppGlobalVariable.Manager.TimeSeriesDataRootDir, ImportConstant.ChannelDataRootFolderName);
+                foreach (var item in metas)
+                {
+                    string channelId = item._Id;
+                    // A channel is kept only when its _Id maps to true. Ids that are absent
+                    // from the tree are treated as unselected, and their data folders are
+                    // deleted.
+                    if (chSelections.ContainsKey(channelId) && chSelections[channelId])
                     {
-                        return;
+                        selectedMetas.Add(item);
+                        continue;
                     }
 
-                    // 選択した波形だけ残す
-                    var metas = JsonSerializer.DeserializeFromFile<List<ChannelMeta>>(filePath, Encoding.UTF8);
-                    if (metas == null)
+                    string channelFolderPath = Path.Combine(channelDataRootFolder, channelId);
+                    if (Directory.Exists(channelFolderPath))
                     {
-                        return;
-                    }
-
-                    string channelDataRootFolder = Path.Combine(AppGlobalVariable.Manager.TimeSeriesDataRootDir, ImportConstant.ChannelDataRootFolderName);
-                    foreach (var item in metas)
-                    {
-                        string channelId = item._Id;
-                        // A channel is kept only when its _Id maps to true. Ids that are absent
-                        // from the tree are treated as unselected, and their data folders are
-                        // deleted.
-                        if (chSelections.ContainsKey(channelId) && chSelections[channelId])
+                        try
                         {
-                            selectedMetas.Add(item);
-                            continue;
+                            // The delete is recursive. A failure on one folder is swallowed so
+                            // the remaining channels are still processed.
+                            Directory.Delete(channelFolderPath, true);
                         }
-
-                        string channelFolderPath = Path.Combine(channelDataRootFolder, channelId);
-                        if (Directory.Exists(channelFolderPath))
+                        catch
                         {
-                            try
-                            {
-                                // The delete is recursive. A failure on one folder is swallowed so
-                                // the remaining channels are still processed.
-                                Directory.Delete(channelFolderPath, true);
-                            }
-                            catch
-                            {
-                            }
                         }
                     }
+                }
 
-                    // The file is rewritten after the loop, holding only the kept channels in
-                    // their original order. An empty selection cannot reach this point because of
-                    // the zero check above.
-                    JsonSerializer.SerializeToFile(filePath, selectedMetas, Encoding.UTF8);
-                }
-                catch
-                {
-                    throw;
-                }
+                // The file is rewritten after the loop, holding only the kept channels in
+                // their original order. An empty selection cannot reach this point because of
+                // the zero check above.
+                JsonSerializer.SerializeToFile(filePath, selectedMetas, Encoding.UTF8);
             }).ContinueWith(_ =>
             {
                 try
