@@ -409,16 +409,16 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Import.View {
             Dictionary<string, List<FileGroupData.ChannelData>> workerArgs = GetFileGroupSelectedChannelsDictionary(ref workerArgsDirectAllCh);
 
             // Three checks keep the form open by resetting DialogResult, so the user can fix the
-            // selection. They are: no groups, groups with no checked channels, and more than 512
-            // checked items.
+            // selection. They are: no groups, groups with no checked channels, and more than
+            // MaxChannelCount checked items.
             if (workerArgs == null || workerArgs.Count == 0 || workerArgs.Sum(p => p.Value.Count) == 0) {
                 MessageBoxEx.Show(this, Resources.TSI_MSG_COMMON_MEASUREMENT_ITEMS_NOT_SELECTED, MessageBoxType.Information, MessageBoxButtons.OK);
                 this.DialogResult = DialogResult.None;
                 return;
             }
 
-            if (this.checkedCount > 512) {
-                MessageBoxEx.Show(this, string.Format(Resources.TSI_MSG_INFO_CHANNEL_OVER, 512), MessageBoxType.Information, MessageBoxButtons.OK);
+            if (this.checkedCount > ImportConstant.MaxChannelCount) {
+                MessageBoxEx.Show(this, string.Format(Resources.TSI_MSG_INFO_CHANNEL_OVER, ImportConstant.MaxChannelCount), MessageBoxType.Information, MessageBoxButtons.OK);
                 this.DialogResult = DialogResult.None;
                 return;
             }

@@ -376,8 +376,8 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Import.View {
 				// message.
 				this.DialogResult = DialogResult.None;
 				return;
-			} else if (this.checkedCount > 512) {
-				MessageBoxEx.Show(this, string.Format(Resources.TSI_MSG_INFO_CHANNEL_OVER, 512), MessageBoxType.NotifyInfomation, MessageBoxButtons.OK);
+			} else if (this.checkedCount > ImportConstant.MaxChannelCount) {
+				MessageBoxEx.Show(this, string.Format(Resources.TSI_MSG_INFO_CHANNEL_OVER, ImportConstant.MaxChannelCount), MessageBoxType.NotifyInfomation, MessageBoxButtons.OK);
 				this.DialogResult = DialogResult.None;
 				return;
 			} else {

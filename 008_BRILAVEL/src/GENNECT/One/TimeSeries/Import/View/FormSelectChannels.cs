@@ -473,11 +473,11 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Import.View
                 return;
             }
 
-            // Confirmation is refused above 512 checked channels, and the same literal is filled
-            // into the message.
-            if (this.checkedCount > 512)
+            // Confirmation is refused above MaxChannelCount checked channels, and the same count is
+            // filled into the message.
+            if (this.checkedCount > ImportConstant.MaxChannelCount)
             {
-                MessageBoxEx.Show(this, string.Format(Properties.Resources.TSI_MSG_INFO_CHANNEL_OVER, 512), MessageBoxType.Error, MessageBoxButtons.OK);
+                MessageBoxEx.Show(this, string.Format(Properties.Resources.TSI_MSG_INFO_CHANNEL_OVER, ImportConstant.MaxChannelCount), MessageBoxType.Error, MessageBoxButtons.OK);
                 this.DialogResult = DialogResult.None;
                 return;
             }
