@@ -117,7 +117,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Import.Model
         /// </summary>
         private bool AggregateLevel(int level, string dataRootDir, ChannelMeta meta)
         {
-            // Area plot types keep min/max pairs at level 0, so they use the envelope reader
+            // Area plot types keep max/min pairs at level 0, so they use the envelope reader
             // instead.
             if (meta._PlotType == "LINE_AREA" || meta._PlotType == "STEP_AREA_LOG" || meta._PlotType == "STEP_AREA_ANA")
                 return AggregateLevel_envelope_maxmin(level, dataRootDir, meta);
@@ -152,8 +152,8 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Import.Model
                     reader.BaseStream.Position = bPos;
                     writer.BaseStream.Position = ePos = prevAggregationMeta._Position + (prevAggregationMeta._ElementLength * prevAggregationMeta._ElementCount);
 
-                    object max = GetAbsoluteMax(type);
-                    object min = GetAbsoluteMin(type);
+                    object low = GetAbsoluteMax(type);
+                    object high = GetAbsoluteMin(type);
                     object tmp = 0;
 
                     for (long i = 0; i < count; i++)
@@ -164,16 +164,14 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Import.Model
                             object tmpVal = GetValue(value, type);
                             if (i == 0)
                             {
-                                max = tmpVal;
-                                min = tmpVal;
+                                low = tmpVal;
+                                high = tmpVal;
                                 tmp = tmpVal;
                             }
 
-                            // The names are swapped: UpdateMin keeps the smaller value, so "max"
-                            // here holds the low of the block and "min" holds the high. Each
-                            // record is written as first, low, high.
-                            max = UpdateMin(tmpVal, max, type);
-                            min = UpdateMax(tmpVal, min, type);
+                            // Each record is written as first, low, high.
+                            low = UpdateMin(tmpVal, low, type);
+                            high = UpdateMax(tmpVal, high, type);
                             // A block is closed at every multiple of factor and at the last
                             // element. With factor 4 and 10 inputs it closes at indexes 4, 8, 9,
                             // giving 3 records. A factor of 0 divides by zero, which is caught and
@@ -181,13 +179,13 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Import.Model
                             if (i != 0 && i % factor == 0 || i == count - 1)
                             {
                                 writer.Write(GetBytes(tmp, type));
-                                writer.Write(GetBytes(max, type));
-                                writer.Write(GetBytes(min, type));
+                                writer.Write(GetBytes(low, type));
+                                writer.Write(GetBytes(high, type));
 
                                 // The value that closes a block also becomes the first value of
                                 // the next block, so neighbouring blocks overlap by one element.
-                                max = tmpVal;
-                                min = tmpVal;
+                                low = tmpVal;
+                                high = tmpVal;
                                 tmp = tmpVal;
                                 elementCount++;
                             }
@@ -201,26 +199,26 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Import.Model
                             byte[] thirdValue = reader.ReadBytes(byteLength);
 
                             object tmpVal = GetValue(firstValue, type);
-                            object _max = GetValue(secondValue, type);
-                            object _min = GetValue(thirdValue, type);
+                            object _low = GetValue(secondValue, type);
+                            object _high = GetValue(thirdValue, type);
 
                             if (i == 0)
                             {
-                                max = _max;
-                                min = _min;
+                                low = _low;
+                                high = _high;
                                 tmp = tmpVal;
                             }
 
-                            max = UpdateMin(_max, max, type);
-                            min = UpdateMax(_min, min, type);
+                            low = UpdateMin(_low, low, type);
+                            high = UpdateMax(_high, high, type);
                             if (i != 0 && i % factor == 0 || i == count - 1)
                             {
                                 writer.Write(GetBytes(tmp, type));
-                                writer.Write(GetBytes(max, type));
-                                writer.Write(GetBytes(min, type));
+                                writer.Write(GetBytes(low, type));
+                                writer.Write(GetBytes(high, type));
 
-                                max = _max;
-                                min = _min;
+                                low = _low;
+                                high = _high;
                                 tmp = tmpVal;
                                 elementCount++;
                             }
@@ -258,8 +256,8 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Import.Model
         }
 
         /// <summary>
-        /// Same as AggregateLevel, except that level 1 reads min/max pairs from the raw data and
-        /// takes the first value of each block from the min.
+        /// Same as AggregateLevel, except that level 1 reads max/min pairs from the raw data and
+        /// takes the first value of each block from the max.
         /// </summary>
         private bool AggregateLevel_envelope_maxmin(int level, string dataRootDir, ChannelMeta meta)
         {
@@ -289,36 +287,36 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Import.Model
                     reader.BaseStream.Position = bPos;
                     writer.BaseStream.Position = ePos = prevAggregationMeta._Position + (prevAggregationMeta._ElementLength * prevAggregationMeta._ElementCount);
 
-                    object max = GetAbsoluteMax(type);
-                    object min = GetAbsoluteMin(type);
+                    object low = GetAbsoluteMax(type);
+                    object high = GetAbsoluteMin(type);
                     object tmp = 0;
 
                     for (long i = 0; i < count; i++)
                     {
                         if (level == 1)
                         {
-                            byte[] minValue = reader.ReadBytes(byteLength);
                             byte[] maxValue = reader.ReadBytes(byteLength);
-                            object minVal = GetValue(minValue, type);
+                            byte[] minValue = reader.ReadBytes(byteLength);
                             object maxVal = GetValue(maxValue, type);
+                            object minVal = GetValue(minValue, type);
                             if (i == 0)
                             {
-                                max = maxVal;
-                                min = minVal;
-                                tmp = minVal;
+                                low = minVal;
+                                high = maxVal;
+                                tmp = maxVal;
                             }
 
-                            max = UpdateMin(maxVal, max, type);
-                            min = UpdateMax(minVal, min, type);
+                            low = UpdateMin(minVal, low, type);
+                            high = UpdateMax(maxVal, high, type);
                             if (i != 0 && i % factor == 0 || i == count - 1)
                             {
                                 writer.Write(GetBytes(tmp, type));
-                                writer.Write(GetBytes(max, type));
-                                writer.Write(GetBytes(min, type));
+                                writer.Write(GetBytes(low, type));
+                                writer.Write(GetBytes(high, type));
 
-                                max = maxVal;
-                                min = minVal;
-                                tmp = minVal;
+                                low = minVal;
+                                high = maxVal;
+                                tmp = maxVal;
                                 elementCount++;
                             }
                         }
@@ -329,26 +327,26 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Import.Model
                             byte[] thirdValue = reader.ReadBytes(byteLength);
 
                             object tmpVal = GetValue(firstValue, type);
-                            object _max = GetValue(secondValue, type);
-                            object _min = GetValue(thirdValue, type);
+                            object _low = GetValue(secondValue, type);
+                            object _high = GetValue(thirdValue, type);
 
                             if (i == 0)
                             {
-                                max = _max;
-                                min = _min;
+                                low = _low;
+                                high = _high;
                                 tmp = tmpVal;
                             }
 
-                            max = UpdateMin(_max, max, type);
-                            min = UpdateMax(_min, min, type);
+                            low = UpdateMin(_low, low, type);
+                            high = UpdateMax(_high, high, type);
                             if (i != 0 && i % factor == 0 || i == count - 1)
                             {
                                 writer.Write(GetBytes(tmp, type));
-                                writer.Write(GetBytes(max, type));
-                                writer.Write(GetBytes(min, type));
+                                writer.Write(GetBytes(low, type));
+                                writer.Write(GetBytes(high, type));
 
-                                max = _max;
-                                min = _min;
+                                low = _low;
+                                high = _high;
                                 tmp = tmpVal;
                                 elementCount++;
                             }
@@ -648,16 +646,15 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Import.Model
                         }
                         else
                         {
-                            byte[] valueMaxBytes = reader.ReadBytes(8);
-                            byte[] valueMinBytes = reader.ReadBytes(8);
-                            byte[] valueDeltaBytes = reader.ReadBytes(8);
+                            byte[] valueFirstBytes = reader.ReadBytes(8);
+                            byte[] valueLowBytes = reader.ReadBytes(8);
+                            byte[] valueHighBytes = reader.ReadBytes(8);
 
-                            double valueMax = BitConverter.ToDouble(valueMaxBytes, 0);
-                            double valueMin = BitConverter.ToDouble(valueMinBytes, 0);
-                            double valueDelta = BitConverter.ToDouble(valueDeltaBytes, 0);
-                            // The three columns follow the stored order (first, low, high),
-                            // whatever the local names say.
-                            string text = $"{level}-{j},{valueMax},{valueMin},{valueDelta}";
+                            double valueFirst = BitConverter.ToDouble(valueFirstBytes, 0);
+                            double valueLow = BitConverter.ToDouble(valueLowBytes, 0);
+                            double valueHigh = BitConverter.ToDouble(valueHighBytes, 0);
+                            // The three columns follow the stored order (first, low, high).
+                            string text = $"{level}-{j},{valueFirst},{valueLow},{valueHigh}";
                             writer.WriteLine(text);
                         }
                     }
