@@ -688,7 +688,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Import.Model
 
                 // The row count comes from the first channel before the loop starts, so the counts
                 // incremented inside the loop do not change the number of rows read.
-                long maxValue = metaList[0]._Data._Count;
+                long rowCount = metaList[0]._Data._Count;
 
                 metaDataList.ForEach(item =>
                 {
@@ -697,7 +697,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Import.Model
                     item.InitializeAggregate();
                 });
 
-                for (long i = 0; i < maxValue; ++i)
+                for (long i = 0; i < rowCount; ++i)
                 {
                     // A short read stops the loop, and the metadata is still saved with the counts
                     // reached so far.
