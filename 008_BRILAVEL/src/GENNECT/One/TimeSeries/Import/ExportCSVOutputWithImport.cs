@@ -102,7 +102,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Import
                 // Gennect Oneのファイル保存ディレクトリにあるヘッダファイルと環境オブジェクト
                 TimeSeriesDataDir = Path.Combine(gennectDataRootDir, gennectHeaderMmf);
                 // Without import, the caller's header is used as-is and the data directory is
-                // built from the root and header name with a backslash separator.
+                // built from the root and header name.
                 ImportedCommonHeader = commonHeader;
 
                 // CSV出力
