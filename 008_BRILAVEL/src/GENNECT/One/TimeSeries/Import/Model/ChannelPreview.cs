@@ -93,10 +93,6 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Import.Model
 					// The minimum is taken as the smallest across all triggered channels.
 					var t0Number = 0 - ch.Meta._Time._Trigger._Start;// トリガ位置での時間を0に設定した場合の数
 					minTimeSec = Math.Min(minTimeSec, ch.Meta._Time._Interval._Interval * t0Number);
-					if (minTimeSec == Double.MaxValue)
-					{
-						minTimeSec = 0.0;
-					}
 
 					// Example: 1000 samples with trigger start 200 at 0.01 s give a last time of
 					// 799 * 0.01 = 7.99 s after the trigger.
