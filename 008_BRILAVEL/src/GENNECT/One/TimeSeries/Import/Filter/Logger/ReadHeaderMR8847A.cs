@@ -4,7 +4,6 @@ using System.Text;
 using System.IO;
 using System.Windows.Forms;
 
-
 namespace BRILAVEL.GENNECT.One.TimeSeries.Import.Filter.Logger
 {
     /// <summary>

@@ -1,6 +1,5 @@
 using System.IO;
 
-
 namespace BRILAVEL.GENNECT.One.TimeSeries.Import.Filter.Logger
 {
     /// <summary>
