@@ -523,22 +523,22 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Import.Model
                     obj = double.MinValue;
                     break;
                 case "SHORT":
-                    obj = (short)short.MinValue;
+                    obj = short.MinValue;
                     break;
                 case "USHORT":
-                    obj = (ushort)ushort.MinValue;
+                    obj = ushort.MinValue;
                     break;
                 case "INT":
-                    obj = (int)int.MinValue;
+                    obj = int.MinValue;
                     break;
                 case "UINT":
-                    obj = (uint)uint.MinValue;
+                    obj = uint.MinValue;
                     break;
                 case "LONG":
-                    obj = (long)long.MinValue;
+                    obj = long.MinValue;
                     break;
                 case "ULONG":
-                    obj = (ulong)ulong.MinValue;
+                    obj = ulong.MinValue;
                     break;
                 default:
                     throw new InvalidDataException("Data.Type is not supported.");
@@ -560,22 +560,22 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Import.Model
                     obj = double.MaxValue;
                     break;
                 case "SHORT":
-                    obj = (short)short.MaxValue;
+                    obj = short.MaxValue;
                     break;
                 case "USHORT":
-                    obj = (ushort)ushort.MaxValue;
+                    obj = ushort.MaxValue;
                     break;
                 case "INT":
-                    obj = (int)int.MaxValue;
+                    obj = int.MaxValue;
                     break;
                 case "UINT":
-                    obj = (uint)uint.MaxValue;
+                    obj = uint.MaxValue;
                     break;
                 case "LONG":
-                    obj = (long)long.MaxValue;
+                    obj = long.MaxValue;
                     break;
                 case "ULONG":
-                    obj = (ulong)ulong.MaxValue;
+                    obj = ulong.MaxValue;
                     break;
                 default:
                     throw new InvalidDataException("Data.Type is not supported.");
@@ -711,8 +711,8 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Import.Model
                     {
                         double value = ChannelSameIO.ReadCHValue(item, 0);
                         item.WriteValue(value);
-                        ((ChannelMeta)item)._Data._Count += 1;
-                        ((ChannelMeta)item)._Data._Aggr._List[0]._ElementCount++;
+                        item._Data._Count += 1;
+                        item._Data._Aggr._List[0]._ElementCount++;
                     }
 
                     // Aggregates are flushed after each line, once every channel has written its
