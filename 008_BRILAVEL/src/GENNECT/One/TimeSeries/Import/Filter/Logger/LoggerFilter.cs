@@ -882,10 +882,10 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Import.Filter.Logger
                     Dictionary<string, int> minValues_Int = channels.ToDictionary(k => k.Key, v => int.MaxValue);
                     Dictionary<string, uint> maxValues_UInt = channels.ToDictionary(k => k.Key, v => (uint)0);
                     Dictionary<string, uint> minValues_UInt = channels.ToDictionary(k => k.Key, v => uint.MaxValue);
-                    Dictionary<string, short> maxValues_Short = channels.ToDictionary(k => k.Key, v => (short)short.MinValue);
-                    Dictionary<string, short> minValues_Short = channels.ToDictionary(k => k.Key, v => (short)short.MaxValue);
+                    Dictionary<string, short> maxValues_Short = channels.ToDictionary(k => k.Key, v => short.MinValue);
+                    Dictionary<string, short> minValues_Short = channels.ToDictionary(k => k.Key, v => short.MaxValue);
                     Dictionary<string, ushort> maxValues_UShort = channels.ToDictionary(k => k.Key, v => (ushort)0);
-                    Dictionary<string, ushort> minValues_UShort = channels.ToDictionary(k => k.Key, v => (ushort)ushort.MaxValue);
+                    Dictionary<string, ushort> minValues_UShort = channels.ToDictionary(k => k.Key, v => ushort.MaxValue);
                     Dictionary<string, long> countValues = channels.ToDictionary(k => k.Key, v => 0L);
                     Dictionary<string, long> countValuesOrg = channels.ToDictionary(k => k.Key, v => 0L);
                     Dictionary<string, double> maxValuesOrg_Double = channels.ToDictionary(k => k.Key, v => double.MinValue);
@@ -900,10 +900,10 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Import.Filter.Logger
                     Dictionary<string, int> minValuesOrg_Int = channels.ToDictionary(k => k.Key, v => int.MaxValue);
                     Dictionary<string, uint> maxValuesOrg_UInt = channels.ToDictionary(k => k.Key, v => (uint)0);
                     Dictionary<string, uint> minValuesOrg_UInt = channels.ToDictionary(k => k.Key, v => uint.MaxValue);
-                    Dictionary<string, short> maxValuesOrg_Short = channels.ToDictionary(k => k.Key, v => (short)short.MinValue);
-                    Dictionary<string, short> minValuesOrg_Short = channels.ToDictionary(k => k.Key, v => (short)short.MaxValue);
+                    Dictionary<string, short> maxValuesOrg_Short = channels.ToDictionary(k => k.Key, v => short.MinValue);
+                    Dictionary<string, short> minValuesOrg_Short = channels.ToDictionary(k => k.Key, v => short.MaxValue);
                     Dictionary<string, ushort> maxValuesOrg_UShort = channels.ToDictionary(k => k.Key, v => (ushort)0);
-                    Dictionary<string, ushort> minValuesOrg_UShort = channels.ToDictionary(k => k.Key, v => (ushort)ushort.MaxValue);
+                    Dictionary<string, ushort> minValuesOrg_UShort = channels.ToDictionary(k => k.Key, v => ushort.MaxValue);
                     Dictionary<string, double> sumValuesOrg_Double = channels.ToDictionary(k => k.Key, v => 0.0);
                     Dictionary<string, double> sumValuesOrg_Float = channels.ToDictionary(k => k.Key, v => 0.0);
                     Dictionary<string, double> sumValuesOrg_Long = channels.ToDictionary(k => k.Key, v => 0.0);
