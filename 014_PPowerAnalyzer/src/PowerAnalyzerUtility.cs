@@ -52,7 +52,7 @@ namespace PPowerAnalyzer
             {
                 string tempPath = Path.GetTempPath();
                 // Every precondition failure returns silently, and the caller gets no signal that
-                // Paint was not opened.
+                // the image viewer was not opened.
                 if (!File.Exists(file) ||
                     !Directory.Exists(tempPath) ||
                     string.IsNullOrEmpty(rootFolderName))
@@ -82,8 +82,8 @@ namespace PPowerAnalyzer
                 FileInfo copyFileInfo = new FileInfo(copyFilePath);
                 if (isAddReadOnly)
                 {
-                    // The read-only flag is on the copy only, so Paint cannot save over it; the
-                    // recorded file is never touched.
+                    // The read-only flag is on the copy only, so the image viewer cannot save over
+                    // it; the recorded file is never touched.
                     copyFileInfo.Attributes = copyFileInfo.Attributes | FileAttributes.ReadOnly;
                 }
                 // The path is quoted so names with spaces reach the image viewer as one argument.
@@ -126,8 +126,8 @@ namespace PPowerAnalyzer
                 // Read-only flags set when opening must be removed first, or Delete fails on those
                 // files.
                 Common.Utilities.CommonUtility.RemoveDirFilesReadOnlyRecursively(directoryInfo.FullName, out dirs, out files);
-                // Any failure, for example a file still held open by Paint, is swallowed and the
-                // folder stays.
+                // Any failure, for example a file still held open by the image viewer, is swallowed
+                // and the folder stays.
                 directoryInfo.Delete(true);
             }
             catch (Exception exception)
