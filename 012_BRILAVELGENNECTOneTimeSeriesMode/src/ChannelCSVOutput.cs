@@ -1040,7 +1040,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
 				int num7 = Math.Min((this.fileChSeparateNo - 1 + 1) * this.MAX_CH, csvObjects.Count);
 				// Pick the smallest pending time across the group as the next row time. Ties on
 				// ticks are decided by the sub-field. long.MaxValue marks an exhausted channel.
-				time = 9223372036854775807L;
+				time = long.MaxValue;
 				for (int j = num6; j < num7; j++)
 				{
 					if (csvObjects[j].Time < time)
@@ -1058,7 +1058,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
 					}
 				}
 
-				if (time == 9223372036854775807L)
+				if (time == long.MaxValue)
 				{
 					return false;
 				}
@@ -1858,8 +1858,8 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
 			streamWriter.WriteLine();
 			streamWriter.Write("No." + this.spr + "Time");
 			int num = 0;
-			long num2 = 9223372036854775807L;
-			long num3 = -9223372036854775808L;
+			long num2 = long.MaxValue;
+			long num3 = long.MinValue;
 			for (int i = 0; i < channelMetas.Count; i++)
 			{
 				ChannelMetaData channelMetaData = channelMetas[i];
