@@ -871,7 +871,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
 			}
 			// The shortest interval, converted from seconds to ticks. For example, 0.01 s becomes
 			// 100,000 ticks.
-			return (long)Math.Round(num * 10000000.0);
+			return (long)Math.Round(num * TICK_COUNT);
 		}
 
 		private double GetIntervalMinDouble(List<ChannelMetaData> channelMetas)
@@ -902,7 +902,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
 			bool flag = this.axisRelativeZeroPos == Common.Constant.TimeRelativeZeroPos.Start;
 			if (channelMetaData._Time._Trigger._IsStart && flag)
 			{
-				long num2 = (long)(channelMetaData._Time._Trigger._Start * channelMetaData._Time._Interval._Interval * 10000000.0);
+				long num2 = (long)(channelMetaData._Time._Trigger._Start * channelMetaData._Time._Interval._Interval * TICK_COUNT);
 				num -= num2;
 			}
 
@@ -1092,7 +1092,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
 				{
 					// Relative seconds are the ticks plus, for sub-millisecond channels, the 100
 					// ps sub-field divided by 1e10.
-					double value = t / 10000000.0;
+					double value = t / TICK_COUNT;
 					string text2 = string.Empty;
 					if (intervalMinDouble < 0.001)
 					{
@@ -1108,7 +1108,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
 				}
 				else if (this.axisRelativeMode == Common.Constant.AxisRelativeMode.Interval)
 				{
-					double value = t / 10000000.0;
+					double value = t / TICK_COUNT;
 					if (intervalMinDouble < 0.001)
 					{
 						value += t_100ns_9999900ns / 10000000000.0;
@@ -1134,7 +1134,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
 				}
 				else
 				{
-					double value = t / 10000000.0;
+					double value = t / TICK_COUNT;
 					string text2 = string.Empty;
 					if (intervalMinDouble < 0.001)
 					{
@@ -1300,7 +1300,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
 					if (channelMetaData._Time._Trigger._IsStart)
 					{
 						// The trigger time is the start plus trigger samples × interval in ticks.
-						long num5 = (long)(channelMetaData._Time._Interval._Interval * 10000000.0);
+						long num5 = (long)(channelMetaData._Time._Interval._Interval * TICK_COUNT);
 						long binary = channelMetaData._Time._Start + channelMetaData._Time._Trigger._Start * num5;
 						dateTime = DateTime.FromBinary(binary);
 						streamWriter.Write(this.spr + dateTime.ToString("yyyy-MM-dd HH:mm:ss"));
@@ -1431,7 +1431,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
 							{
 								double num2 = channelMetaData.Index2Time(channelMetaData._Value._Statistic._MaxIndex, flag);
 								string str = (!(num2 < 0.0)) ? string.Empty : "-";
-								TimeSpan t = new TimeSpan((long)(num2 * 10000000.0));
+								TimeSpan t = new TimeSpan((long)(num2 * TICK_COUNT));
 								text2 = str + t.ToString(this.GetTimeIncFormat(timeSpan, out arg2), CultureInfo.InvariantCulture) + arg2;
 							}
 							streamWriter.Write(this.spr + text2);
@@ -1508,7 +1508,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
 							{
 								double num6 = channelMetaData.Index2Time(channelMetaData._Value._Statistic._MinIndex, flag2);
 								string str2 = (!(num6 < 0.0)) ? string.Empty : "-";
-								TimeSpan t2 = new TimeSpan((long)(num6 * 10000000.0));
+								TimeSpan t2 = new TimeSpan((long)(num6 * TICK_COUNT));
 								text3 = str2 + t2.ToString(this.GetTimeIncFormat(timeSpan, out arg4), CultureInfo.InvariantCulture) + arg4;
 							}
 							streamWriter.Write(this.spr + text3);
@@ -1631,7 +1631,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
 							else
 							{
 								double num12 = channelMetaData2.Index2Time(channelMetaData2._Value._Statistic._MaxIndex, flag3);
-								TimeSpan timeSpan2 = new TimeSpan((long)(num12 * 10000000.0));
+								TimeSpan timeSpan2 = new TimeSpan((long)(num12 * TICK_COUNT));
 								text4 = ((!(timeSpan2 < TimeSpan.Zero)) ? string.Empty : "-") + timeSpan2.ToString(timeFormat) + unit;
 							}
 							streamWriter.Write(this.spr + text4);
@@ -1708,7 +1708,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
 							else
 							{
 								double num16 = channelMetaData2.Index2Time(channelMetaData2._Value._Statistic._MinIndex, flag4);
-								TimeSpan timeSpan3 = new TimeSpan((long)(num16 * 10000000.0));
+								TimeSpan timeSpan3 = new TimeSpan((long)(num16 * TICK_COUNT));
 								text4 = ((!(timeSpan3 < TimeSpan.Zero)) ? string.Empty : "-") + timeSpan3.ToString(timeFormat) + unit;
 							}
 							streamWriter.Write(this.spr + text4);
