@@ -1900,8 +1900,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
 							// counted.
 							if (!(timeSpan.TotalHours < 0.0) && !(timeSpan.TotalHours > 24.0) && num6 < num4)
 							{
-								ref int ptr = ref array[num6, num5];
-								ptr++;
+								array[num6, num5]++;
 							}
 						}
 					}
