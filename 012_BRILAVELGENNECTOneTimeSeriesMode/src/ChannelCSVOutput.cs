@@ -1857,32 +1857,32 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
 			streamWriter.WriteLine("#Alarm Count Statistics");
 			streamWriter.WriteLine();
 			streamWriter.Write("No." + this.spr + "Time");
-			int num = 0;
-			long num2 = long.MaxValue;
-			long num3 = long.MinValue;
+			int alarmChannelCount = 0;
+			long firstStart = long.MaxValue;
+			long lastStop = long.MinValue;
 			for (int i = 0; i < channelMetas.Count; i++)
 			{
 				ChannelMetaData channelMetaData = channelMetas[i];
-				num2 = Math.Min(num2, channelMetaData._Time._Start);
-				num3 = Math.Max(num3, channelMetaData._Time._Stop);
+				firstStart = Math.Min(firstStart, channelMetaData._Time._Start);
+				lastStop = Math.Max(lastStop, channelMetaData._Time._Stop);
 				if (channelMetaData._Value._IsAlarm)
 				{
 					streamWriter.Write(string.Format("{0}CH{1}", this.spr, i + 1));
-					num++;
+					alarmChannelCount++;
 				}
 			}
 			streamWriter.WriteLine();
-			if (num <= 0)
+			if (alarmChannelCount <= 0)
 			{
 				return;
 			}
-			DateTime dateTime = DateTime.FromBinary(num2);
-			DateTime dateTime2 = DateTime.FromBinary(num3);
+			DateTime startTime = DateTime.FromBinary(firstStart);
+			DateTime stopTime = DateTime.FromBinary(lastStop);
 			// One row per clock hour, counted from the hour of the earliest start to the hour of
 			// the latest stop. The dates are included, so a range past midnight keeps counting.
-			int num4 = (int)(dateTime2.Date.AddHours(dateTime2.Hour) - dateTime.Date.AddHours(dateTime.Hour)).TotalHours + 1;
-			int[,] array = new int[num4, num];
-			int num5 = 0;
+			int hourCount = (int)(stopTime.Date.AddHours(stopTime.Hour) - startTime.Date.AddHours(startTime.Hour)).TotalHours + 1;
+			int[,] counts = new int[hourCount, alarmChannelCount];
+			int alarmChannel = 0;
 			for (int j = 0; j < channelMetas.Count; j++)
 			{
 				ChannelMetaData channelMetaData2 = channelMetas[j];
@@ -1890,31 +1890,31 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
 				{
 					if (this.analysisEvents.ContainsKey(channelMetaData2._Id))
 					{
-						List<EventBase> list = this.analysisEvents[channelMetaData2._Id];
-						for (int k = 0; k < list.Count; k++)
+						List<EventBase> events = this.analysisEvents[channelMetaData2._Id];
+						for (int k = 0; k < events.Count; k++)
 						{
-							DateTime dateTime3 = DateTime.Parse(((list[k] as AlarmEvent).Condition as AlarmCondition).AlarmTime);
-							TimeSpan timeSpan = dateTime3 - dateTime;
-							int num6 = (int)(dateTime3.Date.AddHours(dateTime3.Hour) - dateTime.Date.AddHours(dateTime.Hour)).TotalHours;
+							DateTime alarmTime = DateTime.Parse(((events[k] as AlarmEvent).Condition as AlarmCondition).AlarmTime);
+							TimeSpan sinceStart = alarmTime - startTime;
+							int hourIndex = (int)(alarmTime.Date.AddHours(alarmTime.Hour) - startTime.Date.AddHours(startTime.Hour)).TotalHours;
 							// Events before the first start or more than 24 hours after it are not
 							// counted.
-							if (!(timeSpan.TotalHours < 0.0) && !(timeSpan.TotalHours > 24.0) && num6 < num4)
+							if (!(sinceStart.TotalHours < 0.0) && !(sinceStart.TotalHours > 24.0) && hourIndex < hourCount)
 							{
-								array[num6, num5]++;
+								counts[hourIndex, alarmChannel]++;
 							}
 						}
 					}
-					num5++;
+					alarmChannel++;
 				}
 			}
 
-			for (int l = 0; l < num4; l++)
+			for (int l = 0; l < hourCount; l++)
 			{
 				streamWriter.Write("{0}", l + 1);
-				streamWriter.Write(this.spr + "{0:00}:00", (dateTime.Hour + l) % 24);
-				for (int m = 0; m < num; m++)
+				streamWriter.Write(this.spr + "{0:00}:00", (startTime.Hour + l) % 24);
+				for (int m = 0; m < alarmChannelCount; m++)
 				{
-					streamWriter.Write(this.spr + "{0}", array[l, m]);
+					streamWriter.Write(this.spr + "{0}", counts[l, m]);
 				}
 				streamWriter.WriteLine();
 			}
