@@ -54,7 +54,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
 			List<ChannelMetaData> list = args["channelList"] as List<ChannelMetaData>;
 			bool flag = true;
 			StreamWriter streamWriter = null;
-			List<string> list2 = new List<string>();
+			List<string> csvFiles = new List<string>();
 			string path = this.autoGenerateCsv.TargetDir;
 			string text = Guid.NewGuid().ToString();
 			string text2 = Path.Combine(this.autoGenerateCsv.TargetDir, text) + ".csv";
@@ -437,7 +437,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
 
 							// The file is written with a UTF-8 byte order mark.
 							streamWriter = new StreamWriter(text5, false, new UTF8Encoding(true));
-							list2.Add(text5);
+							csvFiles.Add(text5);
 							this.CsvOutputHeader(streamWriter, num2, intervalCount, this.fileChSaparateMax, this.fileChSeparateNo);
 							this.CsvOutputChannelInformation(streamWriter, list);
 							this.CsvOutputChannelStatistics(streamWriter, list);
@@ -630,37 +630,37 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
 			// errors are ignored so the rest still get removed.
 			if ((backgroundWorker != null && backgroundWorker.CancellationPending) || flag == false)
 			{
-				for (int n = 0; n < list2.Count; n++)
+				for (int n = 0; n < csvFiles.Count; n++)
 				{
 					try
 					{
-						File.Delete(list2[n]);
+						File.Delete(csvFiles[n]);
 					}
 					catch
 					{
 					}
 				}
 			}
-			else if (list2.Count != 0)
+			else if (csvFiles.Count != 0)
 			{
-				bool flag2 = false;
-				// flag2 means the files will be renamed with a date or time postfix further down.
+				bool postfixRename = false;
+				// Set when the files will be renamed with a date or time postfix further down.
 				// In that case the steps below must leave the temporary files in place for that
 				// rename.
 				if (autoGenerateCsv.TargetSaveMethod == Communication.AutoGenerateCsv.OutputSaveMethod.Overwrite && autoGenerateCsv.FileNamePostfix != Communication.AutoGenerateCsv.FileNamePostfixType.None)
 				{
-					flag2 = true;
+					postfixRename = true;
 				}
 
 				// Several parts in one channel group are renamed to "<FileNameBody>_<n:0000>.csv"
 				// in write order. A four-digit suffix is added on a name clash.
-				if (flag2 == false && list2.Count > 1 && this.fileChSaparateMax == 1)
+				if (postfixRename == false && csvFiles.Count > 1 && this.fileChSaparateMax == 1)
 				{
 					try
 					{
 						text2 = Path.Combine(this.autoGenerateCsv.TargetDir, this.autoGenerateCsv.FileNameBody) + ".csv";
 						path2 = Path.Combine(path, Path.GetFileNameWithoutExtension(text2));
-						for (int num14 = 0; num14 < list2.Count; num14++)
+						for (int num14 = 0; num14 < csvFiles.Count; num14++)
 						{
 							string text6 = string.Format("{0}_{1:0000}", path2, num14 + 1) + extension;
 							if (File.Exists(text6))
@@ -674,7 +674,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
 									}
 								}
 							}
-							File.Move(list2[num14], text6);
+							File.Move(csvFiles[num14], text6);
 						}
 					}
 					catch (Exception ex)
@@ -683,7 +683,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
 						flag = false;
 					}
 				}
-				else if (list2.Count == 1)
+				else if (csvFiles.Count == 1)
 				{
 					// A single file goes to "<FileNameBody>.csv" and replaces any existing file.
 					// With a postfix pending, a copy failure is ignored and the temporary file is
@@ -693,11 +693,11 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
 					try
 					{
 						// ファイルがマージないため移動ではなくコピー
-						File.Copy(list2[0], text2, true);
+						File.Copy(csvFiles[0], text2, true);
 					}
 					catch (Exception ex)
 					{
-						if(flag2 == false)
+						if(postfixRename == false)
 						{
 							errMsg = ex.Message;
 							flag = false;
@@ -706,24 +706,24 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
 
 					try
 					{
-						if(flag2 == false)
+						if(postfixRename == false)
 						{
-							File.Delete(list2[0]);
+							File.Delete(csvFiles[0]);
 						}
 					}
 					catch
 					{
 					}
 				}
-				else if (flag2 == false && this.fileChSaparateMax != 1)
+				else if (postfixRename == false && this.fileChSaparateMax != 1)
 				{
 					try
 					{
 						text2 = Path.Combine(this.autoGenerateCsv.TargetDir, this.autoGenerateCsv.FileNameBody) + ".csv";
 						path2 = Path.Combine(path, Path.GetFileNameWithoutExtension(text2));
-						for (int num16 = 0; num16 < list2.Count; num16++)
+						for (int num16 = 0; num16 < csvFiles.Count; num16++)
 						{
-							string fileNameWithoutExtension = Path.GetFileNameWithoutExtension(list2[num16]);
+							string fileNameWithoutExtension = Path.GetFileNameWithoutExtension(csvFiles[num16]);
 							// Strip the GUID prefix, which leaves "<group>_<part>" and possibly a
 							// clash counter. Only the first two numbers are parsed back to rebuild
 							// the final name.
@@ -746,7 +746,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
 									}
 								}
 							}
-							File.Move(list2[num16], text7);
+							File.Move(csvFiles[num16], text7);
 						}
 					}
 					catch (Exception ex)
@@ -757,19 +757,19 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
 				}
 
 
-				if (flag2 == true)
+				if (postfixRename == true)
                 {
 					// The postfix date comes from the range start ticks, not from the current
 					// clock.
 					DateTime t = DateTime.FromBinary(this.rangeStart);
 					try
 					{
-						for (int k = 0; k < list2.Count; k++)
+						for (int k = 0; k < csvFiles.Count; k++)
 						{
 							// Swapping the GUID for FileNameBody keeps any "_group_part" suffixes,
 							// and the postfix is added after them. On a clash, "_0001", "_0002"
 							// and so on are tried until a free name is found.
-							path2 = list2[k].Replace(text, this.autoGenerateCsv.FileNameBody);
+							path2 = csvFiles[k].Replace(text, this.autoGenerateCsv.FileNameBody);
 							text2 = this.GetCSVFileName(Path.GetFileNameWithoutExtension(path2), t);
 							if (File.Exists(text2))
 							{
@@ -782,11 +782,11 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
 									text2 = Path.Combine(path3, string.Format("{0}_{1:0000}", fileNameWithoutExtension, num2++)) + ext;
 								}
 								while (File.Exists(text2));
-								File.Move(list2[k], text2);
+								File.Move(csvFiles[k], text2);
 							}
 							else
 							{
-								File.Move(list2[k], text2);
+								File.Move(csvFiles[k], text2);
 							}
 						}
 					}
@@ -802,12 +802,12 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
                 {
 					// Files already moved or renamed are gone, so only leftovers, such as the
 					// copied single file, are deleted here.
-					for (int k = 0; k < list2.Count; k++)
+					for (int k = 0; k < csvFiles.Count; k++)
                     {
 						// 重複を考慮して上書き保存するため,無くなっている可能性を考慮しチェックする。
-						if (File.Exists(list2[k]) == true)
+						if (File.Exists(csvFiles[k]) == true)
                         {
-							File.Delete(list2[k]);
+							File.Delete(csvFiles[k]);
 						}
 					}
 				}
