@@ -45,7 +45,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.View
             set
             {
                 this.mode = value;
-                this.lblMode.Text = (int)value == (int)AxisMode._Absolute ? Resources.TS_TXT_TITLE_TIME_ABS : Resources.TS_TXT_TITLE_TIME_REL;
+                this.lblMode.Text = value == AxisMode._Absolute ? Resources.TS_TXT_TITLE_TIME_ABS : Resources.TS_TXT_TITLE_TIME_REL;
             }
         }
 

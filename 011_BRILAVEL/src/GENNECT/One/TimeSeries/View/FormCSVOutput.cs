@@ -102,11 +102,11 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.View
             autoGenerateCsv.TargetType = AutoGenerateCsv.OutputLocationType.Direct;
             autoGenerateCsv.TargetDir = Path.GetDirectoryName(filePath);
             autoGenerateCsv.TargetSaveMethod = AutoGenerateCsv.OutputSaveMethod.OneFile;
-            autoGenerateCsv.TimeFormat = (AutoGenerateCsv.TimeFormatType)(int)model.GetAbsoluteX(this.WaveNo);
-            autoGenerateCsv.TimeRelativeFormat = (AutoGenerateCsv.TimeRelativeFormatType)(int)model.GetRelativeX(this.WaveNo);
+            autoGenerateCsv.TimeFormat = (AutoGenerateCsv.TimeFormatType)model.GetAbsoluteX(this.WaveNo);
+            autoGenerateCsv.TimeRelativeFormat = (AutoGenerateCsv.TimeRelativeFormatType)model.GetRelativeX(this.WaveNo);
             autoGenerateCsv.FileNamePostfix = AutoGenerateCsv.FileNamePostfixType.None;
-            autoGenerateCsv.TimeRelativeZeroPos = (AutoGenerateCsv.TimeRelativeZeroPosType)(int)model.GetTimeRelativeZeroPos(this.WaveNo);
-            autoGenerateCsv.CsvChName = (AutoGenerateCsv.CsvChNameType)(int)model.GetCsvChName(this.WaveNo);
+            autoGenerateCsv.TimeRelativeZeroPos = (AutoGenerateCsv.TimeRelativeZeroPosType)model.GetTimeRelativeZeroPos(this.WaveNo);
+            autoGenerateCsv.CsvChName = (AutoGenerateCsv.CsvChNameType)model.GetCsvChName(this.WaveNo);
 
             int intervalCount = userSettings.TimeSeries.CsvDataThining > 1 ? userSettings.TimeSeries.CsvDataThining : 1;
             var param = new Dictionary<string, object>
