@@ -253,10 +253,9 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
             GraphCursorSeparately = false;
             GraphCursorLineDisplay = true;
             GraphSideSame = false;
-            // The literal 2 is TextSize.DefaultSize; it must change together with the enum.
-            TextHarmonicsSize = 2;
-            TextVectorSize = 2;
-            TextHarmonicsListSize = 2;
+            TextHarmonicsSize = (int)TextSize.DefaultSize;
+            TextVectorSize = (int)TextSize.DefaultSize;
+            TextHarmonicsListSize = (int)TextSize.DefaultSize;
             // A size of 0 by 0 serves as the default value; how it is read is left to the drawing
             // code.
             GraphSize = new Size(0, 0);
