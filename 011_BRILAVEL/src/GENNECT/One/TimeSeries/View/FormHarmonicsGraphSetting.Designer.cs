@@ -1,4 +1,3 @@
-
 namespace BRILAVEL.GENNECT.One.TimeSeries.View
 {
     partial class FormHarmonicsGraphSetting

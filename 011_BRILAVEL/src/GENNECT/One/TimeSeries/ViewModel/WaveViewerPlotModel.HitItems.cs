@@ -225,7 +225,6 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.ViewModel
         };
         }
 
-
         private class CursorItems
         {
             private List<CursorItem> cursorItems = new List<CursorItem>();
