@@ -12,9 +12,9 @@ namespace BRILAVEL.GENNECT.One.Gui.Winforms.DataGridView
     {
         protected override object GetFormattedValue(object value, int rowIndex, ref DataGridViewCellStyle cellStyle, TypeConverter valueTypeConverter, TypeConverter formattedValueTypeConverter, DataGridViewDataErrorContexts context)
         {
-            if (cellStyle?.FormatProvider is ICustomFormatter)
+            if (cellStyle?.FormatProvider is ICustomFormatter formatter)
             {
-                return (cellStyle.FormatProvider as ICustomFormatter)?.Format(cellStyle.Format, value, cellStyle.FormatProvider);
+                return formatter.Format(cellStyle.Format, value, cellStyle.FormatProvider);
             }
 
             return base.GetFormattedValue(value, rowIndex, ref cellStyle, valueTypeConverter, formattedValueTypeConverter, context);
