@@ -95,7 +95,7 @@ namespace BRILAVEL.GENNECT.One.Gui.Winforms.Panel
             // are not read here.
             foreach (System.Windows.Forms.DataGridView dgv in pnlExpand.Controls)
             {
-                if ((dgv as System.Windows.Forms.DataGridView).Visible)
+                if (dgv.Visible)
                 {
                     dgv.Top = p;
                     p += dgv.Height;
