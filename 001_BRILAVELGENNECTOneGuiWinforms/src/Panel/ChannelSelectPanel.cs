@@ -107,7 +107,7 @@ namespace BRILAVEL.GENNECT.One.Gui.Winforms.Panel
             dgv.Columns.Add(cAvg);
             dgv.Columns.Add(cMax);
             dgv.Columns.Add(cMin);
-            // Every column must be NotSortable before ColumnHeaderSelect is set on line 99.
+            // Every column must be NotSortable before ColumnHeaderSelect is set below.
             // WinForms throws InvalidOperationException if any column is still sortable, so keep
             // these lines ahead of it.
             dgv.Columns[0].SortMode = DataGridViewColumnSortMode.NotSortable;
@@ -115,7 +115,7 @@ namespace BRILAVEL.GENNECT.One.Gui.Winforms.Panel
             dgv.Columns[2].SortMode = DataGridViewColumnSortMode.NotSortable;
             dgv.Columns[3].SortMode = DataGridViewColumnSortMode.NotSortable;
             dgv.Columns[4].SortMode = DataGridViewColumnSortMode.NotSortable;
-            // Replaces the FullRowSelect set on line 60; only this last value takes effect.
+            // Replaces the FullRowSelect set above; only this last value takes effect.
             dgv.SelectionMode = DataGridViewSelectionMode.ColumnHeaderSelect;
             this.infoPanel.MakeChannelTree();
 
