@@ -238,7 +238,6 @@ namespace BRILAVEL.GENNECT.One.Gui.Winforms.Panel_Cloud
 			linkDelete.Width = 40;
 			linkDelete.MinimumWidth = 20;
 
-
 			// Long addresses wrap, but rows keep their template height because AutoSizeRowsMode is
 			// None.
 			dgv.Columns["Email"].DefaultCellStyle.WrapMode = DataGridViewTriState.True;
