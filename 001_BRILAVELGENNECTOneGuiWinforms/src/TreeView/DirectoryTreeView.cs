@@ -793,7 +793,7 @@ namespace BRILAVEL.GENNECT.One.Gui.Winforms.TreeView
                 if (checkRect.Width > 0)
                 {
                     // with checked space [NODE_PART_SPACE]
-                    iconRect.X = node.Bounds.Location.X + checkRect.Width + 2;
+                    iconRect.X = node.Bounds.Location.X + checkRect.Width + NODE_PART_SPACE;
                     iconRect.Y = node.Bounds.Location.Y + (node.Bounds.Height - iconImage.Height) / 2;
                     iconRect.Width = iconImage.Width;
                     iconRect.Height = iconImage.Height;
@@ -826,7 +826,7 @@ namespace BRILAVEL.GENNECT.One.Gui.Winforms.TreeView
                 {
                     // For example, with a 13-pixel check box and a 16-pixel icon the text area
                     // starts at 13 + 2 + 16 + 2 = 33 pixels right of the node bounds.
-                    rect.X = node.Bounds.Location.X + checkRect.Width + 2 + iconRect.Width + 2;
+                    rect.X = node.Bounds.Location.X + checkRect.Width + NODE_PART_SPACE + iconRect.Width + NODE_PART_SPACE;
                     rect.Y = node.Bounds.Location.Y;
                     // The measured text width is rounded to the nearest pixel, then 8 pixels of
                     // margin are added.
@@ -835,7 +835,7 @@ namespace BRILAVEL.GENNECT.One.Gui.Winforms.TreeView
                 }
                 else
                 {
-                    rect.X = node.Bounds.Location.X + checkRect.Width + 2;
+                    rect.X = node.Bounds.Location.X + checkRect.Width + NODE_PART_SPACE;
                     rect.Y = node.Bounds.Location.Y;
                     rect.Width = (int)(graphic.MeasureString(node.Text, this.Font).Width + 0.5) + 8;    // with margin
                     rect.Height = node.Bounds.Height;
@@ -843,7 +843,7 @@ namespace BRILAVEL.GENNECT.One.Gui.Winforms.TreeView
             }
             else if (iconRect.Width > 0)
             {
-                rect.X = node.Bounds.Location.X + iconRect.Width + 2;
+                rect.X = node.Bounds.Location.X + iconRect.Width + NODE_PART_SPACE;
                 rect.Y = node.Bounds.Location.Y;
                 rect.Width = (int)(graphic.MeasureString(node.Text, this.Font).Width + 0.5) + 8;    // with margin
                 rect.Height = node.Bounds.Height;
