@@ -216,12 +216,10 @@ namespace BRILAVEL.GENNECT.One.Gui.Winforms.TreeView
             if (mMltiSelectedNodes.Count == 0) return;
             // The colors to restore come from this TreeView, so nodes that were removed from the
             // tree are restored as well.
-            Color backColor = BackColor;
-            Color foreColor = ForeColor;
             foreach (TreeNodeEx nodeEx in mMltiSelectedNodes)
             {
-                nodeEx.BackColor = backColor;
-                nodeEx.ForeColor = foreColor;
+                nodeEx.BackColor = BackColor;
+                nodeEx.ForeColor = ForeColor;
             }
         }
 
