@@ -51,20 +51,20 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
         public bool CSVOutput(Dictionary<string, object> args, out string errMsg)
 		{
 			this.autoGenerateCsv = args["autoGenerateCsv"] as Communication.AutoGenerateCsv;
-			List<ChannelMetaData> list = args["channelList"] as List<ChannelMetaData>;
-			bool flag = true;
+			List<ChannelMetaData> channelList = args["channelList"] as List<ChannelMetaData>;
+			bool result = true;
 			StreamWriter streamWriter = null;
 			List<string> csvFiles = new List<string>();
 			string path = this.autoGenerateCsv.TargetDir;
-			string text = Guid.NewGuid().ToString();
-			string text2 = Path.Combine(this.autoGenerateCsv.TargetDir, text) + ".csv";
-			string path2 = Path.Combine(path, Path.GetFileNameWithoutExtension(text2));
-			string extension = Path.GetExtension(text2);
+			string tempName = Guid.NewGuid().ToString();
+			string csvPath = Path.Combine(this.autoGenerateCsv.TargetDir, tempName) + ".csv";
+			string path2 = Path.Combine(path, Path.GetFileNameWithoutExtension(csvPath));
+			string extension = Path.GetExtension(csvPath);
 			errMsg = string.Empty;
-			long num = 0L;
-			int num2 = 0;
-			string[] array = new string[2];
-			List<CSVObject> list3 = new List<CSVObject>();
+			long lineNo = 0L;
+			int splitNo = 0;
+			string[] timeFormat = new string[2];
+			List<CSVObject> csvObjects = new List<CSVObject>();
 			BackgroundWorker backgroundWorker = null;
             this.gennectOneCommonUserSetting = GennectOneCommonUserSetting.LoadSetting();
 			this.spr = gennectOneCommonUserSetting?.Common?.CsvSeparator != null ? this.gennectOneCommonUserSetting?.Common?.CsvSeparator : ",";
@@ -79,7 +79,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
 			// Absolute time columns only reach millisecond resolution, so sub-millisecond data is
 			// always written on a relative axis. The channel list must not be empty:
 			// GetIntervalMinDouble reads element 0.
-			if (GetIntervalMinDouble(list) < 0.001)
+			if (GetIntervalMinDouble(channelList) < 0.001)
 			{
 				this.axisMode = AxisMode.Relative;
 			}
@@ -180,49 +180,49 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
 			{
 				if (isRangeStart == false)
 				{
-					this.GetTimeRange(list, out this.rangeStart, out this.rangeStop, out rangeStart_100ps_999999900ps, out rangeStop_100ps_999999900ps);
+					this.GetTimeRange(channelList, out this.rangeStart, out this.rangeStop, out rangeStart_100ps_999999900ps, out rangeStop_100ps_999999900ps);
 				}
 			}
 
-            this.intervalMin = GetIntervalMin(list);
-            this.intervalMinDouble = GetIntervalMinDouble(list);
+            this.intervalMin = GetIntervalMin(channelList);
+            this.intervalMinDouble = GetIntervalMinDouble(channelList);
             if (this.axisMode == Common.Constant.AxisMode.Absolute)
             {
-                array[0] = "yyyy-MM-dd HH:mm:ss";
-                array[1] = "fff";
+                timeFormat[0] = "yyyy-MM-dd HH:mm:ss";
+                timeFormat[1] = "fff";
             }
             else
             {
                 // In relative mode the span of the largest stop sets the time unit and format used
                 // for every row. For example, a stop of 90 s gives "m\ms\.fff" and unit "s".
                 TimeSpan timeSpan = new TimeSpan(rangeStop);
-                array[0] = this.GetTimeIncFormat(timeSpan, out array[1]);
+                timeFormat[0] = this.GetTimeIncFormat(timeSpan, out timeFormat[1]);
             }
 
-            for (int i = 0; i < list.Count; i++)
+            for (int i = 0; i < channelList.Count; i++)
 			{
 				// Every channel starts at its own first time within the range. Values start as
 				// NaN, so a channel prints an empty cell until its first sample.
-				list3.Add(new CSVObject
+				csvObjects.Add(new CSVObject
 				{
-					Time = GetStartTime(list[i]),
+					Time = GetStartTime(channelList[i]),
 					IntervalCount = intervalCount,
 					Value = double.NaN,
 					Value_Max = double.NaN,
 					Value_Min = double.NaN,
-					MetaData = list[i],
+					MetaData = channelList[i],
 					Time_100ps_999999900ps = rangeStart_100ps_999999900ps,
 					Csv_Count = 0,
-                    Time_Top = GetStartTime(list[i]),
+                    Time_Top = GetStartTime(channelList[i]),
                     Time_Top_100ps_999999900ps = rangeStart_100ps_999999900ps
 
 
                 });
-                string text3 = Path.Combine(Path.GetDirectoryName(list[i].ChannelDataFile), Common.Constant.ChannelEventFileName);
-				if (File.Exists(text3))
+                string eventFile = Path.Combine(Path.GetDirectoryName(channelList[i].ChannelDataFile), Common.Constant.ChannelEventFileName);
+				if (File.Exists(eventFile))
 				{
 					string s = string.Empty;
-					using (StreamReader streamReader = new StreamReader(text3, Encoding.UTF8))
+					using (StreamReader streamReader = new StreamReader(eventFile, Encoding.UTF8))
 					{
 						s = streamReader.ReadToEnd();
 					}
@@ -240,22 +240,22 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
 					if (eventList != null && eventList.Count != 0)
 					{
 						// 解析イベントのみにする。
-						List<EventBase> list4 = new List<EventBase>();
+						List<EventBase> alarmEvents = new List<EventBase>();
 						foreach (EventBase eventBase in eventList)
 						{
 							if (eventBase.GetType() == typeof(AlarmEvent))
 							{
-								list4.Add(eventBase);
+								alarmEvents.Add(eventBase);
 							}
 						}
 						// AlarmTimeでソートする。
-						if (list4.Count != 0)
+						if (alarmEvents.Count != 0)
 						{
-							list4.Sort((EventBase a, EventBase b) =>
+							alarmEvents.Sort((EventBase a, EventBase b) =>
 							{
 								return string.Compare(((a as AlarmEvent).Condition as AlarmCondition).AlarmTime, ((b as AlarmEvent).Condition as AlarmCondition).AlarmTime);
 							});
-							this.analysisEvents[list[i]._Id] = list4;
+							this.analysisEvents[channelList[i]._Id] = alarmEvents;
 						}
 					}
 				}
@@ -264,7 +264,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
 			try
 			{
 				this.fileChSeparateNo = 0;
-				if (list.Count == 0)
+				if (channelList.Count == 0)
 				{
 					this.fileChSaparateMax = 1;
 				}
@@ -272,35 +272,36 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
 				{
 					// Ceiling division into groups of MAX_CH channels. For example, 15,001
 					// channels give (15000 / 15000) + 1 = 2 groups.
-					this.fileChSaparateMax = (list.Count - 1) / this.MAX_CH + 1;
+					this.fileChSaparateMax = (channelList.Count - 1) / this.MAX_CH + 1;
 				}
 
 				for (int j = 0; j < this.fileChSaparateMax; j++)
 				{
 					this.fileChSeparateNo++;
-					num = 0L;
-					num2 = 0;
-					long num3 = this.rangeStart;
-					long num4 = 0L;
-                    long num5 = rangeStop - rangeStart;
-					int num6 = 0;
-					long num7 = rangeStart_100ps_999999900ps;
-					long num8 = rangeStop_100ps_999999900ps - rangeStart_100ps_999999900ps;
+					lineNo = 0L;
+					splitNo = 0;
+					long time = this.rangeStart;
+					long fileLineCount = 0L;
+                    long span = rangeStop - rangeStart;
+					int progress = 0;
+					long time_100ps_999999900ps = rangeStart_100ps_999999900ps;
+					long span_100ps_999999900ps = rangeStop_100ps_999999900ps - rangeStart_100ps_999999900ps;
 					// When the stop sub-field is smaller than the start sub-field, borrow 1 ms:
 					// 10,000 ticks from the tick span and 10,000,000 units of 100 ps into the
 					// sub-span. This keeps both span parts non-negative.
 					if (rangeStop_100ps_999999900ps < rangeStart_100ps_999999900ps)
 					{
-						num5 -= 10000;
-						num8 += 10000000;
+						span -= 10000;
+						span_100ps_999999900ps += 10000000;
 					}
 
 					// A time is two parts: ticks, and a sub-millisecond remainder in 100 ps units.
 					// The loop runs while the current time is before the stop time, comparing
-					// ticks first and then the sub-field. CSVOutputLine moves num3 and num7
-					// forward to the next pending sample time, and sets num3 to long.MaxValue once
-					// every channel in the group is exhausted, which ends the loop.
-					while (num3 < rangeStop || (num3 == rangeStop && num7 <= rangeStop_100ps_999999900ps + 1))
+					// ticks first and then the sub-field. CSVOutputLine moves time and
+					// time_100ps_999999900ps forward to the next pending sample time, and sets
+					// time to long.MaxValue once every channel in the group is exhausted, which
+					// ends the loop.
+					while (time < rangeStop || (time == rangeStop && time_100ps_999999900ps <= rangeStop_100ps_999999900ps + 1))
 					{
 						if (backgroundWorker != null)
 						{
@@ -308,18 +309,18 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
 							{
 								break;
 							}
-							int num9 = 0;
+							int percent = 0;
 							if (intervalMinDouble < 0.001)
 							{
 								// For sub-millisecond channels, progress is measured in 100 ps
 								// units. Ticks × 1000 gives 100 ps units (written here as
 								// ×10,000,000 ÷ 10,000), and then the sub-field is added.
-								long num10 = num5 * 10000000 / 10000 + num8;
-								long num11 = num3 * 10000000 / 10000 + num7;
+								long span_100ps = span * 10000000 / 10000 + span_100ps_999999900ps;
+								long time_100ps = time * 10000000 / 10000 + time_100ps_999999900ps;
 								long nRangStart_100ns = rangeStart * 10000000 / 10000 + rangeStart_100ps_999999900ps;
-								if (num10 == 0)
+								if (span_100ps == 0)
 								{
-									num9 = 100;
+									percent = 100;
 								}
 								else
 								{
@@ -328,84 +329,84 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
 									// 50–100.
 									if (this.fileChSaparateMax != 1)
 									{
-										num9 = (int)((num11 - nRangStart_100ns + num10 * (this.fileChSeparateNo - 1)) * 100 / (num10 * this.fileChSaparateMax));
+										percent = (int)((time_100ps - nRangStart_100ns + span_100ps * (this.fileChSeparateNo - 1)) * 100 / (span_100ps * this.fileChSaparateMax));
 									}
 									else
 									{
-										num9 = (int)((num11 - nRangStart_100ns) * 100 / (num10));
+										percent = (int)((time_100ps - nRangStart_100ns) * 100 / (span_100ps));
 									}
-									if (num9 > 100)
+									if (percent > 100)
 									{
-										num9 = 100;
+										percent = 100;
 									}
 								}
 							}
 							else
 							{
-								if (num5 == 0)
+								if (span == 0)
 								{
-									num9 = 100;
+									percent = 100;
 								}
 								else
 								{
 									if (this.fileChSaparateMax != 1)
 									{
-										num9 = (int)((num3 - rangeStart + num5 * (this.fileChSeparateNo - 1)) * 100 / (num5 * this.fileChSaparateMax));
+										percent = (int)((time - rangeStart + span * (this.fileChSeparateNo - 1)) * 100 / (span * this.fileChSaparateMax));
 									}
 									else
 									{
-										num9 = (int)((num3 - rangeStart) * 100 / (num5));
+										percent = (int)((time - rangeStart) * 100 / (span));
 									}
-									if (num9 > 100)
+									if (percent > 100)
 									{
-										num9 = 100;
+										percent = 100;
 									}
 								}
 							}
 
-							if (num9 != num6)
+							if (percent != progress)
 							{
-								num6 = num9;
+								progress = percent;
 								if (status != string.Empty)
 								{
-									string text4 = string.Format(status, completed, total);
-									text4 = text4 + " " + saving;
-									backgroundWorker.ReportProgress(num6, text4);
+									string progressText = string.Format(status, completed, total);
+									progressText = progressText + " " + saving;
+									backgroundWorker.ReportProgress(progress, progressText);
 								}
 								else
 								{
-									backgroundWorker.ReportProgress(num6);
+									backgroundWorker.ReportProgress(progress);
 								}
 							}
 						}
 
 						// A new file is started every MAX_LINE data rows, and also before the
-						// first row because num starts at 0. Each file repeats the header, channel
+						// first row because lineNo starts at 0. Each file repeats the header, channel
 						// information, statistics and column titles, so every part can be read on
 						// its own.
-						if (num % MAX_LINE == 0)
+						if (lineNo % MAX_LINE == 0)
 						{
-							num2++;
-							num4 = 0L;
+							splitNo++;
+							fileLineCount = 0L;
 							if (streamWriter != null)
 							{
 								streamWriter.Close();
 								streamWriter = null;
 							}
 
-							string text5 = string.Empty;
+							string partFile = string.Empty;
 							if (this.fileChSaparateMax != 1)
 							{
 								// Part files are named "<temp>_<group:000>_<part:0000>", or
 								// "<temp>_<part:0000>" when there is one group. A four-digit
 								// counter is appended when the name is already taken.
-								text5 = string.Format("{0}_{1:000}_{2:0000}", path2, this.fileChSeparateNo, num2) + extension;
-								if (File.Exists(text5))
+								partFile = string.Format("{0}_{1:000}_{2:0000}", path2, this.fileChSeparateNo, splitNo) + extension;
+								if (File.Exists(partFile))
 								{
 									for (int k = 1; k <= 9999; k++)
 									{
-										text5 = string.Format("{0}_{1:000}_{2:0000}_{3:0000}", path2, this.fileChSeparateNo, num2, k) + extension;
-										if (!File.Exists(text5))
+										partFile = string.Format("{0}_{1:000}_{2:0000}_{3:0000}", path2, this.fileChSeparateNo, splitNo, k) + extension;
+										if (!File.Exists(partFile))
 										{
 											break;
 										}
@@ -414,13 +415,13 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
 							}
 							else
 							{
-								text5 = string.Format("{0}_{1:0000}", path2, num2) + extension;
-								if (File.Exists(text5))
+								partFile = string.Format("{0}_{1:0000}", path2, splitNo) + extension;
+								if (File.Exists(partFile))
 								{
 									for (int l = 1; l <= 9999; l++)
 									{
-										text5 = string.Format("{0}_{1:0000}_{2:0000}", path2, num2, l) + extension;
-										if (!File.Exists(text5))
+										partFile = string.Format("{0}_{1:0000}_{2:0000}", path2, splitNo, l) + extension;
+										if (!File.Exists(partFile))
 										{
 											break;
 										}
@@ -430,17 +431,17 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
 							// The first part of a single-group export keeps the plain temporary
 							// name. The rename step below relies on this: a single file is copied
 							// from it, and multi-part files get "_0001"-style names.
-							if (num2 == 1 && this.fileChSaparateMax == 1)
+							if (splitNo == 1 && this.fileChSaparateMax == 1)
 							{
-								text5 = text2;
+								partFile = csvPath;
 							}
 
 							// The file is written with a UTF-8 byte order mark.
-							streamWriter = new StreamWriter(text5, false, new UTF8Encoding(true));
-							csvFiles.Add(text5);
-							this.CsvOutputHeader(streamWriter, num2, intervalCount, this.fileChSaparateMax, this.fileChSeparateNo);
-							this.CsvOutputChannelInformation(streamWriter, list);
-							this.CsvOutputChannelStatistics(streamWriter, list);
+							streamWriter = new StreamWriter(partFile, false, new UTF8Encoding(true));
+							csvFiles.Add(partFile);
+							this.CsvOutputHeader(streamWriter, splitNo, intervalCount, this.fileChSaparateMax, this.fileChSeparateNo);
+							this.CsvOutputChannelInformation(streamWriter, channelList);
+							this.CsvOutputChannelStatistics(streamWriter, channelList);
 							streamWriter.WriteLine();
 							streamWriter.WriteLine("#Data List");
 							streamWriter.WriteLine();
@@ -463,38 +464,38 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
 							// smaller of group×MAX_CH and the channel count. The same window is
 							// recomputed in every section writer and in CSVOutputLine, so they
 							// must stay in step.
-							int num12 = (this.fileChSeparateNo - 1) * this.MAX_CH;
-							int num13 = Math.Min((this.fileChSeparateNo - 1 + 1) * this.MAX_CH, list.Count);
-							for (int m = num12; m < num13; m++)
+							int firstCh = (this.fileChSeparateNo - 1) * this.MAX_CH;
+							int endCh = Math.Min((this.fileChSeparateNo - 1 + 1) * this.MAX_CH, channelList.Count);
+							for (int m = firstCh; m < endCh; m++)
 							{
 								if (isLogging && this.gennectOneCommonUserSetting.Logging.CsvFormat == GennectOneCommonUserSetting.CsvType.TypeA)
 								{
 									if (this.axisCsvChName == CsvChNameType.InsNameWithUnit)
 									{
-										streamWriter.Write(this.spr + list[m]._Name + "(" + list[m]._Value._Unit + ")-" + list[m]._Instrument._Name);
+										streamWriter.Write(this.spr + channelList[m]._Name + "(" + channelList[m]._Value._Unit + ")-" + channelList[m]._Instrument._Name);
 									}
 									else if (this.axisCsvChName == CsvChNameType.Name)
 									{
-										streamWriter.Write(this.spr + list[m]._Name + "(" + list[m]._Value._Unit + ")");
+										streamWriter.Write(this.spr + channelList[m]._Name + "(" + channelList[m]._Value._Unit + ")");
 									}
 									else
 									{
-										streamWriter.Write(string.Format("{0}CH{1}({2})", this.spr, m + 1, list[m]._Value._Unit));
+										streamWriter.Write(string.Format("{0}CH{1}({2})", this.spr, m + 1, channelList[m]._Value._Unit));
 									}
 								}
-								else if (list[m]._PlotType == "LINE_AREA" || list[m]._PlotType == "STEP_AREA_LOG" || list[m]._PlotType == "STEP_AREA_ANA")
+								else if (channelList[m]._PlotType == "LINE_AREA" || channelList[m]._PlotType == "STEP_AREA_LOG" || channelList[m]._PlotType == "STEP_AREA_ANA")
 								{
 									if (this.axisCsvChName == CsvChNameType.InsNameWithUnit)
 									{
 										streamWriter.Write(string.Concat(new object[]
 										{
 										this.spr,
-										list[m]._Name,
+										channelList[m]._Name,
 										" Max(",
-										list[m]._Value._UnitPrefix,
-										list[m]._Value._Unit,
+										channelList[m]._Value._UnitPrefix,
+										channelList[m]._Value._Unit,
 										")-",
-										list[m]._Instrument._Name
+										channelList[m]._Instrument._Name
 										}));
 									}
 									else if (this.axisCsvChName == CsvChNameType.Name)
@@ -502,28 +503,28 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
 										streamWriter.Write(string.Concat(new object[]
 										{
 										this.spr,
-										list[m]._Name,
+										channelList[m]._Name,
 										" Max(",
-										list[m]._Value._UnitPrefix,
-										list[m]._Value._Unit,
+										channelList[m]._Value._UnitPrefix,
+										channelList[m]._Value._Unit,
 										")"
 										}));
 									}
 									else
 									{
-										streamWriter.Write(string.Format("{0}CH{1} Max({2})", this.spr, m + 1, list[m]._Value._UnitPrefix + list[m]._Value._Unit));
+										streamWriter.Write(string.Format("{0}CH{1} Max({2})", this.spr, m + 1, channelList[m]._Value._UnitPrefix + channelList[m]._Value._Unit));
 									}
 									if (this.axisCsvChName == CsvChNameType.InsNameWithUnit)
 									{
 										streamWriter.Write(string.Concat(new object[]
 										{
 										this.spr,
-										list[m]._Name,
+										channelList[m]._Name,
 										" Min(",
-										list[m]._Value._UnitPrefix,
-										list[m]._Value._Unit,
+										channelList[m]._Value._UnitPrefix,
+										channelList[m]._Value._Unit,
 										")-",
-										list[m]._Instrument._Name
+										channelList[m]._Instrument._Name
 										}));
 									}
 									else if (this.axisCsvChName == CsvChNameType.Name)
@@ -531,16 +532,16 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
 										streamWriter.Write(string.Concat(new object[]
 										{
 										this.spr,
-										list[m]._Name,
+										channelList[m]._Name,
 										" Min(",
-										list[m]._Value._UnitPrefix,
-										list[m]._Value._Unit,
+										channelList[m]._Value._UnitPrefix,
+										channelList[m]._Value._Unit,
 										")"
 										}));
 									}
 									else
 									{
-										streamWriter.Write(string.Format("{0}CH{1} Min({2})", this.spr, m + 1, list[m]._Value._UnitPrefix + list[m]._Value._Unit));
+										streamWriter.Write(string.Format("{0}CH{1} Min({2})", this.spr, m + 1, channelList[m]._Value._UnitPrefix + channelList[m]._Value._Unit));
 									}
 								}
 								else if (this.axisCsvChName == CsvChNameType.InsNameWithUnit)
@@ -548,12 +549,12 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
 									streamWriter.Write(string.Concat(new object[]
 									{
 									this.spr,
-									list[m]._Name,
+									channelList[m]._Name,
 									"(",
-									list[m]._Value._UnitPrefix,
-									list[m]._Value._Unit,
+									channelList[m]._Value._UnitPrefix,
+									channelList[m]._Value._Unit,
 									")-",
-									list[m]._Instrument._Name
+									channelList[m]._Instrument._Name
 									}));
 								}
 								else if (this.axisCsvChName == CsvChNameType.Name)
@@ -561,16 +562,16 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
 									streamWriter.Write(string.Concat(new object[]
 									{
 									this.spr,
-									list[m]._Name,
+									channelList[m]._Name,
 									"(",
-									list[m]._Value._UnitPrefix,
-									list[m]._Value._Unit,
+									channelList[m]._Value._UnitPrefix,
+									channelList[m]._Value._Unit,
 									")"
 									}));
 								}
 								else
 								{
-									streamWriter.Write(string.Format("{0}CH{1}({2})", this.spr, m + 1, list[m]._Value._UnitPrefix + list[m]._Value._Unit));
+									streamWriter.Write(string.Format("{0}CH{1}({2})", this.spr, m + 1, channelList[m]._Value._UnitPrefix + channelList[m]._Value._Unit));
 								}
 							}
 							streamWriter.WriteLine();
@@ -578,10 +579,10 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
 
 						// Only a row that was actually written counts toward the line number and
 						// the MAX_LINE file split.
-						if (this.CSVOutputLine(streamWriter, num, ref num3, ref num7, array, complement, list3))
+						if (this.CSVOutputLine(streamWriter, lineNo, ref time, ref time_100ps_999999900ps, timeFormat, complement, csvObjects))
 						{
-							num += 1L;
-							num4 += 1L;
+							lineNo += 1L;
+							fileLineCount += 1L;
 						}
 					}
 					if (backgroundWorker != null)
@@ -600,23 +601,23 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
 			catch (Exception ex)
 			{
 				errMsg = ex.Message;
-				flag = false;
+				result = false;
 			}
 
 			// Alarm sections go only to the last open file, after its data rows. They run only if
 			// the data export succeeded.
-			if (flag && this.autoGenerateCsv.SystemType == Communication.AutoGenerateCsv.CallSystemType.Analysis)
+			if (result && this.autoGenerateCsv.SystemType == Communication.AutoGenerateCsv.CallSystemType.Analysis)
 			{
 				try
 				{
-					this.AlarmInformation(streamWriter, list);
-					this.AlarmCountStatistics(streamWriter, list);
-					this.AlarmList(streamWriter, list);
+					this.AlarmInformation(streamWriter, channelList);
+					this.AlarmCountStatistics(streamWriter, channelList);
+					this.AlarmList(streamWriter, channelList);
 				}
 				catch (Exception ex)
 				{
 					errMsg = ex.Message;
-					flag = false;
+					result = false;
 				}
 			}
 
@@ -628,7 +629,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
 
 			// On cancel or any failure, every temporary file written so far is deleted. Delete
 			// errors are ignored so the rest still get removed.
-			if ((backgroundWorker != null && backgroundWorker.CancellationPending) || flag == false)
+			if ((backgroundWorker != null && backgroundWorker.CancellationPending) || result == false)
 			{
 				for (int n = 0; n < csvFiles.Count; n++)
 				{
@@ -658,29 +659,29 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
 				{
 					try
 					{
-						text2 = Path.Combine(this.autoGenerateCsv.TargetDir, this.autoGenerateCsv.FileNameBody) + ".csv";
-						path2 = Path.Combine(path, Path.GetFileNameWithoutExtension(text2));
-						for (int num14 = 0; num14 < csvFiles.Count; num14++)
+						csvPath = Path.Combine(this.autoGenerateCsv.TargetDir, this.autoGenerateCsv.FileNameBody) + ".csv";
+						path2 = Path.Combine(path, Path.GetFileNameWithoutExtension(csvPath));
+						for (int fileIndex = 0; fileIndex < csvFiles.Count; fileIndex++)
 						{
-							string text6 = string.Format("{0}_{1:0000}", path2, num14 + 1) + extension;
-							if (File.Exists(text6))
+							string newFile = string.Format("{0}_{1:0000}", path2, fileIndex + 1) + extension;
+							if (File.Exists(newFile))
 							{
-								for (int num15 = 1; num15 <= 9999; num15++)
+								for (int suffixNo = 1; suffixNo <= 9999; suffixNo++)
 								{
-									text6 = string.Format("{0}_{1:0000}_{2:0000}", path2, num14 + 1, num15) + extension;
-									if (!File.Exists(text6))
+									newFile = string.Format("{0}_{1:0000}_{2:0000}", path2, fileIndex + 1, suffixNo) + extension;
+									if (!File.Exists(newFile))
 									{
 										break;
 									}
 								}
 							}
-							File.Move(csvFiles[num14], text6);
+							File.Move(csvFiles[fileIndex], newFile);
 						}
 					}
 					catch (Exception ex)
 					{
 						errMsg = ex.Message;
-						flag = false;
+						result = false;
 					}
 				}
 				else if (csvFiles.Count == 1)
@@ -688,19 +689,19 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
 					// A single file goes to "<FileNameBody>.csv" and replaces any existing file.
 					// With a postfix pending, a copy failure is ignored and the temporary file is
 					// kept for the postfix rename.
-					text2 = Path.Combine(this.autoGenerateCsv.TargetDir, this.autoGenerateCsv.FileNameBody) + ".csv";
+					csvPath = Path.Combine(this.autoGenerateCsv.TargetDir, this.autoGenerateCsv.FileNameBody) + ".csv";
 
 					try
 					{
 						// ファイルがマージないため移動ではなくコピー
-						File.Copy(csvFiles[0], text2, true);
+						File.Copy(csvFiles[0], csvPath, true);
 					}
 					catch (Exception ex)
 					{
 						if(postfixRename == false)
 						{
 							errMsg = ex.Message;
-							flag = false;
+							result = false;
 						}
 					}
 
@@ -719,40 +720,40 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
 				{
 					try
 					{
-						text2 = Path.Combine(this.autoGenerateCsv.TargetDir, this.autoGenerateCsv.FileNameBody) + ".csv";
-						path2 = Path.Combine(path, Path.GetFileNameWithoutExtension(text2));
-						for (int num16 = 0; num16 < csvFiles.Count; num16++)
+						csvPath = Path.Combine(this.autoGenerateCsv.TargetDir, this.autoGenerateCsv.FileNameBody) + ".csv";
+						path2 = Path.Combine(path, Path.GetFileNameWithoutExtension(csvPath));
+						for (int fileIndex = 0; fileIndex < csvFiles.Count; fileIndex++)
 						{
-							string fileNameWithoutExtension = Path.GetFileNameWithoutExtension(csvFiles[num16]);
+							string fileNameWithoutExtension = Path.GetFileNameWithoutExtension(csvFiles[fileIndex]);
 							// Strip the GUID prefix, which leaves "<group>_<part>" and possibly a
 							// clash counter. Only the first two numbers are parsed back to rebuild
 							// the final name.
-							fileNameWithoutExtension = fileNameWithoutExtension.Replace(text + "_", string.Empty);
-							string[] array2 = fileNameWithoutExtension.Split(new char[]
+							fileNameWithoutExtension = fileNameWithoutExtension.Replace(tempName + "_", string.Empty);
+							string[] nameParts = fileNameWithoutExtension.Split(new char[]
 							{
 							'_'
 							});
-							int num17 = int.Parse(array2[0]);
-							num2 = int.Parse(array2[1]);
-							string text7 = string.Format("{0}_{1:000}_{2:0000}", path2, num17, num2) + extension;
-							if (File.Exists(text7))
+							int groupNo = int.Parse(nameParts[0]);
+							splitNo = int.Parse(nameParts[1]);
+							string newFile = string.Format("{0}_{1:000}_{2:0000}", path2, groupNo, splitNo) + extension;
+							if (File.Exists(newFile))
 							{
-								for (int num18 = 1; num18 <= 9999; num18++)
+								for (int suffixNo = 1; suffixNo <= 9999; suffixNo++)
 								{
-									text7 = string.Format("{0}_{1:000}_{2:0000}_{3:0000}", path2, num17, num2, num18) + extension;
-									if (!File.Exists(text7))
+									newFile = string.Format("{0}_{1:000}_{2:0000}_{3:0000}", path2, groupNo, splitNo, suffixNo) + extension;
+									if (!File.Exists(newFile))
 									{
 										break;
 									}
 								}
 							}
-							File.Move(csvFiles[num16], text7);
+							File.Move(csvFiles[fileIndex], newFile);
 						}
 					}
 					catch (Exception ex)
 					{
 						errMsg = ex.Message;
-						flag = false;
+						result = false;
 					}
 				}
 
@@ -769,31 +770,31 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
 							// Swapping the GUID for FileNameBody keeps any "_group_part" suffixes,
 							// and the postfix is added after them. On a clash, "_0001", "_0002"
 							// and so on are tried until a free name is found.
-							path2 = csvFiles[k].Replace(text, this.autoGenerateCsv.FileNameBody);
-							text2 = this.GetCSVFileName(Path.GetFileNameWithoutExtension(path2), t);
-							if (File.Exists(text2))
+							path2 = csvFiles[k].Replace(tempName, this.autoGenerateCsv.FileNameBody);
+							csvPath = this.GetCSVFileName(Path.GetFileNameWithoutExtension(path2), t);
+							if (File.Exists(csvPath))
 							{
-								string path3 = Path.GetDirectoryName(text2);
-								string fileNameWithoutExtension = Path.GetFileNameWithoutExtension(text2);
-								string ext = Path.GetExtension(text2);
-								num2 = 1;
+								string path3 = Path.GetDirectoryName(csvPath);
+								string fileNameWithoutExtension = Path.GetFileNameWithoutExtension(csvPath);
+								string ext = Path.GetExtension(csvPath);
+								splitNo = 1;
 								do
 								{
-									text2 = Path.Combine(path3, string.Format("{0}_{1:0000}", fileNameWithoutExtension, num2++)) + ext;
+									csvPath = Path.Combine(path3, string.Format("{0}_{1:0000}", fileNameWithoutExtension, splitNo++)) + ext;
 								}
-								while (File.Exists(text2));
-								File.Move(csvFiles[k], text2);
+								while (File.Exists(csvPath));
+								File.Move(csvFiles[k], csvPath);
 							}
 							else
 							{
-								File.Move(csvFiles[k], text2);
+								File.Move(csvFiles[k], csvPath);
 							}
 						}
 					}
 					catch (Exception ex)
                     {
 						errMsg = ex.Message;
-						flag = false;
+						result = false;
 					}
 				}
 
@@ -815,7 +816,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
                 {
 				}
 			}
-			return flag;
+			return result;
 		}
 
 		/// <summary>
