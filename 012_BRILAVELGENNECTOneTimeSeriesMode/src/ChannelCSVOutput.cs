@@ -862,30 +862,30 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
 
 		private long GetIntervalMin(List<ChannelMetaData> channelMetas)
 		{
-			double num = channelMetas[0]._Time._Interval._Interval;
+			double minInterval = channelMetas[0]._Time._Interval._Interval;
 			for (int i = 1; i < channelMetas.Count; i++)
 			{
-				if (channelMetas[i]._Time._Interval._Interval < num)
+				if (channelMetas[i]._Time._Interval._Interval < minInterval)
 				{
-					num = channelMetas[i]._Time._Interval._Interval;
+					minInterval = channelMetas[i]._Time._Interval._Interval;
 				}
 			}
 			// The shortest interval, converted from seconds to ticks. For example, 0.01 s becomes
 			// 100,000 ticks.
-			return (long)Math.Round(num * TICK_COUNT);
+			return (long)Math.Round(minInterval * TICK_COUNT);
 		}
 
 		private double GetIntervalMinDouble(List<ChannelMetaData> channelMetas)
 		{
-			double num = channelMetas[0]._Time._Interval._Interval;
+			double minInterval = channelMetas[0]._Time._Interval._Interval;
 			for (int i = 1; i < channelMetas.Count; i++)
 			{
-				if (channelMetas[i]._Time._Interval._Interval < num)
+				if (channelMetas[i]._Time._Interval._Interval < minInterval)
 				{
-					num = channelMetas[i]._Time._Interval._Interval;
+					minInterval = channelMetas[i]._Time._Interval._Interval;
 				}
 			}
-			return num;
+			return minInterval;
 		}
 
 		/// <summary>
@@ -899,15 +899,15 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
 			{
 				return Math.Max(this.rangeStart, channelMetaData._Time._Start);
 			}
-			long num = 0L;
-			bool flag = this.axisRelativeZeroPos == Common.Constant.TimeRelativeZeroPos.Start;
-			if (channelMetaData._Time._Trigger._IsStart && flag)
+			long startTime = 0L;
+			bool isStart = this.axisRelativeZeroPos == Common.Constant.TimeRelativeZeroPos.Start;
+			if (channelMetaData._Time._Trigger._IsStart && isStart)
 			{
-				long num2 = (long)(channelMetaData._Time._Trigger._Start * channelMetaData._Time._Interval._Interval * TICK_COUNT);
-				num -= num2;
+				long preTriggerTicks = (long)(channelMetaData._Time._Trigger._Start * channelMetaData._Time._Interval._Interval * TICK_COUNT);
+				startTime -= preTriggerTicks;
 			}
 
-			return Math.Max(this.rangeStart, num);
+			return Math.Max(this.rangeStart, startTime);
 		}
 
 		/// <summary>
