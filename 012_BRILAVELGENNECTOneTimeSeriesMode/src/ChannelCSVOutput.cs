@@ -916,8 +916,8 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
 		/// </summary>
 		private bool CSVOutputLine(StreamWriter streamWriter, long lineNo, ref long time, ref long time_100ps_999999900ps, string[] timeFormat, bool complement, List<CSVObject> csvObjects)
 		{
-			bool flag = false;
-			string text;
+			bool hasValue = false;
+			string valueText;
 			long t;
 			long t_100ns_9999900ns;
 
@@ -927,16 +927,16 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
 			// repeats its last value instead of leaving the cell empty.
 			do
 			{
-				text = string.Empty;
+				valueText = string.Empty;
 				t = time;
                 t_100ns_9999900ns = time_100ps_999999900ps;
-				int num = (this.fileChSeparateNo - 1) * this.MAX_CH;
-				int num2 = Math.Min((this.fileChSeparateNo - 1 + 1) * this.MAX_CH, csvObjects.Count);
-				for (int i = num; i < num2; i++)
+				int firstCh = (this.fileChSeparateNo - 1) * this.MAX_CH;
+				int endCh = Math.Min((this.fileChSeparateNo - 1 + 1) * this.MAX_CH, csvObjects.Count);
+				for (int i = firstCh; i < endCh; i++)
 				{
-					double num3 = double.NaN;
-					double num4 = double.NaN;
-					double num5 = double.NaN;
+					double value = double.NaN;
+					double valueMax = double.NaN;
+					double valueMin = double.NaN;
 					CSVObject csvObject = csvObjects[i];
 					channelMetaData = csvObjects[i].MetaData;
 					if (csvObject.IsValidateTime(this.axisMode, time, t_100ns_9999900ns, this.axisRelativeZeroPos))
@@ -946,15 +946,15 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
 						{
 							if (csvObject.IsValidateValue_Max() && csvObject.IsValidateValue_Min())
 							{
-								num4 = csvObject.Value_Max;
-								num5 = csvObject.Value_Min;
-								flag = true;
+								valueMax = csvObject.Value_Max;
+								valueMin = csvObject.Value_Min;
+								hasValue = true;
 							}
 						}
 						else if (csvObject.IsValidateValue())
 						{
-							num3 = csvObject.Value;
-							flag = true;
+							value = csvObject.Value;
+							hasValue = true;
 						}
 					}
 					else if (complement)
@@ -963,77 +963,77 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
 						{
 							if (csvObject.IsValidateValue_Max() && csvObject.IsValidateValue_Min())
 							{
-								num4 = csvObject.Value_Max;
-								num5 = csvObject.Value_Min;
-								flag = true;
+								valueMax = csvObject.Value_Max;
+								valueMin = csvObject.Value_Min;
+								hasValue = true;
 							}
 						}
 						else if (csvObject.IsValidateValue())
 						{
-							num3 = csvObject.Value;
-							flag = true;
+							value = csvObject.Value;
+							hasValue = true;
 						}
 					}
 
 					if (channelMetaData._PlotType == "LINE_AREA" || channelMetaData._PlotType == "STEP_AREA_LOG" || channelMetaData._PlotType == "STEP_AREA_ANA")
 					{
-						if (double.IsNaN(num4))
+						if (double.IsNaN(valueMax))
 						{
-							text += this.spr;
+							valueText += this.spr;
 						}
-						else if (csvObject.MetaData.SpecialPlotValues.ContainsKey(num4.ToString("G", CultureInfo.InvariantCulture)))
+						else if (csvObject.MetaData.SpecialPlotValues.ContainsKey(valueMax.ToString("G", CultureInfo.InvariantCulture)))
 						{
-							text = text + this.spr + csvObject.MetaData.SpecialPlotValues[num4.ToString("G", CultureInfo.InvariantCulture)];
+							valueText = valueText + this.spr + csvObject.MetaData.SpecialPlotValues[valueMax.ToString("G", CultureInfo.InvariantCulture)];
 						}
 						else if (isLogging)
 						{
 							// Logging output uses plain E notation. Otherwise the unit prefix is
 							// added to the format specifier handed to csvFormatter.
 							string format = this.spr + "{0:" + string.Format("{0}{1}{2}", "E", this.decimalPointNumberCsv, string.Empty) + "}";
-							text += string.Format(this.csvFormatter, format, num4);
+							valueText += string.Format(this.csvFormatter, format, valueMax);
 						}
 						else
 						{
 							string format = this.spr + "{0:" + string.Format("{0}{1}{2}", "E", this.decimalPointNumberCsv, channelMetaData._Value._UnitPrefix) + "}";
-							text += string.Format(this.csvFormatter, format, num4);
+							valueText += string.Format(this.csvFormatter, format, valueMax);
 						}
 
-						if (double.IsNaN(num5))
+						if (double.IsNaN(valueMin))
 						{
-							text += this.spr;
+							valueText += this.spr;
 						}
-						else if (csvObject.MetaData.SpecialPlotValues.ContainsKey(num5.ToString("G", CultureInfo.InvariantCulture)))
+						else if (csvObject.MetaData.SpecialPlotValues.ContainsKey(valueMin.ToString("G", CultureInfo.InvariantCulture)))
 						{
-							text += string.Format(this.spr + csvObject.MetaData.SpecialPlotValues[num5.ToString("G", CultureInfo.InvariantCulture)]);
+							valueText += string.Format(this.spr + csvObject.MetaData.SpecialPlotValues[valueMin.ToString("G", CultureInfo.InvariantCulture)]);
 						}
 						else if (isLogging)
 						{
 							string format = this.spr + "{0:" + string.Format("{0}{1}{2}", "E", this.decimalPointNumberCsv, string.Empty) + "}";
-							text += string.Format(this.csvFormatter, format, num5);
+							valueText += string.Format(this.csvFormatter, format, valueMin);
 						}
 						else
 						{
 							string format = this.spr + "{0:" + string.Format("{0}{1}{2}", "E", this.decimalPointNumberCsv, channelMetaData._Value._UnitPrefix) + "}";
-							text += string.Format(this.csvFormatter, format, num5);
+							valueText += string.Format(this.csvFormatter, format, valueMin);
 						}
 					}
-					else if (double.IsNaN(num3))
+					else if (double.IsNaN(value))
 					{
-						text += this.spr;
+						valueText += this.spr;
 					}
-					else if (csvObject.MetaData.SpecialPlotValues.ContainsKey(num3.ToString("G", CultureInfo.InvariantCulture)))
+					else if (csvObject.MetaData.SpecialPlotValues.ContainsKey(value.ToString("G", CultureInfo.InvariantCulture)))
 					{
-						text = text + this.spr + csvObject.MetaData.SpecialPlotValues[num3.ToString("G", CultureInfo.InvariantCulture)];
+						valueText = valueText + this.spr + csvObject.MetaData.SpecialPlotValues[value.ToString("G", CultureInfo.InvariantCulture)];
 					}
 					else if (isLogging)
 					{
 						string format = this.spr + "{0:" + string.Format("{0}{1}{2}", "E", this.decimalPointNumberCsv, string.Empty) + "}";
-						text += string.Format(this.csvFormatter, format, num3);
+						valueText += string.Format(this.csvFormatter, format, value);
 					}
 					else
 					{
 						string format = this.spr + "{0:" + string.Format("{0}{1}{2}", "E", this.decimalPointNumberCsv, channelMetaData._Value._UnitPrefix) + "}";
-						text += string.Format(this.csvFormatter, format, num3);
+						valueText += string.Format(this.csvFormatter, format, value);
 					}
 				}
 
@@ -1064,25 +1064,25 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
 					return false;
 				}
 			}
-			while (!flag);
+			while (!hasValue);
 			if (this.axisMode == AxisMode.Absolute)
 			{
 				if (isLogging && this.gennectOneCommonUserSetting.Logging.CsvFormat == GennectOneCommonUserSetting.CsvType.TypeA)
 				{
-					DateTime dateTime = DateTime.FromBinary(t);
+					DateTime rowTime = DateTime.FromBinary(t);
 					streamWriter.Write("{0}", lineNo + 1L);
-					streamWriter.Write(this.spr + dateTime.ToString("yyyy-MM-dd"));
-					streamWriter.Write(this.spr + dateTime.ToString("HH:mm:ss"));
-					streamWriter.Write(this.spr + dateTime.ToString("yyyy-MM-dd HH:mm:ss"));
-					streamWriter.WriteLine("{0}", text);
+					streamWriter.Write(this.spr + rowTime.ToString("yyyy-MM-dd"));
+					streamWriter.Write(this.spr + rowTime.ToString("HH:mm:ss"));
+					streamWriter.Write(this.spr + rowTime.ToString("yyyy-MM-dd HH:mm:ss"));
+					streamWriter.WriteLine("{0}", valueText);
 				}
 				else
 				{
-					DateTime dateTime2 = DateTime.FromBinary(t);
+					DateTime rowTime = DateTime.FromBinary(t);
 					streamWriter.Write("{0}", lineNo + 1L);
-					streamWriter.Write(this.spr + dateTime2.ToString(timeFormat[0]));
-					streamWriter.Write(this.spr + dateTime2.ToString(timeFormat[1]));
-					streamWriter.WriteLine("{0}", text);
+					streamWriter.Write(this.spr + rowTime.ToString(timeFormat[0]));
+					streamWriter.Write(this.spr + rowTime.ToString(timeFormat[1]));
+					streamWriter.WriteLine("{0}", valueText);
 				}
 			}
 			else
@@ -1094,17 +1094,17 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
 					// Relative seconds are the ticks plus, for sub-millisecond channels, the 100
 					// ps sub-field divided by 1e10.
 					double value = t / TICK_COUNT;
-					string text2 = string.Empty;
+					string timeText = string.Empty;
 					if (intervalMinDouble < 0.001)
 					{
 						value += t_100ns_9999900ns / 10000000000.0;
-						text2 = this.GetTimeValue_Relative_Auto_100ps_999999900ps(value, false);
+						timeText = this.GetTimeValue_Relative_Auto_100ps_999999900ps(value, false);
 					}
 					else
 					{
-						text2 = ((!(timeSpan < TimeSpan.Zero)) ? string.Empty : "-") + timeSpan.ToString(timeFormat[0], CultureInfo.InvariantCulture) + timeFormat[1];
+						timeText = ((!(timeSpan < TimeSpan.Zero)) ? string.Empty : "-") + timeSpan.ToString(timeFormat[0], CultureInfo.InvariantCulture) + timeFormat[1];
 					}
-					streamWriter.Write(this.spr + text2);
+					streamWriter.Write(this.spr + timeText);
 					streamWriter.Write(this.spr + "");
 				}
 				else if (this.axisRelativeMode == Common.Constant.AxisRelativeMode.Interval)
@@ -1127,29 +1127,29 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
 					// Interval mode writes the sample index as truncated time divided by the
 					// shortest interval. The half-unit offset keeps, for example, 2.9999999999
 					// from truncating to 2.
-					double value2 = intervalMinDouble;
-					double value3 = value / value2;
-					string text3 = string.Format("{0}", (long)value3);
-					streamWriter.Write(this.spr + text3);
+					double minInterval = intervalMinDouble;
+					double sampleIndex = value / minInterval;
+					string indexText = string.Format("{0}", (long)sampleIndex);
+					streamWriter.Write(this.spr + indexText);
 					streamWriter.Write(this.spr + "");
 				}
 				else
 				{
 					double value = t / TICK_COUNT;
-					string text2 = string.Empty;
+					string timeText = string.Empty;
 					if (intervalMinDouble < 0.001)
 					{
 						value += t_100ns_9999900ns / 10000000000.0;
-						text2 = this.GetTimeValue_Relative_Sec_100ps_999999900ps(value, false);
+						timeText = this.GetTimeValue_Relative_Sec_100ps_999999900ps(value, false);
 					}
 					else
 					{
-						text2 = value.ToString("F3", CultureInfo.InvariantCulture);
+						timeText = value.ToString("F3", CultureInfo.InvariantCulture);
 					}
-					streamWriter.Write(this.spr + text2);
+					streamWriter.Write(this.spr + timeText);
 					streamWriter.Write(this.spr + "s");
 				}
-				streamWriter.WriteLine("{0}", text);
+				streamWriter.WriteLine("{0}", valueText);
 			}
 			return true;
 		}
