@@ -1183,16 +1183,16 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
 			else
 			{
 				DateTime now = DateTime.Now;
-				string str = "Absolute";
+				string axisFormat = "Absolute";
 				if (this.axisMode == AxisMode.Relative)
 				{
-					str = "Relative";
+					axisFormat = "Relative";
 				}
-				string str2 = (intervalCount == 1) ? "None" : intervalCount.ToString(CultureInfo.InvariantCulture);
+				string thinning = (intervalCount == 1) ? "None" : intervalCount.ToString(CultureInfo.InvariantCulture);
 				streamWriter.WriteLine("#Type" + spr + "=" + spr + "\"" + type + "\"");
 				streamWriter.WriteLine("#Creation DateTime" + spr + "=" + spr + "\"" + now.ToString("yyyy-MM-dd HH:mm:ss") + "\"");
-				streamWriter.WriteLine("#Time Axis Format" + spr + "=" + spr + "\"" + str + "\"");
-				streamWriter.WriteLine("#Thining Number" + spr + "=" + spr + "\"" + str2 + "\"");
+				streamWriter.WriteLine("#Time Axis Format" + spr + "=" + spr + "\"" + axisFormat + "\"");
+				streamWriter.WriteLine("#Thining Number" + spr + "=" + spr + "\"" + thinning + "\"");
 				if (chSaparateMax != 1)
 				{
 					streamWriter.WriteLine(string.Format("#Splitting Number{0}={1}\"{2}_{3}\"", new object[]
@@ -1226,9 +1226,9 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
 				streamWriter.WriteLine("#Channel Information");
 				streamWriter.WriteLine();
 				streamWriter.WriteLine("CH" + this.spr + "Instrument" + this.spr + "Comment");
-				int num = (this.fileChSeparateNo - 1) * this.MAX_CH;
-				int num2 = Math.Min((this.fileChSeparateNo - 1 + 1) * this.MAX_CH, channelMetas.Count);
-				for (int i = num; i < num2; i++)
+				int firstCh = (this.fileChSeparateNo - 1) * this.MAX_CH;
+				int endCh = Math.Min((this.fileChSeparateNo - 1 + 1) * this.MAX_CH, channelMetas.Count);
+				for (int i = firstCh; i < endCh; i++)
 				{
 					ChannelMetaData channelMetaData = channelMetas[i];
 					streamWriter.Write("CH{0}", i + 1);
@@ -1242,13 +1242,13 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
 				streamWriter.WriteLine("#Channel Information");
 				streamWriter.WriteLine();
 				streamWriter.WriteLine("CH" + this.spr + "Name" + this.spr + "Instrument" + this.spr + "Interval(s)" + this.spr + "Start Time" + this.spr + "ms" + this.spr + "End Time" + this.spr + "ms" + this.spr + "Trigger Time" + this.spr + "ms");
-				int num3 = (this.fileChSeparateNo - 1) * this.MAX_CH;
-				int num4 = (this.fileChSeparateNo - 1 + 1) * this.MAX_CH;
-				if (num4 > channelMetas.Count)
+				int firstCh = (this.fileChSeparateNo - 1) * this.MAX_CH;
+				int endCh = (this.fileChSeparateNo - 1 + 1) * this.MAX_CH;
+				if (endCh > channelMetas.Count)
 				{
-					num4 = channelMetas.Count;
+					endCh = channelMetas.Count;
 				}
-				for (int j = num3; j < num4; j++)
+				for (int j = firstCh; j < endCh; j++)
 				{
 					ChannelMetaData channelMetaData = channelMetas[j];
 					streamWriter.Write("CH{0}", j + 1);
@@ -1301,9 +1301,9 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
 					if (channelMetaData._Time._Trigger._IsStart)
 					{
 						// The trigger time is the start plus trigger samples × interval in ticks.
-						long num5 = (long)(channelMetaData._Time._Interval._Interval * TICK_COUNT);
-						long binary = channelMetaData._Time._Start + channelMetaData._Time._Trigger._Start * num5;
-						dateTime = DateTime.FromBinary(binary);
+						long intervalTicks = (long)(channelMetaData._Time._Interval._Interval * TICK_COUNT);
+						long triggerTime = channelMetaData._Time._Start + channelMetaData._Time._Trigger._Start * intervalTicks;
+						dateTime = DateTime.FromBinary(triggerTime);
 						streamWriter.Write(this.spr + dateTime.ToString("yyyy-MM-dd HH:mm:ss"));
 						streamWriter.Write(this.spr + dateTime.ToString("fff"));
 					}
