@@ -1365,12 +1365,12 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
 				{
 					streamWriter.WriteLine("CH" + this.spr + "Ave" + this.spr + "" + this.spr + "Max" + this.spr + "" + this.spr + "Time" + this.spr + "" + this.spr + "Min" + this.spr + "" + this.spr + "Time" + this.spr);
 				}
-				int num = (this.fileChSeparateNo - 1) * this.MAX_CH;
-				int i = Math.Min((this.fileChSeparateNo - 1 + 1) * this.MAX_CH, channelMetas.Count);
-				for (int j = num; j < i; j++)
+				int firstCh = (this.fileChSeparateNo - 1) * this.MAX_CH;
+				int endCh = Math.Min((this.fileChSeparateNo - 1 + 1) * this.MAX_CH, channelMetas.Count);
+				for (int j = firstCh; j < endCh; j++)
 				{
 					ChannelMetaData channelMetaData = channelMetas[j];
-					string text = string.Empty;
+					string format = string.Empty;
 					if (this.axisCsvChName == CsvChNameType.InsNameWithUnit)
 					{
 						streamWriter.Write(channelMetas[j]._Name + "-" + channelMetas[j]._Instrument._Name, j + 1);
@@ -1390,8 +1390,8 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
 					}
 					else
 					{
-						text = this.spr + "{0:" + string.Format("{0}{1}{2}", "E", this.decimalPointNumberCsv, string.Empty) + "}";
-						streamWriter.Write(string.Format(this.csvFormatter, text, channelMetaData._Value._Statistic._Avg));
+						format = this.spr + "{0:" + string.Format("{0}{1}{2}", "E", this.decimalPointNumberCsv, string.Empty) + "}";
+						streamWriter.Write(string.Format(this.csvFormatter, format, channelMetaData._Value._Statistic._Avg));
 					}
 					streamWriter.Write(this.spr + channelMetaData._Value._Unit);
 					if (channelMetaData.SpecialPlotValues.ContainsKey(channelMetaData._Value._Statistic._Max.ToString("G", CultureInfo.InvariantCulture)))
@@ -1404,71 +1404,71 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
 					}
 					else
 					{
-						text = this.spr + "{0:" + string.Format("{0}{1}{2}", "E", this.decimalPointNumberCsv, string.Empty) + "}";
-						streamWriter.Write(string.Format(this.csvFormatter, text, channelMetaData._Value._Statistic._Max));
+						format = this.spr + "{0:" + string.Format("{0}{1}{2}", "E", this.decimalPointNumberCsv, string.Empty) + "}";
+						streamWriter.Write(string.Format(this.csvFormatter, format, channelMetaData._Value._Statistic._Max));
 					}
 					streamWriter.Write(this.spr + channelMetaData._Value._Unit);
 					if (this.axisMode == Common.Constant.AxisMode.Absolute)
 					{
 						// Index2DateTime gives an OLE Automation date, hence FromOADate.
-						DateTime dateTime = DateTime.FromOADate(channelMetaData.Index2DateTime(channelMetaData._Value._Statistic._MaxIndex));
-						streamWriter.Write(this.spr + dateTime.ToString("yyyy-MM-dd"));
-						streamWriter.Write(this.spr + dateTime.ToString("HH:mm:ss"));
+						DateTime maxTime = DateTime.FromOADate(channelMetaData.Index2DateTime(channelMetaData._Value._Statistic._MaxIndex));
+						streamWriter.Write(this.spr + maxTime.ToString("yyyy-MM-dd"));
+						streamWriter.Write(this.spr + maxTime.ToString("HH:mm:ss"));
 					}
 					else
 					{
-						bool flag = this.axisRelativeZeroPos == Common.Constant.TimeRelativeZeroPos.Start;
+						bool isStart = this.axisRelativeZeroPos == Common.Constant.TimeRelativeZeroPos.Start;
 						if (this.axisRelativeMode == Common.Constant.AxisRelativeMode.Min)
 						{
-							string arg2 = string.Empty;
+							string unit = string.Empty;
 							TimeSpan timeSpan = new TimeSpan(this.rangeStop);
-							string text2 = string.Empty;
+							string timeText = string.Empty;
 							if (channelMetaData.Interval() < 0.001)
 							{
-								double value = channelMetaData.Index2Time(channelMetaData._Value._Statistic._MaxIndex, flag);
-								text2 = this.GetTimeValue_Relative_Auto_100ps_999999900ps(value, false);
+								double seconds = channelMetaData.Index2Time(channelMetaData._Value._Statistic._MaxIndex, isStart);
+								timeText = this.GetTimeValue_Relative_Auto_100ps_999999900ps(seconds, false);
 							}
 							else
 							{
-								double num2 = channelMetaData.Index2Time(channelMetaData._Value._Statistic._MaxIndex, flag);
-								string str = (!(num2 < 0.0)) ? string.Empty : "-";
-								TimeSpan t = new TimeSpan((long)(num2 * TICK_COUNT));
-								text2 = str + t.ToString(this.GetTimeIncFormat(timeSpan, out arg2), CultureInfo.InvariantCulture) + arg2;
+								double seconds = channelMetaData.Index2Time(channelMetaData._Value._Statistic._MaxIndex, isStart);
+								string sign = (!(seconds < 0.0)) ? string.Empty : "-";
+								TimeSpan t = new TimeSpan((long)(seconds * TICK_COUNT));
+								timeText = sign + t.ToString(this.GetTimeIncFormat(timeSpan, out unit), CultureInfo.InvariantCulture) + unit;
 							}
-							streamWriter.Write(this.spr + text2);
+							streamWriter.Write(this.spr + timeText);
 							streamWriter.Write(this.spr + "");
 						}
 						else if (this.axisRelativeMode == Common.Constant.AxisRelativeMode.Interval)
 						{
-							double num3 = channelMetaData.Index2Time(channelMetaData._Value._Statistic._MaxIndex, flag);
-							double num4 = channelMetaData.Interval();
-							if (num3 >= 0.0)
+							double seconds = channelMetaData.Index2Time(channelMetaData._Value._Statistic._MaxIndex, isStart);
+							double interval = channelMetaData.Interval();
+							if (seconds >= 0.0)
 							{
-								num3 += 0.000000000050000000;
+								seconds += 0.000000000050000000;
 							}
 							else
 							{
-								num3 -= 0.000000000050000000;
+								seconds -= 0.000000000050000000;
 							}
 
-							double num5 = num3 / num4;
-							string text2 = string.Format("{0}", (long)num5);
-							streamWriter.Write(this.spr + text2);
+							double sampleIndex = seconds / interval;
+							string timeText = string.Format("{0}", (long)sampleIndex);
+							streamWriter.Write(this.spr + timeText);
 							streamWriter.Write(this.spr + "");
 						}
 						else
 						{
-							double value2 = channelMetaData.Index2Time(channelMetaData._Value._Statistic._MaxIndex, flag);
-							string text2 = string.Empty;
+							double seconds = channelMetaData.Index2Time(channelMetaData._Value._Statistic._MaxIndex, isStart);
+							string timeText = string.Empty;
 							if (channelMetaData.Interval() < 0.001)
 							{
-								text2 = this.GetTimeValue_Relative_Sec_100ps_999999900ps(value2, false);
+								timeText = this.GetTimeValue_Relative_Sec_100ps_999999900ps(seconds, false);
 							}
 							else
 							{
-								text2 = value2.ToString("F3", csvFormatter.CultureInformation);
+								timeText = seconds.ToString("F3", csvFormatter.CultureInformation);
 							}
-							streamWriter.Write(this.spr + text2);
+							streamWriter.Write(this.spr + timeText);
 							streamWriter.Write(this.spr + "s");
 						}
 					}
@@ -1482,70 +1482,70 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
 					}
 					else
 					{
-						text = this.spr + "{0:" + string.Format("{0}{1}{2}", "E", this.decimalPointNumberCsv, string.Empty) + "}";
-						streamWriter.Write(string.Format(this.csvFormatter, text, channelMetaData._Value._Statistic._Min));
+						format = this.spr + "{0:" + string.Format("{0}{1}{2}", "E", this.decimalPointNumberCsv, string.Empty) + "}";
+						streamWriter.Write(string.Format(this.csvFormatter, format, channelMetaData._Value._Statistic._Min));
 					}
 					streamWriter.Write(this.spr + channelMetaData._Value._Unit);
 					if (this.axisMode == Common.Constant.AxisMode.Absolute)
 					{
-						DateTime dateTime = DateTime.FromOADate(channelMetaData.Index2DateTime(channelMetaData._Value._Statistic._MinIndex));
-						streamWriter.Write(this.spr + dateTime.ToString("yyyy-MM-dd"));
-						streamWriter.Write(this.spr + dateTime.ToString("HH:mm:ss"));
+						DateTime minTime = DateTime.FromOADate(channelMetaData.Index2DateTime(channelMetaData._Value._Statistic._MinIndex));
+						streamWriter.Write(this.spr + minTime.ToString("yyyy-MM-dd"));
+						streamWriter.Write(this.spr + minTime.ToString("HH:mm:ss"));
 					}
 					else
 					{
-						bool flag2 = this.axisRelativeZeroPos == Common.Constant.TimeRelativeZeroPos.Start;
+						bool isStart = this.axisRelativeZeroPos == Common.Constant.TimeRelativeZeroPos.Start;
 						if (this.axisRelativeMode == Common.Constant.AxisRelativeMode.Min)
 						{
-							string arg4 = string.Empty;
+							string unit = string.Empty;
 							TimeSpan timeSpan = new TimeSpan(this.rangeStop);
-							string text3 = string.Empty;
+							string timeText = string.Empty;
 							if (channelMetaData.Interval() < 0.001)
 							{
-								double value3 = channelMetaData.Index2Time(channelMetaData._Value._Statistic._MinIndex, flag2);
-								text3 = this.GetTimeValue_Relative_Auto_100ps_999999900ps(value3, false);
+								double seconds = channelMetaData.Index2Time(channelMetaData._Value._Statistic._MinIndex, isStart);
+								timeText = this.GetTimeValue_Relative_Auto_100ps_999999900ps(seconds, false);
 							}
 							else
 							{
-								double num6 = channelMetaData.Index2Time(channelMetaData._Value._Statistic._MinIndex, flag2);
-								string str2 = (!(num6 < 0.0)) ? string.Empty : "-";
-								TimeSpan t2 = new TimeSpan((long)(num6 * TICK_COUNT));
-								text3 = str2 + t2.ToString(this.GetTimeIncFormat(timeSpan, out arg4), CultureInfo.InvariantCulture) + arg4;
+								double seconds = channelMetaData.Index2Time(channelMetaData._Value._Statistic._MinIndex, isStart);
+								string sign = (!(seconds < 0.0)) ? string.Empty : "-";
+								TimeSpan t2 = new TimeSpan((long)(seconds * TICK_COUNT));
+								timeText = sign + t2.ToString(this.GetTimeIncFormat(timeSpan, out unit), CultureInfo.InvariantCulture) + unit;
 							}
-							streamWriter.Write(this.spr + text3);
+							streamWriter.Write(this.spr + timeText);
 							streamWriter.Write(this.spr + "");
 						}
 						else if (this.axisRelativeMode == Common.Constant.AxisRelativeMode.Interval)
 						{
-							double num7 = channelMetaData.Index2Time(channelMetaData._Value._Statistic._MinIndex, flag2);
-							double num8 = channelMetaData.Interval();
-							if (num7 >= 0.0)
+							double seconds = channelMetaData.Index2Time(channelMetaData._Value._Statistic._MinIndex, isStart);
+							double interval = channelMetaData.Interval();
+							if (seconds >= 0.0)
 							{
-								num7 += 0.000000000050000000;
+								seconds += 0.000000000050000000;
 							}
 							else
 							{
-								num7 -= 0.000000000050000000;
+								seconds -= 0.000000000050000000;
 							}
 
-							double num9 = num7 / num8;
-							string text3 = string.Format("{0}", (long)num9);
-							streamWriter.Write(this.spr + text3);
+							double sampleIndex = seconds / interval;
+							string timeText = string.Format("{0}", (long)sampleIndex);
+							streamWriter.Write(this.spr + timeText);
 							streamWriter.Write(this.spr + "");
 						}
 						else
 						{
-							double value4 = channelMetaData.Index2Time(channelMetaData._Value._Statistic._MinIndex, flag2);
-							string text3 = string.Empty;
+							double seconds = channelMetaData.Index2Time(channelMetaData._Value._Statistic._MinIndex, isStart);
+							string timeText = string.Empty;
 							if (channelMetaData.Interval() < 0.001)
 							{
-								text3 = this.GetTimeValue_Relative_Sec_100ps_999999900ps(value4, false);
+								timeText = this.GetTimeValue_Relative_Sec_100ps_999999900ps(seconds, false);
 							}
 							else
 							{
-								text3 = value4.ToString("F3", csvFormatter.CultureInformation);
+								timeText = seconds.ToString("F3", csvFormatter.CultureInformation);
 							}
-							streamWriter.Write(this.spr + text3);
+							streamWriter.Write(this.spr + timeText);
 							streamWriter.Write(this.spr + "s");
 						}
 					}
@@ -1568,9 +1568,9 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
 				{
 					streamWriter.WriteLine("CH" + this.spr + "Avg" + this.spr + "" + this.spr + "Max" + this.spr + "" + this.spr + "Time" + this.spr + "" + this.spr + "Min" + this.spr + "" + this.spr + "Time" + this.spr);
 				}
-				int num10 = (this.fileChSeparateNo - 1) * this.MAX_CH;
-				int num11 = Math.Min((this.fileChSeparateNo - 1 + 1) * this.MAX_CH, channelMetas.Count);
-				for (int k = num10; k < num11; k++)
+				int firstCh = (this.fileChSeparateNo - 1) * this.MAX_CH;
+				int endCh = Math.Min((this.fileChSeparateNo - 1 + 1) * this.MAX_CH, channelMetas.Count);
+				for (int k = firstCh; k < endCh; k++)
 				{
 					ChannelMetaData channelMetaData2 = channelMetas[k];
 					string format = string.Empty;
@@ -1612,63 +1612,63 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
 					streamWriter.Write(this.spr + channelMetaData2._Value._UnitPrefix + channelMetaData2._Value._Unit);
 					if (this.axisMode == Common.Constant.AxisMode.Absolute)
 					{
-						DateTime dateTime2 = DateTime.FromOADate(channelMetaData2.Index2DateTime(channelMetaData2._Value._Statistic._MaxIndex));
-						streamWriter.Write(this.spr + dateTime2.ToString("yyyy-MM-dd HH:mm:ss"));
-						streamWriter.Write(this.spr + dateTime2.ToString("fff"));
+						DateTime maxTime = DateTime.FromOADate(channelMetaData2.Index2DateTime(channelMetaData2._Value._Statistic._MaxIndex));
+						streamWriter.Write(this.spr + maxTime.ToString("yyyy-MM-dd HH:mm:ss"));
+						streamWriter.Write(this.spr + maxTime.ToString("fff"));
 					}
 					else
 					{
-						bool flag3 = this.axisRelativeZeroPos == Common.Constant.TimeRelativeZeroPos.Start;
+						bool isStart = this.axisRelativeZeroPos == Common.Constant.TimeRelativeZeroPos.Start;
 						if (this.axisRelativeMode == Common.Constant.AxisRelativeMode.Min)
 						{
 							timeSpan = new TimeSpan(this.rangeStop);
 							timeFormat = this.GetTimeIncFormat(timeSpan, out unit);
-							string text4 = string.Empty;
+							string timeText = string.Empty;
 							if (channelMetaData2.Interval() < 0.001)
 							{
-								double value5 = channelMetaData2.Index2Time(channelMetaData2._Value._Statistic._MaxIndex, flag3);
-								text4 = this.GetTimeValue_Relative_Auto_100ps_999999900ps(value5, false);
+								double seconds = channelMetaData2.Index2Time(channelMetaData2._Value._Statistic._MaxIndex, isStart);
+								timeText = this.GetTimeValue_Relative_Auto_100ps_999999900ps(seconds, false);
 							}
 							else
 							{
-								double num12 = channelMetaData2.Index2Time(channelMetaData2._Value._Statistic._MaxIndex, flag3);
-								TimeSpan timeSpan2 = new TimeSpan((long)(num12 * TICK_COUNT));
-								text4 = ((!(timeSpan2 < TimeSpan.Zero)) ? string.Empty : "-") + timeSpan2.ToString(timeFormat) + unit;
+								double seconds = channelMetaData2.Index2Time(channelMetaData2._Value._Statistic._MaxIndex, isStart);
+								TimeSpan timeSpan2 = new TimeSpan((long)(seconds * TICK_COUNT));
+								timeText = ((!(timeSpan2 < TimeSpan.Zero)) ? string.Empty : "-") + timeSpan2.ToString(timeFormat) + unit;
 							}
-							streamWriter.Write(this.spr + text4);
+							streamWriter.Write(this.spr + timeText);
 							streamWriter.Write(this.spr + "");
 						}
 						else if (this.axisRelativeMode == Common.Constant.AxisRelativeMode.Interval)
 						{
-							double num13 = channelMetaData2.Index2Time(channelMetaData2._Value._Statistic._MaxIndex, flag3);
-							double num14 = channelMetaData2.Interval();
-							if (num13 >= 0.0)
+							double seconds = channelMetaData2.Index2Time(channelMetaData2._Value._Statistic._MaxIndex, isStart);
+							double interval = channelMetaData2.Interval();
+							if (seconds >= 0.0)
 							{
-								num13 += 0.000000000050000000;
+								seconds += 0.000000000050000000;
 							}
 							else
 							{
-								num13 -= 0.000000000050000000;
+								seconds -= 0.000000000050000000;
 							}
 
-							double num15 = num13 / num14;
-							string text4 = string.Format("{0}", (long)num15);
-							streamWriter.Write(this.spr + text4);
+							double sampleIndex = seconds / interval;
+							string timeText = string.Format("{0}", (long)sampleIndex);
+							streamWriter.Write(this.spr + timeText);
 							streamWriter.Write(this.spr + "");
 						}
 						else
 						{
-							double value6 = channelMetaData2.Index2Time(channelMetaData2._Value._Statistic._MaxIndex, flag3);
-							string text4 = string.Empty;
+							double seconds = channelMetaData2.Index2Time(channelMetaData2._Value._Statistic._MaxIndex, isStart);
+							string timeText = string.Empty;
 							if (channelMetaData2.Interval() < 0.001)
 							{
-								text4 = this.GetTimeValue_Relative_Sec_100ps_999999900ps(value6, false);
+								timeText = this.GetTimeValue_Relative_Sec_100ps_999999900ps(seconds, false);
 							}
 							else
 							{
-								text4 = value6.ToString("F3", csvFormatter.CultureInformation);
+								timeText = seconds.ToString("F3", csvFormatter.CultureInformation);
 							}
-							streamWriter.Write(this.spr + text4);
+							streamWriter.Write(this.spr + timeText);
 							streamWriter.Write(this.spr + "s");
 						}
 					}
@@ -1689,63 +1689,63 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
 					streamWriter.Write(this.spr + channelMetaData2._Value._UnitPrefix + channelMetaData2._Value._Unit);
 					if (this.axisMode == Common.Constant.AxisMode.Absolute)
 					{
-						DateTime dateTime2 = DateTime.FromOADate(channelMetaData2.Index2DateTime(channelMetaData2._Value._Statistic._MinIndex));
-						streamWriter.Write(this.spr + dateTime2.ToString("yyyy-MM-dd HH:mm:ss"));
-						streamWriter.Write(this.spr + dateTime2.ToString("fff"));
+						DateTime minTime = DateTime.FromOADate(channelMetaData2.Index2DateTime(channelMetaData2._Value._Statistic._MinIndex));
+						streamWriter.Write(this.spr + minTime.ToString("yyyy-MM-dd HH:mm:ss"));
+						streamWriter.Write(this.spr + minTime.ToString("fff"));
 					}
 					else
 					{
-						bool flag4 = this.axisRelativeZeroPos == Common.Constant.TimeRelativeZeroPos.Start;
+						bool isStart = this.axisRelativeZeroPos == Common.Constant.TimeRelativeZeroPos.Start;
 						if (this.axisRelativeMode == Common.Constant.AxisRelativeMode.Min)
 						{
 							timeSpan = new TimeSpan(this.rangeStop);
 							timeFormat = this.GetTimeIncFormat(timeSpan, out unit);
-							string text4 = string.Empty;
+							string timeText = string.Empty;
 							if (channelMetaData2.Interval() < 0.001)
 							{
-								double value7 = channelMetaData2.Index2Time(channelMetaData2._Value._Statistic._MinIndex, flag4);
-								text4 = this.GetTimeValue_Relative_Auto_100ps_999999900ps(value7, false);
+								double seconds = channelMetaData2.Index2Time(channelMetaData2._Value._Statistic._MinIndex, isStart);
+								timeText = this.GetTimeValue_Relative_Auto_100ps_999999900ps(seconds, false);
 							}
 							else
 							{
-								double num16 = channelMetaData2.Index2Time(channelMetaData2._Value._Statistic._MinIndex, flag4);
-								TimeSpan timeSpan3 = new TimeSpan((long)(num16 * TICK_COUNT));
-								text4 = ((!(timeSpan3 < TimeSpan.Zero)) ? string.Empty : "-") + timeSpan3.ToString(timeFormat) + unit;
+								double seconds = channelMetaData2.Index2Time(channelMetaData2._Value._Statistic._MinIndex, isStart);
+								TimeSpan timeSpan3 = new TimeSpan((long)(seconds * TICK_COUNT));
+								timeText = ((!(timeSpan3 < TimeSpan.Zero)) ? string.Empty : "-") + timeSpan3.ToString(timeFormat) + unit;
 							}
-							streamWriter.Write(this.spr + text4);
+							streamWriter.Write(this.spr + timeText);
 							streamWriter.Write(this.spr + "");
 						}
 						else if (this.axisRelativeMode == Common.Constant.AxisRelativeMode.Interval)
 						{
-							double num17 = channelMetaData2.Index2Time(channelMetaData2._Value._Statistic._MinIndex, flag4);
-							double num18 = channelMetaData2.Interval();
-							if (num17 >= 0.0)
+							double seconds = channelMetaData2.Index2Time(channelMetaData2._Value._Statistic._MinIndex, isStart);
+							double interval = channelMetaData2.Interval();
+							if (seconds >= 0.0)
 							{
-								num17 += 0.000000000050000000;
+								seconds += 0.000000000050000000;
 							}
 							else
 							{
-								num17 -= 0.000000000050000000;
+								seconds -= 0.000000000050000000;
 							}
 
-							double num19 = num17 / num18;
-							string text4 = string.Format("{0}", (long)num19);
-							streamWriter.Write(this.spr + text4);
+							double sampleIndex = seconds / interval;
+							string timeText = string.Format("{0}", (long)sampleIndex);
+							streamWriter.Write(this.spr + timeText);
 							streamWriter.Write(this.spr + "");
 						}
 						else
 						{
-							double value8 = channelMetaData2.Index2Time(channelMetaData2._Value._Statistic._MinIndex, flag4);
-							string text4 = string.Empty;
+							double seconds = channelMetaData2.Index2Time(channelMetaData2._Value._Statistic._MinIndex, isStart);
+							string timeText = string.Empty;
 							if (channelMetaData2.Interval() < 0.001)
 							{
-								text4 = this.GetTimeValue_Relative_Sec_100ps_999999900ps(value8, false);
+								timeText = this.GetTimeValue_Relative_Sec_100ps_999999900ps(seconds, false);
 							}
 							else
 							{
-								text4 = value8.ToString("F3", csvFormatter.CultureInformation);
+								timeText = seconds.ToString("F3", csvFormatter.CultureInformation);
 							}
-							streamWriter.Write(this.spr + text4);
+							streamWriter.Write(this.spr + timeText);
 							streamWriter.Write(this.spr + "s");
 						}
 					}
