@@ -1760,20 +1760,20 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
 		/// </summary>
 		private string GetCSVFileName(string fileNameBody, DateTime now)
 		{
-			string text = ".csv";
-			string text2 = fileNameBody;
+			string extension = ".csv";
+			string fileName = fileNameBody;
 			switch (autoGenerateCsv.FileNamePostfix)
 			{
 				case Communication.AutoGenerateCsv.FileNamePostfixType.Date:
-					text2 += string.Format("_{0:0000}-{1:00}-{2:00}", now.Year, now.Month, now.Day);
+					fileName += string.Format("_{0:0000}-{1:00}-{2:00}", now.Year, now.Month, now.Day);
 					break;
 
 				case Communication.AutoGenerateCsv.FileNamePostfixType.DateTime:
-					text2 += string.Format("_{0:0000}-{1:00}-{2:00}_{3:00}-{4:00}-{5:00}", now.Year, now.Month, now.Day, now.Hour, now.Minute, now.Second);
+					fileName += string.Format("_{0:0000}-{1:00}-{2:00}_{3:00}-{4:00}-{5:00}", now.Year, now.Month, now.Day, now.Hour, now.Minute, now.Second);
 					break;
 			}
 
-			return Path.Combine(autoGenerateCsv.TargetDir, text2) + text;
+			return Path.Combine(autoGenerateCsv.TargetDir, fileName) + extension;
 		}
 
 		/// <summary>
@@ -1924,8 +1924,8 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
 		private void AlarmList(StreamWriter streamWriter, List<ChannelMetaData> channelMetas)
 		{
 			// This timestamp marks an unset clear time or confirm time, and is written as "-".
-			string text = "0001-01-01 00:00:00.000";
-			Dictionary<string, string> dictionary = new Dictionary<string, string>();
+			string unsetTime = "0001-01-01 00:00:00.000";
+			Dictionary<string, string> channelNos = new Dictionary<string, string>();
 			streamWriter.WriteLine();
 			streamWriter.WriteLine("#Alarm List");
 			streamWriter.WriteLine();
@@ -1955,37 +1955,37 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
 			this.spr,
 			"Time Alarm Confirmed"
 			}));
-			List<EventBase> list = new List<EventBase>();
+			List<EventBase> events = new List<EventBase>();
 			for (int i = 0; i < channelMetas.Count; i++)
 			{
 				ChannelMetaData channelMetaData = channelMetas[i];
 				if (this.analysisEvents.ContainsKey(channelMetaData._Id))
 				{
-					list.AddRange(this.analysisEvents[channelMetaData._Id]);
-					dictionary[channelMetaData._Id] = string.Format("CH{0}", i + 1);
+					events.AddRange(this.analysisEvents[channelMetaData._Id]);
+					channelNos[channelMetaData._Id] = string.Format("CH{0}", i + 1);
 				}
 			}
 
-			if (list.Count <= 0)
+			if (events.Count <= 0)
 			{
 				return;
 			}
 			// The events of all channels are merged and re-sorted by AlarmTime text, so numbering
 			// runs across all channels.
-			list.Sort((EventBase a, EventBase b) =>
+			events.Sort((EventBase a, EventBase b) =>
 			{
 				return String.Compare(((a as AlarmEvent).Condition as AlarmCondition).AlarmTime, ((b as AlarmEvent).Condition as AlarmCondition).AlarmTime);
 			});
-			for (int i = 0; i < list.Count; i++)
+			for (int i = 0; i < events.Count; i++)
 			{
-				AlarmCondition alarmCondition = (list[i] as AlarmEvent).Condition as AlarmCondition;
-				ChannelMetaData s = channelMetas.Find((ChannelMetaData ch) =>
+				AlarmCondition alarmCondition = (events[i] as AlarmEvent).Condition as AlarmCondition;
+				ChannelMetaData channel = channelMetas.Find((ChannelMetaData ch) =>
 				{
-					return ch._Id == (list[i] as AlarmEvent).ChannelId;
+					return ch._Id == (events[i] as AlarmEvent).ChannelId;
 				});
 				streamWriter.Write("{0}", i + 1);
 				streamWriter.Write(this.spr + alarmCondition.AlarmTime);
-				if (alarmCondition.RecoveryTime == text)
+				if (alarmCondition.RecoveryTime == unsetTime)
 				{
 					streamWriter.Write(this.spr + "-");
 				}
@@ -1994,9 +1994,9 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
 					streamWriter.Write(this.spr + alarmCondition.RecoveryTime);
 				}
 
-				streamWriter.Write(this.spr + s._Instrument._Name);
-				streamWriter.Write(this.spr + s._Instrument._Name);
-				streamWriter.Write(this.spr + dictionary[s._Id]);
+				streamWriter.Write(this.spr + channel._Instrument._Name);
+				streamWriter.Write(this.spr + channel._Instrument._Name);
+				streamWriter.Write(this.spr + channelNos[channel._Id]);
 				string format = "{0:" + string.Format("{0}{1}", "E", this.decimalPointNumberCsv) + "}";
 				if (string.IsNullOrEmpty(alarmCondition.StrSpecialValue))
 				{
@@ -2014,7 +2014,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
 				}
 				else
 				{
-					streamWriter.Write(this.spr + s._Value._UnitPrefix + s._Value._Unit);
+					streamWriter.Write(this.spr + channel._Value._UnitPrefix + channel._Value._Unit);
 				}
 
 				if (alarmCondition.LoValue != -3.4E+38)
@@ -2050,7 +2050,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Model
 						streamWriter.Write(this.spr + "TRIGGER");
 						break;
 				}
-				if (alarmCondition.RecognizedTime == text)
+				if (alarmCondition.RecognizedTime == unsetTime)
 				{
 					streamWriter.Write(this.spr + "-");
 				}
