@@ -1791,22 +1791,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.View
                             wgcGraph.DrawToBitmap(bmp, new Rectangle(0, 0, size.Width, size.Height));
                             if (saveMode == FormPowerScreenShot.SaveMode.EMF_FILE)
                             {
-                                using (Graphics refGraphics = wgcGraph.CreateGraphics())
-                                {
-                                    IntPtr hdc = refGraphics.GetHdc();
-                                    try
-                                    {
-                                        using (Metafile emf = new Metafile(file_name, hdc, new Rectangle(0, 0, size.Width, size.Height), MetafileFrameUnit.Pixel, EmfType.EmfPlusDual))
-                                        using (Graphics g = Graphics.FromImage(emf))
-                                        {
-                                            g.DrawImage(bmp, 0, 0, size.Width, size.Height);
-                                        }
-                                    }
-                                    finally
-                                    {
-                                        refGraphics.ReleaseHdc(hdc);
-                                    }
-                                }
+                                FormPowerScreenShot.SaveEmf(wgcGraph, bmp, file_name);
                             }
                             else
                             {

@@ -1005,22 +1005,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.View
 							}
 							if (saveMode == FormPowerScreenShot.SaveMode.EMF_FILE)
 							{
-								using (Graphics refGraphics = tblLayoutPanel.CreateGraphics())
-								{
-									IntPtr hdc = refGraphics.GetHdc();
-									try
-									{
-										using (Metafile metafile = new Metafile(file_name, hdc, new Rectangle(0, 0, bitmap_size.Width, bitmap_size.Height), MetafileFrameUnit.Pixel, EmfType.EmfPlusDual))
-										using (Graphics g = Graphics.FromImage(metafile))
-										{
-											g.DrawImage(bitmap, 0, 0, bitmap_size.Width, bitmap_size.Height);
-										}
-									}
-									finally
-									{
-										refGraphics.ReleaseHdc(hdc);
-									}
-								}
+								FormPowerScreenShot.SaveEmf(tblLayoutPanel, bitmap, file_name);
 							}
 							else
 							{

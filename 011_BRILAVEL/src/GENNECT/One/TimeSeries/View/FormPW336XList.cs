@@ -1231,22 +1231,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.View
                                 if (saveMode == FormPowerScreenShot.SaveMode.EMF_FILE)
                                 {
                                     // ファイルに変換
-                                    using (Graphics refGraphics = dgvList.CreateGraphics())
-                                    {
-                                        IntPtr hdc = refGraphics.GetHdc();
-                                        try
-                                        {
-                                            using (Metafile metafile = new Metafile(file_name, hdc, new Rectangle(0, 0, bitmap.Width, bitmap.Height), MetafileFrameUnit.Pixel, EmfType.EmfPlusDual))
-                                            using (Graphics g = Graphics.FromImage(metafile))
-                                            {
-                                                g.DrawImage(bitmap, 0, 0, bitmap.Width, bitmap.Height);
-                                            }
-                                        }
-                                        finally
-                                        {
-                                            refGraphics.ReleaseHdc(hdc);
-                                        }
-                                    }
+                                    FormPowerScreenShot.SaveEmf(dgvList, bitmap, file_name);
                                 }
                                 else
                                 {

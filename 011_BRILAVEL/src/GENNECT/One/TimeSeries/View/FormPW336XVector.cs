@@ -278,22 +278,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.View
                             if (saveMode == FormPowerScreenShot.SaveMode.EMF_FILE)
                             {
                                 // 拡張メタファイル形式で保存
-                                using (Graphics ref_g = this.hvcVectorControl.CreateGraphics())
-                                {
-                                    IntPtr hdc = ref_g.GetHdc();
-                                    try
-                                    {
-                                        using (Metafile emf = new Metafile(file_name, hdc, new Rectangle(0, 0, size2.Width, size2.Height), MetafileFrameUnit.Pixel, EmfType.EmfPlusDual))
-                                        using (Graphics emf_g = Graphics.FromImage(emf))
-                                        {
-                                            emf_g.DrawImage(svg_image, 0, 0, size2.Width, size2.Height);
-                                        }
-                                    }
-                                    finally
-                                    {
-                                        ref_g.ReleaseHdc(hdc);
-                                    }
-                                }
+                                FormPowerScreenShot.SaveEmf(this.hvcVectorControl, svg_image, file_name);
                             }
                             else
                             {

@@ -794,22 +794,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.View
                 tblLayoutPanel.DrawToBitmap(bmp, new Rectangle(0, 0, size.Width, size.Height));
                 if (saveMode == FormPowerScreenShot.SaveMode.EMF_FILE)
                 {
-                  using (Graphics refGraphics = tblLayoutPanel.CreateGraphics())
-                  {
-                    IntPtr hdc = refGraphics.GetHdc();
-                    try
-                    {
-                      using (var mf = new Metafile(file_name, hdc, new Rectangle(0, 0, size.Width, size.Height), MetafileFrameUnit.Pixel, EmfType.EmfPlusDual))
-                      using (Graphics g = Graphics.FromImage(mf))
-                      {
-                        g.DrawImage(bmp, 0, 0, size.Width, size.Height);
-                      }
-                    }
-                    finally
-                    {
-                      refGraphics.ReleaseHdc(hdc);
-                    }
-                  }
+                  FormPowerScreenShot.SaveEmf(tblLayoutPanel, bmp, file_name);
                 }
                 else
                 {

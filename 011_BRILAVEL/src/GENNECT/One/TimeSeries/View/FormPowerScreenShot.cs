@@ -1,5 +1,7 @@
 using BRILAVEL.GENNECT.One.Common.Utilities;
 using System;
+using System.Drawing;
+using System.Drawing.Imaging;
 using System.Windows.Forms;
 
 namespace BRILAVEL.GENNECT.One.TimeSeries.View
@@ -54,6 +56,31 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.View
         /// <param name="file_name">ファイル名</param>
         /// <returns>処理結果を返却</returns>
         public delegate bool SaveProc(SaveMode saveMode, string file_name);
+
+        /// <summary>
+        /// Writes the image, at its own size, into an enhanced metafile (EMF file) for the EMF
+        /// save mode. Bitmap.Save with ImageFormat.Emf writes PNG data instead. The reference
+        /// control's device context sets the metafile's resolution.
+        /// </summary>
+        public static void SaveEmf(Control reference, Image image, string file_name)
+        {
+            using (Graphics refGraphics = reference.CreateGraphics())
+            {
+                IntPtr hdc = refGraphics.GetHdc();
+                try
+                {
+                    using (Metafile metafile = new Metafile(file_name, hdc, new Rectangle(0, 0, image.Width, image.Height), MetafileFrameUnit.Pixel, EmfType.EmfPlusDual))
+                    using (Graphics g = Graphics.FromImage(metafile))
+                    {
+                        g.DrawImage(image, 0, 0, image.Width, image.Height);
+                    }
+                }
+                finally
+                {
+                    refGraphics.ReleaseHdc(hdc);
+                }
+            }
+        }
 
         /// <summary>
         /// コンストラクタ

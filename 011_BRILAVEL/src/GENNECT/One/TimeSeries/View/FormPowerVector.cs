@@ -352,22 +352,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.View
                                 pnlVector.DrawToBitmap(bmp, new Rectangle(0, 0, size.Width, size.Height));
                                 if (saveMode == FormPowerScreenShot.SaveMode.EMF_FILE)
                                 {
-                                    using (Graphics refGraphics = this.CreateGraphics())
-                                    {
-                                        IntPtr hdc = refGraphics.GetHdc();
-                                        try
-                                        {
-                                            using (var mf = new System.Drawing.Imaging.Metafile(file_name, hdc))
-                                            using (Graphics g = Graphics.FromImage(mf))
-                                            {
-                                                g.DrawImage(bmp, 0, 0, size.Width, size.Height);
-                                            }
-                                        }
-                                        finally
-                                        {
-                                            refGraphics.ReleaseHdc(hdc);
-                                        }
-                                    }
+                                    FormPowerScreenShot.SaveEmf(this, bmp, file_name);
                                 }
                                 else
                                 {

@@ -454,22 +454,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.View
                                 {
                                     // The image is rendered as a bitmap first, and then drawn into
                                     // a metafile that is written to the file.
-                                    using (var refGraphics = pnlVector.CreateGraphics())
-                                    {
-                                        IntPtr hdc = refGraphics.GetHdc();
-                                        try
-                                        {
-                                            using (var metafile = new Metafile(file_name, hdc, new Rectangle(0, 0, size.Width, size.Height), MetafileFrameUnit.Pixel))
-                                            using (var mg = Graphics.FromImage(metafile))
-                                            {
-                                                mg.DrawImage(bmp, 0, 0, size.Width, size.Height);
-                                            }
-                                        }
-                                        finally
-                                        {
-                                            refGraphics.ReleaseHdc(hdc);
-                                        }
-                                    }
+                                    FormPowerScreenShot.SaveEmf(pnlVector, bmp, file_name);
                                 }
                                 else
                                 {
