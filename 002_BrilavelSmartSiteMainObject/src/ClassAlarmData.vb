@@ -417,7 +417,7 @@ Public Class ClassAlarmData
 
   Private Function GetrpID() As String
     '2023.06.50 単位系設定(ユニットID表記・ユニットカテゴリ表記)の追加
-    Return _AlarmModule.ToStringID
+    Return If(_AlarmModule Is Nothing, String.Empty, _AlarmModule.ToStringID)
   End Function
 
 
