@@ -40,6 +40,7 @@ Public Class ClassVirtualCalcModule
     Private CLassRPN As HiLibRPN.RPNCalc = New HiLibRPN.RPNCalc
     Protected Record As H2300.ClassRecord = New H2300.ClassRecord
     Private m_AlarmCollectSetting As Module2300MeasModule.ClassAlarmCollectSetting
+    Private ReadOnly m_AlarmCollectLock As New Object
 #End Region
 
 #Region "アプリケーションレイヤー向けのメソッドなど"
@@ -67,9 +68,9 @@ Public Class ClassVirtualCalcModule
             MeasMemberSetting = CreateMeasMemberSetting()
             Me.SetDefaultValue(Manager, ModuleType, ModuleID, ComModule, fNewCreate)
             SetMeasMember(MeasMemberSetting)  '基本クラスの配列変数も初期化しておく
-            ' Alarm collection state is only set up on this default path.
-            InitAlarmCollect(fNewCreate)
         End If
+        ' Alarm collection state is set up on both the loaded and default paths.
+        InitAlarmCollect(fNewCreate)
     End Sub
     Protected Overrides Sub DisposeFunc()
         RemoveHandler MyManager.InitializeCompleted, New ClassModuleManager.InitializeCompletedEventHandler(AddressOf ModuleManager_InitializeCompleted)
@@ -278,13 +279,13 @@ Public Class ClassVirtualCalcModule
         Get
             ' Readers get a clone, so a setter replacing the object cannot change a copy
             ' already handed out.
-            SyncLock m_AlarmCollectSetting
+            SyncLock m_AlarmCollectLock
                 Return m_AlarmCollectSetting.Clone()
             End SyncLock
         End Get
         Set(ByVal Value As Module2300MeasModule.ClassAlarmCollectSetting)
             '読みとりイベントをとめることが出来ないため SyncLockで直接保護
-            SyncLock m_AlarmCollectSetting
+            SyncLock m_AlarmCollectLock
                 m_AlarmCollectSetting = Value
                 ' Every assignment is written to disk straight away.
                 HiLib.ModuleSystem.ObjectSerialize(GetAlarmSettingFileName, m_AlarmCollectSetting, True)

@@ -7,6 +7,8 @@ Public Module H2300
     Private ReadOnly Time2300Base As New DateTime(2000, 1, 1, 0, 0, 0)
 
     Public Function To2300Time(ByVal d As DateTime) As Integer
+        ' A date before the base, such as the unset start date of a module that never recorded, gives 0.
+        If d < Time2300Base Then Return 0
         Return CInt(Math.Floor((d - Time2300Base).TotalSeconds))
     End Function
 

@@ -122,11 +122,13 @@ Namespace P002
             Assert.Equal(5.0!, calc.MeasMember(0).MeasValue)
             Assert.Equal("Name CH1", calc.MeasMember(0).Comment)
 
-            ' The expression and the channel come back with the saved list.
+            ' The expression, the channel and the alarm collection state come back with the saved list.
+            calc.AlarmCollectSetting = New Module2300MeasModule.ClassAlarmCollectSetting With {.CollectedAlarmNo = 3}
             sm.SaveSetting()
             sm = New ClassSystemManager(ListName, True)
             calc = DirectCast(sm.GetMeasModule(calc.ComID, 1), ClassVirtualCalcModule)
             Assert.Equal("Name CH1", calc.MeasMember(0).Comment)
+            Assert.Equal(3, calc.AlarmCollectSetting.CollectedAlarmNo)
             sm.GetComModule(m.ComID).MonitorSetValue(New List(Of Dictionary(Of String, Object)) From {Entry(m, 0, 1.0), Entry(m, 1, -7.0)})
             Assert.Equal(-3.0!, calc.MeasMember(0).MeasValue)
         End Sub
