@@ -657,6 +657,9 @@ Public Module ModuleHelper
     If TypeOf _mm Is Class_MR8875 Then
       CType(_mm, Class_MR8875).GetSetting(r, l, m)
     End If
+    If TypeOf _mm Is Class_MR8847A Then
+      CType(_mm, Class_MR8847A).GetSetting(r, l, m)
+    End If
     If TypeOf _mm Is Class_LR8101 Then
       CType(_mm, Class_LR8101).GetSetting(r, l, m)
     End If
@@ -722,6 +725,9 @@ Public Module ModuleHelper
     End If
     If TypeOf _mm Is Class_MR8875 Then
       CType(_mm, Class_MR8875).SetSetting(r, l, m, _ModuleID)
+    End If
+    If TypeOf _mm Is Class_MR8847A Then
+      CType(_mm, Class_MR8847A).SetSetting(r, l, m, _ModuleID)
     End If
     If TypeOf _mm Is Class_LR8101 Then
       CType(_mm, Class_LR8101).SetSetting(r, l, m, _ModuleID)

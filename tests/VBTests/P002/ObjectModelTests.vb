@@ -108,6 +108,17 @@ Namespace P002
         End Sub
 
         <Fact>
+        Public Sub MR8847AHandsOutAndTakesItsChannelSettings()
+            Dim sm As New ClassSystemManager(ListName, True)
+            Dim m As ClassMeasModule = AddInstrument(sm, "MR8847A", "8", SysDefine.MODULE_MR8847A, {"V"}, Nothing)
+            Dim r As H2300.ClassRecord = Nothing, l As Module230x.ClassLowPower = Nothing, ms As ModuleMeasMember.ClassMeasMemberSetting() = Nothing
+            ModuleHelper.GetSetting(m, r, l, ms)
+            ms(0).Comment = "Edited"
+            ModuleHelper.SetSetting(m, r, l, ms, m.ModuleID)
+            Assert.Equal("Edited", m.MeasMember(0).Comment)
+        End Sub
+
+        <Fact>
         Public Sub CalculationModuleComputesItsChannelsFromOtherMembersThroughRpn()
             Dim sm As New ClassSystemManager(ListName, True)
             Dim m As ClassMeasModule = AddInstrument(sm, "LR8450", "5", SysDefine.MODULE_LR8450, {"V", "V"}, Nothing)
