@@ -49,6 +49,16 @@ Partial Public Class DashboardPage
     ''' <param name="IParentContainer"></param>
     Public Sub New(ByVal IParentContainer As HiLibForm.IFormContainer, language As Integer, nOperationId As Integer, loginStatus As Boolean)
 
+        Select Case language
+            Case PARAM_ENGLISH
+                currentUILanguage = New CultureInfo("en")
+            Case PARAM_JAPANESE
+                currentUILanguage = New CultureInfo("ja")
+        End Select
+        If currentUILanguage IsNot Nothing Then
+            System.Threading.Thread.CurrentThread.CurrentUICulture = currentUILanguage
+        End If
+
         ' この呼び出しはデザイナーで必要です。
         InitializeComponent()
 
