@@ -288,8 +288,8 @@ Public Class FormElapsedTime
                 Next
 
                 FontReset() ' フォントのリセット
-                Me.ArrangeLabel() 'ラベルを設定された条件どおりに中央に配置する
                 Me.ResetLabel() '各項目の名称をセット
+                Me.ArrangeLabel() 'ラベルを設定された条件どおりに中央に配置する
 
             End If
         End Using
@@ -563,7 +563,7 @@ Public Class FormElapsedTime
 #Region "リソース初期化"
     Private Sub InitResources()
 
-        My.Resources.FormMDI_Res.Culture = New System.Globalization.CultureInfo(Settings.Default.Language)
+        My.Resources.FormElapsedTime_Res.Culture = New System.Globalization.CultureInfo(Settings.Default.Language)
 
         Me.Text = My.Resources.FormElapsedTime_Res.Res_TitleName
 
