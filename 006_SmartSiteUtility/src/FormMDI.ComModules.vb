@@ -245,6 +245,7 @@ Partial Public Class FormMDI
                     Call ModuleHelper.GetSetting(ClassMeasModuleSet, setRecorder, lowPower, measSet)
 
                     Call UpdateModule(moduleType, comms(i), eachMeterPoint)
+                    If eachMeterPoint Is Nothing Then Exit For
 
                     Call ModuleHelper.GetSetting(eachMeterPoint, setRecorder, lowPower, measMember)
 
@@ -285,7 +286,6 @@ Partial Public Class FormMDI
                             Next
                         End If
                     End If
-                    If eachMeterPoint Is Nothing Then Exit For
                     ' The module's combine entry is cleared and then rebuilt from the new channel
                     ' selection.
                     ClearGennectSsuCombineList(eachMeterPoint.ComID, eachMeterPoint.ModuleID)
@@ -385,6 +385,7 @@ Partial Public Class FormMDI
         ' The dialog is modal and owned by this form. The call returns only after the dialog is
         ' closed.
         oMeasValueDigitForm.ShowDialog(Me)
+        oMeasValueDigitForm.Dispose()
     End Sub
 
     Private Sub OnApplyEvent()
