@@ -47,8 +47,8 @@ Partial Public Class FormMDI
         'アラームは設定時に上書きするため問題なし（設定時は問題なかった？）
         'countがあっていればロード後の処理でも問題なく更新されます。
         Dim coms() As ClassComModule = SystemManager.GetAllComModule()
-		' The layout is written back and LayoutManager closed only inside this block. When
-		' GetAllComModule returns Nothing, neither happens.
+		' The layout is written back and LayoutManager closed after this block, whether or not
+		' GetAllComModule returns any modules.
 		If Not coms Is Nothing Then
 			For Each com As ClassComModule In coms
 				Dim meass() As ClassMeasModule = com.GetAllMeasModule()
@@ -66,6 +66,10 @@ Partial Public Class FormMDI
                                 End If
                             Next
                         End If
+                    Next
+                End If
+            Next
+        End If
 
                         'ch layoutの改行処理
                         Try
@@ -131,9 +135,6 @@ Partial Public Class FormMDI
                             End If
                         Catch ex As Exception
                         End Try
-                    Next
-                End If
-            Next
 
             'ロードしたレイアウト情報をパラメータ保存フォルダにコピー
             SystemManager.LayoutOwnerControl = New ScrollableControl
@@ -144,7 +145,6 @@ Partial Public Class FormMDI
 
             LayoutManager.Close()
             LayoutManager = Nothing
-        End If
     End Sub
 
     Private Sub MapEditor_FormClosed(sender As Object, e As FormClosedEventArgs)
@@ -554,9 +554,9 @@ Partial Public Class FormMDI
         Dim _val = New Dictionary(Of String, String)
         ' Gets the unit of each channel of this model/serial from GENNECTXSSU_Combine.MeasItemCombineList
         For Each _combine As MeasItemCombineTable In mMainController.RTMainController.GENNECTXSSU_Combine.MeasItemCombineList
-            ' This is a prefix match on both fields. Model "ABC" also picks up entries for "ABC1",
+            ' Both fields must match exactly. Model "ABC" does not pick up entries for "ABC1",
             ' and the same holds for serials.
-            If _combine IsNot Nothing AndAlso Not (Not _combine.Model.StartsWith(model) Or Not _combine.Serial.StartsWith(serial)) Then
+            If _combine IsNot Nothing AndAlso _combine.Model = model AndAlso _combine.Serial = serial Then
                 ' Entries with the same ChId overwrite each other; the last one in the list wins.
                 _val(_combine.ChId) = GetUnitFromModule(_combine)
             End If

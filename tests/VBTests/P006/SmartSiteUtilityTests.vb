@@ -217,6 +217,32 @@ Namespace P006
             Assert.StartsWith("LR8450#1 #01", FormAlarmList.GetAlarmItemTexts(a)(1))
         End Sub
 
+        ' After the map editor swaps an instrument's two channels, each layout item follows its
+        ' channel once (FormMDI.UpdateLayoutList), also in a list of two instruments.
+        <Fact>
+        Public Sub LayoutItemFollowsItsSwappedChannelOnce()
+            Dim sm As ClassSystemManager = NewList("LR8450")
+            Dim root As TreeNode = sm.GetModuleManager.GetRouteTreeNode()
+            Dim cm As ClassComModule = sm.GetModuleManager.AddModuleCom(SysDefine.E_MODULEMODE.MM_GPIB, root)
+            sm.SetChCountModel(cm.ComID, 1, 2)
+            sm.GetModuleManager.AddModuleMeas(SysDefine.MODULE_LR8450, SysDefine.SearchTreeNode(root, cm))
+            Dim m As ClassMeasModule = sm.GetAllMeasModule()(0)
+            Dim LayoutFile As String = sm.GetLayoutSettingPath(True) & Brilavel.SmartSite.LibLayout.ClassCurrentLayout.Load().CurrentLayoutName & ".xml"
+            Dim Layout As New Brilavel.SmartSite.LibLayout.ClassLayoutSave
+            Layout.LayoutParts.Add(New Brilavel.SmartSite.LibLayout.ControlSave With {.MemberList = New List(Of SysDefine.MeasMemberSaveLoad) From {New SysDefine.MeasMemberSaveLoad With {.ComID = m.ComID, .ModuleID = m.ModuleID, .MemberIndex = 0}}})
+            Assert.True(Brilavel.SmartSite.Lib.ModuleSystem.ObjectSerialize(LayoutFile, Layout, False))
+
+            GetType(FormMDI).Assembly.GetType("SmartSiteUtility.SysMain").GetMethod("InitializeLanguage", BindingFlags.Static Or BindingFlags.NonPublic).Invoke(Nothing, Nothing)
+            Using Main As New FormMDI()
+                GetType(FormMDI).GetField("SystemManager", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(Main, sm)
+                Dim Swap As New List(Of FormMDI.ChLayoutCombineInfoClass) From {New FormMDI.ChLayoutCombineInfoClass(m.ComID, m.ModuleID, 0, 1), New FormMDI.ChLayoutCombineInfoClass(m.ComID, m.ModuleID, 1, 0)}
+                GetType(FormMDI).GetMethod("UpdateLayoutList", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Main, New Object() {Swap})
+            End Using
+
+            Layout = DirectCast(Brilavel.SmartSite.Lib.ModuleSystem.ObjectDeserialize(LayoutFile, GetType(Brilavel.SmartSite.LibLayout.ClassLayoutSave)), Brilavel.SmartSite.LibLayout.ClassLayoutSave)
+            Assert.Equal(1, Layout.LayoutParts(0).MemberList(0).MemberIndex)
+        End Sub
+
         ' The elapsed-time window closed with its title bar's close button is no longer displayed
         ' at the next start (Mono draws that title bar and sends no WM_SYSCOMMAND).
         <Fact>
