@@ -426,6 +426,7 @@ Partial Public Class FormMDI
         SystemManager.SetBackGroundFunction(False)
         Dim f As New FormComCheck(SystemManager)
         f.ShowDialog()
+        f.Dispose()
         SystemManager.SetBackGroundFunction(True)
 
         WaveButtonVisibleControl()
