@@ -684,24 +684,34 @@ Public MustInherit Class ClassFormControl
     End Sub
 
     ''' <summary>
-    ''' For line graphs, Nothing leaves the list unchanged. Otherwise the list is replaced, with
-    ''' Nothing entries and duplicates dropped. If the result is empty, the method stops before
-    ''' the subclass is notified. Other parts need UseMeasMember, or the call does nothing.
+    ''' For line graphs, Nothing leaves the list unchanged. Otherwise the new items, with Nothing
+    ''' entries and duplicates dropped, go to the subclass if any are left, and the list then
+    ''' holds every member of every module again, as when the graph is created or loaded. Other
+    ''' parts need UseMeasMember, or the call does nothing.
     ''' </summary>
     Private Sub _ChangedMeasMember(NewList As List(Of ISaveLoadObject), Optional fAppend As Boolean = False)
         If ControlType = EnumLayoutPartsType.LineGraph Then
             If NewList Is Nothing Then Exit Sub
 
+            RemoveHandlerMeasMember(MeasMemberList)
             MeasMemberList.Clear()
             For N As Integer = 0 To NewList.Count - 1
                 If Not NewList(N) Is Nothing AndAlso MeasMemberList.IndexOf(NewList(N)) < 0 Then
                     MeasMemberList.Add(NewList(N))
                 End If
             Next
-            If MeasMemberList.Count = 0 Then Exit Sub
-            ov_ChangedMeasMember()
+            If MeasMemberList.Count > 0 Then
+                ov_ChangedMeasMember()
 
-            ov_UpdateMeasValue()
+                ov_UpdateMeasValue()
+            End If
+
+            ' The graph plots items of any module, so it listens to them all.
+            MeasMemberList.Clear()
+            For Each M As ClassMeasModule In SysManager.GetAllMeasModule
+                MeasMemberList.AddRange(M.MeasMember)
+            Next
+            AddHandlerMeasMember(MeasMemberList)
         ElseIf IsAttribute(EnumAttribute.UseMeasMember) Then
             ' Single-item parts always replace their item. They ignore a list with more than
             ' one item or a list holding the item they already show; e.g. dropping two items
