@@ -340,6 +340,7 @@ Public Class ClassIoPicture
             Setting.ConnectionStatus = fDispConnectStatus
         End If
 
+        SetEventHandler()
         ov_UpdateMeasValue()
     End Sub
 
