@@ -15,7 +15,7 @@ Public Class ClassJsonSerializer
 
         Using ms As New MemoryStream()
             ser.WriteObject(ms, obj)
-            json = encoding.GetString(ms.ToArray())
+            json = System.Text.Encoding.UTF8.GetString(ms.ToArray())
         End Using
 
         Return json
