@@ -184,7 +184,7 @@ Public Class ClassLayoutManager
         ' only when a name recurs after CSVNo is reset for the same layout. For layout A, the
         ' first run gives A_1, A_2, and the next run gives A_1_2, A_2_2.
         CSVNo += 1
-        Key = String.Format(String.Format("{0}_{1}", CurrentGraphLayoutName, CSVNo))
+        Key = String.Format("{0}_{1}", CurrentGraphLayoutName, CSVNo)
 
         If GraphLayoutNameCSV.ContainsKey(Key) = True Then
             Count = GraphLayoutNameCSV(Key)
@@ -196,7 +196,7 @@ Public Class ClassLayoutManager
         If Count = 1 Then
             str = Key
         Else
-            str = String.Format(String.Format("{0}_{1}", Key, Count))
+            str = String.Format("{0}_{1}", Key, Count)
         End If
 
         Return str
@@ -1162,7 +1162,10 @@ Public Class ClassLayoutManager
             Return 0
         End If
 
-        Dim FunctionNumber As Integer = Mid(Key, 2, Key.Length - 1)
+        Dim FunctionNumber As Integer
+        If Integer.TryParse(Mid(Key, 2, Key.Length - 1), FunctionNumber) = False Then
+            Return 0
+        End If
 
         If 1 <= FunctionNumber AndAlso FunctionNumber <= 8 Then
             Return FunctionNumber
@@ -1550,6 +1553,8 @@ Public Class ClassLayoutManager
             If a.Length <> b.Length Then
                 Return False
             End If
+            a.Position = 0
+            b.Position = 0
             For pos As Long = 0 To a.Length
                 If a.ReadByte() <> b.ReadByte() Then
                     Return False
@@ -2277,6 +2282,7 @@ Public Class ClassLayoutManager
         g.InterpolationMode = Quality
         '縮小した画像を描画する
         g.DrawImage(Source, Point.X, Point.Y, rectDest.Width, rectDest.Height)
+        g.Dispose()
 
         Return bmpDest
     End Function
