@@ -152,7 +152,7 @@ Public Class ControlGraphPage
         Dim rMax, rMin As Single
 
         Try
-            rMax = CType(TextRangeMax.Text, Single)
+            rMax = Single.Parse(TextRangeMax.Text, CultureInfo.InvariantCulture)
         Catch ex As Exception
             tabCtrl.SelectedTab = Me.Parent
             MessageBox.Show(ex.Message)
@@ -161,7 +161,7 @@ Public Class ControlGraphPage
         End Try
 
         Try
-            rMin = CType(TextRangeMin.Text, Single)
+            rMin = Single.Parse(TextRangeMin.Text, CultureInfo.InvariantCulture)
         Catch ex As Exception
             tabCtrl.SelectedTab = Me.Parent
             MessageBox.Show(ex.Message)
@@ -249,6 +249,7 @@ Public Class ControlGraphPage
         ' Custom (5) is never offered.
         drawPen.DashStyle = CType(index, Drawing2D.DashStyle)
         e.Graphics.DrawLine(drawPen, e.Bounds.Left, y, e.Bounds.Right, y)
+        drawPen.Dispose()
 
         ''フォーカスを示す矩形を描く
         e.DrawFocusRectangle()
@@ -702,6 +703,7 @@ Public Class ControlGraphPage
                     ' boxes show. On failure that page's tab is selected and nothing is copied.
                     If Not DirectCast(tabCon.TabPages(i).Controls(0), ControlGraphPage).UpdateData Then
                         tabCon.SelectedIndex = i
+                        Cd.Dispose()
                         Exit Sub
                     End If
                     copitem = DirectCast(tabCon.TabPages(i).Controls(0), ControlGraphPage).PageItem
@@ -761,6 +763,7 @@ Public Class ControlGraphPage
             RedisplayData()
 
         End If
+        Cd.Dispose()
     End Sub
 
     ''' <summary>

@@ -265,5 +265,25 @@ Namespace P010
             Assert.Equal(3, refused)
             Assert.Equal({7, 7}, g.aa.Select(Function(i) i.DivisionNumber).ToArray())
         End Sub
+
+        <Fact>
+        Public Sub GraphSettingKeepsTheRangeItShowsUnderACommaDecimalCulture()
+            Dim sm As ClassSystemManager = NewSystem()
+            Dim lm As ClassLayoutManager = NewLayoutManager(sm)
+            Dim cs As ControlSave = LineGraphSave({sm.GetAllMeasModule()(0).MeasMember(0)})
+            cs.LineGraph.aa(0).RangeMax = 1.5F
+            lm.AddLayoutParts(cs)
+            Dim culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+            Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+            Try
+                ' The graph page shows 1.5; OK stores it back unchanged.
+                RunPartDialog(lm.GetAllLayoutParts()(0), New List(Of KeyValuePair(Of Func(Of Boolean), Action)) From {
+                    [Step](Function() Open("FormGraphSetting") IsNot Nothing, Sub() Find(Of TabControl)(Open("FormGraphSetting"), "TabControl").SelectedIndex = 1),
+                    [Step](Function() CopyButton().CanSelect, Sub() Find(Of Button)(Open("FormGraphSetting"), "ButtonUpdate").PerformClick())})
+            Finally
+                Threading.Thread.CurrentThread.CurrentCulture = culture
+            End Try
+            Assert.Equal(1.5F, lm.GetAllLayoutParts()(0).ToControlSave().LineGraph.aa(0).RangeMax)
+        End Sub
     End Class
 End Namespace
