@@ -205,10 +205,14 @@ Class ControlGraphicBar
                 '表示するバー要素の設定
                 If m = 1 Then
                     PictureBox1.Height = 0
+                    PictureBox1.Width = 0
                     PictureBox2.Height = Me.Panel1.Height
+                    PictureBox2.Width = Me.Panel1.Width
                 Else
                     PictureBox1.Height = Me.Panel1.Height
+                    PictureBox1.Width = Me.Panel1.Width
                     PictureBox2.Height = 0
+                    PictureBox2.Width = 0
                 End If
 
                 'リミットラインの無効化・位置・幅高さ設定
@@ -547,6 +551,7 @@ Class ControlGraphicBar
             g.DrawString(sScale, fnt, bAlarm, 6, PictureBox4.Top + sz.Height / 2)
         End If
 
+        sf.Dispose()
         fnt.Dispose()
         bAlarm.Dispose()
         brush.Dispose()
@@ -587,10 +592,10 @@ Class ControlGraphicBar
         Else
             ' These 10 px margins match the scale margins used in SetGaugeLine.
             Me.Panel1.Top = 10
-            Me.Panel1.Left = 0
-            Me.Panel1.Height = Me.Height - 20
-            Me.Panel1.Width = Me.Width
             PictureBox5.Width = GetGaugeWidth()
+            Me.Panel1.Left = PictureBox5.Width
+            Me.Panel1.Height = Me.Height - 20
+            Me.Panel1.Width = Me.Width - PictureBox5.Width
             PictureBox5.Height = Me.Height
         End If
     End Sub
