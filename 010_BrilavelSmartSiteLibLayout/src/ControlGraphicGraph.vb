@@ -679,6 +679,7 @@ SET_VERT_LEAVE_FUNC2:
         ' 処理終了後の後始末
         myNewSolidBrush.Dispose()
         myPen.Dispose()
+        format.Dispose()
         gg.Dispose()
         gb.Dispose()
 
@@ -1215,7 +1216,7 @@ SET_VERT_LEAVE_FUNC2:
 
         If ms < monitorIntervalMs Then
             ms = monitorIntervalMs
-        ElseIf Me.stepTime.TotalMilliseconds Mod monitorIntervalMs Then
+        ElseIf ms Mod monitorIntervalMs Then
             ms = monitorIntervalMs
         End If
 
@@ -1381,7 +1382,7 @@ SET_VERT_LEAVE_FUNC2:
                 arg = New MouseEventArgs(.Button, .Clicks, p.X, p.Y, .Delta)
             End With
         End If
-        RaiseEvent MouseMove2(sender, e)
+        RaiseEvent MouseMove2(sender, arg)
     End Sub
 
     ''' <summary>
@@ -1591,8 +1592,12 @@ SET_VERT_LEAVE_FUNC2:
 
                             WriteCSVValues(out_values, out_text)
                             ' DrawGraph touches controls and bitmaps, so it is marshalled to the
-                            ' UI thread. Invoke blocks the task until it has run.
-                            Me.Invoke(Sub() DrawGraph())
+                            ' UI thread. BeginInvoke queues it without blocking the task.
+                            Try
+                                Me.BeginInvoke(Sub() If Not Me.IsDisposed Then DrawGraph())
+                            Catch ex As InvalidOperationException
+                                ' The handle is gone once the control is disposed, so there is nothing to redraw.
+                            End Try
                             calcSnapshot = Nothing
                         End Sub
                     )
