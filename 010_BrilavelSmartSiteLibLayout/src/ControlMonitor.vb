@@ -293,8 +293,8 @@ Public Class ControlMonitor
     Private Sub ChangeWidth(ByVal Data As String, ByVal isValue As Boolean, ByVal isValuePrev As Boolean)
         Dim DataWidth As Integer
 
-        DataWidth = DataLength(Data, isValue)
         IsDefaultWidthPrev = IsDefaultWidth
+        DataWidth = DataLength(Data, isValue)
         IsWidthChanged = False
 
         ' And binds tighter than Or, so this reads (prev And cur) Or (Not prev And Not cur): the
