@@ -395,21 +395,20 @@ L:
     End Sub
 
     ''' <summary>
-    ''' The OFF-image test reads ImageExList, not the grid, so it sees the list as passed in, not
-    ''' images picked in the grid before OK.
+    ''' The OFF-image test reads the grid, so it sees the images picked or cleared in the grid
+    ''' before OK.
     ''' </summary>
     Private Function CheckImageExList() As Boolean
         ' // Nothing許可必須
         If IsNullOrEmpty(Me.TextImageOFF.Text) Then
             Dim checked As Boolean = False
-            If Me.ImageExList IsNot Nothing Then
-                For Each imgEx As IoPictureItem.ImageEx In Me.ImageExList
-                    If Not IsNullOrEmpty(imgEx.Image) Then
-                        checked = True
-                        Exit For
-                    End If
-                Next
-            End If
+            For Each row As DataGridViewRow In Me.DataGridView1.Rows
+                Dim cellValue As Object = row.Cells(Me.ColumnImageFile.Index).Value
+                If cellValue IsNot Nothing AndAlso Not IsNullOrEmpty(cellValue.ToString) Then
+                    checked = True
+                    Exit For
+                End If
+            Next
 
             If Not checked Then
                 '// 異常終了 (設定を要求するコントロールへSELECT)

@@ -6,7 +6,7 @@ Imports Brilavel.SmartSite.MainObject
 Imports Xunit
 
 Namespace P010
-    ' Line graphs of a layout.
+    ' Line graphs and the I/O picture dialog of a layout.
     Public Class GraphTests
         Implements IDisposable
 
@@ -89,6 +89,66 @@ Namespace P010
             Dim lines As String() = Monitor(sm, 1000, 301)
             Assert.InRange(watch.Elapsed.TotalSeconds, 0, 5)
             Assert.Equal("1", lines.Last().Split(","c)(0))
+        End Sub
+
+        Private Shared Function Find(Of T As Control)(parent As Control, name As String) As T
+            Return DirectCast(parent.Controls.Find(name, True)(0), T)
+        End Function
+
+        <Fact>
+        Public Sub IoPictureOfTwoMembersTakesTheImagePickedForOneOfThemInItsGrid()
+            Dim lm As ClassLayoutManager = NewLayout()
+            Dim members As ClassMeasMember() = lm.GetSystemManager.GetAllMeasModule()(0).MeasMember
+            Dim pic As String = Path.Combine(Path.GetTempPath(), ListName & ".png")
+            Using bmp As New Drawing.Bitmap(8, 8)
+                bmp.Save(pic, Drawing.Imaging.ImageFormat.Png)
+            End Using
+            ' The part as a layout file holds it: Monitor keeps its colours, MemberList its members.
+            lm.AddLayoutParts(New ControlSave With {.ControlType = EnumLayoutPartsType.IoPicture, .Size = New Drawing.Size(32, 32),
+                .FontSize = New ControlSave.FontSave With {.Name = "Arial"}, .IoPicture = New IoPictureItem, .Monitor = New MonitorItem,
+                .MemberList = members.Select(Function(m) SysDefine.MakeMeasMemberSaveLoad(m)).ToList()})
+            Dim io As ClassFormControl = lm.GetAllLayoutParts()(0)
+
+            ' The part's setting dialog (first entry of its menu): image mode, one image per member,
+            ' picked for the first member only, then OK. A refusal is closed and the dialog cancelled.
+            Dim refused As Integer = 0
+            Dim picked As Boolean = False
+            Using t As New Timer With {.Interval = 100}
+                AddHandler t.Tick, Sub()
+                                       Dim dlg As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.Visible AndAlso f.Name = "DialogIoPicture")
+                                       Dim box As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.Visible AndAlso f.GetType().Name.Contains("MessageBox"))
+                                       If box IsNot Nothing Then
+                                           refused += 1
+                                           box.Close()
+                                       ElseIf dlg IsNot Nothing AndAlso picked Then
+                                           Find(Of Button)(dlg, "Cancel_Button").PerformClick()
+                                       ElseIf dlg IsNot Nothing Then
+                                           picked = True
+                                           Find(Of RadioButton)(dlg, "RadioImage").Checked = True
+                                           Find(Of CheckBox)(dlg, "CheckEx").Checked = True
+                                           Dim cell As DataGridViewCell = Find(Of DataGridView)(dlg, "DataGridView1")(1, 0)
+                                           cell.Tag = pic
+                                           cell.Value = Path.GetFileName(pic)
+                                           ' OK runs on a timer of its own, so that this one keeps ticking
+                                           ' while a refusal waits in its message box.
+                                           Dim once As New Timer With {.Interval = 1}
+                                           AddHandler once.Tick, Sub()
+                                                                     once.Dispose()
+                                                                     Find(Of Button)(dlg, "OK_Button").PerformClick()
+                                                                 End Sub
+                                           once.Start()
+                                       End If
+                                   End Sub
+                t.Start()
+                Dim menu As ContextMenu = DirectCast(GetType(ClassFormControl).GetField("Context", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(io), ContextMenu)
+                menu.MenuItems(0).PerformClick()
+            End Using
+            File.Delete(pic)
+
+            Assert.Equal(0, refused)
+            Dim p As IoPictureItem = io.ToControlSave().IoPicture
+            Assert.True(p.ImageExMode)
+            Assert.Equal({Path.GetFileName(pic), ""}, p.ImageExList.Select(Function(x) x.Image).ToArray())
         End Sub
     End Class
 End Namespace
