@@ -348,11 +348,16 @@ Public Class FormGraphSetting
 
         ' Typed input is limited to digits by Text_KeyPressInteger and to 4 characters (width,
         ' height) or 2 (the others) by MaxLength.
-        Dim w As Integer = Integer.Parse(TextWidth.Text)
-        Dim h As Integer = Integer.Parse(TextHeight.Text)
-        Dim p As Integer = Integer.Parse(TextPointNum.Text)
-        Dim s As Integer = Integer.Parse(TextScale.Text)
-        Dim ss As Integer = Integer.Parse(TextSubScale.Text)
+        Dim w As Integer
+        If Not Integer.TryParse(TextWidth.Text, w) Then w = 0
+        Dim h As Integer
+        If Not Integer.TryParse(TextHeight.Text, h) Then h = 0
+        Dim p As Integer
+        If Not Integer.TryParse(TextPointNum.Text, p) Then p = 0
+        Dim s As Integer
+        If Not Integer.TryParse(TextScale.Text, s) Then s = 0
+        Dim ss As Integer
+        If Not Integer.TryParse(TextSubScale.Text, ss) Then ss = -1
         ' Accepted ranges: width 10 to 3840, height 10 to 2160, plot spacing at least 1, scale 1
         ' to 30, sub scale 0 to 30. The first failure focuses its field and stops.
         If w < 10 Or LIMIT_WIDTH < w Then
@@ -519,15 +524,16 @@ Public Class FormGraphSetting
                     preMm = Items.aa(Items.aa.Count - 1).MeasMember
                 End If
 
-                Dim dialog = New DialogLayoutButton(Nothing, MeasMember, preMm)
-                dialog.ShowDialog()
-                If dialog.DialogResult <> Windows.Forms.DialogResult.OK Then
-                    Return
-                End If
+                Using dialog = New DialogLayoutButton(Nothing, MeasMember, preMm)
+                    dialog.ShowDialog()
+                    If dialog.DialogResult <> Windows.Forms.DialogResult.OK Then
+                        Return
+                    End If
 
-                GIT = New GraphItem
-                GIT.MeasMember = dialog.GetSelectMember '[DN_20160510_1] ※使用箇所は1か所の為変更可能
-                dialog.GetSelectMember.GetMemberSetting()
+                    GIT = New GraphItem
+                    GIT.MeasMember = dialog.GetSelectMember '[DN_20160510_1] ※使用箇所は1か所の為変更可能
+                    dialog.GetSelectMember.GetMemberSetting()
+                End Using
             Catch ex As Exception
                 AppMsgBox(My.Resources.Res_ClassLayout.Res_itemCount0, MsgBoxStyle.OkOnly)
                 Return
