@@ -322,6 +322,7 @@ Public Class FormGraphicBar
         End If
 
         If CheckGauge.Checked Then
+            UpdateSaveDataForGaugeWidth()
             SetGaugeWidth()
             ' The gauge and the minimum bar must fit in the free space. For example, gauge 30
             ' plus minimum 20 needs at least 50. On failure the gauge is unchecked, so the
@@ -438,6 +439,7 @@ Public Class FormGraphicBar
         If msg <> "" Then
             _FocusTextBox(focusBox)
             MessageBox.Show(msg, "", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            Return False
         End If
 
         MainObject.ModuleMeasMember.ClassMeasMemberSetting.FormatInputValue(TextMin, TextMax,
@@ -541,8 +543,14 @@ Public Class FormGraphicBar
     End Sub
 
     Private Sub ButtonUpdate_Click(sender As Object, e As EventArgs) Handles ButtonUpdate.Click
-
+        ' CheckSetting measures the gauge with the new range stored, so a failed check puts the
+        ' old range back in the part.
+        Dim graphicMax As Single = dataList.Graphic.GraphicMax
+        Dim graphicMin As Single = dataList.Graphic.GraphicMin
         If Not CheckSetting() Then
+            dataList.Graphic.GraphicMax = graphicMax
+            dataList.Graphic.GraphicMin = graphicMin
+            measGraphic.SetControlSave(dataList, measMember)
             Return
         End If
 
