@@ -122,7 +122,7 @@ Public Class TimeSeriesFormatterVB
 
         Dim regex As Regex = New Regex("^([GE])([-+]?[0-9]+)([TGMkmuμnpf]?)$")
         Dim mat As Match = regex.Match(_format)
-        If mat.Groups.Count < 4 Then
+        If Not mat.Success Then
             Throw New ArgumentException("Format patern should be <G or E><resolution (numeric number)><sub unit>.")
         End If
 
