@@ -692,7 +692,9 @@ Public Class ClassAlarmData
     Get
       Dim result As String
       ' Module type 11 formats the value with the member chosen by RealAlarmMemberOn2342.
-      If AlarmMember.Parent.ModuleType <> 11 Then
+      If AlarmMember Is Nothing Then
+        result = String.Empty
+      ElseIf AlarmMember.Parent.ModuleType <> 11 Then
         result = AlarmMember.FormatNoExpAndUnit(Value)
       Else
         result = RealAlarmMemberOn2342().FormatNoExpAndUnit(Value)
