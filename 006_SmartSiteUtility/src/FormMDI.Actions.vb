@@ -811,6 +811,7 @@ TRYAGAIN:
     Private Sub MenuRecCollectSetting_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuRecCollectSetting.Click
         Dim f As New FormCollect(SystemManager)
         f.ShowDialog()
+        f.Dispose()
         SetAllControlProperty()
 
     End Sub
@@ -818,6 +819,7 @@ TRYAGAIN:
     Private Sub MenuRecTimeAdjust_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuRecTimeAdjust.Click
         Dim f As New FormTimeAdjust(SystemManager)
         f.ShowDialog()
+        f.Dispose()
     End Sub
 
 #Region "TYPE2354"
