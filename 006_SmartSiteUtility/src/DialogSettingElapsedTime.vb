@@ -201,7 +201,7 @@ Public Class DialogSettingElapsedTime
     ' フォームリソース初期化
     Private Sub InitResources()
         ' 選択言語に応じてリソースを取得（デフォルト表示を切り替え）
-        My.Resources.FormMDI_Res.Culture = New CultureInfo(Settings.Default.Language)
+        Global.My.Resources.DialogSettingElapsedTime_Res.Culture = New CultureInfo(Settings.Default.Language)
 
         ' タイトル
         Me.Text = Global.My.Resources.DialogSettingElapsedTime_Res.Res_TitleName
