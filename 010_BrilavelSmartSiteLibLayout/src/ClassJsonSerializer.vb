@@ -24,10 +24,10 @@ Public Class ClassJsonSerializer
 
     Public Shared Function Deserialize(Of T)(ByVal str As String, Optional encoding As Encoding = Nothing) As T
         Dim ser As New DataContractJsonSerializer(GetType(T))
-        ' The encoding must match the one used by Serialize so the bytes round-trip unchanged.
+        ' ReadObject reads UTF-8 bytes, as WriteObject writes them.
         encoding = If(encoding, System.Text.Encoding.UTF8)
 
-        Using ms As New MemoryStream(encoding.GetBytes(str))
+        Using ms As New MemoryStream(System.Text.Encoding.UTF8.GetBytes(str))
             Return DirectCast(ser.ReadObject(ms), T)
         End Using
 
