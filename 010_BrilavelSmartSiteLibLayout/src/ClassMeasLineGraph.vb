@@ -438,8 +438,9 @@ Public Class ClassMeasLineGraph : Inherits ClassFormControl
                     If SysManager.MonitorParam.ContainsKey("csvBackupDate") = True Then
                         args("CSVBackupDate") = SysManager.MonitorParam("csvBackupDate")
                         ' The "{0}" sits outside the interpolated string, so it stays a
-                        ' literal placeholder: "log_L1_{0}.csv".
-                        args("CSVPathBackup") = System.IO.Path.Combine(targetDir, $"{CStr(SysManager.MonitorParam("csvFileNameBody"))}_{layoutName}_" & "{0}.csv")
+                        ' literal placeholder: "log_L1_{0}.csv". Braces of the body and the
+                        ' layout name are doubled, so String.Format keeps them as text.
+                        args("CSVPathBackup") = System.IO.Path.Combine(targetDir, $"{CStr(SysManager.MonitorParam("csvFileNameBody"))}_{layoutName}_".Replace("{", "{{").Replace("}", "}}") & "{0}.csv")
                     End If
                     ' A missing key here throws. The catch then drops only CSVPath, so keys
                     ' already added, such as CSVPathBackup, are still passed on.

@@ -141,6 +141,24 @@ Namespace P010
             Dim backup As String = Path.Combine(CsvDir, "log_L1_1_" & m.MeasMember(0).MeasDate.ToString("yyyyMMdd") & ".csv")
             Assert.Equal(lines, File.ReadAllLines(backup))
         End Sub
+        <Fact>
+        Public Sub LineGraphLogsUnderALayoutNameWithBraces()
+            Dim sm As ClassSystemManager = NewSystem()
+            Dim m As ClassMeasModule = sm.GetAllMeasModule()(0)
+            Dim lm As ClassLayoutManager = NewLayoutManager(sm)
+            lm.CurrentLayout.CurrentLayoutName = "L{1}"
+            lm.AddLayoutParts(LineGraphSave(m.MeasMember))
+
+            sm.StartMonitor(1000, New Dictionary(Of String, Object) From {
+                {"csvTargetDir", CsvDir}, {"csvFileNameBody", "log"}, {"csvBackupDate", "yyyyMMdd"},
+                {"spr", ","}, {"decimalPoint", "."}, {"decimalPointNumberCsv", 3}, {"comment", ""}})
+            Feed(sm, m, 1.0, 2.0)
+            Feed(sm, m, 3.0, 4.0)
+            sm.StopMonitor()
+
+            Assert.Equal(2, Directory.GetFiles(CsvDir, "log_L{1}_1*.csv").Length)
+        End Sub
+
         ' Opens a part's own setting dialog (the first entry of its context menu) and works the modal
         ' windows with the given steps, each run on a UI timer tick once its window is up.
         Private Shared Sub RunPartDialog(part As ClassFormControl, steps As List(Of KeyValuePair(Of Func(Of Boolean), Action)))
