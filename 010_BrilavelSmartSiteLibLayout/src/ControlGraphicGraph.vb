@@ -460,6 +460,7 @@ Friend Class ControlGraphicGraph
                 gg.Dispose()
                 mySolidBrush.Dispose()
                 myPen.Dispose()
+                format.Dispose()
                 gb.Dispose()
                 Return
             End If
@@ -525,6 +526,7 @@ SET_VERT_LEAVE_FUNC2:
 
             mySolidBrush.Dispose()
             myPen.Dispose()
+            format.Dispose()
             gb.Dispose()
         End If
 
