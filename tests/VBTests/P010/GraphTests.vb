@@ -113,6 +113,7 @@ Namespace P010
             ' picked for the first member only, then OK. A refusal is closed and the dialog cancelled.
             Dim refused As Integer = 0
             Dim picked As Boolean = False
+            Dim okClicked As Boolean = False
             Using t As New Timer With {.Interval = 100}
                 AddHandler t.Tick, Sub()
                                        Dim dlg As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.Visible AndAlso f.Name = "DialogIoPicture")
@@ -120,9 +121,9 @@ Namespace P010
                                        If box IsNot Nothing Then
                                            refused += 1
                                            box.Close()
-                                       ElseIf dlg IsNot Nothing AndAlso picked Then
+                                       ElseIf dlg IsNot Nothing AndAlso okClicked Then
                                            Find(Of Button)(dlg, "Cancel_Button").PerformClick()
-                                       ElseIf dlg IsNot Nothing Then
+                                       ElseIf dlg IsNot Nothing AndAlso Not picked Then
                                            picked = True
                                            Find(Of RadioButton)(dlg, "RadioImage").Checked = True
                                            Find(Of CheckBox)(dlg, "CheckEx").Checked = True
@@ -134,6 +135,7 @@ Namespace P010
                                            Dim once As New Timer With {.Interval = 1}
                                            AddHandler once.Tick, Sub()
                                                                      once.Dispose()
+                                                                     okClicked = True
                                                                      Find(Of Button)(dlg, "OK_Button").PerformClick()
                                                                  End Sub
                                            once.Start()
