@@ -52,103 +52,103 @@ Public Module ModuleHelper
     Select Case _ModuleType
       ' These five codes build the same class; the constructor receives _ModuleType, so each
       ' object keeps its own code.
-      Case 0, 1, 2, 3, 4
+      Case MODULE_2301, MODULE_2302, MODULE_2303, MODULE_2304, MODULE_2305
         mm = New Class230x(_Manager, _ModuleType, _ModuleID, _c, _fNewCreate)
-      Case 15
+      Case MODULE_2306
         mm = New Class2306(_Manager, _ModuleType, _ModuleID, _c, _fNewCreate)
-      Case 14
+      Case MODULE_2321
         mm = New Class2321(_Manager, _ModuleType, _ModuleID, _c, _fNewCreate)
-      Case 5
+      Case MODULE_2331
         mm = New Class2331(_Manager, _ModuleType, _ModuleID, _c, _fNewCreate)
-      Case 13
+      Case MODULE_2332
         mm = New Class2332(_Manager, _ModuleType, _ModuleID, _c, _fNewCreate)
-      Case 10
+      Case MODULE_2341
         mm = New Class2341(_Manager, _ModuleType, _ModuleID, _c, _fNewCreate)
-      Case 11
+      Case MODULE_2342
         mm = New Class2342(_Manager, _ModuleType, _ModuleID, _c, _fNewCreate)
-      Case 12
+      Case MODULE_2343
         mm = New Class2343(_Manager, _ModuleType, _ModuleID, _c, _fNewCreate)
-      Case 110
+      Case MODULE_LR8400
         mm = New Class_LR8400(_Manager, _ModuleType, _ModuleID, _c, _fNewCreate)
-      Case 121
+      Case MODULE_LR8401
         mm = New Class_LR8401(_Manager, _ModuleType, _ModuleID, _c, _fNewCreate)
-      Case 122
+      Case MODULE_LR8402
         mm = New Class_LR8402(_Manager, _ModuleType, _ModuleID, _c, _fNewCreate)
-      Case 111
+      Case MODULE_LR8410
         mm = New Class_LR8410(_Manager, _ModuleType, _ModuleID, _c, _fNewCreate)
-      Case 123
+      Case MODULE_LR8416
         mm = New Class_LR8416(_Manager, _ModuleType, _ModuleID, _c, _fNewCreate)
-      Case 124
+      Case MODULE_LR8450
         mm = New Class_LR8450(_Manager, _ModuleType, _ModuleID, _c, _fNewCreate)
-      Case 113
+      Case MODULE_PW3360
         mm = New Class_PW3360(_Manager, _ModuleType, _ModuleID, _c, _fNewCreate)
-      Case 114
+      Case MODULE_PW3365
         mm = New Class_PW3365(_Manager, _ModuleType, _ModuleID, _c, _fNewCreate)
-      Case 112
+      Case MODULE_PQ3100
         mm = New Class_PQ3100(_Manager, _ModuleType, _ModuleID, _c, _fNewCreate)
-      Case 115
+      Case MODULE_PW3390
         mm = New Class_PW3390(_Manager, _ModuleType, _ModuleID, _c, _fNewCreate)
-      Case 116
+      Case MODULE_3390
         mm = New Class_3390(_Manager, _ModuleType, _ModuleID, _c, _fNewCreate)
-      Case 117
+      Case MODULE_PW6001
         mm = New Class_PW6001(_Manager, _ModuleType, _ModuleID, _c, _fNewCreate)
-      Case 118
+      Case MODULE_PQ3198
         mm = New Class_PQ3198(_Manager, _ModuleType, _ModuleID, _c, _fNewCreate)
-      Case 119
+      Case MODULE_MR6000
         mm = New Class_MR6000(_Manager, _ModuleType, _ModuleID, _c, _fNewCreate)
-      Case 120
+      Case MODULE_MR8875
         mm = New Class_MR8875(_Manager, _ModuleType, _ModuleID, _c, _fNewCreate)
-      Case 132
+      Case MODULE_MR8847A
         mm = New Class_MR8847A(_Manager, _ModuleType, _ModuleID, _c, _fNewCreate)
       ' From here many codes build Class_PW6001. Each keeps its own code through the
       ' constructor, and every helper below lists each code separately.
-      Case 125
+      Case MODULE_PW8001
         mm = New Class_PW6001(_Manager, _ModuleType, _ModuleID, _c, _fNewCreate)
-      Case 126
+      Case MODULE_PW3335
         mm = New Class_PW6001(_Manager, _ModuleType, _ModuleID, _c, _fNewCreate)
-      Case 127
+      Case MODULE_PW3336
         mm = New Class_PW6001(_Manager, _ModuleType, _ModuleID, _c, _fNewCreate)
-      Case 128
+      Case MODULE_PW3337
         mm = New Class_PW6001(_Manager, _ModuleType, _ModuleID, _c, _fNewCreate)
-      Case 129
+      Case MODULE_IM2704
         mm = New Class_PW6001(_Manager, _ModuleType, _ModuleID, _c, _fNewCreate)
-      Case 130
+      Case MODULE_RM3545A
         mm = New Class_PW6001(_Manager, _ModuleType, _ModuleID, _c, _fNewCreate)
-      Case 131
+      Case MODULE_RM3546
         mm = New Class_PW6001(_Manager, _ModuleType, _ModuleID, _c, _fNewCreate)
-      Case 133
+      Case MODULE_BT5525
         mm = New Class_PW6001(_Manager, _ModuleType, _ModuleID, _c, _fNewCreate)
-      Case 134
+      Case MODULE_ST5680
         mm = New Class_PW6001(_Manager, _ModuleType, _ModuleID, _c, _fNewCreate)
-      Case 135
+      Case MODULE_BT6065
         mm = New Class_PW6001(_Manager, _ModuleType, _ModuleID, _c, _fNewCreate)
-      Case 136
+      Case MODULE_BT6075
         mm = New Class_PW6001(_Manager, _ModuleType, _ModuleID, _c, _fNewCreate)
-      Case 137
+      Case MODULE_IM3523A
         mm = New Class_PW6001(_Manager, _ModuleType, _ModuleID, _c, _fNewCreate)
-      Case 138
+      Case MODULE_IM2706
         mm = New Class_PW6001(_Manager, _ModuleType, _ModuleID, _c, _fNewCreate)
-      Case 139
+      Case MODULE_LR8101
         mm = New Class_LR8101(_Manager, _ModuleType, _ModuleID, _c, _fNewCreate)
-      Case 140
+      Case MODULE_LR8102
         mm = New Class_LR8102(_Manager, _ModuleType, _ModuleID, _c, _fNewCreate)
-      Case 141
+      Case MODULE_BT4560_50
         mm = New Class_PW6001(_Manager, _ModuleType, _ModuleID, _c, _fNewCreate)
-      Case 146
+      Case MODULE_BT4560_60
         mm = New Class_PW6001(_Manager, _ModuleType, _ModuleID, _c, _fNewCreate)
-      Case 142
+      Case MODULE_DM7275
         mm = New Class_PW6001(_Manager, _ModuleType, _ModuleID, _c, _fNewCreate)
-      Case 143
+      Case MODULE_DM7276
         mm = New Class_PW6001(_Manager, _ModuleType, _ModuleID, _c, _fNewCreate)
-      Case 144
+      Case MODULE_MR8848
         mm = New Class_MR8848(_Manager, _ModuleType, _ModuleID, _c, _fNewCreate)
-      Case 145
+      Case MODULE_PW4001
         mm = New Class_PW4001(_Manager, _ModuleType, _ModuleID, _c, _fNewCreate)
 
 
-      ' Code 102 is the calculation module; the get helpers give it fixed values instead of
+      ' MODULE_CALC is the calculation module; the get helpers give it fixed values instead of
       ' reading instrument data.
-      Case 102
+      Case MODULE_CALC
         mm = New ClassVirtualCalcModule(_Manager, _ModuleType, _ModuleID, _c, _fNewCreate)
 
       ' An unknown code leaves the implicit return value unset, so the function returns Nothing;
@@ -163,87 +163,87 @@ Public Module ModuleHelper
   ''' CType throws InvalidCastException. A Nothing module throws on the ModuleType read.
   ''' </summary>
   Public Function GetModelName(m As ClassMeasModule) As String
-    ' Starts empty, so codes 0 to 5 and 10 to 15, which have no case, return an empty string
+    ' Starts empty, so the 2300-series codes, which have no case, return an empty string
     ' rather than Nothing.
     Dim _model As String = ""
     Select Case m.ModuleType
-      Case 110
+      Case MODULE_LR8400
         _model = CType(m, Class_LR8400).Model
-      Case 121
+      Case MODULE_LR8401
         _model = CType(m, Class_LR8401).Model
-      Case 122
+      Case MODULE_LR8402
         _model = CType(m, Class_LR8402).Model
-      Case 111
+      Case MODULE_LR8410
         _model = CType(m, Class_LR8410).Model
-      Case 123
+      Case MODULE_LR8416
         _model = CType(m, Class_LR8416).Model
-      Case 124
+      Case MODULE_LR8450
         _model = CType(m, Class_LR8450).Model
-      Case 112
+      Case MODULE_PQ3100
         _model = CType(m, Class_PQ3100).Model
-      Case 113
+      Case MODULE_PW3360
         _model = CType(m, Class_PW3360).Model
-      Case 114
+      Case MODULE_PW3365
         _model = CType(m, Class_PW3365).Model
-      Case 115
+      Case MODULE_PW3390
         _model = CType(m, Class_PW3390).Model
-      Case 116
+      Case MODULE_3390
         _model = CType(m, Class_3390).Model
-      Case 117
+      Case MODULE_PW6001
         _model = CType(m, Class_PW6001).Model
-      Case 118
+      Case MODULE_PQ3198
         _model = CType(m, Class_PQ3198).Model
-      Case 119
+      Case MODULE_MR6000
         _model = CType(m, Class_MR6000).Model
-      Case 120
+      Case MODULE_MR8875
         _model = CType(m, Class_MR8875).Model
-      Case 132
+      Case MODULE_MR8847A
         _model = CType(m, Class_MR8847A).Model
-      Case 125
+      Case MODULE_PW8001
         _model = CType(m, Class_PW6001).Model
-      Case 126
+      Case MODULE_PW3335
         _model = CType(m, Class_PW6001).Model
-      Case 127
+      Case MODULE_PW3336
         _model = CType(m, Class_PW6001).Model
-      Case 128
+      Case MODULE_PW3337
         _model = CType(m, Class_PW6001).Model
-      Case 129
+      Case MODULE_IM2704
         _model = CType(m, Class_PW6001).Model
-      Case 130
+      Case MODULE_RM3545A
         _model = CType(m, Class_PW6001).Model
-      Case 131
+      Case MODULE_RM3546
         _model = CType(m, Class_PW6001).Model
-      Case 133
+      Case MODULE_BT5525
         _model = CType(m, Class_PW6001).Model
-      Case 134
+      Case MODULE_ST5680
         _model = CType(m, Class_PW6001).Model
-      Case 135
+      Case MODULE_BT6065
         _model = CType(m, Class_PW6001).Model
-      Case 136
+      Case MODULE_BT6075
         _model = CType(m, Class_PW6001).Model
-      Case 137
+      Case MODULE_IM3523A
         _model = CType(m, Class_PW6001).Model
-      Case 138
+      Case MODULE_IM2706
         _model = CType(m, Class_PW6001).Model
-      Case 139
+      Case MODULE_LR8101
         _model = CType(m, Class_LR8101).Model
-      Case 140
+      Case MODULE_LR8102
         _model = CType(m, Class_LR8102).Model
-      Case 141
+      Case MODULE_BT4560_50
         _model = CType(m, Class_PW6001).Model
-      Case 146
+      Case MODULE_BT4560_60
         _model = CType(m, Class_PW6001).Model
-      Case 142
+      Case MODULE_DM7275
         _model = CType(m, Class_PW6001).Model
-      Case 143
+      Case MODULE_DM7276
         _model = CType(m, Class_PW6001).Model
-      Case 144
+      Case MODULE_MR8848
         _model = CType(m, Class_MR8848).Model
-      Case 145
+      Case MODULE_PW4001
         _model = CType(m, Class_PW4001).Model
       ' Every calculation module reports the same fixed text CALC.
-      Case 102
-        _model = "CALC"
+      Case MODULE_CALC
+        _model = CALC_MODEL
     End Select
 
     Return _model
@@ -251,84 +251,84 @@ Public Module ModuleHelper
   End Function
 
   ''' <summary>
-  ''' Returns True whether or not a case matched. Code 102 and codes 0 to 5 and 10 to 15 leave the
+  ''' Returns True whether or not a case matched. MODULE_CALC and the 2300-series codes leave the
   ''' module unchanged. The same ModuleType-to-class cast rule as GetModelName applies.
   ''' </summary>
   Public Function SetModelName(m As ClassMeasModule, _model As String) As Boolean
     Select Case m.ModuleType
-      Case 110
+      Case MODULE_LR8400
         CType(m, Class_LR8400).Model = _model
-      Case 121
+      Case MODULE_LR8401
         CType(m, Class_LR8401).Model = _model
-      Case 122
+      Case MODULE_LR8402
         CType(m, Class_LR8402).Model = _model
-      Case 111
+      Case MODULE_LR8410
         CType(m, Class_LR8410).Model = _model
-      Case 123
+      Case MODULE_LR8416
         CType(m, Class_LR8416).Model = _model
-      Case 124
+      Case MODULE_LR8450
         CType(m, Class_LR8450).Model = _model
-      Case 112
+      Case MODULE_PQ3100
         CType(m, Class_PQ3100).Model = _model
-      Case 113
+      Case MODULE_PW3360
         CType(m, Class_PW3360).Model = _model
-      Case 114
+      Case MODULE_PW3365
         CType(m, Class_PW3365).Model = _model
-      Case 115
+      Case MODULE_PW3390
         CType(m, Class_PW3390).Model = _model
-      Case 116
+      Case MODULE_3390
         CType(m, Class_3390).Model = _model
-      Case 117
+      Case MODULE_PW6001
         CType(m, Class_PW6001).Model = _model
-      Case 118
+      Case MODULE_PQ3198
         CType(m, Class_PQ3198).Model = _model
-      Case 119
+      Case MODULE_MR6000
         CType(m, Class_MR6000).Model = _model
-      Case 120
+      Case MODULE_MR8875
         CType(m, Class_MR8875).Model = _model
-      Case 132
+      Case MODULE_MR8847A
         CType(m, Class_MR8847A).Model = _model
-      Case 125
+      Case MODULE_PW8001
         CType(m, Class_PW6001).Model = _model
-      Case 126
+      Case MODULE_PW3335
         CType(m, Class_PW6001).Model = _model
-      Case 127
+      Case MODULE_PW3336
         CType(m, Class_PW6001).Model = _model
-      Case 128
+      Case MODULE_PW3337
         CType(m, Class_PW6001).Model = _model
-      Case 129
+      Case MODULE_IM2704
         CType(m, Class_PW6001).Model = _model
-      Case 130
+      Case MODULE_RM3545A
         CType(m, Class_PW6001).Model = _model
-      Case 131
+      Case MODULE_RM3546
         CType(m, Class_PW6001).Model = _model
-      Case 133
+      Case MODULE_BT5525
         CType(m, Class_PW6001).Model = _model
-      Case 134
+      Case MODULE_ST5680
         CType(m, Class_PW6001).Model = _model
-      Case 135
+      Case MODULE_BT6065
         CType(m, Class_PW6001).Model = _model
-      Case 136
+      Case MODULE_BT6075
         CType(m, Class_PW6001).Model = _model
-      Case 137
+      Case MODULE_IM3523A
         CType(m, Class_PW6001).Model = _model
-      Case 138
+      Case MODULE_IM2706
         CType(m, Class_PW6001).Model = _model
-      Case 139
+      Case MODULE_LR8101
         CType(m, Class_LR8101).Model = _model
-      Case 140
+      Case MODULE_LR8102
         CType(m, Class_LR8102).Model = _model
-      Case 141
+      Case MODULE_BT4560_50
         CType(m, Class_PW6001).Model = _model
-      Case 146
+      Case MODULE_BT4560_60
         CType(m, Class_PW6001).Model = _model
-      Case 142
+      Case MODULE_DM7275
         CType(m, Class_PW6001).Model = _model
-      Case 143
+      Case MODULE_DM7276
         CType(m, Class_PW6001).Model = _model
-      Case 144
+      Case MODULE_MR8848
         CType(m, Class_MR8848).Model = _model
-      Case 145
+      Case MODULE_PW4001
         CType(m, Class_PW4001).Model = _model
     End Select
     Return True
@@ -343,84 +343,84 @@ Public Module ModuleHelper
     ' Starts empty, so codes with no case return an empty string.
     Dim _serial As String = ""
     Select Case m.ModuleType
-      Case 110
+      Case MODULE_LR8400
         _serial = CType(m, Class_LR8400).Serial
-      Case 121
+      Case MODULE_LR8401
         _serial = CType(m, Class_LR8401).Serial
-      Case 122
+      Case MODULE_LR8402
         _serial = CType(m, Class_LR8402).Serial
-      Case 111
+      Case MODULE_LR8410
         _serial = CType(m, Class_LR8410).Serial
-      Case 123
+      Case MODULE_LR8416
         _serial = CType(m, Class_LR8416).Serial
-      Case 124
+      Case MODULE_LR8450
         _serial = CType(m, Class_LR8450).Serial
-      Case 112
+      Case MODULE_PQ3100
         _serial = CType(m, Class_PQ3100).Serial
-      Case 113
+      Case MODULE_PW3360
         _serial = CType(m, Class_PW3360).Serial
-      Case 114
+      Case MODULE_PW3365
         _serial = CType(m, Class_PW3365).Serial
-      Case 115
+      Case MODULE_PW3390
         _serial = CType(m, Class_PW3390).Serial
-      Case 116
+      Case MODULE_3390
         _serial = CType(m, Class_3390).Serial
-      Case 117
+      Case MODULE_PW6001
         _serial = CType(m, Class_PW6001).Serial
-      Case 118
+      Case MODULE_PQ3198
         _serial = CType(m, Class_PQ3198).Serial
-      Case 119
+      Case MODULE_MR6000
         _serial = CType(m, Class_MR6000).Serial
-      Case 120
+      Case MODULE_MR8875
         _serial = CType(m, Class_MR8875).Serial
-      Case 132
+      Case MODULE_MR8847A
         _serial = CType(m, Class_MR8847A).Serial
-      Case 125
+      Case MODULE_PW8001
         _serial = CType(m, Class_PW6001).Serial
-      Case 126
+      Case MODULE_PW3335
         _serial = CType(m, Class_PW6001).Serial
-      Case 127
+      Case MODULE_PW3336
         _serial = CType(m, Class_PW6001).Serial
-      Case 128
+      Case MODULE_PW3337
         _serial = CType(m, Class_PW6001).Serial
-      Case 129
+      Case MODULE_IM2704
         _serial = CType(m, Class_PW6001).Serial
-      Case 130
+      Case MODULE_RM3545A
         _serial = CType(m, Class_PW6001).Serial
-      Case 131
+      Case MODULE_RM3546
         _serial = CType(m, Class_PW6001).Serial
-      Case 133
+      Case MODULE_BT5525
         _serial = CType(m, Class_PW6001).Serial
-      Case 134
+      Case MODULE_ST5680
         _serial = CType(m, Class_PW6001).Serial
-      Case 135
+      Case MODULE_BT6065
         _serial = CType(m, Class_PW6001).Serial
-      Case 136
+      Case MODULE_BT6075
         _serial = CType(m, Class_PW6001).Serial
-      Case 137
+      Case MODULE_IM3523A
         _serial = CType(m, Class_PW6001).Serial
-      Case 138
+      Case MODULE_IM2706
         _serial = CType(m, Class_PW6001).Serial
-      Case 139
+      Case MODULE_LR8101
         _serial = CType(m, Class_LR8101).Serial
-      Case 140
+      Case MODULE_LR8102
         _serial = CType(m, Class_LR8102).Serial
-      Case 141
+      Case MODULE_BT4560_50
         _serial = CType(m, Class_PW6001).Serial
-      Case 146
+      Case MODULE_BT4560_60
         _serial = CType(m, Class_PW6001).Serial
-      Case 142
+      Case MODULE_DM7275
         _serial = CType(m, Class_PW6001).Serial
-      Case 143
+      Case MODULE_DM7276
         _serial = CType(m, Class_PW6001).Serial
-      Case 144
+      Case MODULE_MR8848
         _serial = CType(m, Class_MR8848).Serial
-      Case 145
+      Case MODULE_PW4001
         _serial = CType(m, Class_PW4001).Serial
       ' Every calculation module gets this same fixed serial, so the serial alone cannot tell
       ' two of them apart.
-      Case 102
-        _serial = "999999999"
+      Case MODULE_CALC
+        _serial = CALC_SERIAL
     End Select
 
     Return _serial
@@ -428,84 +428,84 @@ Public Module ModuleHelper
   End Function
 
   ''' <summary>
-  ''' Returns True even when no case matched. Code 102 has no case here, and GetSerialName returns
+  ''' Returns True even when no case matched. MODULE_CALC has no case here, and GetSerialName returns
   ''' its fixed serial without reading the object.
   ''' </summary>
   Public Function SetSerialName(m As ClassMeasModule, _serial As String) As Boolean
     Select Case m.ModuleType
-      Case 110
+      Case MODULE_LR8400
         CType(m, Class_LR8400).Serial = _serial
-      Case 121
+      Case MODULE_LR8401
         CType(m, Class_LR8401).Serial = _serial
-      Case 122
+      Case MODULE_LR8402
         CType(m, Class_LR8402).Serial = _serial
-      Case 111
+      Case MODULE_LR8410
         CType(m, Class_LR8410).Serial = _serial
-      Case 123
+      Case MODULE_LR8416
         CType(m, Class_LR8416).Serial = _serial
-      Case 124
+      Case MODULE_LR8450
         CType(m, Class_LR8450).Serial = _serial
-      Case 112
+      Case MODULE_PQ3100
         CType(m, Class_PQ3100).Serial = _serial
-      Case 113
+      Case MODULE_PW3360
         CType(m, Class_PW3360).Serial = _serial
-      Case 114
+      Case MODULE_PW3365
         CType(m, Class_PW3365).Serial = _serial
-      Case 115
+      Case MODULE_PW3390
         CType(m, Class_PW3390).Serial = _serial
-      Case 116
+      Case MODULE_3390
         CType(m, Class_3390).Serial = _serial
-      Case 117
+      Case MODULE_PW6001
         CType(m, Class_PW6001).Serial = _serial
-      Case 118
+      Case MODULE_PQ3198
         CType(m, Class_PQ3198).Serial = _serial
-      Case 119
+      Case MODULE_MR6000
         CType(m, Class_MR6000).Serial = _serial
-      Case 120
+      Case MODULE_MR8875
         CType(m, Class_MR8875).Serial = _serial
-      Case 132
+      Case MODULE_MR8847A
         CType(m, Class_MR8847A).Serial = _serial
-      Case 125
+      Case MODULE_PW8001
         CType(m, Class_PW6001).Serial = _serial
-      Case 126
+      Case MODULE_PW3335
         CType(m, Class_PW6001).Serial = _serial
-      Case 127
+      Case MODULE_PW3336
         CType(m, Class_PW6001).Serial = _serial
-      Case 128
+      Case MODULE_PW3337
         CType(m, Class_PW6001).Serial = _serial
-      Case 129
+      Case MODULE_IM2704
         CType(m, Class_PW6001).Serial = _serial
-      Case 130
+      Case MODULE_RM3545A
         CType(m, Class_PW6001).Serial = _serial
-      Case 131
+      Case MODULE_RM3546
         CType(m, Class_PW6001).Serial = _serial
-      Case 133
+      Case MODULE_BT5525
         CType(m, Class_PW6001).Serial = _serial
-      Case 134
+      Case MODULE_ST5680
         CType(m, Class_PW6001).Serial = _serial
-      Case 135
+      Case MODULE_BT6065
         CType(m, Class_PW6001).Serial = _serial
-      Case 136
+      Case MODULE_BT6075
         CType(m, Class_PW6001).Serial = _serial
-      Case 137
+      Case MODULE_IM3523A
         CType(m, Class_PW6001).Serial = _serial
-      Case 138
+      Case MODULE_IM2706
         CType(m, Class_PW6001).Serial = _serial
-      Case 139
+      Case MODULE_LR8101
         CType(m, Class_LR8101).Serial = _serial
-      Case 140
+      Case MODULE_LR8102
         CType(m, Class_LR8102).Serial = _serial
-      Case 141
+      Case MODULE_BT4560_50
         CType(m, Class_PW6001).Serial = _serial
-      Case 146
+      Case MODULE_BT4560_60
         CType(m, Class_PW6001).Serial = _serial
-      Case 142
+      Case MODULE_DM7275
         CType(m, Class_PW6001).Serial = _serial
-      Case 143
+      Case MODULE_DM7276
         CType(m, Class_PW6001).Serial = _serial
-      Case 144
+      Case MODULE_MR8848
         CType(m, Class_MR8848).Serial = _serial
-      Case 145
+      Case MODULE_PW4001
         CType(m, Class_PW4001).Serial = _serial
     End Select
     Return True
@@ -513,89 +513,89 @@ Public Module ModuleHelper
 
 
   ''' <summary>
-  ''' Same cast rule as GetModelName, except that code 102 is also cast, so a code-102 module must
-  ''' be a ClassVirtualCalcModule.
+  ''' Same cast rule as GetModelName, except that MODULE_CALC is also cast, so a MODULE_CALC module
+  ''' must be a ClassVirtualCalcModule.
   ''' </summary>
   Public Function GetFullName(m As ClassMeasModule) As String
     Dim _fullName As String = ""
     Select Case m.ModuleType
-      Case 110
+      Case MODULE_LR8400
         _fullName = CType(m, Class_LR8400).FullName
-      Case 121
+      Case MODULE_LR8401
         _fullName = CType(m, Class_LR8401).FullName
-      Case 122
+      Case MODULE_LR8402
         _fullName = CType(m, Class_LR8402).FullName
-      Case 111
+      Case MODULE_LR8410
         _fullName = CType(m, Class_LR8410).FullName
-      Case 123
+      Case MODULE_LR8416
         _fullName = CType(m, Class_LR8416).FullName
-      Case 124
+      Case MODULE_LR8450
         _fullName = CType(m, Class_LR8450).FullName
-      Case 112
+      Case MODULE_PQ3100
         _fullName = CType(m, Class_PQ3100).FullName
-      Case 113
+      Case MODULE_PW3360
         _fullName = CType(m, Class_PW3360).FullName
-      Case 114
+      Case MODULE_PW3365
         _fullName = CType(m, Class_PW3365).FullName
-      Case 115
+      Case MODULE_PW3390
         _fullName = CType(m, Class_PW3390).FullName
-      Case 116
+      Case MODULE_3390
         _fullName = CType(m, Class_3390).FullName
-      Case 117
+      Case MODULE_PW6001
         _fullName = CType(m, Class_PW6001).FullName
-      Case 118
+      Case MODULE_PQ3198
         _fullName = CType(m, Class_PQ3198).FullName
-      Case 119
+      Case MODULE_MR6000
         _fullName = CType(m, Class_MR6000).FullName
-      Case 120
+      Case MODULE_MR8875
         _fullName = CType(m, Class_MR8875).FullName
-      Case 132
+      Case MODULE_MR8847A
         _fullName = CType(m, Class_MR8847A).FullName
-      Case 125
+      Case MODULE_PW8001
         _fullName = CType(m, Class_PW6001).FullName
-      Case 126
+      Case MODULE_PW3335
         _fullName = CType(m, Class_PW6001).FullName
-      Case 127
+      Case MODULE_PW3336
         _fullName = CType(m, Class_PW6001).FullName
-      Case 128
+      Case MODULE_PW3337
         _fullName = CType(m, Class_PW6001).FullName
-      Case 129
+      Case MODULE_IM2704
         _fullName = CType(m, Class_PW6001).FullName
-      Case 130
+      Case MODULE_RM3545A
         _fullName = CType(m, Class_PW6001).FullName
-      Case 131
+      Case MODULE_RM3546
         _fullName = CType(m, Class_PW6001).FullName
-      Case 133
+      Case MODULE_BT5525
         _fullName = CType(m, Class_PW6001).FullName
-      Case 134
+      Case MODULE_ST5680
         _fullName = CType(m, Class_PW6001).FullName
-      Case 135
+      Case MODULE_BT6065
         _fullName = CType(m, Class_PW6001).FullName
-      Case 136
+      Case MODULE_BT6075
         _fullName = CType(m, Class_PW6001).FullName
-      Case 137
+      Case MODULE_IM3523A
         _fullName = CType(m, Class_PW6001).FullName
-      Case 138
+      Case MODULE_IM2706
         _fullName = CType(m, Class_PW6001).FullName
-      Case 139
+      Case MODULE_LR8101
         _fullName = CType(m, Class_LR8101).FullName
-      Case 140
+      Case MODULE_LR8102
         _fullName = CType(m, Class_LR8102).FullName
-      Case 141
+      Case MODULE_BT4560_50
         _fullName = CType(m, Class_PW6001).FullName
-      Case 146
+      Case MODULE_BT4560_60
         _fullName = CType(m, Class_PW6001).FullName
-      Case 142
+      Case MODULE_DM7275
         _fullName = CType(m, Class_PW6001).FullName
-      Case 143
+      Case MODULE_DM7276
         _fullName = CType(m, Class_PW6001).FullName
-      Case 144
+      Case MODULE_MR8848
         _fullName = CType(m, Class_MR8848).FullName
-      Case 145
+      Case MODULE_PW4001
         _fullName = CType(m, Class_PW4001).FullName
       ' Unlike model and serial, the calculation module's full name is read from the object
       ' itself.
-      Case 102
+      Case MODULE_CALC
         _fullName = CType(m, ClassVirtualCalcModule).FullName
       Case Else
         _fullName = ""
