@@ -521,9 +521,9 @@ Public Class ClassAlarmData
       result = String.Empty
     ElseIf AlarmMember IsNot Nothing Then
       If AlarmMember.IsLogic Then
-        If AlarmMember.Parent.ModuleType = 11 Then
+        If AlarmMember.Parent.ModuleType = MODULE_2342 Then
           mm = RealAlarmMemberOn2342()
-          ' On module type 11, "ON" is shown only when the resolver returns the record's own
+          ' On MODULE_2342, "ON" is shown only when the resolver returns the record's own
           ' member. Otherwise result stays Nothing and mm now points at the analog member, so the
           ' value text below is formatted with that member.
           If mm Is AlarmMember Then
@@ -620,7 +620,7 @@ Public Class ClassAlarmData
       result = String.Empty
     ElseIf AlarmMember IsNot Nothing Then
       If AlarmMember.IsLogic Then
-        If AlarmMember.Parent.ModuleType = 11 Then
+        If AlarmMember.Parent.ModuleType = MODULE_2342 Then
           mm = RealAlarmMemberOn2342()
           If mm Is AlarmMember Then
             result = "ON"
@@ -691,10 +691,10 @@ Public Class ClassAlarmData
   Public ReadOnly Property rpAlarmValueString As String
     Get
       Dim result As String
-      ' Module type 11 formats the value with the member chosen by RealAlarmMemberOn2342.
+      ' MODULE_2342 formats the value with the member chosen by RealAlarmMemberOn2342.
       If AlarmMember Is Nothing Then
         result = String.Empty
-      ElseIf AlarmMember.Parent.ModuleType <> 11 Then
+      ElseIf AlarmMember.Parent.ModuleType <> MODULE_2342 Then
         result = AlarmMember.FormatNoExpAndUnit(Value)
       Else
         result = RealAlarmMemberOn2342().FormatNoExpAndUnit(Value)

@@ -280,7 +280,7 @@ Public Class ClassMeasMember
 
             MeasDatePC = Now
 
-            If ModuleSystem.SIMULATION AndAlso Parent.ModuleType <> 102 Then
+            If ModuleSystem.SIMULATION AndAlso Parent.ModuleType <> MODULE_CALC Then
                 Value = CalcDebugValue()
             End If
 
@@ -327,7 +327,7 @@ Public Class ClassMeasMember
 
             MeasDatePC = Now
 
-            If ModuleSystem.SIMULATION AndAlso Parent.ModuleType <> 102 Then
+            If ModuleSystem.SIMULATION AndAlso Parent.ModuleType <> MODULE_CALC Then
                 Value = CalcDebugValue()
             End If
 
@@ -380,7 +380,7 @@ Public Class ClassMeasMember
         Try
             MeasDatePC = Now
 
-            If ModuleSystem.SIMULATION AndAlso Parent.ModuleType <> 102 Then
+            If ModuleSystem.SIMULATION AndAlso Parent.ModuleType <> MODULE_CALC Then
                 _measValue = CalcDebugValue()
             End If
 

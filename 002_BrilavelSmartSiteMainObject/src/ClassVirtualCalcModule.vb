@@ -233,10 +233,10 @@ Public Class ClassVirtualCalcModule
     End Function
     Public ReadOnly Property IsEnabledVersionAlarmFilter16bit As Boolean
         Get
-            ' Types 3 and 12 never qualify, whatever their version.
-            If Me.ModuleType = 3 Then Return False
+            ' MODULE_2304 and MODULE_2343 never qualify, whatever their version.
+            If Me.ModuleType = MODULE_2304 Then Return False
             Select Case Me.ModuleType
-                Case 3, 12
+                Case MODULE_2304, MODULE_2343
                     Return False
             End Select
             Dim version As Integer = Me.Version
@@ -318,9 +318,9 @@ Public Class ClassVirtualCalcModule
                 End With
             End If
         Next
-        ' Types 5 and 13 are also marked as version 230 with data enabled before saving.
-        If Me.ModuleType = 5 Or _
-            Me.ModuleType = 13 Then
+        ' MODULE_2331 and MODULE_2332 are also marked as version 230 with data enabled before saving.
+        If Me.ModuleType = MODULE_2331 Or _
+            Me.ModuleType = MODULE_2332 Then
             Me.Identity.Version = 230
             Me.Identity.DataEnabled = True
         End If
