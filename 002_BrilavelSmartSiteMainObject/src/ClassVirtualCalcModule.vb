@@ -78,12 +78,12 @@ Public Class ClassVirtualCalcModule
     End Sub
     Protected Overrides Sub RemoveFunc()
         ' The alarm settings file is left alone in the map editor. Delete failures are logged
-        ' with code 900 and swallowed, so removal still completes.
+        ' as errors (MSGLVL_RESULT_ERR) and swallowed, so removal still completes.
         If Not SystemManager.InMapEditor Then
             Try
                 System.IO.File.Delete(GetAlarmSettingFileName())
             Catch ex As Exception
-                HiLib.ModuleSystem.ClassLog.OutLog(GetAlarmSettingFileName() & ": " & ex.Message, 900)
+                HiLib.ModuleSystem.ClassLog.OutLog(GetAlarmSettingFileName() & ": " & ex.Message, HiLib.ModuleSystem.ClassLog.MSGLVL_RESULT_ERR)
             End Try
         End If
     End Sub
