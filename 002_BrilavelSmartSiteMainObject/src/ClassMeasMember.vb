@@ -416,9 +416,9 @@ Public Class ClassMeasMember
         Dim str As String = Val.ToString(Globalization.CultureInfo.InvariantCulture)
         Dim pos As Integer = str.IndexOf(".")
         If pos = -1 Then
-            Return CInt(0)
+            Return 0
         Else
-            Return CInt(str.Substring(pos + 1).Length)
+            Return str.Substring(pos + 1).Length
         End If
     End Function
     ''' <summary>
@@ -953,7 +953,7 @@ Public Class ClassMeasMember
         ' character long or has no known prefix.
         Dim tmpUnit As String = DefaultUnit.Trim()
         If String.IsNullOrEmpty(tmpUnit) Then
-            Return CInt(0)
+            Return 0
         Else
             If tmpUnit.Length >= 2 Then
                 Dim idx As Integer = Array.FindIndex(Of String)(ModuleValue.ExpStringArray, Function(x) x = CStr(tmpUnit(0)))
@@ -963,7 +963,7 @@ Public Class ClassMeasMember
                 End If
             End If
             ' 指数文字がなければ指数を0とする
-            Return CInt(0)
+            Return 0
         End If
     End Function
 End Class
