@@ -78,9 +78,7 @@ Public Class ClassMeasMember
 
     Public ReadOnly Property Comment As String
         Get
-            Dim ret As String
-            ret = Setting.Comment
-            Return ret
+            Return Setting.Comment
         End Get
     End Property
 
@@ -210,17 +208,13 @@ Public Class ClassMeasMember
     End Property
     Public ReadOnly Property MeasValue As Single
         Get
-            Dim ret As Single
-            ret = m_MeasValue
-            Return ret
+            Return m_MeasValue
         End Get
     End Property
     '' HRD,ODF用の測定値（標準固定桁）
     Public ReadOnly Property MeasValueExp As Single
         Get
-            Dim ret As Single
-            ret = m_measValueExp
-            Return ret
+            Return m_measValueExp
         End Get
     End Property
     Public ReadOnly Property StrMeasValue As String
@@ -258,17 +252,12 @@ Public Class ClassMeasMember
     End Property
 
     Public Function IsMeasValueValid() As Boolean
-        Dim bRet As Boolean
-        bRet = IsMeasValueValid(m_MeasValue)
-        Return bRet
+        Return IsMeasValueValid(m_MeasValue)
     End Function
     Public Shared Function IsMeasValueValid(ByVal v As Single) As Boolean
-        Dim bRet As Boolean
         ' Magnitudes of 1e15 and above, including the MaxValue start value, count as invalid.
         ' NaN also fails, because the comparison is False.
-        bRet = Math.Abs(v) < 1.0E+15F
-
-        Return bRet
+        Return Math.Abs(v) < 1.0E+15F
     End Function
 
     Public Sub SetMeasValue(ByVal Value As Single, ByVal IntAlarmWatchMode As Boolean)

@@ -113,8 +113,7 @@ Public Class ClassVirtualCalcModule
     Private Sub SetDefaultValue(ByVal Manager As ClassModuleManager, ByVal ModuleType As Integer, ByVal ModuleID As Integer, ByVal ComModule As ClassComModule, ByVal fNewCreate As Boolean)
         ' This replaces the time-based ID built in the constructor with the hash of the
         ' default module comment.
-        Dim InternalID As Long = GetSystemManager.GetDefaultModuleComment.GetHashCode
-        SetInternalID(InternalID)
+        SetInternalID(GetSystemManager.GetDefaultModuleComment.GetHashCode)
         For iCH As Integer = 0 To MeasMemberSetting.Length - 1
             MeasMemberSetting(iCH).Comment = GetSystemManager.GetDefaultChComment(iCH)
             MeasMemberSetting(iCH).Name = GetSystemManager.GetDefaultChId(iCH)

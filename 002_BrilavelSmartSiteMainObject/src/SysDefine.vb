@@ -264,12 +264,9 @@ Partial Public Module SysDefine
     ''' </summary>
     Public ReadOnly Property GetDefaultModuleName(ModuleType As Integer) As String
         Get
-            Dim rtn As String
-
             For n As Integer = 0 To ModuleList.GetUpperBound(0)
                 If ModuleType = ModuleList(n) Then
-                    rtn = ResString(n)
-                    Return rtn
+                    Return ResString(n)
                 End If
             Next
 
@@ -283,12 +280,9 @@ Partial Public Module SysDefine
     ''' </summary>
     Public ReadOnly Property GetModuleModelNumber(ModuleType As Integer) As String
         Get
-            Dim rtn As String
-
             For n As Integer = 0 To ModuleList.GetUpperBound(0)
                 If ModuleType = ModuleList(n) Then
-                    rtn = ModuleNumber(n)
-                    Return rtn
+                    Return ModuleNumber(n)
                 End If
             Next
 
