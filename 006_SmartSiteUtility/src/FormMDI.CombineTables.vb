@@ -71,80 +71,80 @@ Partial Public Class FormMDI
             Next
         End If
 
-                        'ch layoutの改行処理
-                        Try
-                            'ch layoutがない場合処理しない
-                            'レイアウト情報を見直し、改行位置があればレイアウト変更
-                            If chLayoutCombineList.Count > 0 AndAlso layout.LayoutParts IsNot Nothing AndAlso layout.LayoutParts.Count > 0 Then
-                                For i As Integer = 0 To layout.LayoutParts.Count - 1
-                                    'グリッド
-                                    If layout.LayoutParts(i).MemberList IsNot Nothing AndAlso layout.LayoutParts(i).MemberList.Count > 0 Then
-                                        ' Walk the members from the end, because RemoveAt(j) below
-                                        ' shifts every later element down, and the members still
-                                        ' to be visited sit at lower indexes.
-                                        For j As Integer = layout.LayoutParts(i).MemberList.Count - 1 To 0 Step -1
-                                            For k As Integer = 0 To chLayoutCombineList.Count - 1
-                                                If layout.LayoutParts(i).MemberList(j).ComID = chLayoutCombineList(k).ComID AndAlso
-                                                        layout.LayoutParts(i).MemberList(j).ModuleID = chLayoutCombineList(k).ModuleID AndAlso
-                                                        layout.LayoutParts(i).MemberList(j).MemberIndex = chLayoutCombineList(k).OldMemberIndex Then
-                                                    'ch layoutにてレイアウトから外れた場合は削除する
-                                                    If layout.LayoutParts(i).ControlTypeForXml = E_CONTROLTYPE.ChannelLayout AndAlso chLayoutCombineList(k).NewMemberIndex = -1 Then
-                                                        ' A member is dropped only from ChannelLayout parts.
-                                                        ' In other part types a NewMemberIndex of -1 falls
-                                                        ' through and is written into the member like any
-                                                        ' other index.
-                                                        layout.LayoutParts(i).MemberList.RemoveAt(j)
-                                                        ' Leave the k loop once a member has matched one
-                                                        ' entry. Otherwise a member just given a new index
-                                                        ' could match another entry whose OldMemberIndex
-                                                        ' equals that new index and be remapped a second
-                                                        ' time.
-                                                        Exit For
-                                                    End If
-                                                    'ch layoutにてレイアウトが変更された場合はchLayoutCombineListを参照して、index番号を更新する
-                                                    Dim newMemberSaveLoad As SysDefine.MeasMemberSaveLoad = ModuleHelper.DeepClone(layout.LayoutParts(i).MemberList(j))
-                                                    'ch layoutのMemberIndexを更新
-                                                    newMemberSaveLoad.MemberIndex = chLayoutCombineList(k).NewMemberIndex
-                                                    'メンバーをいったん削除
-                                                    layout.LayoutParts(i).MemberList.RemoveAt(j)
-                                                    'メンバーの挿入
-                                                    layout.LayoutParts(i).MemberList.Insert(j, newMemberSaveLoad)
-                                                    ' Same rule as above: each member is remapped by at
-                                                    ' most one entry per pass.
-                                                    Exit For
-                                                End If
-                                            Next
-                                        Next
+        'ch layoutの改行処理
+        Try
+            'ch layoutがない場合処理しない
+            'レイアウト情報を見直し、改行位置があればレイアウト変更
+            If chLayoutCombineList.Count > 0 AndAlso layout.LayoutParts IsNot Nothing AndAlso layout.LayoutParts.Count > 0 Then
+                For i As Integer = 0 To layout.LayoutParts.Count - 1
+                    'グリッド
+                    If layout.LayoutParts(i).MemberList IsNot Nothing AndAlso layout.LayoutParts(i).MemberList.Count > 0 Then
+                        ' Walk the members from the end, because RemoveAt(j) below
+                        ' shifts every later element down, and the members still
+                        ' to be visited sit at lower indexes.
+                        For j As Integer = layout.LayoutParts(i).MemberList.Count - 1 To 0 Step -1
+                            For k As Integer = 0 To chLayoutCombineList.Count - 1
+                                If layout.LayoutParts(i).MemberList(j).ComID = chLayoutCombineList(k).ComID AndAlso
+                                        layout.LayoutParts(i).MemberList(j).ModuleID = chLayoutCombineList(k).ModuleID AndAlso
+                                        layout.LayoutParts(i).MemberList(j).MemberIndex = chLayoutCombineList(k).OldMemberIndex Then
+                                    'ch layoutにてレイアウトから外れた場合は削除する
+                                    If layout.LayoutParts(i).ControlTypeForXml = E_CONTROLTYPE.ChannelLayout AndAlso chLayoutCombineList(k).NewMemberIndex = -1 Then
+                                        ' A member is dropped only from ChannelLayout parts.
+                                        ' In other part types a NewMemberIndex of -1 falls
+                                        ' through and is written into the member like any
+                                        ' other index.
+                                        layout.LayoutParts(i).MemberList.RemoveAt(j)
+                                        ' Leave the k loop once a member has matched one
+                                        ' entry. Otherwise a member just given a new index
+                                        ' could match another entry whose OldMemberIndex
+                                        ' equals that new index and be remapped a second
+                                        ' time.
+                                        Exit For
                                     End If
-                                    'チャート
-                                    If layout.LayoutParts(i).LineGraph IsNot Nothing AndAlso layout.LayoutParts(i).LineGraph.GraphItems IsNot Nothing AndAlso layout.LayoutParts(i).LineGraph.GraphItems.Count > 0 Then
-                                        For j As Integer = 0 To layout.LayoutParts(i).LineGraph.GraphItems.Count - 1
-                                            For k As Integer = 0 To chLayoutCombineList.Count - 1
-                                                If layout.LayoutParts(i).LineGraph.GraphItems(j).mmsl.ComID = chLayoutCombineList(k).ComID AndAlso
-                                                        layout.LayoutParts(i).LineGraph.GraphItems(j).mmsl.ModuleID = chLayoutCombineList(k).ModuleID AndAlso
-                                                        layout.LayoutParts(i).LineGraph.GraphItems(j).mmsl.MemberIndex = chLayoutCombineList(k).OldMemberIndex Then
-                                                    ' Chart items are never removed; a NewMemberIndex of
-                                                    ' -1 is stored here as is.
-                                                    layout.LayoutParts(i).LineGraph.GraphItems(j).mmsl.MemberIndex = chLayoutCombineList(k).NewMemberIndex
-                                                    Exit For
-                                                End If
-                                            Next
-                                        Next
-                                    End If
-                                Next
-                            End If
-                        Catch ex As Exception
-                        End Try
+                                    'ch layoutにてレイアウトが変更された場合はchLayoutCombineListを参照して、index番号を更新する
+                                    Dim newMemberSaveLoad As SysDefine.MeasMemberSaveLoad = ModuleHelper.DeepClone(layout.LayoutParts(i).MemberList(j))
+                                    'ch layoutのMemberIndexを更新
+                                    newMemberSaveLoad.MemberIndex = chLayoutCombineList(k).NewMemberIndex
+                                    'メンバーをいったん削除
+                                    layout.LayoutParts(i).MemberList.RemoveAt(j)
+                                    'メンバーの挿入
+                                    layout.LayoutParts(i).MemberList.Insert(j, newMemberSaveLoad)
+                                    ' Same rule as above: each member is remapped by at
+                                    ' most one entry per pass.
+                                    Exit For
+                                End If
+                            Next
+                        Next
+                    End If
+                    'チャート
+                    If layout.LayoutParts(i).LineGraph IsNot Nothing AndAlso layout.LayoutParts(i).LineGraph.GraphItems IsNot Nothing AndAlso layout.LayoutParts(i).LineGraph.GraphItems.Count > 0 Then
+                        For j As Integer = 0 To layout.LayoutParts(i).LineGraph.GraphItems.Count - 1
+                            For k As Integer = 0 To chLayoutCombineList.Count - 1
+                                If layout.LayoutParts(i).LineGraph.GraphItems(j).mmsl.ComID = chLayoutCombineList(k).ComID AndAlso
+                                        layout.LayoutParts(i).LineGraph.GraphItems(j).mmsl.ModuleID = chLayoutCombineList(k).ModuleID AndAlso
+                                        layout.LayoutParts(i).LineGraph.GraphItems(j).mmsl.MemberIndex = chLayoutCombineList(k).OldMemberIndex Then
+                                    ' Chart items are never removed; a NewMemberIndex of
+                                    ' -1 is stored here as is.
+                                    layout.LayoutParts(i).LineGraph.GraphItems(j).mmsl.MemberIndex = chLayoutCombineList(k).NewMemberIndex
+                                    Exit For
+                                End If
+                            Next
+                        Next
+                    End If
+                Next
+            End If
+        Catch ex As Exception
+        End Try
 
-            'ロードしたレイアウト情報をパラメータ保存フォルダにコピー
-            SystemManager.LayoutOwnerControl = New ScrollableControl
-            SystemManager.LayoutPictureBox = New PictureBox
-            ' The layout is saved as "<name>.xml" in the setting folder, using the name captured
-            ' before the remapping.
-            ObjectSerialize(SystemManager.GetLayoutSettingPath(True) & OpenLayoutFileName & ".xml", layout, True)
+        'ロードしたレイアウト情報をパラメータ保存フォルダにコピー
+        SystemManager.LayoutOwnerControl = New ScrollableControl
+        SystemManager.LayoutPictureBox = New PictureBox
+        ' The layout is saved as "<name>.xml" in the setting folder, using the name captured
+        ' before the remapping.
+        ObjectSerialize(SystemManager.GetLayoutSettingPath(True) & OpenLayoutFileName & ".xml", layout, True)
 
-            LayoutManager.Close()
-            LayoutManager = Nothing
+        LayoutManager.Close()
+        LayoutManager = Nothing
     End Sub
 
     Private Sub MapEditor_FormClosed(sender As Object, e As FormClosedEventArgs)
