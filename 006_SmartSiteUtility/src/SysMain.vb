@@ -140,7 +140,7 @@ Module SysMain
                 NewModule = New MainObject.Class_HUB(ManagerObj, ModuleType, ID)
             Case SysDefine.eMODULE_TYPE.VIRTUAL_COMMODULE
                 ' The passed ID is not used here; this module always gets 90.
-                NewModule = New MainObject.ClassVirtualComModule(ManagerObj, ModuleType, 90)
+                NewModule = New MainObject.ClassVirtualComModule(ManagerObj, ModuleType, SysDefine.MODULE_VCOM_COMID)
             Case Else
                 ' Any unrecognised type is built as Class235x.
                 NewModule = New MainObject.Class235x(ManagerObj, ModuleType, ID)
@@ -162,7 +162,7 @@ Module SysMain
         Select Case MeasModuleObj.ModuleType
             ' Types listed here do nothing inside the Select, so they fall through to the generic
             ' FormMonitor below; every other case returns before reaching it.
-            Case SysDefine.eMODULE_TYPE.METERMODULE2301, SysDefine.eMODULE_TYPE.METERMODULE2302, SysDefine.eMODULE_TYPE.METERMODULE2303, SysDefine.eMODULE_TYPE.METERMODULE2304, SysDefine.eMODULE_TYPE.METERMODULE2305, SysDefine.eMODULE_TYPE.METERMODULE2331, SysDefine.eMODULE_TYPE.METERMODULE2343, SysDefine.eMODULE_TYPE.METERMODULE2306, 102, 110 To 145
+            Case SysDefine.eMODULE_TYPE.METERMODULE2301, SysDefine.eMODULE_TYPE.METERMODULE2302, SysDefine.eMODULE_TYPE.METERMODULE2303, SysDefine.eMODULE_TYPE.METERMODULE2304, SysDefine.eMODULE_TYPE.METERMODULE2305, SysDefine.eMODULE_TYPE.METERMODULE2331, SysDefine.eMODULE_TYPE.METERMODULE2343, SysDefine.eMODULE_TYPE.METERMODULE2306, SysDefine.MODULE_CALC, SysDefine.MODULE_LR8400 To SysDefine.MODULE_PW4001
             Case SysDefine.eMODULE_TYPE.METERMODULE2321
                 Return New FormMonitor2321(LayoutManager, ModObj, Save)
             Case SysDefine.eMODULE_TYPE.METERMODULE2332_2
