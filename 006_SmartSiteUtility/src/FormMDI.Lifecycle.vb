@@ -428,7 +428,7 @@ Retry:
 
             ' Only channels whose model starts with CALC, in any case, supply units; a later
             ' duplicate Id overwrites an earlier one.
-            If ci.Model IsNot Nothing AndAlso ci.Model.ToUpperInvariant.StartsWith("CALC") Then
+            If ci.Model IsNot Nothing AndAlso ci.Model.ToUpperInvariant.StartsWith(CALC_MODEL) Then
                 calcIds(ci.Id) = ci.CalcUnit
             End If
         Next
@@ -636,10 +636,10 @@ Retry:
 
         ' Missing layout files are created from the current state, so that LoadLayout below always
         ' finds the current layout's file.
-        If Not File.Exists(SystemManager.GetLayoutSettingPath(True) + "DEFAULT_LAYOUT_TEMPLATE.xml") Then
+        If Not File.Exists(SystemManager.GetLayoutSettingPath(True) + ClassLayoutManager.DEFAULT_LAYOUT_TEMPLATE + ".xml") Then
             Dim normalLayoutData As ClassLayoutSave = New ClassLayoutSave
             LayoutManager.ToClassLayoutSave(normalLayoutData, False)
-            ObjectSerialize(SystemManager.GetLayoutSettingPath(True) + "DEFAULT_LAYOUT_TEMPLATE.xml", normalLayoutData, True)
+            ObjectSerialize(SystemManager.GetLayoutSettingPath(True) + ClassLayoutManager.DEFAULT_LAYOUT_TEMPLATE + ".xml", normalLayoutData, True)
         End If
         If Not File.Exists(SystemManager.GetLayoutSettingPath(True) + ClassLayoutManager.TOP_LAYOUT_VIEW + ".xml") Then
             Dim normalLayoutData As ClassLayoutSave = New ClassLayoutSave
