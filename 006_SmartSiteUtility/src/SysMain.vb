@@ -55,8 +55,8 @@ Module SysMain
         [Lib].ModuleSystem.ClassLog.OutLog("Apprication Start", [Lib].ModuleSystem.ClassLog.LogLevel.High)
 
         'コマンドライン引数の解析
-        For Each arg_Renamed As String In My.Application.CommandLineArgs
-            Select Case arg_Renamed.ToUpperInvariant
+        For Each Arg As String In My.Application.CommandLineArgs
+            Select Case Arg.ToUpperInvariant
                 Case "/SIM"
                     'シミュレーションモード指定
                     [Lib].ModuleSystem.SetSIMULATION(True)
