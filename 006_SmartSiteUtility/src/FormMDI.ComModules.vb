@@ -102,7 +102,7 @@ Partial Public Class FormMDI
         If allCom Is Nothing OrElse allCom.Count = 0 Then
             Return
         End If
-        Dim blnFlg As Boolean
+        Dim fRemove As Boolean
         If lanRepository Is Nothing OrElse lanRepository.Count = 0 Then
             For Each comModule As ClassComModule In allCom
                 GetModuleManager.RemoveComModule(comModule)
@@ -110,12 +110,12 @@ Partial Public Class FormMDI
             ClearAllGennectSsuCombineList()
             AllDeleteChCountModel()
         Else
-            blnFlg = True
+            fRemove = True
 
             For Each comModule As ClassComModule In allCom
                 ' The flag starts as "remove" for every module and is cleared only by a LAN entry
                 ' with the same model and serial.
-                blnFlg = True
+                fRemove = True
                 ' Only capture 1 is checked. A module with no measurement module there, or whose
                 ' model or serial name is Nothing, keeps the flag set and is removed.
                 Dim measmodule As ClassMeasModule = GetMeasModule(comModule.ComID, 1)
@@ -130,7 +130,7 @@ Partial Public Class FormMDI
                             Exit For
                         End If
                         If modelSmartsite = modelLanRepository AndAlso serialSmartsite = serialLanRepository Then
-                            blnFlg = False
+                            fRemove = False
                             Exit For
                         End If
                     Next
@@ -138,7 +138,7 @@ Partial Public Class FormMDI
                 End If
                 ' The combine list and channel count entries for this ComID at capture 1 are
                 ' cleared along with the module.
-                If blnFlg Then
+                If fRemove Then
                     GetModuleManager.RemoveComModule(comModule)
                     ClearGennectSsuCombineList(comModule.ComID, 1)
                     DeleteChCountModel(comModule.ComID, 1)

@@ -507,7 +507,7 @@ Partial Public Class FormMDI
         prd.AddProduct(company, model, serial, version, _con, commonConfig)
 
         ' Update the ch unit of instrument established.
-        Dim _flg As Boolean = False
+        Dim _unitReadFailed As Boolean = False
         Dim _ids As List(Of String) = New List(Of String)
         Dim _names As List(Of String) = New List(Of String)
         Dim _units As List(Of String) = New List(Of String)
@@ -523,7 +523,7 @@ Partial Public Class FormMDI
                     ' After the first failed unit read, no more channels are queried and each
                     ' remaining channel gets an empty unit. Every branch adds exactly one unit, so
                     ' _ids, _names and _units stay the same length and index-aligned.
-                    If _flg Then
+                    If _unitReadFailed Then
                         _units.Add(String.Empty)
                         Continue For
                     End If
@@ -536,7 +536,7 @@ Partial Public Class FormMDI
                         If unit = String.Empty Then unit = " " 'ダミー文字を入れる
                         _units.Add(unit)
                     Else
-                        _flg = True
+                        _unitReadFailed = True
                         _units.Add(String.Empty)
                     End If
                 Catch ex As Exception

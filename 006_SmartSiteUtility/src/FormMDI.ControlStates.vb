@@ -289,14 +289,14 @@ Partial Public Class FormMDI
     Private Sub SetVisibleDependentUponManageMode()
         'マネージメントモード時に制御する物
         'マッピング
-        Dim a As Boolean = ModuleAppSetting.IsManageMode
+        Dim isManageMode As Boolean = ModuleAppSetting.IsManageMode
         ToolBar1.SuspendLayout()
-        Me.BUTTON_MAP.Visible = a
+        Me.BUTTON_MAP.Visible = isManageMode
         ToolBar1.ResumeLayout()
 
         ' Only submenu items change. The top-level menus keep their visibility.
         For Each Men As MenuItem In Me.MainMenu1.MenuItems
-            MenuVisibleDependentUponManageMode(Men, a)
+            MenuVisibleDependentUponManageMode(Men, isManageMode)
         Next
 
         'ログアウトメニューの表示制御　「ログイン有り」の時のみ表示
@@ -312,14 +312,14 @@ Partial Public Class FormMDI
         ' GENNECTX 向けの為無条件Invisible
         Me.MenuToolClient.Visible = False
         'ModbusServerメニュー
-        MenuToolModbus.Visible = a And Module9768Option.IsModbusServerEnabled
+        MenuToolModbus.Visible = isManageMode And Module9768Option.IsModbusServerEnabled
 
         'アラームメニューのセパレータなど表示隠し
         Me.MenuAlarmBar1.Visible = False
         Me.MenuAlarmDelete.Visible = False
 
         If Module9768Option.IsOptionBravirexMultiTestEnabled = True Then
-            Me.MenuTokuBravirex.Visible = a
+            Me.MenuTokuBravirex.Visible = isManageMode
 
         Else
             Me.MenuTokuBravirex.Visible = False
@@ -327,7 +327,7 @@ Partial Public Class FormMDI
         End If
 
         ' 統合メニュー
-        Me.MenuFileCombine.Visible = a
+        Me.MenuFileCombine.Visible = isManageMode
 
         'ヘルプメニュー
         If Module9768Option.IsOptionBMS Then
@@ -339,7 +339,7 @@ Partial Public Class FormMDI
         End If
         ' 特別仕様の場合メニューに「イベントファイル」を表示する
         If Module9768Option.IsOptionSoltetiaCityEnabled Then
-            Me.MenuEvtFile.Visible = a
+            Me.MenuEvtFile.Visible = isManageMode
         End If
         ' 本社計測オプション用メニュー表示処理
         If Module9768Option.IsOptionHQEnabled Then

@@ -337,17 +337,17 @@ Retry:
 
         Dim allMeasModuleSortedByComID = mms.OrderBy(Function(n) n.ComID).ToArray()
         ' True here means the model and serial mapping below runs.
-        Dim ignoreChecking As Boolean = True
+        Dim mapModelSerial As Boolean = True
         If allMeasModuleSortedByComID Is Nothing Then
-            ignoreChecking = False
+            mapModelSerial = False
         End If
 
         Dim mmSetting = mMainController.Model.RepositoryInterface.LanRepository
         If mmSetting Is Nothing Then
-            ignoreChecking = False
+            mapModelSerial = False
         End If
 
-        If ignoreChecking Then
+        If mapModelSerial Then
             Dim allMeasModuleEx = allMeasModuleSortedByComID
             ' When the counts differ, virtual calculation modules are dropped so that index j of
             ' the repository lines up with the real modules in ComID order. For example, modules
