@@ -335,7 +335,7 @@ Public Class FormElapsedTime
 
         ' The right column width is measured from the current lblStart text in pnlMain.Font. The
         ' label text and the font must be current before this runs.
-        Dim uploadford As String = lblStart.Text
+        Dim valueText As String = lblStart.Text
 
         'パラメータに設定されている高さを取得（各ラベル共通）
         pt.Y = SPACE_H
@@ -371,7 +371,7 @@ Public Class FormElapsedTime
 
         Using g As Graphics = Me.CreateGraphics
             ' データの長さを計測するための文字列
-            ss = g.MeasureString(uploadford, pnlMain.Font)
+            ss = g.MeasureString(valueText, pnlMain.Font)
         End Using
 
         ' 右側の項目
