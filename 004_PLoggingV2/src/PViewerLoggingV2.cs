@@ -33,9 +33,7 @@ namespace PLoggingV2
                 #region Pre arrange
                 /* Arguments */
                 string gennectRootDir = _data_store;
-                // Despite the parameter name, this is the path of the executable that
-                // Process.Start launches.
-                string mmfPathFormat = _exe_path;
+                string exePath = _exe_path;
 
                 /* Get Common Header */
                 List<CommonHeader> commonHeaders = new List<CommonHeader>();
@@ -62,7 +60,7 @@ namespace PLoggingV2
                     string arg = string.Format(@"""{0}"" ""{1}"" ""{2}"" ""{3}"" ""{4}""", mode, header, rootDir, pid, language);
 
                     /* Run Process */
-                    Process.Start(mmfPathFormat, arg);
+                    Process.Start(exePath, arg);
                 }
             }
             catch (Exception e)
