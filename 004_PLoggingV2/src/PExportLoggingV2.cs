@@ -49,8 +49,8 @@ namespace PLoggingV2
             {
                 /* 作成先フォルダのパスと作成csvファイル名1つしか指定されないので、Autoクラスを自前作成 */
                 string csvName = System.IO.Path.GetFileName(_target_file);    // csvファイル名 (拡張子 ".csv" つき)
-                string targetDir = _target_file;   // 作成先ファイルパス 
-                AutoGenerateCsv autoGenerateCsv = Utility.CreateAutoGenerateCsv(_common_header, csvName, targetDir);
+                string targetFilePath = _target_file;   // 作成先ファイルパス 
+                AutoGenerateCsv autoGenerateCsv = Utility.CreateAutoGenerateCsv(_common_header, csvName, targetFilePath);
 
                 // Only the first logging directory is read; CreateAutoGenerateCsv always sets
                 // exactly one.
