@@ -123,12 +123,12 @@ namespace PLoggingV2
                     break;
                 case "LOGGING":
                     {
-                        foreach (CommonHeader autoGenerateFiles in headers)
+                        foreach (CommonHeader c in headers)
                         {
                             /* 先に保存しておかないとマルチスレッドで保存先にコレクション形式でアクセスした時に確実に例外発生 */
                             Guid uuid = Guid.NewGuid();    // UUID
                             string mmfName = uuid.ToString();    // MMF名
-                            List<CommonHeader> newHeaders = new List<CommonHeader>() { autoGenerateFiles };
+                            List<CommonHeader> newHeaders = new List<CommonHeader>() { c };
                             CommonUtility.SaveToTmp<List<CommonHeader>>(mmfName, newHeaders);
 
                             /* 作ったMMF名を覚えておく */
