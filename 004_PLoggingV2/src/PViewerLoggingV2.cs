@@ -89,9 +89,7 @@ namespace PLoggingV2
 
             // The comparison is case-insensitive, so "viewer" and "Viewer" both select the VIEWER
             // case.
-            string underMode = mode.ToUpperInvariant();
-
-            switch (underMode)
+            switch (mode.ToUpperInvariant())
             {
                 // Import mode stores the whole header list under one name, which gives a single
                 // entry however many headers there are.
