@@ -24,7 +24,7 @@ namespace PLR5000Series
         /// <returns></returns>
         public bool Export(string saveFilePath, CommonHeader commonHeader, PCommonOpt commonOption, out PMessagePlugin message)
         {
-            bool isOver1000 = false;
+            bool isFinished = false;
             message = new PMessagePlugin();
 
             //IMPORT共通DLLで処理できる形に変換する
@@ -42,8 +42,8 @@ namespace PLR5000Series
             CommonUtility.SaveToTmp(sdirID, activeCmH);
 
             //一旦IMPORTして中間ファイルを作成
-            new ExportCSVOutputWithImport(program_files_directory, sdirID, saveFilePath, commonHeader, commonOption.Dict, true, out isOver1000);
-            return isOver1000;
+            new ExportCSVOutputWithImport(program_files_directory, sdirID, saveFilePath, commonHeader, commonOption.Dict, true, out isFinished);
+            return isFinished;
         }
 
         /// <summary>
@@ -55,7 +55,7 @@ namespace PLR5000Series
         /// <returns></returns>
         public bool Export(string saveDir, List<CommonHeader> commonHeaders, PCommonOpt commonOption, ref List<PMessagePlugin> messages)
         {
-            bool isOver1000 = false;
+            bool isFinished = false;
 
             // Any list passed in is replaced, and nothing is ever added to it, so callers always
             // get an empty list back.
@@ -78,11 +78,11 @@ namespace PLR5000Series
                 {
                     // One recording raising the flag is enough for the whole call to report it;
                     // later files are still written.
-                    isOver1000 = true;
+                    isFinished = true;
                 }
             }
 
-            return isOver1000;
+            return isFinished;
         }
     }
 }

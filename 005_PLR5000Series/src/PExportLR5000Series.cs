@@ -33,10 +33,10 @@ namespace PLR5000Series
             _message = null;
 
             LR5000SeriesExporter exporter = new LR5000SeriesExporter();
-            bool isOver1000 = exporter.Export(_target_file, _common_header, _common_opt, out _message);
+            bool isFinished = exporter.Export(_target_file, _common_header, _common_opt, out _message);
 
             // 0 when the exporter's flag stays false, 1 when it is set.
-            if (!isOver1000)
+            if (!isFinished)
             {
                 return result;
             }
@@ -53,9 +53,9 @@ namespace PLR5000Series
 
             LR5000SeriesExporter exporter = new LR5000SeriesExporter();
             // The list passed in is replaced by the exporter and comes back empty.
-            bool is1000Min = exporter.Export(_target_folder, _list_common_header, _common_opt, ref _list_message);
+            bool isFinished = exporter.Export(_target_folder, _list_common_header, _common_opt, ref _list_message);
 
-            if (!is1000Min)
+            if (!isFinished)
             {
                 return result;
             }
