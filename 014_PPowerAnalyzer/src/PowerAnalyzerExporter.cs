@@ -37,11 +37,10 @@ namespace PPowerAnalyzer
             // A new GUID names the temporary folder, so concurrent exports never share one.
             string tmpFoldername = Guid.NewGuid().ToString();
             CommonUtility.SaveToTmp(tmpFoldername, commonHeaders);
-            string tmpFolder = tmpFoldername;
 
             // The constructor does the whole export; the final true and the out flag report
             // success back into isFinished.
-            new ExportCSVOutputWithImport(folder, tmpFolder, saveFilePath, commonHeader, commonOption.Dict, true, out isFinished);
+            new ExportCSVOutputWithImport(folder, tmpFoldername, saveFilePath, commonHeader, commonOption.Dict, true, out isFinished);
 
             return isFinished;
 
