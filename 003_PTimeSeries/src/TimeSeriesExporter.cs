@@ -22,8 +22,6 @@ namespace PTimeSeries
             string root = CommonHeaderUtility.GetProgramFilesCommonDir(CommonHeaderUtility.GetDataGroup("TimeSeries"), false); 
 
 
-            List<CommonHeader> commonHeadersExportCSVFile = new List<CommonHeader>();
-            commonHeadersExportCSVFile.Add(commonHeader);
             string commonHeaderFolder = commonHeader.Folder;
 
             // The result comes only from the out flag.
