@@ -109,8 +109,8 @@ Class ControlGraphicBar
         data = saveData
 
         '表示するグラフィックモニタの幅をフラグとワーク変数に格納
-        dMax = CSng(data.Graphic.GraphicMax)
-        dMin = CSng(data.Graphic.GraphicMin)
+        dMax = data.Graphic.GraphicMax
+        dMin = data.Graphic.GraphicMin
 
         'グラフィックスバーの方向を設定
         Change_Dock(data.Graphic.Direction)
@@ -244,17 +244,17 @@ Class ControlGraphicBar
                 ' give 0.25 × 80 = 20 px.
                 If alm Then
                     PictureBox1.Height = 0
-                    PictureBox2.Height = CInt(Panel1.Height * CalcWariai(CSng((m - dn) / max)))
+                    PictureBox2.Height = CInt(Panel1.Height * CalcWariai((m - dn) / max))
                 Else
-                    PictureBox1.Height = CInt(Panel1.Height * CalcWariai(CSng((m - dn) / max)))
+                    PictureBox1.Height = CInt(Panel1.Height * CalcWariai((m - dn) / max))
                     PictureBox2.Height = 0
                 End If
             Case ControlGraphicBarDirection.Left, ControlGraphicBarDirection.Right
                 If alm Then
                     PictureBox1.Width = 0
-                    PictureBox2.Width = CInt(Panel1.Width * CalcWariai(CSng((m - dn) / max)))
+                    PictureBox2.Width = CInt(Panel1.Width * CalcWariai((m - dn) / max))
                 Else
-                    PictureBox1.Width = CInt(Panel1.Width * CalcWariai(CSng((m - dn) / max)))
+                    PictureBox1.Width = CInt(Panel1.Width * CalcWariai((m - dn) / max))
                     PictureBox2.Width = 0
                 End If
         End Select
@@ -278,23 +278,23 @@ Class ControlGraphicBar
                 PictureBox3.Left = 0
                 ' The bar grows up from the bottom, so the offset from the top is the inverse
                 ' ratio. Example: dn 0, dx 100 and tx 80 on a 100 px panel give Top 20.
-                PictureBox3.Top = CInt(Panel1.Height * CalcWariai(CSng(1.0F - (tx - dn) / max)))
+                PictureBox3.Top = CInt(Panel1.Height * CalcWariai(1.0F - (tx - dn) / max))
                 PictureBox3.Width = Panel1.Width
                 PictureBox3.Height = 1
 
                 PictureBox4.Left = 0
-                PictureBox4.Top = CInt(Panel1.Height * CalcWariai(CSng(1.0F - (tn - dn) / max)))
+                PictureBox4.Top = CInt(Panel1.Height * CalcWariai(1.0F - (tn - dn) / max))
                 PictureBox4.Width = Panel1.Width
                 PictureBox4.Height = 1
             Case ControlGraphicBarDirection.Top
                 PictureBox3.Left = 0
                 ' Here the bar grows down from the top, so the ratio is used directly.
-                PictureBox3.Top = CInt(Panel1.Height * CalcWariai(CSng((tx - dn) / max)))
+                PictureBox3.Top = CInt(Panel1.Height * CalcWariai((tx - dn) / max))
                 PictureBox3.Width = Panel1.Width
                 PictureBox3.Height = 1
 
                 PictureBox4.Left = 0
-                PictureBox4.Top = CInt(Panel1.Height * CalcWariai(CSng((tn - dn) / max)))
+                PictureBox4.Top = CInt(Panel1.Height * CalcWariai((tn - dn) / max))
                 PictureBox4.Width = Panel1.Width
                 PictureBox4.Height = 1
             Case ControlGraphicBarDirection.Left
@@ -310,12 +310,12 @@ Class ControlGraphicBar
             Case ControlGraphicBarDirection.Right
                 ' Growing from the right edge, the line's Left is the inverse ratio, as for
                 ' Bottom.
-                PictureBox3.Left = CInt(Panel1.Width * CalcWariai(CSng(1.0F - (tx - dn) / max)))
+                PictureBox3.Left = CInt(Panel1.Width * CalcWariai(1.0F - (tx - dn) / max))
                 PictureBox3.Top = 0
                 PictureBox3.Width = 1
                 PictureBox3.Height = Panel1.Height
 
-                PictureBox4.Left = CInt(Panel1.Width * CalcWariai(CSng(1.0F - (tn - dn) / max)))
+                PictureBox4.Left = CInt(Panel1.Width * CalcWariai(1.0F - (tn - dn) / max))
                 PictureBox4.Top = 0
                 PictureBox4.Width = 1
                 PictureBox4.Height = Panel1.Height
