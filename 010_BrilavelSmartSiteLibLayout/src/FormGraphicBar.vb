@@ -193,7 +193,7 @@ Public Class FormGraphicBar
 
         CheckLimit.Checked = dataList.Graphic.LimitLineEnabled
         ' Colours are stored as ARGB integers.
-        lmtLineColor = Color.FromArgb(CType(dataList.Graphic.LimitLineColor, Integer))
+        lmtLineColor = Color.FromArgb(dataList.Graphic.LimitLineColor)
 
         CheckGauge.Checked = dataList.Graphic.GaugeEnabled
         ' Must run after CheckGauge is loaded and before the size boxes are filled, so the
@@ -205,13 +205,13 @@ Public Class FormGraphicBar
 
         TextScale.Text = CStr(dataList.Graphic.ScaleNumber)
         TextAssistScale.Text = CStr(dataList.Graphic.AssistScaleNumber)
-        scaleColor = Color.FromArgb(CType(dataList.Graphic.ScaleColor, Integer))
-        scaleBackColor = Color.FromArgb(CType(dataList.BackgroundColor, Integer))
+        scaleColor = Color.FromArgb(dataList.Graphic.ScaleColor)
+        scaleBackColor = Color.FromArgb(dataList.BackgroundColor)
 
         ' 色
-        fColor(0) = Color.FromArgb(CType(dataList.Monitor.NormalColor, Integer))
-        fColor(1) = Color.FromArgb(CType(dataList.Monitor.AlarmColor, Integer))
-        bColor = Color.FromArgb(CType(dataList.Graphic.PanelColor, Integer))
+        fColor(0) = Color.FromArgb(dataList.Monitor.NormalColor)
+        fColor(1) = Color.FromArgb(dataList.Monitor.AlarmColor)
+        bColor = Color.FromArgb(dataList.Graphic.PanelColor)
 
         If measMember.IsLogic Then
             InitIsLogic()
