@@ -407,7 +407,6 @@ Friend Class ControlGraphicGraph
             Dim i As Integer
 
             Dim digit As Integer
-            Dim parts() As String
             Dim out_value As Single
 
             Dim format As StringFormat = New StringFormat()
@@ -503,8 +502,6 @@ Friend Class ControlGraphicGraph
                     graphText = graphText.PadLeft(digit)
                 End If
                 gb.DrawString(graphText, myFont, mySolidBrush, 0, py - textSize.Height / 2 + Me.PictureGraph.Top)
-                Dim h As Single = Math.Abs(py - Me.PictureGraph.Top)
-                Dim u As Single = Math.Abs(py - Me.PictureGraph.Top + Me.PictureGraph.Height)
             Next
 
             If NumberOfDivision < 0 Then
@@ -539,7 +536,6 @@ SET_VERT_LEAVE_FUNC2:
     ''' </summary>
     Private Sub GetHorizontalGaugeText(ByVal pos As Integer, ByVal text() As String)
         Dim time As Date
-        Dim length As Integer
 
         text(1) = String.Empty
 
@@ -730,8 +726,6 @@ SET_VERT_LEAVE_FUNC2:
             Dim py As Single
             Dim y As Integer
             Dim index As Integer = graphConfig.aa.FindIndex(Function(xx) xx.ThisItem)
-            Dim out_value As Single
-            Dim out_value2 As Single
             Dim length As Integer
 
             GetPixelStep()
