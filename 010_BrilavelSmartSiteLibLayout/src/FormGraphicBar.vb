@@ -312,8 +312,6 @@ Public Class FormGraphicBar
     Private Function CheckSetting() As Boolean
         Dim msg As String = ""
 
-        Dim maxStr As String = TextMax.Text
-        Dim minStr As String = TextMin.Text
         Dim widthStr As String = TextWidth.Text
         Dim heightStr As String = TextHeight.Text
 
