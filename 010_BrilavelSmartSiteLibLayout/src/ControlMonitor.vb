@@ -444,18 +444,18 @@ Public Class ControlMonitor
     End Property
 
     ''' <summary>
-    ''' These literals are compared with MoniSize. A size value outside 0–3 leaves the font
+    ''' The cases are compared with MoniSize. A size value outside EMonitorSize leaves the font
     ''' unchanged.
     ''' </summary>
     Private Sub ChangeFont(ByVal monitorSizeType As Integer)
         Select Case monitorSizeType
-            Case 0
+            Case EMonitorSize.Maximum
                 MonitorLabelFontMax()
-            Case 1
+            Case EMonitorSize.Medium
                 MonitorLabelFontMid()
-            Case 2
+            Case EMonitorSize.Minimum
                 MonitorLabelFontMin()
-            Case 3
+            Case EMonitorSize.Minimum_Integer
                 MonitorLabelFontExrMin()
         End Select
     End Sub
