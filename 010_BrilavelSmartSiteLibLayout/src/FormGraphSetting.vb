@@ -96,27 +96,27 @@ Public Class FormGraphSetting
         End Set
     End Property
     ''' <summary>
-    ''' The stored value runs opposite to the radio numbering: large (radioTextSize1) = 2, medium =
-    ''' 1, small (radioTextSize3) = 0. The setter leaves the selection unchanged for any other
-    ''' value.
+    ''' The stored value runs opposite to the radio numbering: large (radioTextSize1) = BIG, medium
+    ''' = MIDDLE, small (radioTextSize3) = SMALL. The setter leaves the selection unchanged for any
+    ''' other value.
     ''' </summary>
     Public Property TextSize As Integer
         Get
             If radioTextSize1.Checked = True Then
-                Return 2
+                Return TEXT_SIZE.BIG
             ElseIf radioTextSize2.Checked = True Then
-                Return 1
+                Return TEXT_SIZE.MIDDLE
             Else
-                Return 0
+                Return TEXT_SIZE.SMALL
             End If
         End Get
         Set(val As Integer)
             Select Case val
-                Case 0
+                Case TEXT_SIZE.SMALL
                     radioTextSize3.Checked = True
-                Case 1
+                Case TEXT_SIZE.MIDDLE
                     radioTextSize2.Checked = True
-                Case 2
+                Case TEXT_SIZE.BIG
                     radioTextSize1.Checked = True
                 Case Else
             End Select
