@@ -525,11 +525,11 @@ Public Class FormGraphicBar
     End Sub
 
     ''' <summary>
-    ''' The gauge is only offered for direction index 0. Other directions clear and disable it.
+    ''' The gauge is only offered for the Bottom direction. Other directions clear and disable it.
     ''' </summary>
     Private Sub ComboMove_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ComboMove.SelectedIndexChanged
         Dim flagEnabled = True
-        If ComboMove.SelectedIndex <> 0 Then
+        If ComboMove.SelectedIndex <> ControlGraphicBarDirection.Bottom Then
             CheckGauge.Checked = False
             flagEnabled = False
         End If
