@@ -901,7 +901,7 @@ SET_VERT_LEAVE_FUNC2:
                                 gb.DrawLines(penLine, ary.ToArray())
                             End If
 
-                            If .MarkerType <> 0 And ary.Count <> 0 Then
+                            If .MarkerType <> GRAPH_MARKER.NONE And ary.Count <> 0 Then
                                 For t = 0 To ary.Count - 1
                                     DrawMark(.MarkerType, gb, solLine, penLine, ary(t).X, ary(t).Y, CInt(.MarkerSize / 2))
                                 Next
@@ -925,7 +925,7 @@ SET_VERT_LEAVE_FUNC2:
                     If ary.Count >= 2 Then
                         gb.DrawLines(penLine, ary.ToArray())
                     End If
-                    If .MarkerType <> 0 And ary.Count <> 0 Then
+                    If .MarkerType <> GRAPH_MARKER.NONE And ary.Count <> 0 Then
                         For t = 0 To ary.Count - 1
                             DrawMark(.MarkerType, gb, solLine, penLine, ary(t).X, ary(t).Y, CInt(.MarkerSize / 2))
                         Next
