@@ -169,8 +169,8 @@ Public Class FormGraphicBar
             labelIp(ii).Text = ModuleValue.ToExpString(ModuleValue.ToExpReal(measMember.GetMemberSetting.Disp.DgtExpIndex)) + measMember.GetMemberSetting.Disp.DefUnitWithoutExp
         Next
 
-        ' Must run before 655, which picks an item by the stored Direction index. An index
-        ' outside 0 to 3 throws.
+        ' Must run before ComboMove.Text is set below, which picks an item by the stored
+        ' Direction index. An index outside 0 to 3 throws.
         ComboInit()
 
         TextMax.Text = MainObject.ModuleMeasMember.ClassMeasMemberSetting.ToAlarmString(dataList.Graphic.GraphicMax, setting.Disp.DgtExpIndex)
