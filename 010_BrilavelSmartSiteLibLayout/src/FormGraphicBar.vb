@@ -228,7 +228,7 @@ Public Class FormGraphicBar
         ' Setting Checked in code does not raise Click, so the handlers are called here to
         ' match the dependent controls to the loaded state.
         CheckLimit_Click(Nothing, Nothing)
-        CheckBox2_Click(Nothing, Nothing)
+        CheckGauge_Click(Nothing, Nothing)
 
     End Sub
 
@@ -328,7 +328,7 @@ Public Class FormGraphicBar
             If maxSize.Width < gaugeWidth + minSize.Width Then
                 ModuleSystem.AppMsgBox(FormGraphicBar_Res.Res_GaugeWidthError, MsgBoxStyle.Exclamation)
                 CheckGauge.Checked = False
-                CheckBox2_Click(Nothing, Nothing)
+                CheckGauge_Click(Nothing, Nothing)
                 Return False
             End If
 
@@ -336,7 +336,7 @@ Public Class FormGraphicBar
             If maxSize.Height < gaugeHeight + minSize.Height Then
                 ModuleSystem.AppMsgBox(FormGraphicBar_Res.Res_GaugeHeightError, MsgBoxStyle.Exclamation)
                 CheckGauge.Checked = False
-                CheckBox2_Click(Nothing, Nothing)
+                CheckGauge_Click(Nothing, Nothing)
                 Return False
             End If
         End If
@@ -537,7 +537,7 @@ Public Class FormGraphicBar
         CheckGauge.Enabled = flagEnabled
         ' Setting Checked in code does not raise Click, so the dependent controls are
         ' refreshed here.
-        CheckBox2_Click(Nothing, Nothing)
+        CheckGauge_Click(Nothing, Nothing)
     End Sub
 
     Private Sub ButtonUpdate_Click(sender As Object, e As EventArgs) Handles ButtonUpdate.Click
@@ -638,7 +638,7 @@ Public Class FormGraphicBar
         ButtonLimitColor.Enabled = flg
     End Sub
 
-    Private Sub CheckBox2_Click(sender As Object, e As EventArgs) Handles CheckGauge.Click
+    Private Sub CheckGauge_Click(sender As Object, e As EventArgs) Handles CheckGauge.Click
         Dim flg As Boolean
 
         flg = CheckGauge.Checked
