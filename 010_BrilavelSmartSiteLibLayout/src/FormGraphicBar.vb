@@ -572,7 +572,7 @@ Public Class FormGraphicBar
     ''' Ignored while limit lines are off, so the line colour changes only when the lines are
     ''' shown.
     ''' </summary>
-    Private Sub ButtonLimitColor_Click1(sender As Object, e As EventArgs) Handles ButtonLimitColor.Click
+    Private Sub ButtonLimitColor_Click(sender As Object, e As EventArgs) Handles ButtonLimitColor.Click
         If CheckLimit.Checked Then
             Dim lmtLineColorDlg = ColorDialogEx.Create
             lmtLineColorDlg.Color = lmtLineColor
