@@ -584,10 +584,10 @@ Public Class FormGraphicBar
 
     Private Sub ButtonGaugeLineColor_Click(sender As Object, e As EventArgs) Handles ButtonGaugeLineColor.Click
         If CheckGauge.Checked Then
-            Dim gaugeLineColor = ColorDialogEx.Create
-            gaugeLineColor.Color = scaleColor
-            If gaugeLineColor.ShowDialog() = DialogResult.OK Then
-                scaleColor = gaugeLineColor.Color
+            Dim gaugeLineColorDlg = ColorDialogEx.Create
+            gaugeLineColorDlg.Color = scaleColor
+            If gaugeLineColorDlg.ShowDialog() = DialogResult.OK Then
+                scaleColor = gaugeLineColorDlg.Color
             End If
         End If
     End Sub
