@@ -1360,11 +1360,11 @@ SET_VERT_LEAVE_FUNC2:
     ''' Events from the control and both picture boxes are raised as one set of events, so leaving
     ''' one of them into another still raises MouseLeave2.
     ''' </summary>
-    Private Sub ControlGraphicBar_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.MouseLeave, PictureBack.MouseLeave, PictureGraph.MouseLeave
+    Private Sub ControlGraphicGraph_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.MouseLeave, PictureBack.MouseLeave, PictureGraph.MouseLeave
         RaiseEvent MouseLeave2(sender, e)
     End Sub
 
-    Private Sub ControlGraphicBar_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseMove, PictureBack.MouseMove, PictureGraph.MouseMove
+    Private Sub ControlGraphicGraph_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseMove, PictureBack.MouseMove, PictureGraph.MouseMove
         Dim arg As MouseEventArgs
 
         If sender Is Me Then
@@ -1385,7 +1385,7 @@ SET_VERT_LEAVE_FUNC2:
     ''' Child-box coordinates are replaced by control coordinates taken from the current cursor
     ''' position.
     ''' </summary>
-    Private Sub ControlGraphicBar_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseUp, PictureBack.MouseUp, PictureGraph.MouseUp
+    Private Sub ControlGraphicGraph_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseUp, PictureBack.MouseUp, PictureGraph.MouseUp
         Dim arg As MouseEventArgs
 
         If sender Is Me Then
@@ -1403,7 +1403,7 @@ SET_VERT_LEAVE_FUNC2:
         RaiseEvent MouseUp2(sender, arg)
     End Sub
 
-    Private Sub ControlGraphicBar_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseDown, PictureBack.MouseDown, PictureGraph.MouseDown
+    Private Sub ControlGraphicGraph_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseDown, PictureBack.MouseDown, PictureGraph.MouseDown
 
         Dim arg As MouseEventArgs
 
