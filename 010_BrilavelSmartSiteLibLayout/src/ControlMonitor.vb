@@ -210,9 +210,9 @@ Public Class ControlMonitor
 
             ' IIf returns Object, which is converted to Colors here. MonitorColor must have
             ' entries at the Alarm and Normal indices.
-            Dim temp As Colors = IIf(MeasMember.IsAlarm, Colors.Alarm, Colors.Normal)
-            LabMoni.ForeColor = MonitorColor(temp)
-            LabMin_Integer.ForeColor = MonitorColor(temp)
+            Dim colorIndex As Colors = IIf(MeasMember.IsAlarm, Colors.Alarm, Colors.Normal)
+            LabMoni.ForeColor = MonitorColor(colorIndex)
+            LabMin_Integer.ForeColor = MonitorColor(colorIndex)
         Else
 
             If MoniSize = EMonitorSize.Minimum_Integer Then
@@ -224,9 +224,9 @@ Public Class ControlMonitor
             IsValueNormal = False
             ChangeWidth(MeasMember.StrMeasValue, IsValueNormal, IsValueNormalPrev)
             IsValueNormalPrev = False
-            Dim temp As Colors = IIf(MeasMember.IsAlarm, Colors.Alarm, Colors.Normal)
-            LabMoni.ForeColor = MonitorColor(temp)
-            LabMin_Integer.ForeColor = MonitorColor(temp)
+            Dim colorIndex As Colors = IIf(MeasMember.IsAlarm, Colors.Alarm, Colors.Normal)
+            LabMoni.ForeColor = MonitorColor(colorIndex)
+            LabMin_Integer.ForeColor = MonitorColor(colorIndex)
 
             ' An invalid value restores the configured unit in place of the unit returned by
             ' Format.
