@@ -11,8 +11,6 @@ Public Class ClassJsonSerializer
         Dim ser As New DataContractJsonSerializer(GetType(T))
         ' WriteObject emits UTF-8 bytes, so decoding with another encoding would corrupt
         ' non-ASCII text.
-        encoding = If(encoding, System.Text.Encoding.UTF8)
-
         Using ms As New MemoryStream()
             ser.WriteObject(ms, obj)
             json = System.Text.Encoding.UTF8.GetString(ms.ToArray())
@@ -25,8 +23,6 @@ Public Class ClassJsonSerializer
     Public Shared Function Deserialize(Of T)(ByVal str As String, Optional encoding As Encoding = Nothing) As T
         Dim ser As New DataContractJsonSerializer(GetType(T))
         ' ReadObject reads UTF-8 bytes, as WriteObject writes them.
-        encoding = If(encoding, System.Text.Encoding.UTF8)
-
         Using ms As New MemoryStream(System.Text.Encoding.UTF8.GetBytes(str))
             Return DirectCast(ser.ReadObject(ms), T)
         End Using
