@@ -555,7 +555,7 @@ Public Class ClassLayoutManager
                 With MoniProperty(i)
                     ' Files at version 5 or lower hold at most 20 monitors (MAX_FORM_MONI_NUM_5),
                     ' so entries 20 to 49 are blanked instead of read.
-                    If MoniTotalNum <= 5 And i >= 20 Then   '<<Meni表示数>>*10000の時
+                    If MoniTotalNum <= 5 And i >= MAX_FORM_MONI_NUM_5 Then   '<<Meni表示数>>*10000の時
                         .Enable = False
                         .com_id = 0
                         .module_id = 0
@@ -724,8 +724,8 @@ Public Class ClassLayoutManager
 
                 Dim mModule As ClassMeasModule = SysManager.GetMeasModule(MonitorProp.com_id, MonitorProp.module_id)
                 ' Monitors whose module no longer exists are dropped, and so are monitors of
-                ' module_type 14.
-                If mModule Is Nothing OrElse MonitorProp.module_type = 14 Then Continue For
+                ' module_type MODULE_2321.
+                If mModule Is Nothing OrElse MonitorProp.module_type = SysDefine.MODULE_2321 Then Continue For
 
                 Dim m As New MonitorSave
 
@@ -740,8 +740,8 @@ Public Class ClassLayoutManager
                 m.ModuleType = MonitorProp.module_type
                 m.MaxMemberIndex = mModule.MeasMember.GetUpperBound(0)
                 m.AlarmColor = Color.Red.ToArgb
-                If 10 = MonitorProp.module_type _
-                    Or 11 = MonitorProp.module_type Then
+                If SysDefine.MODULE_2341 = MonitorProp.module_type _
+                    Or SysDefine.MODULE_2342 = MonitorProp.module_type Then
                     m.NormalColor = Color.Blue.ToArgb
                 Else
                     m.NormalColor = Color.Lime.ToArgb
@@ -752,7 +752,7 @@ Public Class ClassLayoutManager
                     m.BackgroundColor = Color.White.ToArgb
                 End If
                 Select Case m.ModuleType
-                    Case 5
+                    Case SysDefine.MODULE_2331
                         m.ItemEnabled = New Integer(m.MaxMemberIndex) {}
                         Dim Wiring As Integer = DirectCast(mModule, Class2331).Wiring
                         Dim ItemOn As Integer
@@ -771,7 +771,7 @@ Public Class ClassLayoutManager
                             Next
                             MonitorProp.lngChoose = MonitorProp.lngChoose >> 1
                         Next
-                    Case 13
+                    Case SysDefine.MODULE_2332
                         Dim ModuleD As Class2332 = mModule
                         m.Item2332_Enabled = New Boolean() {False, False, False, False, False, False, False}
                         For index As Integer = 0 To m.Item2332_Enabled.GetUpperBound(0)
@@ -790,7 +790,7 @@ Public Class ClassLayoutManager
                         For index As Integer = 0 To ModuleD.Circuit - 1
                             m.ItemEnabled(index) = 1
                         Next
-                    Case 12
+                    Case SysDefine.MODULE_2343
                         m.ItemEnabled = New Integer(mModule.MeasMember.GetUpperBound(0)) {}
                         For i As Integer = 0 To m.ItemEnabled.GetUpperBound(0)
                             If mModule.MeasMember(i).Enabled = True Then
@@ -1253,7 +1253,7 @@ Public Class ClassLayoutManager
             'コメントデータ
             If .CommentData Is Nothing = False Then
                 For Each ControlSave As ControlSave In .CommentData
-                    ControlSave.ControlTypeForXml = 1
+                    ControlSave.ControlTypeForXml = EnumLayoutPartsType.Comment
                     .LayoutParts.Add(ControlSave)
                 Next
 
@@ -1262,7 +1262,7 @@ Public Class ClassLayoutManager
             'ボタンデータ
             If .ButtonData Is Nothing = False Then
                 For Each ControlSave As ControlSave In .ButtonData
-                    ControlSave.ControlTypeForXml = 2
+                    ControlSave.ControlTypeForXml = EnumLayoutPartsType.Button
                     .LayoutParts.Add(ControlSave)
                 Next
 
@@ -1271,7 +1271,7 @@ Public Class ClassLayoutManager
             '測定結果ラベルデータ
             If .MeasLabelData Is Nothing = False Then
                 For Each ControlSave As ControlSave In .MeasLabelData
-                    ControlSave.ControlTypeForXml = 3
+                    ControlSave.ControlTypeForXml = EnumLayoutPartsType.MeasLabel
                     .LayoutParts.Add(ControlSave)
                 Next
 
@@ -1280,7 +1280,7 @@ Public Class ClassLayoutManager
             '測定棒グラフデータ
             If .MeasGraphicData Is Nothing = False Then
                 For Each ControlSave As ControlSave In .MeasGraphicData
-                    ControlSave.ControlTypeForXml = 4
+                    ControlSave.ControlTypeForXml = EnumLayoutPartsType.GraphicBar
                     .LayoutParts.Add(ControlSave)
                 Next
 
@@ -1289,7 +1289,7 @@ Public Class ClassLayoutManager
             '小窓データ
             If .PictureData Is Nothing = False Then
                 For Each ControlSave As ControlSave In .PictureData
-                    ControlSave.ControlTypeForXml = 5
+                    ControlSave.ControlTypeForXml = EnumLayoutPartsType.PictureBox
                     .LayoutParts.Add(ControlSave)
                 Next
 
@@ -1298,7 +1298,7 @@ Public Class ClassLayoutManager
             'Line Graph
             If .LineGraphData Is Nothing = False Then
                 For Each ControlSave As ControlSave In .LineGraphData
-                    ControlSave.ControlTypeForXml = 17
+                    ControlSave.ControlTypeForXml = EnumLayoutPartsType.LineGraph
                     .LayoutParts.Add(ControlSave)
                 Next
                 .LineGraphData = Nothing
