@@ -67,8 +67,8 @@ Public Class ClassDispObject : Inherits ClassFormControl
         Me.MenuChange = New System.Windows.Forms.MenuItem(My.Resources.Res_ClassLayout.Res_DispSetting, AddressOf Me.Change_Click)
         MyClass.Context.MenuItems.Add(0, MyClass.MenuChange)
 
-        ' This uses the same numeric test as MaskLayoutItem; keep the two in step.
-        If Me.Setting.ControlType = 1 Then
+        ' This uses the same test as MaskLayoutItem; keep the two in step.
+        If Me.Setting.ControlType = ContorolType.COLOR Then
             MyBase.DispMenuAutoSize(False)
             MyBase.DispMenuTextAlign(False)
             MyBase.DispMenuFont(False)
@@ -179,7 +179,7 @@ Public Class ClassDispObject : Inherits ClassFormControl
     End Sub
 
     Public Overrides Sub MaskLayoutItem(data As ControlSave)
-        If Me.Setting.ControlType = 1 Then
+        If Me.Setting.ControlType = ContorolType.COLOR Then
             data.FontColor = System.Drawing.Color.Black.ToArgb()
             data.BackgroundColor = System.Drawing.Color.Black.ToArgb()
         Else

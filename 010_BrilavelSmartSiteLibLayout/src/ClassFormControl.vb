@@ -1712,8 +1712,8 @@ Public MustInherit Class ClassFormControl
         If MeasMemberList.Count > 0 Then
             ret.Monitor = New MonitorItem
             With ret.Monitor
-                .NormalColor = ForeColor(0).ToArgb
-                .AlarmColor = ForeColor(1).ToArgb
+                .NormalColor = ForeColor(Colors.Normal).ToArgb
+                .AlarmColor = ForeColor(Colors.Alarm).ToArgb
             End With
             ret.MemberList = New List(Of MeasMemberSaveLoad)
             For N As Integer = 0 To MeasMemberList.Count - 1
@@ -1757,8 +1757,8 @@ Public MustInherit Class ClassFormControl
         If Not cs.Monitor Is Nothing Then
             Dim M As ClassMeasMember
 
-            ForeColor(0) = Drawing.Color.FromArgb(cs.Monitor.NormalColor)
-            ForeColor(1) = Drawing.Color.FromArgb(cs.Monitor.AlarmColor)
+            ForeColor(Colors.Normal) = Drawing.Color.FromArgb(cs.Monitor.NormalColor)
+            ForeColor(Colors.Alarm) = Drawing.Color.FromArgb(cs.Monitor.AlarmColor)
             With cs.Monitor
                 Dim a As MeasMemberSaveLoad
                 a.InternalID = .InternalID

@@ -37,7 +37,7 @@ Public Class ClassMeasLineGraph : Inherits ClassFormControl
         Dim measMemberList As List(Of MainObject.ClassMeasMember) = DirectCast(args("ClassMeasMember"), List(Of MainObject.ClassMeasMember))
         a_Parent.Controls.Add(measGraphicGraph)
 
-        Init(measGraphicGraph, EnumLayoutPartsType.LineGraph, measMemberList, SaveData, CType(36, EnumAttribute))
+        Init(measGraphicGraph, EnumLayoutPartsType.LineGraph, measMemberList, SaveData, EnumAttribute.UseMeasMember Or EnumAttribute.DisableAutoSize)
         ' With no SaveData this stays Nothing until the block below builds a ControlSave from
         ' the part's current state.
         data = SaveData
@@ -275,7 +275,7 @@ Public Class ClassMeasLineGraph : Inherits ClassFormControl
             ' The cap of 8 counts existing plus incoming entries and is all or nothing. For
             ' example, 6 existing plus 3 new is 9, so none are added, while 8 in total is
             ' allowed. Entries skipped by the TypeOf test still count.
-            If (Me.MeasMemberList.Count + Me.data.LineGraph.aa.Count) > 8 Then
+            If (Me.MeasMemberList.Count + Me.data.LineGraph.aa.Count) > FormGraphSetting.GRAPH_MAX Then
                 ModuleSystem.AppMsgBox(My.Resources.Res_ClassLayout.Res_CantAddToChart, MsgBoxStyle.Exclamation)
                 Exit Sub
             Else
