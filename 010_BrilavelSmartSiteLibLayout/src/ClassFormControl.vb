@@ -1136,7 +1136,7 @@ Public MustInherit Class ClassFormControl
         ' No drag starts when the pointer is in a DataGridView's interior and the cursor is
         ' not the default one; that press is left to the grid.
         If TypeOf LayoutControl Is DataGridView AndAlso
-         GripPos = 0 AndAlso
+         GripPos = EnumPos.NA AndAlso
           Cursor.Current <> Cursors.Default Then Exit Sub
 
         With LayoutControl
@@ -1169,7 +1169,7 @@ Public MustInherit Class ClassFormControl
         End If
     End Sub
 
-    Protected GripPos As Integer = 0
+    Protected GripPos As Integer = EnumPos.NA
 
     ''' <summary>
     ''' コントロール上でのマウスムーブ時の処理。
@@ -1197,7 +1197,7 @@ Public MustInherit Class ClassFormControl
 
             ButtonClickDisable = True
 
-            If GripPos = 0 Then
+            If GripPos = EnumPos.NA Then
                 Dim GridSize As Integer = LayManager.Grid
                 With LayoutControl
                     Dim NewPoint As Point = .Parent.PointToClient(Control.MousePosition)
@@ -1243,7 +1243,7 @@ Public MustInherit Class ClassFormControl
         If LayoutControl Is Nothing Then Exit Sub
 
         ' Applies the final pointer position to a resize.
-        If InDrag AndAlso GripPos <> 0 Then ChangeControlSize()
+        If InDrag AndAlso GripPos <> EnumPos.NA Then ChangeControlSize()
 
         SetMouseMoveArea(True)
         InDrag = False
@@ -1299,26 +1299,26 @@ Public MustInherit Class ClassFormControl
 
         If PosY < GripH Then
             If PosX < GripL Then
-                ret = 1
+                ret = EnumPos.LeftTop
             ElseIf (Me.LayoutControl.Width - GripL) <= PosX Then
-                ret = 3
+                ret = EnumPos.RightTop
             Else
-                ret = 2
+                ret = EnumPos.Top
             End If
         ElseIf (Me.LayoutControl.Height - GripH) <= PosY Then
             If PosX < GripL Then
-                ret = 7
+                ret = EnumPos.LeftBottom
             ElseIf (Me.LayoutControl.Width - GripL) <= PosX Then
-                ret = 5
+                ret = EnumPos.RightBottom
             Else
-                ret = 6
+                ret = EnumPos.Bottom
             End If
         ElseIf PosX < GripL Then
-            ret = 8
+            ret = EnumPos.Left
         ElseIf (Me.LayoutControl.Width - GripL) <= PosX Then
-            ret = 4
+            ret = EnumPos.Right
         Else
-            ret = 0
+            ret = EnumPos.NA
         End If
 
         Return ret
@@ -1327,13 +1327,13 @@ Public MustInherit Class ClassFormControl
     Private Sub SetMouseForm(p As Integer)
         Select Case p
             ' Opposite corners and opposite sides share a cursor.
-            Case 1, 5
+            Case EnumPos.LeftTop, EnumPos.RightBottom
                 LayoutControl.Cursor = Cursors.SizeNWSE
-            Case 2, 6
+            Case EnumPos.Top, EnumPos.Bottom
                 LayoutControl.Cursor = Cursors.SizeNS
-            Case 3, 7
+            Case EnumPos.RightTop, EnumPos.LeftBottom
                 LayoutControl.Cursor = Cursors.SizeNESW
-            Case 4, 8
+            Case EnumPos.Right, EnumPos.Left
                 LayoutControl.Cursor = Cursors.SizeWE
             Case Else
                 LayoutControl.Cursor = Cursors.Default
@@ -1389,7 +1389,7 @@ Public MustInherit Class ClassFormControl
         ' grid wide or high does not move inward. A right or bottom edge that snapped to 0
         ' keeps the current width or height.
         Select Case GripPos
-            Case 1 '左上
+            Case EnumPos.LeftTop '左上
                 Max.X = 0
                 Max.Y = 0
                 If Max <> NewPoint Then
@@ -1403,7 +1403,7 @@ Public MustInherit Class ClassFormControl
                     NewPoint.Y = 0
                     ChangePos2 = True
                 End If
-            Case 2
+            Case EnumPos.Top
                 Max.Y = 0
                 If Max.Y <> NewPoint.Y Then
                     ChangePos = True
@@ -1412,7 +1412,7 @@ Public MustInherit Class ClassFormControl
                     NewPoint.Y = 0
                     ChangePos2 = True
                 End If
-            Case 3
+            Case EnumPos.RightTop
                 Max.Y = 0
                 If Max <> NewPoint Then
                     ChangePos = True
@@ -1425,7 +1425,7 @@ Public MustInherit Class ClassFormControl
                     NewPoint.Y = 0
                     ChangePos2 = True
                 End If
-            Case 4
+            Case EnumPos.Right
                 If Max.X <> NewPoint.X Then
                     ChangePos = True
                 End If
@@ -1433,7 +1433,7 @@ Public MustInherit Class ClassFormControl
                     NewPoint.X = Max.X
                     ChangePos2 = True
                 End If
-            Case 5
+            Case EnumPos.RightBottom
                 If Max <> NewPoint Then
                     ChangePos = True
                 End If
@@ -1445,7 +1445,7 @@ Public MustInherit Class ClassFormControl
                     NewPoint.Y = Max.Y
                     ChangePos2 = True
                 End If
-            Case 6
+            Case EnumPos.Bottom
                 If Max.Y <> NewPoint.Y Then
                     ChangePos = True
                 End If
@@ -1453,7 +1453,7 @@ Public MustInherit Class ClassFormControl
                     NewPoint.Y = Max.Y
                     ChangePos2 = True
                 End If
-            Case 7
+            Case EnumPos.LeftBottom
                 Max.X = 0
                 If Max <> NewPoint Then
                     ChangePos = True
@@ -1466,7 +1466,7 @@ Public MustInherit Class ClassFormControl
                     NewPoint.Y = Max.Y
                     ChangePos2 = True
                 End If
-            Case 8
+            Case EnumPos.Left
                 Max.X = 0
                 If Max.X <> NewPoint.X Then
                     ChangePos = True
@@ -1481,7 +1481,7 @@ Public MustInherit Class ClassFormControl
         ' the final size.
         If (ControlAttribute And EnumAttribute.FixedRatio) <> 0 Then
             Select Case GripPos
-                Case 1, 3, 5, 7
+                Case EnumPos.LeftTop, EnumPos.RightTop, EnumPos.RightBottom, EnumPos.LeftBottom
                     ChangePos = False
             End Select
         End If
@@ -1507,62 +1507,62 @@ Public MustInherit Class ClassFormControl
         ' the same amount. Right and bottom grips take the snapped coordinate as the new size,
         ' e.g. a right grip at x 120 gives width 120.
         Select Case Me.GripPos
-            Case 1 '左上
+            Case EnumPos.LeftTop '左上
                 NewLoc.X += PosX
                 NewLoc.Y += PosY
                 NewSize.Width -= PosX
                 NewSize.Height -= PosY
-            Case 2
+            Case EnumPos.Top
                 NewLoc.Y += PosY
                 NewSize.Height -= PosY
-            Case 3
+            Case EnumPos.RightTop
                 NewLoc.Y += PosY
                 NewSize.Width += PosX - NewSize.Width
                 NewSize.Height -= PosY
-            Case 4
+            Case EnumPos.Right
                 NewSize.Width += PosX - NewSize.Width
-            Case 5
+            Case EnumPos.RightBottom
                 NewSize.Width += PosX - NewSize.Width
                 NewSize.Height += PosY - NewSize.Height
-            Case 6
+            Case EnumPos.Bottom
                 NewSize.Height += PosY - NewSize.Height
-            Case 7
+            Case EnumPos.LeftBottom
                 NewLoc.X += PosX
                 NewSize.Width -= PosX
                 NewSize.Height += PosY - NewSize.Height
-            Case 8
+            Case EnumPos.Left
                 NewLoc.X += PosX
                 NewSize.Width -= PosX
         End Select
 
         If Grid = 0 Then
             Select Case Me.GripPos
-                Case 1 '左上
+                Case EnumPos.LeftTop '左上
                     NewLoc.X -= MouseDownPoint.X
                     NewLoc.Y -= MouseDownPoint.Y
                     NewSize.Width += MouseDownPoint.X
                     NewSize.Height += MouseDownPoint.Y
-                Case 2
+                Case EnumPos.Top
                     NewLoc.Y -= MouseDownPoint.Y
                     NewSize.Height += MouseDownPoint.Y
-                Case 3
+                Case EnumPos.RightTop
                     NewLoc.Y -= MouseDownPoint.Y
                     NewSize.Width += MouseDownCtrlSize.Width - MouseDownPoint.X
                     NewSize.Height += MouseDownPoint.Y
-                Case 4
+                Case EnumPos.Right
                     NewSize.Width += MouseDownCtrlSize.Width - MouseDownPoint.X
 
-                Case 5
+                Case EnumPos.RightBottom
                     NewSize.Width += MouseDownCtrlSize.Width - MouseDownPoint.X
                     NewSize.Height += MouseDownCtrlSize.Height - MouseDownPoint.Y
-                Case 6
+                Case EnumPos.Bottom
                     NewSize.Height += MouseDownCtrlSize.Height - MouseDownPoint.Y
 
-                Case 7
+                Case EnumPos.LeftBottom
                     NewLoc.X -= MouseDownPoint.X
                     NewSize.Width += MouseDownPoint.X
                     NewSize.Height += MouseDownCtrlSize.Height - MouseDownPoint.Y
-                Case 8
+                Case EnumPos.Left
                     NewLoc.X -= MouseDownPoint.X
                     NewSize.Width += MouseDownPoint.X
 
@@ -1578,13 +1578,13 @@ Public MustInherit Class ClassFormControl
             Dim OldLoc = MouseDownCtrlLoc
 
             Select Case Me.GripPos
-                Case 1 '左上
+                Case EnumPos.LeftTop '左上
                     OldLoc += MouseDownCtrlSize
                     OldLoc -= NewSize2
-                Case 3
+                Case EnumPos.RightTop
                     OldLoc.Y += MouseDownCtrlSize.Height
                     OldLoc.Y -= NewSize2.Height
-                Case 7
+                Case EnumPos.LeftBottom
                     OldLoc.X += MouseDownCtrlSize.Width
                     OldLoc.X -= NewSize2.Width
             End Select
@@ -1599,7 +1599,7 @@ Public MustInherit Class ClassFormControl
         ' For left-side grips, the right edge stays where it was at mouse down.
         If NewSize.Width < Wmin Then
             Select Case Me.GripPos
-                Case 1, 7, 8
+                Case EnumPos.LeftTop, EnumPos.LeftBottom, EnumPos.Left
                     NewLoc.X = MouseDownCtrlLoc.X + MouseDownCtrlSize.Width - Wmin
             End Select
             NewSize.Width = Wmin
@@ -1612,9 +1612,9 @@ Public MustInherit Class ClassFormControl
         ' down.
         If NewSize.Height < Hmin Then
             Select Case Me.GripPos
-                Case 1, 2, 3
+                Case EnumPos.LeftTop, EnumPos.Top, EnumPos.RightTop
                     NewLoc.Y = MouseDownCtrlLoc.Y + MouseDownCtrlSize.Height - Hmin
-                Case 5, 6, 7
+                Case EnumPos.RightBottom, EnumPos.Bottom, EnumPos.LeftBottom
             End Select
             NewSize.Height = Hmin
         End If
@@ -1634,7 +1634,7 @@ Public MustInherit Class ClassFormControl
         If (ControlAttribute And EnumAttribute.FixedRatio) = 0 Then Return Size
 
         Select Case GripPos
-            Case 1, 3, 5, 7
+            Case EnumPos.LeftTop, EnumPos.RightTop, EnumPos.RightBottom, EnumPos.LeftBottom
                 Dim Ratio As Double
                 'サイズの挙動の修正。一番下にある差分の大きいほうに依存してしまう所をある程度改善
                 If Size.Height <> DownSize.Height Then
