@@ -116,9 +116,6 @@ Public Class ClassDispObject : Inherits ClassFormControl
         ' only on OK, so Cancel keeps the old one.
         If MyBase.MoveEnabled = False Then Exit Sub
         If MainObject.ModuleAppSetting.IsManageMode() = True Then
-            Dim BuhinName As String
-
-            BuhinName = LayoutControl.Text
             Dim f As New DialogLayoutDispObject(SysManager, Setting)
             If f.ShowDialog() = Windows.Forms.DialogResult.OK Then
                 Setting = f.GetSetting

@@ -249,10 +249,8 @@ Public Class ClassMeasLineGraph : Inherits ClassFormControl
             Member = Me.data.LineGraph.aa(i).MeasMember
             If (Member Is Nothing) = False Then
                 Dim mset As MainObject.ModuleMeasMember.ClassMeasMemberSetting = Member.GetMemberSetting
-                Dim channelId As String
                 If (mset Is Nothing) = False Then
-                    channelId = mset.Name
-                    channelIds.Add(channelId)
+                    channelIds.Add(mset.Name)
                 End If
             End If
         Next
