@@ -529,22 +529,22 @@ L:
     Private Shared Sub MoveRow(dgv As DataGridView, IsUp As Boolean)
         If dgv.CurrentCell Is Nothing Then Return
 
-        Dim num As Integer = dgv.CurrentCell.RowIndex
-        Dim currentIndex As Integer = num
+        Dim newIndex As Integer = dgv.CurrentCell.RowIndex
+        Dim currentIndex As Integer = newIndex
         Dim col As Integer = dgv.CurrentCell.ColumnIndex
 
         If IsUp Then
-            num -= 1
+            newIndex -= 1
         Else
-            num += 1
+            newIndex += 1
         End If
-        If num < 0 Then Return
-        If num >= dgv.Rows.Count Then Return
+        If newIndex < 0 Then Return
+        If newIndex >= dgv.Rows.Count Then Return
 
         Dim dgr As DataGridViewRow
         dgr = dgv.Rows(currentIndex)
         dgv.Rows.Remove(dgr)
-        dgv.Rows.Insert(num, dgr)
+        dgv.Rows.Insert(newIndex, dgr)
 
         dgv.ClearSelection()
         dgr.Selected = True
@@ -552,7 +552,7 @@ L:
         dgv.CurrentCell = dgr.Cells(0)
     End Sub
 
-    Private Sub RadioButton1_CheckedChanged(sender As Object, e As EventArgs) Handles RadioOpeConnect.CheckedChanged
+    Private Sub RadioOpeConnect_CheckedChanged(sender As Object, e As EventArgs) Handles RadioOpeConnect.CheckedChanged
     End Sub
 
     Private Sub InitResources()
