@@ -531,7 +531,6 @@ L:
 
         Dim newIndex As Integer = dgv.CurrentCell.RowIndex
         Dim currentIndex As Integer = newIndex
-        Dim col As Integer = dgv.CurrentCell.ColumnIndex
 
         If IsUp Then
             newIndex -= 1
