@@ -289,7 +289,7 @@ Public Class ClassIoPicture
                 Return Not member.IsMeasValueValid AndAlso _
                     (member.StrMeasValue = "C_ERROR" Or member.StrMeasValue = "C_TIMEOUT")
             ElseIf Setting.fDispAlarmStatus Then
-                Return (SysManager.GetAlarmManager.GetAlarmStatus(member, 0) And ClassAlarmManager.EnumAlarmStatus.AlarmStatus_Occur) <> 0
+                Return (SysManager.GetAlarmManager.GetAlarmStatus(member, ClassAlarmManager.EnumAlarmType.MemberAlarm) And ClassAlarmManager.EnumAlarmStatus.AlarmStatus_Occur) <> 0
             Else
                 ' アラームの状態を表示しない場合は、単純に値等で設定を反映
                 Return If(member.IsLogic, member.MeasValue = 1.0F, member.IsAlarm)
