@@ -159,6 +159,48 @@ Namespace P010
             Assert.Equal(2, Directory.GetFiles(CsvDir, "log_L{1}_1*.csv").Length)
         End Sub
 
+        ' A line graph of both channels, plotting one point per interval.
+        Private Function NewGraphLayout(interval As INTERVAL_TIME_INDEX) As ClassSystemManager
+            Dim sm As ClassSystemManager = NewSystem()
+            Dim lm As ClassLayoutManager = NewLayoutManager(sm)
+            lm.CurrentLayout.CurrentLayoutName = "L1"
+            Dim cs As ControlSave = LineGraphSave(sm.GetAllMeasModule()(0).MeasMember)
+            cs.LineGraph.UpdateInterval = interval
+            lm.AddLayoutParts(cs)
+            Return sm
+        End Function
+
+        ' Monitors for the given rounds of readings and returns the graph's CSV log (each run
+        ' writes a file of its own).
+        Private Function Monitor(sm As ClassSystemManager, intervalMs As Integer, rounds As Integer) As String()
+            If Directory.Exists(CsvDir) Then Directory.Delete(CsvDir, True)
+            sm.StartMonitor(intervalMs, New Dictionary(Of String, Object) From {
+                {"csvTargetDir", CsvDir}, {"csvFileNameBody", "log"}, {"spr", ","}, {"decimalPoint", "."}, {"decimalPointNumberCsv", 3}, {"comment", ""}})
+            For r As Integer = 1 To rounds
+                Feed(sm, sm.GetAllMeasModule()(0), 1.0, 1.0)
+            Next
+            sm.StopMonitor()
+            Return File.ReadAllLines(Directory.GetFiles(CsvDir).Single())
+        End Function
+
+        <Fact>
+        Public Sub LineGraphPlotsAtItsChosenIntervalWhateverTheLastRunFellBackTo()
+            Dim sm As ClassSystemManager = NewGraphLayout(INTERVAL_TIME_INDEX.MIN01)
+            ' One minute is no whole multiple of 7 s, so that run plots every round.
+            Assert.Equal("GraphInterval,7 sec", Monitor(sm, 7000, 0)(1))
+            Assert.Equal("GraphInterval,1 min", Monitor(sm, 2000, 0)(1))
+        End Sub
+
+        <Fact>
+        Public Sub StoppingRightAfterALongIntervalPointWritesItWithoutWaitingForTheScreen()
+            Dim sm As ClassSystemManager = NewGraphLayout(INTERVAL_TIME_INDEX.MIN05)
+            ' At 1 s a 5-min point takes 300 rounds, after the first round that marks the start.
+            Dim watch As Diagnostics.Stopwatch = Diagnostics.Stopwatch.StartNew()
+            Dim lines As String() = Monitor(sm, 1000, 301)
+            Assert.InRange(watch.Elapsed.TotalSeconds, 0, 5)
+            Assert.Equal("1", lines.Last().Split(","c)(0))
+        End Sub
+
         ' Opens a part's own setting dialog (the first entry of its context menu) and works the modal
         ' windows with the given steps, each run on a UI timer tick once its window is up.
         Private Shared Sub RunPartDialog(part As ClassFormControl, steps As List(Of KeyValuePair(Of Func(Of Boolean), Action)))
@@ -302,6 +344,64 @@ Namespace P010
                 Threading.Thread.CurrentThread.CurrentCulture = culture
             End Try
             Assert.Equal(1.5F, lm.GetAllLayoutParts()(0).ToControlSave().LineGraph.aa(0).RangeMax)
+        End Sub
+
+        <Fact>
+        Public Sub IoPictureOfTwoMembersTakesTheImagePickedForOneOfThemInItsGrid()
+            Dim sm As ClassSystemManager = NewSystem()
+            Dim members As ClassMeasMember() = sm.GetAllMeasModule()(0).MeasMember
+            Dim lm As ClassLayoutManager = NewLayoutManager(sm)
+            Dim pic As String = Path.Combine(Path.GetTempPath(), ListName & ".png")
+            Using bmp As New Bitmap(8, 8)
+                bmp.Save(pic, Imaging.ImageFormat.Png)
+            End Using
+            ' The part as a layout file holds it: Monitor keeps its colours, MemberList its members.
+            lm.AddLayoutParts(New ControlSave With {.ControlType = EnumLayoutPartsType.IoPicture, .Size = New Size(32, 32),
+                .FontSize = New ControlSave.FontSave With {.Name = "Arial"}, .IoPicture = New IoPictureItem, .Monitor = New MonitorItem,
+                .MemberList = members.Select(Function(m) SysDefine.MakeMeasMemberSaveLoad(m)).ToList()})
+            Dim io As ClassFormControl = lm.GetAllLayoutParts()(0)
+
+            ' The part's setting dialog (first entry of its menu): image mode, one image per member,
+            ' picked for the first member only, then OK. A refusal is closed and the dialog cancelled.
+            Dim refused As Integer = 0
+            Dim picked As Boolean = False
+            Dim okClicked As Boolean = False
+            Using t As New Timer With {.Interval = 100}
+                AddHandler t.Tick, Sub()
+                                       Dim dlg As Form = Open("DialogIoPicture")
+                                       If MessageBoxUp() IsNot Nothing Then
+                                           refused += 1
+                                           MessageBoxUp().Close()
+                                       ElseIf dlg IsNot Nothing AndAlso okClicked Then
+                                           Find(Of Button)(dlg, "Cancel_Button").PerformClick()
+                                       ElseIf dlg IsNot Nothing AndAlso Not picked Then
+                                           picked = True
+                                           Find(Of RadioButton)(dlg, "RadioImage").Checked = True
+                                           Find(Of CheckBox)(dlg, "CheckEx").Checked = True
+                                           Dim cell As DataGridViewCell = Find(Of DataGridView)(dlg, "DataGridView1")(1, 0)
+                                           cell.Tag = pic
+                                           cell.Value = Path.GetFileName(pic)
+                                           ' OK runs on a timer of its own, so that this one keeps ticking
+                                           ' while a refusal waits in its message box.
+                                           Dim once As New Timer With {.Interval = 1}
+                                           AddHandler once.Tick, Sub()
+                                                                     once.Dispose()
+                                                                     okClicked = True
+                                                                     Find(Of Button)(dlg, "OK_Button").PerformClick()
+                                                                 End Sub
+                                           once.Start()
+                                       End If
+                                   End Sub
+                t.Start()
+                Dim menu As ContextMenu = DirectCast(GetType(ClassFormControl).GetField("Context", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(io), ContextMenu)
+                menu.MenuItems(0).PerformClick()
+            End Using
+            File.Delete(pic)
+
+            Assert.Equal(0, refused)
+            Dim p As IoPictureItem = io.ToControlSave().IoPicture
+            Assert.True(p.ImageExMode)
+            Assert.Equal({Path.GetFileName(pic), ""}, p.ImageExList.Select(Function(x) x.Image).ToArray())
         End Sub
     End Class
 End Namespace
