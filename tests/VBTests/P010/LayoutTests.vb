@@ -116,11 +116,8 @@ Namespace P010
 
         <Fact>
         Public Sub LineGraphPlotsItsMembersAndWritesItsCsvLogWithTheDatedBackup()
-            Dim sm As ClassSystemManager = NewSystem()
+            Dim sm As ClassSystemManager = NewGraphLayout(INTERVAL_TIME_INDEX.SEC01)
             Dim m As ClassMeasModule = sm.GetAllMeasModule()(0)
-            Dim lm As ClassLayoutManager = NewLayoutManager(sm)
-            lm.CurrentLayout.CurrentLayoutName = "L1"
-            lm.AddLayoutParts(LineGraphSave(m.MeasMember))
 
             Dim start As New Date(2024, 5, 6, 7, 8, 9)
             sm.StartMonitor(1000, New Dictionary(Of String, Object) From {
@@ -143,11 +140,8 @@ Namespace P010
         End Sub
         <Fact>
         Public Sub LineGraphLogsUnderALayoutNameWithBraces()
-            Dim sm As ClassSystemManager = NewSystem()
+            Dim sm As ClassSystemManager = NewGraphLayout(INTERVAL_TIME_INDEX.SEC01, "L{1}")
             Dim m As ClassMeasModule = sm.GetAllMeasModule()(0)
-            Dim lm As ClassLayoutManager = NewLayoutManager(sm)
-            lm.CurrentLayout.CurrentLayoutName = "L{1}"
-            lm.AddLayoutParts(LineGraphSave(m.MeasMember))
 
             sm.StartMonitor(1000, New Dictionary(Of String, Object) From {
                 {"csvTargetDir", CsvDir}, {"csvFileNameBody", "log"}, {"csvBackupDate", "yyyyMMdd"},
@@ -159,11 +153,11 @@ Namespace P010
             Assert.Equal(2, Directory.GetFiles(CsvDir, "log_L{1}_1*.csv").Length)
         End Sub
 
-        ' A line graph of both channels, plotting one point per interval.
-        Private Function NewGraphLayout(interval As INTERVAL_TIME_INDEX) As ClassSystemManager
+        ' A layout with a line graph of both channels, plotting one point per interval.
+        Private Function NewGraphLayout(interval As INTERVAL_TIME_INDEX, Optional layoutName As String = "L1") As ClassSystemManager
             Dim sm As ClassSystemManager = NewSystem()
             Dim lm As ClassLayoutManager = NewLayoutManager(sm)
-            lm.CurrentLayout.CurrentLayoutName = "L1"
+            lm.CurrentLayout.CurrentLayoutName = layoutName
             Dim cs As ControlSave = LineGraphSave(sm.GetAllMeasModule()(0).MeasMember)
             cs.LineGraph.UpdateInterval = interval
             lm.AddLayoutParts(cs)
