@@ -262,9 +262,9 @@ namespace MonitoringLibrary.XController
             //デフォルトの値で上書きする場合は、デフォルト値
             if (getDefault == true)
             {
-                // This assigns the default define itself rather than a copy, so later edits to
-                // CurrentCompatibleVersion also change DefaultCompatibleVersion.
-                CurrentCompatibleVersion = DefaultCompatibleVersion;
+                // A fresh copy of the factory define, so later edits to CurrentCompatibleVersion
+                // leave DefaultCompatibleVersion as it is.
+                CurrentCompatibleVersion = FunctionCompatibleVersionDefine.GetDefine(true);
 
                 return;
             }

@@ -121,6 +121,21 @@ namespace CSharpTests.P013
         }
 
         [Fact]
+        public void ResetToDefaultsAfterAppliedEditsRestoresTheFactoryVersions()
+        {
+            var controller = new MonitoringLibrary.XController.ModifyCompatibleVersionController(null);
+            string factory = controller.DefaultCompatibleVersion.FunctionMap[FunctionalityType.Logging].InstrumentCompatibleVersionMap["LR8450"].GetBrilavelVersionStr();
+            controller.UpdateDefine(null, true);
+            controller.UpdateModels("LR8450", "9.99");
+            controller.UpdateDefine(controller.CompatibleVersionModels);
+            Assert.Equal("9.99", controller.CurrentCompatibleVersion.FunctionMap[FunctionalityType.Logging].InstrumentCompatibleVersionMap["LR8450"].GetBrilavelVersionStr());
+
+            controller.UpdateDefine(null, true);
+            Assert.Equal(factory, controller.CurrentCompatibleVersion.FunctionMap[FunctionalityType.Logging].InstrumentCompatibleVersionMap["LR8450"].GetBrilavelVersionStr());
+            Assert.Equal(factory, controller.DefaultCompatibleVersion.FunctionMap[FunctionalityType.Logging].InstrumentCompatibleVersionMap["LR8450"].GetBrilavelVersionStr());
+        }
+
+        [Fact]
         public void AlarmSettingRefusesALowAboveTheHigh()
         {
             using (var alarm = new ControlAlarmSetting2(false))
