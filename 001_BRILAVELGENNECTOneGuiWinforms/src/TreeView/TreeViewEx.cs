@@ -105,6 +105,7 @@ namespace BRILAVEL.GENNECT.One.Gui.Winforms.TreeView
             EnableDoubleBuffering(this);
 
             BeginUpdate();
+            Nodes.Clear();
 
             foreach (var item in sourceItems)
             {
@@ -125,9 +126,6 @@ namespace BRILAVEL.GENNECT.One.Gui.Winforms.TreeView
                     CreateTreeNodeEx(parent, child, isChecked);
                 }
                 IsFirstView = false;
-                // Nodes is cleared for each source item, so after the loop only the last item's
-                // root is left in the tree.
-                Nodes.Clear();
                 Nodes.Add(parent);
                 parent.Expand();
             }

@@ -47,6 +47,21 @@ namespace CSharpTests.P001
         }
 
         [Fact]
+        public void LoadingTwoSourceItemsShowsBothRoots()
+        {
+            var file1 = new Item { Id = "f1", DisplayName = "File1", IsGroup = true, SubItems = new List<SourceItemBase> { new Item { Id = "1", DisplayName = "CH1" } } };
+            var file2 = new Item { Id = "f2", DisplayName = "File2", IsGroup = true, SubItems = new List<SourceItemBase> { new Item { Id = "2", DisplayName = "CH1" } } };
+            using (var tree = new TreeViewEx())
+            {
+                tree.CreateControl();
+                tree.LoadSourceItems(new List<SourceItemBase> { file1, file2 });
+                Assert.Equal(2, tree.Nodes.Count);
+                Assert.Equal("File1", tree.Nodes[0].Text);
+                Assert.Equal("File2", tree.Nodes[1].Text);
+            }
+        }
+
+        [Fact]
         public void ShowingAHiddenNodeWithItsChildrenShowsTheChildrenToo()
         {
             var child = new TreeNodeEx("CH1");
