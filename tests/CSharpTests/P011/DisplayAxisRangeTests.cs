@@ -90,6 +90,22 @@ namespace CSharpTests.P011
             }
         }
 
+        [Fact]
+        public void A_wave_axis_saved_in_nano_loads_and_saves_back_in_nano()
+        {
+            using (var panel = new WaveGraphItemSetPanel())
+            {
+                var saved = new WaveAxisSettingParam { IsAxisAuto = false, IsAutoValue = false, ValueUnit = -9, Min = -2e-9, Max = 5e-9 };
+                panel.ResetParameter(saved, 0);
+                Assert.Equal(5.0, double.Parse(Field<TextBox>(panel, "txtMax").Text, CultureInfo.InvariantCulture), 9);
+
+                var back = new WaveAxisSettingParam();
+                panel.UpdateParam(ref back);
+                Assert.Equal(-9, back.ValueUnit);
+                Assert.Equal(5e-9, back.Max, 15);
+            }
+        }
+
         private static T Field<T>(object owner, string name)
         {
             return (T)owner.GetType().GetField(name, BindingFlags.Instance | BindingFlags.NonPublic).GetValue(owner);

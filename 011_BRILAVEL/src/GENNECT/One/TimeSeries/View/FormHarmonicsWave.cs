@@ -95,6 +95,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.View
             { 3, Resources.TS_TXT_UNIT_KILO },
             { -3, Resources.TS_TXT_UNIT_MILLI },
             { -6, Resources.TS_TXT_UNIT_MICRO },
+            { -9, Resources.TS_TXT_UNIT_NANO },
         };
 
         public FormHarmonicsWave(FormMain parent)

@@ -166,7 +166,8 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.View
                     new UnitItem(Resources.TS_TXT_UNIT_MEGA, 6),
                     new UnitItem(Resources.TS_TXT_UNIT_KILO, 3),
                     new UnitItem(Resources.TS_TXT_UNIT_MILLI, -3),
-                    new UnitItem(Resources.TS_TXT_UNIT_MICRO, -6)
+                    new UnitItem(Resources.TS_TXT_UNIT_MICRO, -6),
+                    new UnitItem(Resources.TS_TXT_UNIT_NANO, -9)
                 });
             // Selecting the first entry guarantees a UnitItem is selected even before
             // ResetParameter runs.
