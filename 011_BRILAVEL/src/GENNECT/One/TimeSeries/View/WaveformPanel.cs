@@ -139,11 +139,12 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.View
                             if (relativeXAxis == AxisRelativeMode.SamplingRelative) {// ポイント表示
                                 var intrval = channel.Meta._Time._Interval._Interval;
                                 // Converts an axis position in seconds to a point number. For
-                                // example, 0.5 / 0.001 = 500. Negative positions are clamped to 0
+                                // example, 0.5 / 0.001 = 500. Positions below the box's minimum
+                                // (0, or minus the trigger point) are clamped to that minimum
                                 // instead of being passed to the NumericUpDown.
                                 var point = pos / intrval;
-                                if (point < 0.0) {
-                                    this.numSearchPoint.Value = 0;
+                                if (point < (double)this.numSearchPoint.Minimum) {
+                                    this.numSearchPoint.Value = this.numSearchPoint.Minimum;
                                 } else {
                                     this.numSearchPoint.Value = (decimal)point;
                                 }
