@@ -12,12 +12,37 @@ using Constant = BRILAVEL.GENNECT.One.TimeSeries.Common.Constant;
 namespace CSharpTests.P011
 {
     /// <summary>
-    /// The event search pane (the list pane's Search tab) on a relative time axis in points: its
-    /// point box takes the flag's place, also before a trigger point.
+    /// The event search pane (the list pane's Search tab) on a relative time axis in points: it
+    /// follows the channel chosen in the channel pane, and its point box takes the flag's place,
+    /// also before a trigger point.
     /// </summary>
     [Collection("P011 viewer model")]
     public class EventSearchTests
     {
+        [Fact]
+        public void The_search_pane_follows_the_channel_chosen_in_the_channel_pane()
+        {
+            string root = RecordedFolder.NewRoot();
+            try
+            {
+                ChannelMetaData u1, i1;
+                using (Form form = OpenSearchPane(root, out u1, out i1))
+                {
+                    WaveformPanel panel = (WaveformPanel)form.Controls[0];
+                    panel.SelectChannel(i1._Id);
+
+                    var selected = (ComboBoxChannelItem)Field<ComboBox>(panel, "cmbChannelDesignation").SelectedItem;
+                    Assert.Equal(i1._Id, selected.Id);
+                    // the point box is rebuilt for I1, which has no trigger point
+                    Assert.Equal(0m, Field<NumericUpDown>(panel, "numSearchPoint").Minimum);
+                }
+            }
+            finally
+            {
+                Directory.Delete(root, true);
+            }
+        }
+
         [Fact]
         public void A_flag_before_the_trigger_point_shows_its_negative_point_number()
         {

@@ -111,6 +111,15 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.View
             this.Enabled = this.cmbChannelDesignation.Items.Count != 0;
 
             this.cmbChannelDesignation.SelectedIndexChanged += new EventHandler( this.CmbChannelDesignation_SelectedIndexChanged );
+
+            // The requested channel is chosen with the handler attached, so a change of channel
+            // rebuilds the inputs. An id not shown in this wave leaves the selection unchanged.
+            for (int i = 0; i < this.cmbChannelDesignation.Items.Count; i++) {
+                if ((this.cmbChannelDesignation.Items[ i ] as ComboBoxChannelItem).Id == id) {
+                    this.cmbChannelDesignation.SelectedIndex = i;
+                    break;
+                }
+            }
         }
 
         /// <summary>
