@@ -31,6 +31,11 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.View {
         /// <summary>マウスクリック位置</summary>
         private Point mClickPos;
         /// <summary>
+        /// Where the left button went down; the drag moves mClickPos along, so MouseUp compares
+        /// with this to tell a click from a drag.
+        /// </summary>
+        private Point mDownPos;
+        /// <summary>
         /// The bar pressed last in multi-select mode, read again on MouseUp; it is -1 when the
         /// press missed every bar.
         /// </summary>
@@ -446,6 +451,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.View {
             if (e.Button == System.Windows.Forms.MouseButtons.Left) {
                 this.pnlBar.Capture = true;
                 this.mClickPos = e.Location;
+                this.mDownPos = e.Location;
                 if (this.chkMultiSelect.Checked) {
                     this.mMouseSelectIndex = this.GetIndex(e.Location);
                     if (this.mMouseSelectIndex < 0) {
@@ -480,7 +486,7 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.View {
                 // A bar is deselected only on a click without movement, so a drag that started on
                 // a selected bar keeps it selected. A press outside the bars stores -1, which is
                 // never a key, so nothing is removed.
-                if (this.chkMultiSelect.Checked && this.mClickPos == e.Location
+                if (this.chkMultiSelect.Checked && this.mDownPos == e.Location
                     && barSelect.TryGetValue(this.mMouseSelectIndex, out bool selected) && !selected) {
                     this.barSelect.Remove(this.mMouseSelectIndex);
                     using (System.Drawing.Graphics g = this.pnlBar.CreateGraphics()) {
