@@ -1,8 +1,12 @@
 using System;
 using System.Collections.Generic;
+using System.Drawing;
 using System.IO;
+using System.Reflection;
 using System.Text;
+using System.Windows.Forms;
 using BRILAVEL.GENNECT.One.TimeSeries.Model;
+using BRILAVEL.GENNECT.One.TimeSeries.View;
 using Xunit;
 
 namespace CSharpTests.P011
@@ -55,6 +59,29 @@ namespace CSharpTests.P011
             finally
             {
                 Directory.Delete(root, true);
+            }
+        }
+
+        [Fact]
+        public void Axis_settings_open_on_a_waveform_range_past_ten_thousand_points()
+        {
+            // as FormHarmonicsWave's H-axis button opens the dialog on a 20000-point waveform
+            var other = new WaveAxisSettingOther { StartPos = 12000, EndPos = 15000, GraphSize = new Size(800, 600) };
+            var args = new Dictionary<string, object>
+            {
+                ["pointsMax"] = 20000,
+                ["formMin"] = new Size(400, 300),
+                ["formMax"] = new Size(1600, 1000),
+                ["leftExpRange"] = 0,
+                ["rightExpRange"] = 0,
+            };
+            using (var dlg = new FormWaveAxisSetting(new[] { new WaveAxisSettingParam(), new WaveAxisSettingParam() }, other, args))
+            {
+                dlg.Show();
+                var start = (NumericUpDown)typeof(FormWaveAxisSetting).GetField("numStartPos", BindingFlags.Instance | BindingFlags.NonPublic).GetValue(dlg);
+                var end = (NumericUpDown)typeof(FormWaveAxisSetting).GetField("numEndPos", BindingFlags.Instance | BindingFlags.NonPublic).GetValue(dlg);
+                Assert.Equal(12000m, start.Value);
+                Assert.Equal(15000m, end.Value);
             }
         }
     }

@@ -96,13 +96,13 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.View
             // right axis.
             this.wavRight.ResetParameter(this.waveAxisSettingParam[1], this.rightExpRange);
 
-            // This assigns Values while the position and size limits are still the designer's.
-            // Positions must be 1 to 10000, sizes 0 to 10000, and frame width 0 to 10. The limits
-            // from args are applied only after this call.
-            this.ResetParameter(this.waveAxisSettingOther);
-
             this.numStartPos.Maximum = pointsMax;
             this.numEndPos.Maximum = pointsMax;
+
+            // This assigns Values while the size limits are still the designer's: positions must
+            // be 1 to pointsMax, sizes 0 to 10000, and frame width 0 to 10. The size limits from
+            // args are applied only after this call.
+            this.ResetParameter(this.waveAxisSettingOther);
 
             // The chart size is limited to the range between formMin and formMax supplied by the
             // caller.
