@@ -217,6 +217,42 @@ namespace CSharpTests.P008
         }
     
         [Fact]
+        public void A_power_logger_csv_with_a_suspension_row_between_its_data_rows_counts_only_the_data_rows()
+        {
+            string root = Path.Combine(Path.GetTempPath(), "p008-" + Guid.NewGuid());
+            string inDir = Path.Combine(root, "in");
+            Directory.CreateDirectory(inDir);
+            try
+            {
+                string file = Path.Combine(inDir, "MEAS0001.CSV");
+                WritePowerLoggerCsv(file, 5);
+                // the third data row (10:02) holds only its timestamp: the measurement was suspended
+                var lines = File.ReadAllLines(file).ToList();
+                lines[6] = lines[6].Split(',')[0];
+                File.WriteAllLines(file, lines);
+
+                var manager = new FilterManager(root, false, string.Empty, false);
+                manager.MessageChanged += (s, e) => { };
+                manager.ProgressChanged += (s, e) => { };
+                manager.Cancelled += (s, e) => { };
+                manager.Completed += (s, e) => { };
+                manager.Started += (s, e) => { };
+                manager.StartInit(new List<string> { inDir }, false, false);
+                var group = manager.FileGroupRepository.Single();
+                group.SelectChannelList.AddRange(group.FileGroupChannelList);
+                manager.StartAggregate(manager.StartImport(false, false));
+
+                var u1 = ChannelStructure.LoadChannelStructure(manager.TimeSeriesDataRootDir, CommandMode.Import).ChannelMetaData.Single(c => c._Name == "U1");
+                Assert.Equal(4, u1._Data._Count);
+                Assert.Equal(new[] { 100.0, 101, 103, 104 }, Enumerable.Range(0, 4).Select(i => Math.Round(u1.GetValue(i), 3)));
+            }
+            finally
+            {
+                Directory.Delete(root, true);
+            }
+        }
+
+        [Fact]
         public void An_LR8450_wave_file_is_imported_into_a_folder_that_the_model_reads_back()
         {
             string root = Path.Combine(Path.GetTempPath(), "p008w-" + Guid.NewGuid());

@@ -147,9 +147,9 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Import.Filter.PowerLogger
         }
         /// <summary>
         /// Scans the file three times. The first forward pass finds the first full data row and
-        /// counts date-only rows. The second counts POWER ON/OFF lines. The reverse pass finds the
-        /// last full data row. The data count is then total lines minus header lines, minus
-        /// trailing lines after the last row, minus power events.
+        /// counts the date-only rows before the last full data row. The second counts POWER ON/OFF
+        /// lines. The reverse pass finds the last full data row. The data count is then total lines
+        /// minus header lines, minus trailing lines after the last row, minus power events.
         /// </summary>
         private void GetStartStopTimeAndDataCount(string file,out DateTime start, out DateTime stop,out long dataCount,out int nodataRows)
         {
@@ -223,6 +223,25 @@ namespace BRILAVEL.GENNECT.One.TimeSeries.Import.Filter.PowerLogger
                         // Counts header lines before the Date line only. detatopLineStart
                         // therefore equals the number of lines up to and including the Date line.
                         lineCounter++;
+                    }
+                }
+
+                // Date-only rows after the first full row are counted once a full row follows
+                // them; those after the last full row are trailing lines that the reverse pass counts.
+                long noDataPending = 0;
+                while ((strline = reader.ReadLine()) != null)
+                {
+                    string[] strword = strline.Split(new char[] { ',' }, StringSplitOptions.RemoveEmptyEntries);
+                    DateTime time;
+                    if (strword.Count() >= 3 && DateTime.TryParse(strword[0], CultureInfo.InvariantCulture, DateTimeStyles.None, out time))
+                    {
+                        noDataCount += noDataPending;
+                        noDataPending = 0;
+                    }
+                    else if (strword.Count() == 1 && DateTime.TryParse(strword[0], CultureInfo.InvariantCulture, DateTimeStyles.None, out time))
+                    {
+                        MeasurementSuspension = true;
+                        noDataPending++;
                     }
                 }
             }
