@@ -119,7 +119,8 @@ namespace LoopbackInstrument
                             return mHeader ? a + " " + value : value;
                         }));
                     }
-                    return Records(c => !IsHarmonic(c) && !IsNoise(c) && !IsDemand(c), same);
+                    // The analyzers' harmonic frequency comes with the harmonic reply only.
+                    return Records(c => !IsHarmonic(c) && !IsNoise(c) && !IsDemand(c) && !(mIsAnalyzer && c == "HFREQ"), same);
                 case ":MEASURE:POWER?":
                     return Records(c => !IsHarmonic(c) && !IsDemand(c) && !IsStatistic(c), same);
                 case ":MEASURE:HARMONIC?":

@@ -85,6 +85,7 @@ namespace CSharpTests.P015
         {
             AssertLogsComputedValues("PW3390-01", "V1.00", ":MEASURE?", ',', "U1", "I1", "P1");
             AssertLogsComputedValues("PW6001-14", "V1.00", ":MEASURE?", ',', "U1", "I2", "P3");
+            AssertLogsComputedValues("PW6001-14", "V1.00", ":MEASURE", ',', "U1", "HFREQ");
             AssertUnknownReplyFails("PW6001-14", "V1.00", "U1");
         }
 

@@ -565,11 +565,12 @@ namespace BRILAVEL.GENNECT.Communication
                         else if (measure.StartsWith("CHC")) { SetReceiveMeasItem_Bit(ref measItemPowerMTSetting[4], 2); }
                         else if (measure.StartsWith("CHD")) { SetReceiveMeasItem_Bit(ref measItemPowerMTSetting[4], 3); }
                     }
-                    else
+                    else if (measure != "HFREQ")
                     {
                         int harmonicCh = 0;
 
-                        // Any name that reaches this branch is treated as a harmonic item.
+                        // Any name that reaches this branch is treated as a harmonic item. HFREQ,
+                        // the harmonic frequency that comes with the harmonic reply, sets no bit.
                         m = LDP.Match(measure);
 
                         measure = m.Groups[3].ToString();
