@@ -26,8 +26,8 @@ namespace CSharpTests.P011
             using (var form = new FormChannelPosAdjustment { Model = model, AxisZoomControls = new List<AxisZoomControl> { zoom } })
             {
                 form.Show();
-                Field<CheckBox>(form, "chkMultiSelect").Checked = true;
-                var selected = Field<Dictionary<int, bool>>(form, "barSelect");
+                DisplayAxisRangeTests.Field<CheckBox>(form, "chkMultiSelect").Checked = true;
+                var selected = DisplayAxisRangeTests.Field<Dictionary<int, bool>>(form, "barSelect");
 
                 // a click selects the first bar
                 Mouse(form, "PnlBar_MouseDown", 10, 50);
@@ -52,11 +52,6 @@ namespace CSharpTests.P011
         {
             form.GetType().GetMethod(handler, BindingFlags.Instance | BindingFlags.NonPublic)
                 .Invoke(form, new object[] { form, new MouseEventArgs(MouseButtons.Left, 1, x, y, 0) });
-        }
-
-        private static T Field<T>(object owner, string name)
-        {
-            return (T)owner.GetType().GetField(name, BindingFlags.Instance | BindingFlags.NonPublic).GetValue(owner);
         }
     }
 }

@@ -1,7 +1,6 @@
 using System;
 using System.Collections.Generic;
 using System.IO;
-using System.Reflection;
 using System.Windows.Forms;
 using BRILAVEL.GENNECT.One.TimeSeries.Model;
 using BRILAVEL.GENNECT.One.TimeSeries.View;
@@ -31,10 +30,10 @@ namespace CSharpTests.P011
                     WaveformPanel panel = (WaveformPanel)form.Controls[0];
                     panel.SelectChannel(i1._Id);
 
-                    var selected = (ComboBoxChannelItem)Field<ComboBox>(panel, "cmbChannelDesignation").SelectedItem;
+                    var selected = (ComboBoxChannelItem)DisplayAxisRangeTests.Field<ComboBox>(panel, "cmbChannelDesignation").SelectedItem;
                     Assert.Equal(i1._Id, selected.Id);
                     // the point box is rebuilt for I1, which has no trigger point
-                    Assert.Equal(0m, Field<NumericUpDown>(panel, "numSearchPoint").Minimum);
+                    Assert.Equal(0m, DisplayAxisRangeTests.Field<NumericUpDown>(panel, "numSearchPoint").Minimum);
                 }
             }
             finally
@@ -56,7 +55,7 @@ namespace CSharpTests.P011
                     // ten points (of 2 s) before the trigger point
                     panel.SelectCursorPos(Constant.CursorMode.Flag, -20.0);
 
-                    Assert.Equal(-10m, Field<NumericUpDown>(panel, "numSearchPoint").Value);
+                    Assert.Equal(-10m, DisplayAxisRangeTests.Field<NumericUpDown>(panel, "numSearchPoint").Value);
                 }
             }
             finally
@@ -95,13 +94,8 @@ namespace CSharpTests.P011
             var form = new Form();
             form.Controls.Add(panel);
             form.Show();
-            Assert.Equal(-30m, Field<NumericUpDown>(panel, "numSearchPoint").Minimum);
+            Assert.Equal(-30m, DisplayAxisRangeTests.Field<NumericUpDown>(panel, "numSearchPoint").Minimum);
             return form;
-        }
-
-        private static T Field<T>(object owner, string name)
-        {
-            return (T)owner.GetType().GetField(name, BindingFlags.Instance | BindingFlags.NonPublic).GetValue(owner);
         }
     }
 }

@@ -2,7 +2,6 @@ using System;
 using System.Collections.Generic;
 using System.Drawing;
 using System.IO;
-using System.Reflection;
 using System.Text;
 using System.Windows.Forms;
 using BRILAVEL.GENNECT.One.TimeSeries.Model;
@@ -78,8 +77,8 @@ namespace CSharpTests.P011
             using (var dlg = new FormWaveAxisSetting(new[] { new WaveAxisSettingParam(), new WaveAxisSettingParam() }, other, args))
             {
                 dlg.Show();
-                var start = (NumericUpDown)typeof(FormWaveAxisSetting).GetField("numStartPos", BindingFlags.Instance | BindingFlags.NonPublic).GetValue(dlg);
-                var end = (NumericUpDown)typeof(FormWaveAxisSetting).GetField("numEndPos", BindingFlags.Instance | BindingFlags.NonPublic).GetValue(dlg);
+                var start = DisplayAxisRangeTests.Field<NumericUpDown>(dlg, "numStartPos");
+                var end = DisplayAxisRangeTests.Field<NumericUpDown>(dlg, "numEndPos");
                 Assert.Equal(12000m, start.Value);
                 Assert.Equal(15000m, end.Value);
             }
